@@ -1,0 +1,6 @@
+''' <summary>
+''' Holds one file name, which starts as Nothing.
+''' </summary>
+Public Class DLdata
+    Public DLFileName As String
+End Class

@@ -1,0 +1,62 @@
+Partial Class dbachart
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents menchart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menref As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menpanel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menced As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menprint As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents chkshadow As System.Windows.Forms.CheckBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Public WithEvents menfile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menlocked As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents gpbYAxis As System.Windows.Forms.GroupBox
+    Friend WithEvents btnYaxisTitle1 As System.Windows.Forms.Button
+    Friend WithEvents btnYAxisText1 As System.Windows.Forms.Button
+    Friend WithEvents lstAxes As System.Windows.Forms.ListBox
+    Friend WithEvents txtaxistit As System.Windows.Forms.TextBox
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents gbyScaleDate As System.Windows.Forms.GroupBox
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents hsbtitlepos As System.Windows.Forms.HScrollBar
+    Friend WithEvents gbyLabel As System.Windows.Forms.GroupBox
+    Friend WithEvents gbyData As System.Windows.Forms.GroupBox
+    Friend WithEvents gbysource As System.Windows.Forms.GroupBox
+    Friend WithEvents optsource2 As System.Windows.Forms.RadioButton
+    Friend WithEvents optsource1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtsource As System.Windows.Forms.TextBox
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lstback As System.Windows.Forms.ListBox
+    Friend WithEvents gbyHeader As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkwallvis As System.Windows.Forms.CheckBox
+    Friend WithEvents comcback As System.Windows.Forms.Button
+    Friend WithEvents btnwallbord As System.Windows.Forms.Button
+    Friend WithEvents txtdatatime As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents btnapplyall As System.Windows.Forms.Button
+    Friend WithEvents chkgridmaj As System.Windows.Forms.CheckBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents hsbLabelVpos As System.Windows.Forms.HScrollBar
+    Friend WithEvents Label49 As System.Windows.Forms.Label
+    Friend WithEvents hsbLabelHpos As System.Windows.Forms.HScrollBar
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents btnLabelFreq As System.Windows.Forms.Button
+    Friend WithEvents ts As System.Windows.Forms.ToolStrip
+    Friend WithEvents ConTS As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents Customize As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menToolbar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lstlabel As System.Windows.Forms.ListBox
+    Friend WithEvents btnaddH As System.Windows.Forms.Button
+    Friend WithEvents btnaddF As System.Windows.Forms.Button
+    Friend WithEvents btmlabelrem As System.Windows.Forms.Button
+    Friend WithEvents chkLabelBord As System.Windows.Forms.CheckBox
+    Friend WithEvents tt As System.Windows.Forms.ToolTip
+
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents cmbLightScheme As System.Windows.Forms.ComboBox
+End Class

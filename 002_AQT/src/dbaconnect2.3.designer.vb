@@ -1,0 +1,67 @@
+Partial Class dbaconnect2
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lbldeldb As AQT.userlabel
+    Friend WithEvents lblodbcmgr As AQT.userlabel
+    Friend WithEvents lblconfig As AQT.userlabel
+    Friend WithEvents lblnew As AQT.userlabel
+    Friend WithEvents pnlacc As System.Windows.Forms.Panel
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents lstacc As System.Windows.Forms.ListBox
+    Friend WithEvents txtacc As System.Windows.Forms.TextBox
+    Friend WithEvents comselacc As System.Windows.Forms.Button
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents txtconnacc As System.Windows.Forms.TextBox
+    Friend WithEvents lblpurgeacc As AQT.userlabel
+    Friend WithEvents chkconn As System.Windows.Forms.CheckBox
+    Friend WithEvents lbladv As AQT.userlabel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+    Friend WithEvents lbltype As System.Windows.Forms.Label
+    Friend WithEvents lblrecdel As AQT.userlabel
+    Friend WithEvents ts As System.Windows.Forms.ToolStrip
+    Friend WithEvents tshelp As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents mennew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsoptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents txtrecent As System.Windows.Forms.TextBox
+    Friend WithEvents btnset As System.Windows.Forms.Button
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents menhelp1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menhelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menreg As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mensite As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menforum As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menemail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menupd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menabout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mendemo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mendemos As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents lbldelacc As AQT.userlabel
+    Friend WithEvents lblpanelmsg As System.Windows.Forms.Label
+    Friend WithEvents cmrec As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mensortrec As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mendesc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents pbrec As System.Windows.Forms.PictureBox
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents txtfilterRD As System.Windows.Forms.TextBox
+    Friend WithEvents txtfilterR As System.Windows.Forms.TextBox
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents pbfiltR As System.Windows.Forms.PictureBox
+    Friend WithEvents mendescr As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lbldb2 As AQT.userlabel
+    Friend WithEvents pnldb2 As System.Windows.Forms.Panel
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents txtdb2db As System.Windows.Forms.TextBox
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents txtdb2port As System.Windows.Forms.TextBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents txtdb2host As System.Windows.Forms.TextBox
+
+End Class

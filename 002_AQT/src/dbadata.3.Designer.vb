@@ -1,0 +1,57 @@
+Partial Class dbadata
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents sc As SplitContainer
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents ts As ToolStrip
+    Friend WithEvents conselmult As ContextMenuStrip
+    Friend WithEvents conrowopt As ContextMenuStrip
+    Friend WithEvents cone As ContextMenuStrip
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Panel3 As Panel
+    Friend WithEvents ConColOpt As ContextMenuStrip
+    Friend WithEvents Concolsel As ToolStripMenuItem
+    Friend WithEvents ConColcopy As ToolStripMenuItem
+    Friend WithEvents ConColsum As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
+    Friend WithEvents ConColf As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents ConColH As ToolStripMenuItem
+    Friend WithEvents ConColHUndoLast As ToolStripMenuItem
+    Friend WithEvents ConColHUndoAll As ToolStripMenuItem
+    Friend WithEvents ConTS As ContextMenuStrip
+    Friend WithEvents Customize As ToolStripMenuItem
+    Friend WithEvents ConRel As ContextMenuStrip
+    Public WithEvents menrelshow As ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem3 As ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem4 As ToolStripMenuItem
+    Public WithEvents menrelnew As ToolStripMenuItem
+    Public WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Public WithEvents conXgRelAll As ToolStripMenuItem
+    Public WithEvents conXgRelRow As ToolStripMenuItem
+    Public WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Public WithEvents conXgRelCell As ToolStripMenuItem
+    Public WithEvents ToolStripSeparator5 As ToolStripSeparator
+    Public WithEvents ToolStripMenuItem10 As ToolStripMenuItem
+    Friend WithEvents menrelprint As ToolStripMenuItem
+    Public WithEvents conXgRelCol As ToolStripMenuItem
+    Friend WithEvents conselMultRel As ContextMenuStrip
+    Public WithEvents ToolStripMenuItem6 As ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem7 As ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem8 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents menrelref As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem9 As ToolStripMenuItem
+    Friend WithEvents mencontot As ToolStripMenuItem
+    Friend WithEvents stattran As ToolStripStatusLabel
+    Friend WithEvents conrow As ContextMenuStrip
+    Friend WithEvents menselrow2 As ToolStripMenuItem
+    Friend WithEvents menhiderow As ToolStripMenuItem
+    Friend WithEvents menunhiderow As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+End Class

@@ -1,0 +1,59 @@
+Partial Friend Class dbagui
+    Inherits System.Windows.Forms.Form
+#Region "Windows Form Designer generated code "
+    Public WithEvents _optbcol_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optbcol_2 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus3 As System.Windows.Forms.GroupBox
+    Public WithEvents chkbon As System.Windows.Forms.CheckBox
+    Public WithEvents chkbkey As System.Windows.Forms.CheckBox
+    Public WithEvents chkbwhere As System.Windows.Forms.CheckBox
+    Public WithEvents chkbtab As System.Windows.Forms.CheckBox
+    Public WithEvents FramePlus2 As System.Windows.Forms.GroupBox
+    Public WithEvents fpopt0 As System.Windows.Forms.GroupBox
+    Public WithEvents _optkeycase_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optkeycase_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optkeycase_2 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus7 As System.Windows.Forms.GroupBox
+    Public WithEvents _opttabcase_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _opttabcase_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _opttabcase_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _opttabcase_1 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus6 As System.Windows.Forms.GroupBox
+    Public WithEvents _optcolcase_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optcolcase_3 As System.Windows.Forms.RadioButton
+    Public WithEvents _optcolcase_2 As System.Windows.Forms.RadioButton
+    Public WithEvents _optcolcase_1 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus5 As System.Windows.Forms.GroupBox
+    Public WithEvents fpopt3 As System.Windows.Forms.GroupBox
+    Public WithEvents _optgroupname_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optgroupname_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optgroupname_2 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus9 As System.Windows.Forms.GroupBox
+    Public WithEvents _optordname_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optordname_1 As System.Windows.Forms.RadioButton
+    Public WithEvents _optordname_2 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus8 As System.Windows.Forms.GroupBox
+    Public WithEvents fpopt5 As System.Windows.Forms.GroupBox
+    Public WithEvents chkselast As System.Windows.Forms.CheckBox
+    Public WithEvents chkqual As System.Windows.Forms.CheckBox
+    Public WithEvents chkqualcase As System.Windows.Forms.CheckBox
+    Public WithEvents chksavepos As System.Windows.Forms.CheckBox
+    Public WithEvents chknewcols As System.Windows.Forms.CheckBox
+    Public WithEvents chksortcol As System.Windows.Forms.CheckBox
+    Public WithEvents txtsqlheight As System.Windows.Forms.TextBox
+    Public WithEvents txtsqlwidth As System.Windows.Forms.TextBox
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents fpopt1 As System.Windows.Forms.GroupBox
+    Public WithEvents tvopt As System.Windows.Forms.TreeView
+    Public WithEvents comsave As System.Windows.Forms.Button
+    Public WithEvents comdef As System.Windows.Forms.Button
+    Public WithEvents _optinnerjoin_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optinnerjoin_1 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus4 As System.Windows.Forms.GroupBox
+    Public WithEvents _optouterjoin_0 As System.Windows.Forms.RadioButton
+    Public WithEvents _optouterjoin_1 As System.Windows.Forms.RadioButton
+    Public WithEvents FramePlus1 As System.Windows.Forms.GroupBox
+#End Region
+End Class

@@ -1,0 +1,50 @@
+Partial Class dbagui
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents fpopt2 As System.Windows.Forms.GroupBox
+    Public WithEvents _sstab_TabPage4 As System.Windows.Forms.TabPage
+    Public WithEvents sstab As System.Windows.Forms.TabControl
+    Public WithEvents menopen As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menreopen As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mensave As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mensaveas As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents x2 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents mensql As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mensqlp As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mensend As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mencopyc As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents x6 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents mennew As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents x7 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menclose As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menfile As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mentbcust As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menv As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menrun As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mensynt As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menexport As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menquery As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mentabadd As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mentabrel As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mentabtype As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mencache As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mentabt As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menopt As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menresults As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents xx As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menhelp As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents xy As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menassist As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menhelpt As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menjoindet As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menjoindel As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menjdelim As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menremem As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents y As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents _menjt_0 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents _menjt_1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents _menjt_2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents _menjt_3 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mennewtab As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents MainMenu1 As System.Windows.Forms.MenuStrip
+End Class

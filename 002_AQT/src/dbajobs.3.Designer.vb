@@ -1,0 +1,4 @@
+Partial Class dbajobs
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class dbasql
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmlstcol As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents meninsert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmtabs As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents conkey As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents menedkeywords As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menreloadkey As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pnlsql As System.Windows.Forms.Panel
+    Friend WithEvents pnllst As System.Windows.Forms.Panel
+    Friend WithEvents menconn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pansql As System.Windows.Forms.Panel
+    Friend WithEvents pancol As System.Windows.Forms.Panel
+    Friend WithEvents panops As System.Windows.Forms.Panel
+    Friend WithEvents panvals As System.Windows.Forms.Panel
+    Friend WithEvents ConGrid As System.Windows.Forms.ContextMenuStrip
+    Public WithEvents menshowrow As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mennewrow As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents conXglAll As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents conXgCol As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents conXgRow As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents conXgCell As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As ToolStripSeparator
+    Friend WithEvents PrintToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CopyCellValueToSQLToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents CopyColumnNameToSQLToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents mencopygrid As ToolStripMenuItem
+    Friend WithEvents menchart As ToolStripMenuItem
+    Friend WithEvents mensumm As ToolStripMenuItem
+    Friend WithEvents menrunall As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As ToolStripSeparator
+    Friend WithEvents menint As ToolStripMenuItem
+    Friend WithEvents menintkey As ToolStripMenuItem
+    Friend WithEvents meninttab As ToolStripMenuItem
+    Friend WithEvents menintcol As ToolStripMenuItem
+    Friend WithEvents menintopt As ToolStripMenuItem
+    Friend WithEvents menintvals As ToolStripMenuItem
+    Friend WithEvents tcgrid As TabControl
+    Public WithEvents statcol1 As ToolStripStatusLabel
+    Public WithEvents statcol3 As ToolStripStatusLabel
+    Public WithEvents statcol As StatusStrip
+    Friend WithEvents statcol4 As ToolStripStatusLabel
+    Friend WithEvents mensqlplus As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As ToolStripSeparator
+    Friend WithEvents menwrap60 As ToolStripMenuItem
+    Friend WithEvents conselMultRel As ContextMenuStrip
+    Public WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+End Class

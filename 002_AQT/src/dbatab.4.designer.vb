@@ -1,0 +1,55 @@
+Partial Class dbatab
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents xcdata As Xceed.Chart.ChartControl
+    Public WithEvents txtfilters As System.Windows.Forms.TextBox
+    Private WithEvents xgtab_drt As Xceed.Grid.DataRow
+    Private WithEvents xgtab_colmgr As Xceed.Grid.ColumnManagerRow
+    Private WithEvents xgdata_drt As Xceed.Grid.DataRow
+    Private WithEvents xgdata_colmgr As Xceed.Grid.ColumnManagerRow
+    Private WithEvents xgdata As Xceed.Grid.GridControl
+    Private WithEvents xgtab As Xceed.Grid.GridControl
+    Friend WithEvents men72 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mentools As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mencomp As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mencompare As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mencomps As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menddl As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mengensource As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menmon As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents s5 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menopenres As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mendbms As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menrunproc As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menexport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menbatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menexphist As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menload As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menloadM As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mendatacomp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mencompM As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menexportall As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents s3 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menrel As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menpk As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tt As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menunicode As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menb64 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menviewxml As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menenv As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mendelim As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents menconfig As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menconfiga As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents menepass As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menqueries As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mencache As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menxl As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents menfontinc As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents menfontd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+End Class

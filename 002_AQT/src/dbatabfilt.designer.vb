@@ -1,0 +1,215 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Partial Class dbatabfilt
+#Region "Windows Form Designer generated code "
+	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+		MyBase.New()
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Required by the Windows Form Designer
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents optmode0 As System.Windows.Forms.RadioButton
+	Public WithEvents optmode1 As System.Windows.Forms.RadioButton
+	Public WithEvents frame1 As System.Windows.Forms.GroupBox
+	Public WithEvents chknot As System.Windows.Forms.CheckBox
+	Public WithEvents comcan As System.Windows.Forms.Button
+	Public WithEvents comok As System.Windows.Forms.Button
+	Public WithEvents txtfilt As System.Windows.Forms.TextBox
+	Public WithEvents Label2 As System.Windows.Forms.Label
+	Public WithEvents Label1 As System.Windows.Forms.Label
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
+		Me.frame1 = New System.Windows.Forms.GroupBox
+		Me.optmode3 = New System.Windows.Forms.RadioButton
+		Me.optmode2 = New System.Windows.Forms.RadioButton
+		Me.optmode0 = New System.Windows.Forms.RadioButton
+		Me.optmode1 = New System.Windows.Forms.RadioButton
+		Me.chknot = New System.Windows.Forms.CheckBox
+		Me.comcan = New System.Windows.Forms.Button
+		Me.comok = New System.Windows.Forms.Button
+		Me.txtfilt = New System.Windows.Forms.TextBox
+		Me.Label2 = New System.Windows.Forms.Label
+		Me.Label1 = New System.Windows.Forms.Label
+		Me.chkallcells = New System.Windows.Forms.CheckBox
+		Me.frame1.SuspendLayout()
+		Me.SuspendLayout()
+		Me.frame1.BackColor = System.Drawing.SystemColors.Control
+		Me.frame1.Controls.Add(Me.optmode3)
+		Me.frame1.Controls.Add(Me.optmode2)
+		Me.frame1.Controls.Add(Me.optmode0)
+		Me.frame1.Controls.Add(Me.optmode1)
+		Me.frame1.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.frame1.ForeColor = System.Drawing.Color.Blue
+		Me.frame1.Location = New System.Drawing.Point(9, 129)
+		Me.frame1.Name = "frame1"
+		Me.frame1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.frame1.Size = New System.Drawing.Size(300, 121)
+		Me.frame1.TabIndex = 6
+		Me.frame1.TabStop = False
+		Me.frame1.Text = "Text is"
+		Me.optmode3.AutoSize = True
+		Me.optmode3.BackColor = System.Drawing.SystemColors.Control
+		Me.optmode3.Cursor = System.Windows.Forms.Cursors.Default
+		Me.optmode3.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.optmode3.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.optmode3.Location = New System.Drawing.Point(9, 95)
+		Me.optmode3.Name = "optmode3"
+		Me.optmode3.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.optmode3.Size = New System.Drawing.Size(186, 19)
+		Me.optmode3.TabIndex = 10
+		Me.optmode3.TabStop = True
+		Me.optmode3.Text = "Use Regular Expression (regex)"
+		Me.optmode3.UseVisualStyleBackColor = True
+		Me.optmode2.AutoSize = True
+		Me.optmode2.BackColor = System.Drawing.SystemColors.Control
+		Me.optmode2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.optmode2.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.optmode2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.optmode2.Location = New System.Drawing.Point(9, 67)
+		Me.optmode2.Name = "optmode2"
+		Me.optmode2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.optmode2.Size = New System.Drawing.Size(89, 19)
+		Me.optmode2.TabIndex = 9
+		Me.optmode2.TabStop = True
+		Me.optmode2.Text = "End of Entry"
+		Me.optmode2.UseVisualStyleBackColor = True
+		Me.optmode0.AutoSize = True
+		Me.optmode0.BackColor = System.Drawing.SystemColors.Control
+		Me.optmode0.Cursor = System.Windows.Forms.Cursors.Default
+		Me.optmode0.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.optmode0.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.optmode0.Location = New System.Drawing.Point(9, 18)
+		Me.optmode0.Name = "optmode0"
+		Me.optmode0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.optmode0.Size = New System.Drawing.Size(121, 19)
+		Me.optmode0.TabIndex = 8
+		Me.optmode0.TabStop = True
+		Me.optmode0.Text = "Anywhere in Entry"
+		Me.optmode0.UseVisualStyleBackColor = True
+		Me.optmode1.AutoSize = True
+		Me.optmode1.BackColor = System.Drawing.SystemColors.Control
+		Me.optmode1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.optmode1.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.optmode1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.optmode1.Location = New System.Drawing.Point(9, 42)
+		Me.optmode1.Name = "optmode1"
+		Me.optmode1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.optmode1.Size = New System.Drawing.Size(93, 19)
+		Me.optmode1.TabIndex = 7
+		Me.optmode1.TabStop = True
+		Me.optmode1.Text = "Start of Entry"
+		Me.optmode1.UseVisualStyleBackColor = True
+		Me.chknot.BackColor = System.Drawing.SystemColors.Control
+		Me.chknot.Cursor = System.Windows.Forms.Cursors.Default
+		Me.chknot.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.chknot.Location = New System.Drawing.Point(9, 256)
+		Me.chknot.Name = "chknot"
+		Me.chknot.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.chknot.Size = New System.Drawing.Size(309, 20)
+		Me.chknot.TabIndex = 5
+		Me.chknot.Text = "Show entries that do NOT match this condition"
+		Me.chknot.UseVisualStyleBackColor = True
+		Me.comcan.BackColor = System.Drawing.SystemColors.Control
+		Me.comcan.Cursor = System.Windows.Forms.Cursors.Default
+		Me.comcan.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me.comcan.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.comcan.Location = New System.Drawing.Point(177, 319)
+		Me.comcan.Name = "comcan"
+		Me.comcan.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.comcan.Size = New System.Drawing.Size(94, 29)
+		Me.comcan.TabIndex = 3
+		Me.comcan.Text = "Cancel"
+		Me.comcan.UseVisualStyleBackColor = True
+		Me.comok.BackColor = System.Drawing.SystemColors.Control
+		Me.comok.Cursor = System.Windows.Forms.Cursors.Default
+		Me.comok.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.comok.Location = New System.Drawing.Point(45, 319)
+		Me.comok.Name = "comok"
+		Me.comok.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.comok.Size = New System.Drawing.Size(94, 29)
+		Me.comok.TabIndex = 2
+		Me.comok.Text = "OK"
+		Me.comok.UseVisualStyleBackColor = True
+		Me.txtfilt.AcceptsReturn = True
+		Me.txtfilt.BackColor = System.Drawing.SystemColors.Window
+		Me.txtfilt.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me.txtfilt.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.txtfilt.Location = New System.Drawing.Point(9, 74)
+		Me.txtfilt.MaxLength = 0
+		Me.txtfilt.Name = "txtfilt"
+		Me.txtfilt.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.txtfilt.Size = New System.Drawing.Size(300, 23)
+		Me.txtfilt.TabIndex = 1
+		Me.Label2.BackColor = System.Drawing.SystemColors.Control
+		Me.Label2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Label2.Location = New System.Drawing.Point(9, 102)
+		Me.Label2.Name = "Label2"
+		Me.Label2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label2.Size = New System.Drawing.Size(300, 20)
+		Me.Label2.TabIndex = 4
+		Me.Label2.Text = "Note: the text is not case sensitive"
+		Me.Label1.BackColor = System.Drawing.SystemColors.Control
+		Me.Label1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Label1.Location = New System.Drawing.Point(9, 9)
+		Me.Label1.Name = "Label1"
+		Me.Label1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label1.Size = New System.Drawing.Size(300, 57)
+		Me.Label1.TabIndex = 0
+		Me.Label1.Text = "Filter"
+		Me.chkallcells.AutoSize = True
+		Me.chkallcells.Location = New System.Drawing.Point(9, 282)
+		Me.chkallcells.Name = "chkallcells"
+		Me.chkallcells.Size = New System.Drawing.Size(121, 19)
+		Me.chkallcells.TabIndex = 7
+		Me.chkallcells.Text = "Seach all columns"
+		Me.chkallcells.UseVisualStyleBackColor = True
+		Me.AcceptButton = Me.comok
+		Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
+		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.CancelButton = Me.comcan
+		Me.ClientSize = New System.Drawing.Size(322, 358)
+		Me.Controls.Add(Me.chkallcells)
+		Me.Controls.Add(Me.frame1)
+		Me.Controls.Add(Me.chknot)
+		Me.Controls.Add(Me.comcan)
+		Me.Controls.Add(Me.comok)
+		Me.Controls.Add(Me.txtfilt)
+		Me.Controls.Add(Me.Label2)
+		Me.Controls.Add(Me.Label1)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Font = New System.Drawing.Font("Segoe UI", 9!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+		Me.Location = New System.Drawing.Point(3, 22)
+		Me.MaximizeBox = False
+		Me.MinimizeBox = False
+		Me.Name = "dbatabfilt"
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+		Me.Text = "Specify Filter"
+		Me.frame1.ResumeLayout(False)
+		Me.frame1.PerformLayout()
+		Me.ResumeLayout(False)
+		Me.PerformLayout()
+
+	End Sub
+    Public WithEvents optmode3 As System.Windows.Forms.RadioButton
+    Public WithEvents optmode2 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkallcells As System.Windows.Forms.CheckBox
+#End Region
+End Class
