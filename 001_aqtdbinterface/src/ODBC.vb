@@ -1037,7 +1037,7 @@ Module ODBC
     ''' environment for SQL_HANDLE_DBC, the connection for SQL_HANDLE_STMT. An environment made here
     ''' needs SQL_ATTR_ODBC_VERSION set before a connection can be allocated on it.
     ''' </summary>
-    Public Declare Function SQLAllocHandle Lib "odbc32.dll" (ByVal htype As Short, ByVal hdbc As Integer, ByRef phstmt As IntPtr) As Short
+    Public Declare Function SQLAllocHandle Lib "odbc32.dll" (ByVal htype As Short, ByVal hdbc As IntPtr, ByRef phstmt As IntPtr) As Short
     Public Declare Function SQLPrepare Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal szSqlStr As String, ByVal cbSqlStr As Integer) As Short
     ''' <summary>
     ''' hValPtr points to caller-owned unmanaged ANSI text, which must stay allocated until the call
@@ -1286,7 +1286,7 @@ Module ODBC
     ''' irow counts from 1 within the rowset; SQL_ENTIRE_ROWSET (0) applies fOption to every row.
     ''' </summary>
     Public Declare Function SQLSetPos Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal irow As Short, ByVal fOption As Short, ByVal fLock As Short) As Short
-    Public Declare Function SQLSetScrollOptions Lib "odbc32.dll" (ByVal IntPtr As Integer, ByVal fConcurrency As Short, ByVal crowKeyset As Integer, ByVal crowRowset As Short) As Short
+    Public Declare Function SQLSetScrollOptions Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal fConcurrency As Short, ByVal crowKeyset As Integer, ByVal crowRowset As Short) As Short
     ''' <summary>
     ''' Integer attributes go by value in vParam, and vLen is ignored for them.
     ''' </summary>
@@ -1294,7 +1294,7 @@ Module ODBC
     Public Declare Function SQLGetStmtAttr Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal Attr As Integer, ByRef ValuePtr As Integer, ByVal BufferLen As Integer, ByRef BufferLenPtr As Integer) As Short
     Public Declare Function SQLSetConnectAttrP Lib "odbc32.dll" Alias "SQLSetConnectAttr" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParamP As IntPtr, ByVal vLen As Integer) As Short
     Public Declare Function SQLSetConnectAttr Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParam As String, ByVal vLen As Integer) As Short
-    Public Declare Function SQLSetConnectAttrL Lib "odbc32.dll" Alias "SQLSetConnectAttr" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParam As Integer, ByVal vLen As Integer) As Short 'used for DB2 style compiles
+    Public Declare Function SQLSetConnectAttrL Lib "odbc32.dll" Alias "SQLSetConnectAttr" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParam As IntPtr, ByVal vLen As Integer) As Short 'used for DB2 style compiles
 
 
     ''' <summary>
