@@ -850,7 +850,7 @@ Friend Class AQTChart
     ''' 3D means the OpenGL render device, and False selects GDI+. Errors while setting the device
     ''' are ignored.
     ''' </summary>
-    Public Property Chart3D(ByVal xc As ChartControl) As Boolean
+    Default Public Property Chart3D(ByVal xc As ChartControl) As Boolean
         Get
             Return xc.Settings.RenderDevice = Xceed.Chart.GraphicsCore.RenderDevice.OpenGL
         End Get

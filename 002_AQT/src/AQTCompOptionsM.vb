@@ -118,7 +118,7 @@ Class AQTCompOptionsM
         ' initialize the values to the "default" settings. This should match the main default settings
         SetDefaults()
 
-        coll = splitup_line_coll(OptionString)
+        coll = splitup_line_coll(OptionString, ",", True, True, True)
         For Each item In coll
             ' if fails to split into two, returns whole line in token1
             split_two(item, "=", name, value, True)

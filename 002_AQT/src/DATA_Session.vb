@@ -28,22 +28,22 @@ Friend Class datasession
     Friend aqtsess As AQT_Session 'associated AQT session root object
     Friend sessionparms As Collection
     Friend f As dbadata 'associated data form object
-    Friend dbname As ModSession.aqtparm
-    Friend caption As ModSession.aqtparm
-    Friend showlinkedgrid As ModSession.aqtparm
-    Friend queryname As ModSession.aqtparm
-    Friend querytime As ModSession.aqtparm
-    Friend currenttab As ModSession.aqtparm
-    Friend show_related As ModSession.aqtparm
-    Friend related_query As ModSession.aqtparm
-    Friend Currentrow As ModSession.aqtparm
-    Friend buttoncaption As ModSession.aqtparm
-    Friend buttonid As ModSession.aqtparm
-    Friend pivotdisplay As ModSession.aqtparm
-    Friend multresultsets As ModSession.aqtparm
-    Friend showparmspanel As ModSession.aqtparm
-    Friend displayingfile As ModSession.aqtparm
-    Friend layoutfile As ModSession.aqtparm
+    Friend dbname As aqtparm
+    Friend caption As aqtparm
+    Friend showlinkedgrid As aqtparm
+    Friend queryname As aqtparm
+    Friend querytime As aqtparm
+    Friend currenttab As aqtparm
+    Friend show_related As aqtparm
+    Friend related_query As aqtparm
+    Friend Currentrow As aqtparm
+    Friend buttoncaption As aqtparm
+    Friend buttonid As aqtparm
+    Friend pivotdisplay As aqtparm
+    Friend multresultsets As aqtparm
+    Friend showparmspanel As aqtparm
+    Friend displayingfile As aqtparm
+    Friend layoutfile As aqtparm
 
     Public Sub New(sess As AQT_Session, datanum As Short)
         ' Format "00" pads to at least two digits: 3 gives "DATA03" and 123 gives "DATA123".
@@ -89,8 +89,8 @@ Friend Class datasession
         f = Nothing
     End Sub
 
-    Private Function AddParm(ParmName As String) As ModSession.aqtparm
-        Dim parm As New ModSession.aqtparm
+    Private Function AddParm(ParmName As String) As aqtparm
+        Dim parm As New aqtparm
         parm.parmname = ParmName
         sessionparms.Add(parm)
         Return parm

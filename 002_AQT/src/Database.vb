@@ -630,7 +630,7 @@ result:
         dbname = Trim(dbname)
         creator = Trim(creator)
         Tname = Trim(Tname)
-        tabinfo.Item(slotno).cols.Clear()
+        tabinfo(slotno).cols.Clear()
 
         If db.aqt_type = "I" And dbname = "" Then
 
@@ -647,7 +647,7 @@ result:
 
         For Each c As aqtdbinterface.aqtdb_Column In cols
             cinfo = New column_type(db)
-            tabinfo.Item(slotno).cols.Add(cinfo)
+            tabinfo(slotno).cols.Add(cinfo)
             cinfo.quote = "'"
             cinfo.Name = c.ColName
             OCIParamPtr = c.ColType
@@ -675,12 +675,12 @@ result:
         Next
 
 leave_func:
-        If dbug Then mod_trace("getODBCColumns ended", tabinfo.Item(slotno).cols.Count)
+        If dbug Then mod_trace("getODBCColumns ended", tabinfo(slotno).cols.Count)
         Exit Sub
 
 ' Clears the list so callers never see a partial column list after an error.
 err:
-        tabinfo.Item(slotno).cols.Clear()
+        tabinfo(slotno).cols.Clear()
         err_msg_simple("getODBCColumns", Err.Description)
         GoTo leave_func
     End Sub

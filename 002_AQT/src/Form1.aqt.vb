@@ -115,7 +115,7 @@ Partial Friend Class dbatab
             menrefm_Click(menrefm, New System.EventArgs())
             Exit Sub
 ' Reached only through the error handler, since the success path exits above.
-Err_rename:     msg_box("Error renaming file " & filename & " to " & newcmdtexts & vbNewLine & Err.Description)
+Err_rename:     msg_box("Error renaming file " & filename & " to " & newcmdtexts & vbNewLine & Err.Description, Me)
         End If
     End Sub
 
@@ -156,7 +156,7 @@ Err_rename:     msg_box("Error renaming file " & filename & " to " & newcmdtexts
             'if no rows have been updated, commit and start a new transaction
             If db.dbobj.NumRowsUpdated = 0 Then
                 db_commit(db)
-                db_trans(db) 'start new transaction
+                db_trans(db, True) 'start new transaction
             Else
                 ToolStripStatusLabel1.Text = "Warning: unable to disconnect from database as have uncommitted changes"
                 Exit Sub
@@ -328,7 +328,7 @@ ErrHandler:     err_msg_simple("setup_window", Err.Description)
             End If
             setup_window()
             cmbtab_load()
-            xgtab_reset()
+            xgtab_reset(True)
             If Not ob Is Nothing Then
                 txtfilters.Visible = (ObjTree.Schema = "Y") And (db.dbms_owner <> "")
             End If
@@ -355,7 +355,7 @@ ErrHandler:     err_msg_simple("setup_window", Err.Description)
             ObjectTreeItemClicked(ListEntry)
             ' display object type as formname (jira 471)
             'Jira 517 Display object type and Object Type ID
-            Me.Text = get_window_caption(db, ObjTree.query)
+            Me.Text = get_window_caption(db, ObjTree.query, "", "")
             ' Jira 499 making same as tab label
             lblobj.Text = Me.Text
         End If
@@ -461,7 +461,7 @@ ErrHandler:     msg = "tv_click"
         Dim this_show As Short
         Dim this_name As String
         Dim ob As aqt_objtree
-        Dim Objgroup As AQTCfgObjGroup
+        Dim Objgroup As AQTCfgObjList
         Dim FavName As String
         Dim FavObject As favobj
         If loadingtv = True Then Exit Sub
@@ -546,7 +546,7 @@ FoundListEntry: gentext = ""
     Private Sub queries_show_queries_in_dir(ByRef xg As Xceed.Grid.GridControl, ByRef dirname As String, ItemsToShow As Short)
         Dim info As DirectoryInfo
         Dim Files() As FileInfo
-        Dim f As FileInfo
+        Dim f As System.IO.FileInfo
         Dim newrow As Xceed.Grid.DataRow
         Dim TypeToShow As String
         Dim extension, filetype, filename, lastfile As String

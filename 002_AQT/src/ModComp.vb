@@ -843,7 +843,7 @@ outx:
         tablist2 = get_tablist_sql(aqtdbobj2, query2, listcols2, querytype2)
 
         'Use the second database name in the query
-        If dbname2 <> "" Then tablist2 = change_sql_database(aqtdbobj2, tablist2, dbname2)
+        If dbname2 <> "" Then tablist2 = change_sql_database(aqtdbobj2, tablist2, dbname2, "")
 
         'If using odbc or custom SQL then get the table list from ODBC
         If aqtdbobj1.useodbc Or querytype1 = "O" Or tablist1 = "" Then

@@ -455,7 +455,7 @@ err_handler:
 
     Public Function GetSQLText_Net(ByVal ec As EditControl, _
             ByRef get_sql_text_partial As Boolean, _
-            Optional ByRef minlen As Short = 5, _
+            Optional ByRef minlen As Integer = 5, _
             Optional ByRef maxlines As Integer = 0) As String
 
         ' The line count is read once and passed on to the overload below.

@@ -390,7 +390,7 @@ Export_multiple_Tables_end:
                         ' Convert to fully qualified name if not already
                         If Not (IsTabnameQualified(db, tabnam)) Then tabnam = get_tabname(db, export_options.schema, tabnam, False, "", False, False, "")
                     End If
-                    ExportGetTablesToProcess.Add(New Export_Table_Type(tabnam, ""))
+                    ExportGetTablesToProcess.Add(New Export_Table_Type(tabnam, "", Nothing))
                 Next
             Else
                 AllTables = GetTableCollection2(db, export_options.schema, False, False)
@@ -405,7 +405,7 @@ Export_multiple_Tables_end:
                         ' qualification.
                         If Not (collection_contains_value(export_options.exclude_tables, s, True)) Then
                             s = get_tabname(db, export_options.schema, s, False, "", False, False, "")
-                            ExportGetTablesToProcess.Add(New Export_Table_Type(s, ""))
+                            ExportGetTablesToProcess.Add(New Export_Table_Type(s, "", Nothing))
                         End If
                     End If
                 Next

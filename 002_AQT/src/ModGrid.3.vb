@@ -146,7 +146,7 @@ Partial Module ModGrid
         Dim msg As String
 
         s = ""
-        t = Timer
+        t = DateAndTime.Timer
         cells_cnt = 0
         heading = ""
         Dim dataStr As New System.Text.StringBuilder
@@ -186,7 +186,7 @@ Partial Module ModGrid
         Next r
 
         s = dataStr.ToString
-        tm = Timer - t
+        tm = DateAndTime.Timer - t
         If tm > 5 Then
             msg = "Elapsed " & tm.ToString("F2") & " secs. Cells=" & cells_cnt & " size=" & dataStr.Length
             If dbug Then mod_trace(m, msg, "", "", "", "", "", "", "")
@@ -234,7 +234,7 @@ ErrHandler:                                     '  error has occured.
         Dim imgicon As System.Drawing.Bitmap, prevkey As String
         Dim limitWidths As Boolean
 
-        t = Timer
+        t = DateAndTime.Timer
         rows_cnt = 0
         prevkey = ""
         imgicon = Nothing
@@ -333,7 +333,7 @@ ErrHandler:                                     '  error has occured.
         If Not limitWidths Then GridSetColWidth(xg, opt.maxwidth.value, False, -1, False, Nothing) Else GridSetColWidthH(xg, opt.maxwidth.value)
         xg.Visible = True
 
-        tm = Timer - t
+        tm = DateAndTime.Timer - t
         If tm > 5 Then
 
             s = "Elapsed " & tm.ToString("F2") & " secs. Rows=" & rows_cnt.ToString & ". Cols=" & ncols.ToString

@@ -384,7 +384,7 @@ Module ModHistory
             Dim strs As Collection = read_file_lines(fname)
             Dim c = 0 ' first screen row
             xg.DataRows.Clear()
-            For Each str In strs
+            For Each str As String In strs
                 s = str
                 ' Lines starting with an apostrophe are comments in the history file. These and
                 ' blank lines are skipped.
@@ -526,7 +526,7 @@ Module ModHistory
         Dim s As String
         Try
             Dim strs As Collection = read_file_lines(fname)
-            For Each str In strs
+            For Each str As String In strs
                 s = str
                 If s.StartsWith("'") Then
                     Continue For

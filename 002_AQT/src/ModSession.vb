@@ -340,7 +340,7 @@ Friend Class ModSession
             End If
             ' Writes one name=value line per parameter; parameters with an empty value are left
             ' out of the file.
-            For Each v As ModSession.aqtparm In sessionparms
+            For Each v As aqtparm In sessionparms
 
                 If v.parmvalue <> "" Then
                     file_write(pfile, v.ToString)
@@ -438,6 +438,8 @@ Friend Class ModSession
         Return "Session Name cannot start with a $, as this is reserved for system-saved sessions"
     End Function
 
+End Class
+
     Friend Class aqtparm
         Friend vparmname As String
         Friend vparmvalue As String
@@ -494,4 +496,3 @@ Friend Class ModSession
 
     End Class
 
-End Class

@@ -104,8 +104,8 @@ Partial Module ModString
     End Function
 
     Public Function collection_tostring(ByVal coll As Collection, _
-                                   ByVal delim As String, _
-                                   ByVal replace_delim As Boolean, _
+                                   Optional ByVal delim As String = ",", _
+                                   Optional ByVal replace_delim As Boolean = False, _
                                    Optional ByVal replace_crlf As Boolean = False, _
                                    Optional ByVal remove_last_delim As Boolean = False) As String
         '-----------------------------------------------------------------------

@@ -486,7 +486,7 @@ Partial Module ModString
                 End If
                 ' if in double quotes then find next quote
                 If l = nextpos And IgnoreInDquote Then
-                    l = FindNextChar(s, Chr(34), l + 1)
+                    l = FindNextChar(s, Chr(34), l + 1, IgnoreIfEscaped)
                     If l = 0 Then
                         Return Len(s)
                     End If

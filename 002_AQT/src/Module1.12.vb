@@ -126,7 +126,7 @@ L0:
         Dim odbcdatabase As String
 
         ' An empty driver name means no ODBC driver is registered for .mdb files.
-        odbcdriver = Get_Driver_Name_for_File("*.mdb")
+        odbcdriver = Get_Driver_Name_for_File("*.mdb", Database.GetDrivers())
         If odbcdriver = "" Then
             If showmsg Then MsgBox("MS Access Driver not installed")
             Exit Sub
@@ -162,7 +162,7 @@ L0:
 
 
             ' Without an Access driver there is nothing to remove.
-            odbcdriver = Get_Driver_Name_for_File("*.mdb")
+            odbcdriver = Get_Driver_Name_for_File("*.mdb", Database.GetDrivers())
             If odbcdriver = "" Then
                 Exit Sub
             End If

@@ -10,7 +10,6 @@ Partial Module Module1
     End Sub
 
     '2401-20/1/09
-    Public Declare Sub Sleep Lib "kernel32" (dwMilliseconds As Integer) 'Sleep current process & allow others.<cLen>2485
 
     Public Sub get_controls(ByVal controls As Collection, ByVal ctl As Control, ByVal ctltype As Type) '<cTrace>2487 <cLen>2548
         '2487-13/9/13 Get controls of given type on a form

@@ -198,7 +198,7 @@ Partial Module Module1
     Optional ByVal UseColumnFunction As Boolean = False) As String
 
         ' Function for formating values returned in recordsets from sample data etc
-        ODBCCode.mod_trace("format_literal", val_Renamed)
+        mod_trace("format_literal", val_Renamed)
 
         Dim res As String, doquotes As Boolean, aqttype As String, rhs As String
 
@@ -459,7 +459,7 @@ en:
         ' **** New Functionality being directed to valtype arriving as a long is being dissolved to a string for processing need in the new ODBC interface
         ' **** Concurrently, the module and function is being renamed to format_literal_string and distinguished from ODBCCode module as format_literal
 
-        ODBCCode.mod_trace("format_literal_string", val_Renamed)
+        mod_trace("format_literal_string", val_Renamed)
 
         ' valtype is a type name, not a code. s holds its first four letters and st its first six.
         Dim res As String, upper_val As String, rhs As String, pos As Short, datechar As String

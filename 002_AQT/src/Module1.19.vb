@@ -5,7 +5,6 @@ Partial Module Module1
 
     ' from sqlext.h
     'ODBC 2.0 values for GetInfo options
-    Public Const SQL_ODBC_VER As Int32 = 10
     Public Const SQL_ROW_UPDATES As Int32 = 11
     Public Const SQL_ODBC_SAG_CLI_CONFORMANCE As Int32 = 12
     Public Const SQL_SERVER_NAME As Int32 = 13

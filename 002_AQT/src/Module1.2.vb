@@ -17,7 +17,7 @@ Partial Module Module1
         Dim msg As String = ""
         Dim sqlx As String = ""
 
-        grid_resize_rows_xg(xg)
+        grid_resize_rows_xg(xg, Nothing)
 
         ' The return value is the SQL that was run, and the other details come back through the
         ' ByRef arguments.
@@ -64,7 +64,7 @@ Partial Module Module1
             chart = New AQTChart(xc)
             chart.LoadLayoutFile(xc, fname)
             chart.get_data_from_sql = False
-            chart.get_data(xc, xg)
+            chart.get_data(xc, xg, Nothing, Nothing)
             nrows = 0
             ncols = 0
             db = ""

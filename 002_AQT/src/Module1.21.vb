@@ -18,7 +18,6 @@ Partial Module Module1
     Public optmwrap, optmdishrink As Boolean,
     opt_display_windowlist_icon As Boolean
 
-    Public Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
 
 
     Sub window_savepos_simple(ByRef f As System.Windows.Forms.Form, ByRef fType As Short, ByRef num As Short, Optional ByRef onlysavepos As Boolean = False, Optional ByVal Dividor1 As Integer = 0, Optional ByVal Dividor2 As Integer = 0)
@@ -418,7 +417,7 @@ procerror:
         Next
 
 
-        ModGrid.resize_grid_xg(xg, 1.4)
+        resize_grid_xg(xg, 1.4)
 
         ModGrid.grid_resize_rows_xg(xg, db)
 
@@ -461,7 +460,7 @@ procerror:
         Next
 
 
-        ModGrid.resize_grid_xg(xg, 1.4)
+        resize_grid_xg(xg, 1.4)
 
         ModGrid.grid_resize_rows_xg(xg, db)
 

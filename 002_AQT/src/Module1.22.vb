@@ -306,7 +306,7 @@ L0:
             ' The id is created once from today's date and the seconds since midnight, then saved
             ' so later calls reuse it.
             If ret = "" Then
-                ret = Date.Today.ToString("yyyyMMdd-") & CInt(Timer)
+                ret = Date.Today.ToString("yyyyMMdd-") & CInt(DateAndTime.Timer)
                 Save_Registration_Key("id3", ret)
             End If
 

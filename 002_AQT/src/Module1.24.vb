@@ -438,7 +438,7 @@ Optional appendmode As Boolean = False) As Short
         rv = 1
 
         t1 = 0
-        t2 = Timer
+        t2 = DateAndTime.Timer
 
         ReDim col_types(0 To 1)
 
@@ -565,7 +565,7 @@ Optional appendmode As Boolean = False) As Short
             End If
 
             objtype0 = ""
-            t4 = Timer
+            t4 = DateAndTime.Timer
 
             With xg.DataRows.AddNew()
                 Dim cval As String
@@ -617,7 +617,7 @@ Optional appendmode As Boolean = False) As Short
             End With
 
             idx = idx + 1
-            t1 = t1 + (Timer - t4)
+            t1 = t1 + (DateAndTime.Timer - t4)
 
             ' Every 100 rows the UI gets a chance to repaint, update the status count and register
             ' an abort click.
@@ -688,7 +688,7 @@ bye2:
         End If
         xg.Tag = num_rows
 
-        t3 = Timer
+        t3 = DateAndTime.Timer
         If Not grid_resystem Then
             Call GridSetColWidth(xg, opt.maxwidthSys(db), False, -1, False, Nothing)
         Else
@@ -700,11 +700,11 @@ bye2:
 
         xg.Visible = True
 
-        t3 = Timer - t3
+        t3 = DateAndTime.Timer - t3
 
         ' Timer values are in seconds. t1 is the time spent adding rows, t3 the final resize time
         ' and t2 the whole call.
-        t2 = Timer - t2
+        t2 = DateAndTime.Timer - t2
         If dbug Then
             Call mod_trace(mn & " elap=" & t2.ToString() & " addrows=" & t1.ToString() & " resize=" & t3.ToString(), "", "", "", "", "", "", "", "")
 

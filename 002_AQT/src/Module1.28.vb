@@ -100,7 +100,7 @@ Partial Module Module1
         Dim tempish, temposh As String
         Dim xlength As Integer
         Dim need_cols As Boolean
-        Dim cfg_obj_type As AQTCfgObjTreeType
+        Dim cfg_obj_type As AQTCfgObjTree
         Dim tempschemalist_query As Integer
         Dim parmsep As String
         Dim v As Short = 0
@@ -615,7 +615,7 @@ Partial Module Module1
                                         While loopcol <= (pcount - 4) \ 2
                                             If loopcol * 2 + 4 > pcount Then Exit While
                                             If parms(loopcol * 2 + 4) = "" Then Exit While
-                                            sqc = New ExSysQueryCol()
+                                            sqc = New ExSysQueryCol("")
                                             sqc.title = parms(loopcol * 2 + 3)
                                             If parms(loopcol * 2 + 4) = "" Then
                                                 errtext = "Parameter " & CStr(loopcol * 2 + 3) & " is unmatched: " & parms(loopcol * 2 + 3)

@@ -163,7 +163,7 @@ L0:
                 If trimvals Then outstring = Trim(outstring)
                 If replace_delim Then
                     outstring = Replace(outstring, "<squote>", "'")
-                    outstring = Replace(outstring, "<dquote>", Chr$(34))
+                    outstring = Replace(outstring, "<dquote>", Chr(34))
                     outstring = Replace(outstring, "<cr>", vbCr)
                     outstring = Replace(outstring, AQTLF, vbLf)
                     If outstring Is Nothing Then outstring = ""

@@ -225,7 +225,7 @@ again: 'where no col info available, try it again passing (select * from table) 
                 For b = 1 To n_colnames
                     rcol = colinfo_coll.Item(b)
                     c = New column_type(db)
-                    tabinfo(slot).cols.Add(Element:=c)
+                    tabinfo(slot).cols.Add(c)
                     c.Name = rcol.colname
                     c.type = col_type(db_group, rcol.coltype, False)
                     If InStr(1, c.type, "lob", CompareMethod.Text) > 0 Then
@@ -401,7 +401,7 @@ donexx:         If Len(db.dbms_owner) = 0 And Len(creator) = 0 Then
                             Next ii
                         End If
                         c = New column_type(db) ' like OO
-                        tabinfo(slot).cols.Add(Element:=c)
+                        tabinfo(slot).cols.Add(c)
                         c.Name = colname
                         c.type = Trim(colnames(2))
                         ' Any type containing "lob", ignoring case, sets uses_long, which

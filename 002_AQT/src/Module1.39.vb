@@ -53,7 +53,7 @@ Partial Module Module1
                 For Each jc In j.JoinCols
                     If jc.colname = colname Then
                         'found
-                        rtab = j.tab(db)
+                        rtab = j.rel_tabname_quoted(db)
                         rcol = jc.rel_colname
                         Exit Sub
                     End If

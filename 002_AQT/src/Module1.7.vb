@@ -115,7 +115,7 @@ errhandler:
 
 
         For Each ot In dbg.object_types
-            If s = ot.type Then get_objname = ot.Desc() : Exit Function
+            If s = ot.type Then get_objname = ot.Desc : Exit Function
         Next ot
 
         If s = AQT_GRD Then get_objname = "Saved Results"
@@ -362,25 +362,25 @@ errhandler:
         ' layout.
         s = ProcHistory.time
 
-        s = s & TAB & ProcHistory.elapsed
+        s = s & vbTab & ProcHistory.elapsed
 
         ' CR and LF are swapped for cntlA and chr2 so a multi-line result stays on one line of the
         ' history file.
         r = Replace(ProcHistory.result, vbCr, cntlA)
         r = Replace(r, vbLf, chr2)
-        s = s & TAB & r
+        s = s & vbTab & r
 
-        s = s & TAB & ProcHistory.pcreator
-        s = s & TAB & ProcHistory.pname
+        s = s & vbTab & ProcHistory.pcreator
+        s = s & vbTab & ProcHistory.pname
         r = Replace(ProcHistory.Parms, vbCr, cntlA)
         r = Replace(r, vbLf, chr2)
-        s = s & TAB & r
+        s = s & vbTab & r
 
-        s = s & TAB & ProcHistory.dbs
-        s = s & TAB & ProcHistory.pname_id
+        s = s & vbTab & ProcHistory.dbs
+        s = s & vbTab & ProcHistory.pname_id
 
-        s = s & TAB & ProcHistory.SectionName
-        s = s & TAB & ProcHistory.Overload
+        s = s & vbTab & ProcHistory.SectionName
+        s = s & vbTab & ProcHistory.Overload
 
         history_proc_record_to_string = s
 
@@ -395,22 +395,22 @@ errhandler:
         If Len(Hist.sqltext) = 0 Then Exit Function
         t = Hist.time
 
-        s = t & TAB & Hist.elapsed
+        s = t & vbTab & Hist.elapsed
 
         t = Replace(Hist.result, vbCr, cntlA)
         t = Replace(t, vbLf, chr2)
 
-        s = s & TAB & Left(t, 1000)
+        s = s & vbTab & Left(t, 1000)
 
-        s = s & TAB & Hist.savedas
+        s = s & vbTab & Hist.savedas
 
 
         Hist.sqltext = clean_text_start(Hist.sqltext)
         t = Left(Hist.sqltext, opt.hist_sql_length.value)
         t = Replace(t, vbCr, cntlA)
         t = Replace(t, vbLf, chr2)
-        s = s & TAB & t & TAB & Hist.dbs & TAB & Hist.query & _
-       TAB & Hist.expl & TAB & Hist.querytime & TAB & Hist.key & TAB & Hist.runfrom
+        s = s & vbTab & t & vbTab & Hist.dbs & vbTab & Hist.query & _
+       vbTab & Hist.expl & vbTab & Hist.querytime & vbTab & Hist.key & vbTab & Hist.runfrom
 
         history_record_to_string_unused = s
 
@@ -424,7 +424,7 @@ errhandler:
         Dim s As String
         ' The leading "save" field marks this line as a saved-result entry in the main history
         ' file.
-        s = "save" & TAB & sqlsave_entry & TAB & grdfilename
+        s = "save" & vbTab & sqlsave_entry & vbTab & grdfilename
         Return s
     End Function
 

@@ -972,11 +972,9 @@ Partial Module Module1
     Public optmdialign As Short
     Public optmdisize As Short
     Public oldoptmdialign As Short
-    Public optmdishrink As Boolean
     Public optmdicap As Short
 
     'can set to show the tab names/window titles instead of icon
-    Public opt_display_windowlist_icon As Boolean
 
     Public outlen As Short
     Public flag1 As Boolean
@@ -1055,16 +1053,9 @@ Partial Module Module1
     Public Const SQL_DRIVER_VER As Integer = 7
     Public Const SQL_FETCH_DIRECTION As Integer = 8
     Public Const SQL_ODBC_API_CONFORMANCE As Integer = 9
-    Public Const SQL_ODBC_VER As Integer = 10
-    Public Const SQL_ROW_UPDATES As Integer = 11
-    Public Const SQL_ODBC_SAG_CLI_CONFORMANCE As Integer = 12
-    Public Const SQL_SERVER_NAME As Integer = 13
-    Public Const SQL_SEARCH_PATTERN_ESCAPE As Integer = 14
-    Public Const SQL_ODBC_SQL_CONFORMANCE As Integer = 15
     Public Const SQL_DBMS_NAME As Integer = 17
     Public Const SQL_DBMS_VER As Integer = 18
     Public Const SQL_ACCESSIBLE_TABLES As Integer = 19
-    Public Const SQL_ACCESSIBLE_PROCEDURES As Integer = 20
     Public Const SQL_PROCEDURES As Integer = 21
     Public Const SQL_CONCAT_NULL_BEHAVIOR As Integer = 22
     Public Const SQL_CURSOR_COMMIT_BEHAVIOR As Integer = 23

@@ -165,7 +165,7 @@ continue1:
         End If
         If isaqtfile(t) Then
             dir1 = Mid(t, 10)
-            CopyFile(dir1, sfile)
+            CopyFile(dir1, sfile, False)
             MsgBox("File copied to " & sfile)
         Else
             If save_to_file(sfile, t) <> 0 Then

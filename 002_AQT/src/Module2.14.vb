@@ -195,7 +195,7 @@ err:
         End If
 
         'access registry keys for this computer
-        saveval = Get_Setting("Register", KeyName, , False)
+        saveval = Get_Setting("Register", KeyName, "", False)
 
         If local_only Then
             regval = ""
@@ -235,7 +235,7 @@ err:
 
 err:
         ' On error the function returns the empty string set at the start.
-        err_msg_simple("Get_Reg_Key")
+        err_msg_simple("Get_Reg_Key", Err.Description)
     End Function
 
     Function Save_Setting(ByRef sys As String, ByRef key As String, ByRef v As String, Optional ByRef machine_key As Boolean = False, Optional ByRef machine_key_only As Boolean = False, Optional ByRef deleted_syskey As Boolean = False) As Short
@@ -429,7 +429,7 @@ derr:
         Next
         Exit Sub
 derr:
-        err_msg_simple("database_history")
+        err_msg_simple("database_history", Err.Description)
     End Sub
 
     Function unformat_col_name(ByRef db As AQTDatabase, ByRef t As String) As String

@@ -437,7 +437,7 @@ Sub show_col_info(ByRef sb As StatusStrip, ByRef slotno As Short, ByRef cnum As 
         ' A slot or column number of 0 means nothing is selected, so nothing is shown.
         If slotno = 0 Or cnum = 0 Then Exit Sub
 
-        ld = tabinfo.Item(slotno).cols.Item(cnum)
+        ld = tabinfo(slotno).cols.Item(cnum)
 
         sb.Items.Item(1).Text = ld.Name
         sb.Items.Item(2).Text = ld.typefull
@@ -460,7 +460,7 @@ Sub show_col_info2(ByRef sb As System.Windows.Forms.ToolStripStatusLabel, ByRef 
 
     ' A slot or column number of 0 means nothing is selected, so the label is left unchanged.
     If slotno = 0 Or cnum = 0 Then Exit Sub
-    ld = tabinfo.Item(slotno).cols.Item(cnum)
+    ld = tabinfo(slotno).cols.Item(cnum)
     s = ld.Name
     s = s & " " & ld.typefull
     s = s & " " & ld.Desc

@@ -162,6 +162,7 @@ Partial Module Module2
     Public Function do_pivot_load_options(ByRef s As String) As String
 
         Dim parm, parmval As String
+        Dim Return_Msg As String = ""
         Dim onepos, i As Short
         parm = "" : parmval = ""
 

@@ -373,7 +373,7 @@ Class schemaobj
     Public schemaname As String = ""
     Dim vtablist As Collection = New Collection
     Public db As AQTDatabase = Nothing
-    Property tablist(ByVal maxentries As Long, Optional ByVal PopulateCollection As Boolean = True, Optional ByVal refresh As Boolean = False) As Collection
+    Default Property tablist(ByVal maxentries As Long, Optional ByVal PopulateCollection As Boolean = True, Optional ByVal refresh As Boolean = False) As Collection
         Get
             Dim date_dud As Boolean
             Dim tsql As String

@@ -282,7 +282,7 @@ Friend Class QTab
 
             If is_expression Then
                 longname = "(" & varexpression & ")"
-                i = get_colinfo(db, longname, "", "")
+                i = get_colinfo(db, longname, "", "", "", "", "", Nothing, Nothing)
             Else
                 ' let's see if it's the owner . tabname
 
@@ -307,18 +307,18 @@ Friend Class QTab
                 End If
 
                 Dim wis_odbc = db.aqt_type <> "O" And db.aqt_type <> "N"
-                i = get_colinfo(db, vartabname, wschema_, vtname, dbname, , , , , , , , decltabname:=longname, is_odbc:=wis_odbc, servername:=servername)
+                i = get_colinfo(db, vartabname, wschema_, vtname, dbname, "", "", Nothing, Nothing, servername:=servername)
                 If wowner_ And i > 0 Then
                     ' Lookup used no explicit schema and found no columns, so it retries under a
                     ' fixed schema: "PUBLIC" for type "O", "admin" for type "N".
                     If tabinfo(i).cols.Count = 0 And db.aqt_type = "O" Then
                         wschema_ = "PUBLIC"
-                        i = get_colinfo(db, "", wschema_, vtname, dbname, , , , , , , , decltabname:=longname, is_odbc:=True, servername:=servername)
+                        i = get_colinfo(db, "", wschema_, vtname, dbname, "", "", Nothing, Nothing, servername:=servername)
                     End If
 
                     If tabinfo(i).cols.Count = 0 And db.aqt_type = "N" Then
                         wschema_ = "admin"
-                        i = get_colinfo(db, "", wschema_, vtname, dbname, , , , , , , , decltabname:=longname, is_odbc:=True, servername:=servername)
+                        i = get_colinfo(db, "", wschema_, vtname, dbname, "", "", Nothing, Nothing, servername:=servername)
                     End If
 
                     ' Once a schema resolves the table, it and the resolved names are kept, so

@@ -402,7 +402,7 @@ End Sub
       ' isgrant is true if there are some 'grant' PERMISSIONS
       num_values = ref_parm.num_datavals
       For ref_slen = 1 To num_values
-        If ref_parm.get_dataval_array_dispval(ref_slen) = "G" Then
+        If ref_parm.dataval_array_dispval(ref_slen) = "G" Then
           isgrant = True
           Exit For
         End If

@@ -42,17 +42,17 @@ Partial Class admconfig
         If objentry And dispwindow <> "auth" Then
             add_xginfo_row("Auth", adm.Auth)
             For j = 1 To 4
-                tarray(j) = adm.get_Auth_Parms(j)
+                tarray(j) = adm.Auth_Parms(j)
             Next
             add_xginfo_row("Auth Parms", delimited_list(tarray, ", ", 0, False), "authp")
             add_xginfo_row("Alter SQL", adm.AltSQL, "altsql")
             add_xginfo_row("Drop SQL", adm.DelSQL, "delsql")
         End If
-        add_xginfo_row("Add SQL1", adm.get_AddSQL(1), "addsql")
+        add_xginfo_row("Add SQL1", adm.AddSQL(1), "addsql")
         If objentry And dispwindow <> "auth" Then
             ' This row has the same "addsql" tag as Add SQL1, so the tag alone does not tell the
             ' two rows apart.
-            add_xginfo_row("Add SQL2", adm.get_AddSQL(2), "addsql")
+            add_xginfo_row("Add SQL2", adm.AddSQL(2), "addsql")
             add_xginfo_row("List Query", adm.List_Query, "listq")
         End If
         If dispwindow = "mult" Then

@@ -93,7 +93,7 @@ getdata_d_err:
         ' Column setup runs on request or when the grid has no columns yet. Later refreshes reuse
         ' the existing layout.
         If setupgrid Or xg.Columns.Count = 0 Then
-            adm_setup_grid_mult_xg(db, xg, admsub, 3, ToolStripStatusLabel1, , True, [single], abortbutton, False, False)
+            adm_setup_grid_mult_xg(db, xg, admsub, 3, ToolStripStatusLabel1, Nothing, True, [single], abortbutton, False, False)
             If Not ec Is Nothing Then ec.Visible = pop_dyn
             With xg
                 .BorderStyle = BorderStyle.None
@@ -126,7 +126,7 @@ getdata_d_err:
 
         If Not ec Is Nothing Then ec.Text = ""
         xg.Visible = False
-        adm_populate_grid_mult_xg(db, xg, admsub, , ToolStripStatusLabel1, , True, "", sql, [single], True, admm.Where, pop_dyn, ec, False, abortbutton, False)
+        adm_populate_grid_mult_xg(db, xg, admsub, Nothing, ToolStripStatusLabel1, Nothing, True, "", sql, [single], True, admm.Where, pop_dyn, ec, False, abortbutton, False)
 
         'Catch any error
         If Not errmsg = "" Then
@@ -379,7 +379,7 @@ setup_window_err:
                         tsdrop = tsi
                         Exit For
                     ElseIf tsi.Text = "" Then
-                        tsi.Text = docase(ac.menu_group)
+                        tsi.Text = docase(ac.menu_group, 3)
                         menu_set_image(tsi, imgname)
                         tsdrop = tsi
                         Exit For
@@ -388,7 +388,7 @@ setup_window_err:
             Next
             ' The group button image comes from admin_get_image, while the menu entry uses the
             ' action's own image.
-            sectionname = docase(ac.title)
+            sectionname = docase(ac.title, 3)
             imgname = ac.image
             tsi = add_toolbar_dropdownitem(tsdrop, sectionname, imgname, imgname, False)
             tsi.Tag = ac.actionno
@@ -468,7 +468,7 @@ setup_act_err:
                 ' The current row is cleared before and after population so that no stale row
                 ' stays selected over the new data.
                 xgMon.CurrentRow = Nothing
-                adm_populate_grid_mult_xg(db, xgMon, adm, , ToolStripStatusLabel1, , setnow, filter_text, , [single], doresize, , , , False, abortbutton, True)
+                adm_populate_grid_mult_xg(db, xgMon, adm, Nothing, ToolStripStatusLabel1, Nothing, setnow, filter_text, , [single], doresize, , , , False, abortbutton, True)
 
                 'Catch any error
                 If Not errmsg = "" Then
@@ -575,7 +575,7 @@ setup_act_err:
         ToolStripStatusLabel1.Text = "Setup grids"
 
         Dim section As admsection = adm.sections(1)
-        adm_setup_grid_mult_xg(db, xgMon, adm, 3, ToolStripStatusLabel1, , True, section.style = "sing", abortbutton, False, True)
+        adm_setup_grid_mult_xg(db, xgMon, adm, 3, ToolStripStatusLabel1, Nothing, True, section.style = "sing", abortbutton, False, True)
         xgMon.BorderStyle = BorderStyle.None
         xgMon.ScrollBars = ScrollBars.None
         For Each cm As Column In xgMon.Columns

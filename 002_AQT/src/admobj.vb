@@ -1112,7 +1112,7 @@
 
 
                     For i = 1 To 4
-                        rel1.set_get_list_parm(i, act_list(i))
+                        rel1.get_list_parm(i) = act_list(i)
                     Next
                 End If
 
@@ -1125,7 +1125,7 @@
                 ' Up to ten display columns are stored. disp_col_num is the count that was
                 ' actually given.
                 For i = 1 To 10
-                    rel1.set_disp_col(i, act_list(i))
+                    rel1.disp_col(i) = act_list(i)
                 Next
                 rel1.disp_col_num = nact_list
 
@@ -1331,12 +1331,12 @@
                     c_adm.has_dbsvals = False
                     For i = 1 To words_count
                         split_two(words(i), ":", pval, acid4, True)
-                        c_adm.set_dataval_array_dispval(i, pval)
+                        c_adm.dataval_array_dispval(i) = pval
                         split_two(acid4, ":", pval, pval0, True)
-                        c_adm.set_dataval_array_passval(i, pval)
+                        c_adm.dataval_array_passval(i) = pval
                         c_adm(i) = pval0
 
-                        If c_adm.get_dataval_array_passval(i) = "" Then c_adm.set_dataval_array_passval(i, c_adm.get_dataval_array_dispval(i))
+                        If c_adm.dataval_array_passval(i) = "" Then c_adm.dataval_array_passval(i) = c_adm.dataval_array_dispval(i)
                         ' has_dbsvals becomes True as soon as any entry has a third part.
                         If c_adm(i) <> "" Then c_adm.has_dbsvals = True
                     Next

@@ -526,7 +526,7 @@ ErrHand:
 		dbanewtab.db = db
 		dbanewtab.dbg = dbg
 		dbanewtab.title = "Select object"
-		dbanewtab.set_table_list() 'all tables in one
+		dbanewtab.set_table_list("") 'all tables in one
 		dbanewtab.showdblist = False 'hide db selector - maybe this must be a third option to show on gens
 		dbanewtab.allow_diffdb = False
 		dbanewtab.showcopy = False
@@ -544,7 +544,7 @@ ErrHand:
 		' Choosing a new table invalidates the chosen columns, so the index column grid is
 		' cleared.
 		If p.Special_Type = "p" Or p.Special_Type = "index" Then 'populate col list and clear indcol
-			load_column_list(dbanewtab_tabname)
+			load_column_list(dbanewtab_tabname, "", "")
 			xgindcol.DataRows.Clear()
 		End If
 		Exit Sub

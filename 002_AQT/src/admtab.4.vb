@@ -127,10 +127,10 @@ Partial Friend Class admtab
                 For i = 1 To 6
                     col = New Xceed.Grid.Column(i.ToString)
                     With col
-                        If gobj.get_disp_col(i) <> "" Then
+                        If gobj.disp_col(i) <> "" Then
                             ' disp_col is used for display title instead of column name.  This is to accomodate case variables generated in API (for SQLServer)
                             .Visible = True
-                            .Title = gobj.get_disp_col(i)
+                            .Title = gobj.disp_col(i)
                         Else
                             .Visible = False
                         End If
@@ -289,8 +289,8 @@ err:
         End If
 
         ' A CopyFrom value starting with "*" hides the copy selector even though it is not empty.
-        com.Visible = (Len(adm.CopyFrom) > 0 And Left(adm.CopyFrom, 1) <> "*")
-        lblselt.Visible = (Len(adm.CopyFrom) > 0 And Left(adm.CopyFrom, 1) <> "*")
+        com.Visible = (Len(adm.CopyFrom) > 0 And Strings.Left(adm.CopyFrom, 1) <> "*")
+        lblselt.Visible = (Len(adm.CopyFrom) > 0 And Strings.Left(adm.CopyFrom, 1) <> "*")
 
         Me.Show()
 
@@ -408,18 +408,18 @@ err:
                             .ReadOnly = True
                         Case "alt"
                             If obj IsNot Nothing Then
-                                If Len(obj.get_AddSQL(1)) > 0 Then
+                                If Len(obj.AddSQL(1)) > 0 Then
                                     Call add_insertion_row(grid)
                                 End If
                                 ' In alt mode a grid is editable only when AltSQL or AddSQL(1) is
                                 ' defined, and gets an insertion row only when AddSQL(1) exists.
                                 ' Grids other than columns are then forced read-only anyway.
-                                .ReadOnly = (Len(obj.AltSQL) = 0 And Len(obj.get_AddSQL(1)) = 0)
+                                .ReadOnly = (Len(obj.AltSQL) = 0 And Len(obj.AddSQL(1)) = 0)
                                 If lock_down_mult Then
                                     .ReadOnly = True
                                 End If
                                 If lock_up_mult Then
-                                    comdelcol.Visible = (Len(obj.DelSQL) > 0 Or Len(obj.get_AddSQL(1)) > 0)
+                                    comdelcol.Visible = (Len(obj.DelSQL) > 0 Or Len(obj.AddSQL(1)) > 0)
                                 End If
                             End If
                             ' Only alt mode hides the column grid's up/down buttons. Reordering

@@ -489,7 +489,7 @@ Err_:
             Else
                 If admp.num_datavals > 0 Then
                     ' The dataval array is indexed from 1, so SelectedIndex 0 maps to entry 1.
-                    e = admp.get_dataval_array_passval(CShort(itemindex + 1))
+                    e = admp.dataval_array_passval(CShort(itemindex + 1))
                 Else
                     e = cmb.Text
                 End If

@@ -60,8 +60,8 @@ Partial Friend Class admtab
 
         ' The selected object's schema and name go into adm(1) and adm(2) before
         ' populate_window_data reads the definition.
-        adm(1) = seltabs.Item(1).Schema
-        adm(2) = seltabs.Item(1).tabname
+        adm(1) = seltabs(1).Schema
+        adm(2) = seltabs(1).tabname
 
         Dim copy_refs As Boolean = True
         'check if we should copy related objects

@@ -35,7 +35,7 @@ Friend Class AQTChartEx
         v = ""
         w = ""
         Dim sp_coll As Microsoft.VisualBasic.Collection
-        sp_coll = splitup_line_coll(inline)
+        sp_coll = splitup_line_coll(inline, ",")
         For Each la As String In sp_coll
             split_two(la, "=", v, w, True)
             Select Case v
@@ -243,7 +243,7 @@ Friend Class AQTChartSeries
         v = ""
         w = ""
         Dim sp_coll As Microsoft.VisualBasic.Collection
-        sp_coll = splitup_line_coll(inline)
+        sp_coll = splitup_line_coll(inline, ",")
         For Each la As String In sp_coll
             split_two(la, "=", v, w, True)
 

@@ -534,7 +534,7 @@ Class AQTOptionBase
                 HaveFoundOption = True 'FOR SET OPTIONS, FOUND = LOCKED = TRUE
                 Exit Sub
             End If
-            retval = Get_Setting(registry_section, vname)
+            retval = Get_Setting(registry_section, vname, Nothing)
             If retval Is Nothing Then
                 vvalue = vdefault
             Else
@@ -589,6 +589,11 @@ Class AQTOptionBoolean : Inherits AQTOptionBase
             Return is_yes(ValueS(db))
         End Get
     End Property
+    Default Public ReadOnly Property Item(ByVal db As AQTDatabase) As Boolean
+        Get
+            Return value(db)
+        End Get
+    End Property
     Public Sub New(ByVal Name As String, ByVal Defaultval As Boolean, ByVal CanBeDbsSpecificOption As Boolean, ByVal Hidden As Boolean)
         Me.name = Name
         Me.defaultval = IIf(Defaultval, "y", "n")
@@ -619,6 +624,11 @@ err:
             Exit Property
 err:
             Return GetColorFromString(defaultval)
+        End Get
+    End Property
+    Default Public ReadOnly Property Item(ByVal db As AQTDatabase) As Color
+        Get
+            Return value(db)
         End Get
     End Property
 
@@ -682,6 +692,11 @@ Class AQTOptionFile : Inherits AQTOptionBase
         Get
             value = ValueS(db)
             value = format_filename(value)
+        End Get
+    End Property
+    Default Public ReadOnly Property Item(ByVal db As AQTDatabase) As String
+        Get
+            Return value(db)
         End Get
     End Property
     Public Sub New(ByVal Name As String, ByVal Defaultval As String, ByVal CanBeDbsSpecificOption As Boolean, ByVal Hidden As Boolean)

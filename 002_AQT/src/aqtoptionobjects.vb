@@ -34,7 +34,7 @@ Friend Class AQTOptionInteger
     ''' </summary>
     Public ReadOnly Property value(ByVal db As AQTDatabase) As Integer
         Get
-            Dim Valstr As String = MyBase.value(db)
+            Dim Valstr As String = MyBase.valueS(db)
 
             If Not IsNumeric(Valstr) Then
                 Return 0
@@ -46,6 +46,11 @@ Friend Class AQTOptionInteger
                 Return CInt(Val(Valstr))
             End If
 
+        End Get
+    End Property
+    Default Public ReadOnly Property Item(ByVal db As AQTDatabase) As Integer
+        Get
+            Return value(db)
         End Get
     End Property
     Public Sub SetValue(ByVal value As String)
@@ -266,7 +271,12 @@ Friend Class AQTOptionString
 
     Public ReadOnly Property value(ByVal db As AQTDatabase) As String
         Get
-            Return MyBase.value(db)
+            Return MyBase.valueS(db)
+        End Get
+    End Property
+    Default Public ReadOnly Property Item(ByVal db As AQTDatabase) As String
+        Get
+            Return value(db)
         End Get
     End Property
 

@@ -34,10 +34,10 @@ Friend Class dbabatchadd
         End If
         init_ts(tsed)
 
-        Dim tbuts, tool As String
+        Dim tbuts, tool As String, showcaption As Short
         tbuts = "rownum,,cut,copy,paste,,find,findnext,replace,goto,,undo,redo,,comment,uncomment,commb,uncommb,,format,unformat,,brak,braksel"
         tool = "jobadd"
-        setup_toolbar_ts(tsed, tool, get_toolbar_info(tool, tbuts))
+        setup_toolbar_ts(tsed, tool, get_toolbar_info(tool, tbuts, showcaption), showcaption)
         lblsched.Text = ms.SchedMesssage()
 
         ' Collection order here is not the step order. ShowPanel picks a panel by its Tag.
@@ -218,7 +218,7 @@ Friend Class dbabatchadd
                     If do_this_command Or do_this_command_old Then
                         Dim split_off As Collection
                         Dim s1, s2 As String
-                        split_off = splitup_line_coll(commpart)
+                        split_off = splitup_line_coll(commpart, ",")
                         s1 = "" : s2 = ""
                         For Each s As String In split_off
                             split_two(s, "=", s1, s2, True)
@@ -288,7 +288,7 @@ Friend Class dbabatchadd
     Private Sub btnsaverun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnsaverun.Click
         Dim batfilename As String = ""
         If SaveBatchJob(batfilename) Then
-            RunBatchJob(batfilename)
+            RunBatchJob(batfilename, statmsg, True)
             Me.Close()
         End If
     End Sub
@@ -641,7 +641,7 @@ Friend Class dbabatchadd
 
     Private Sub tsed_ItemClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolStripItemClickedEventArgs) Handles tsed.ItemClicked
         Dim b As Boolean
-        edit_item_clicked(Nothing, ec, e.ClickedItem.Name)
+        edit_item_clicked(Nothing, ec, e.ClickedItem.Name, Nothing, Nothing, Nothing)
         b = CBool(ec.FindControl.SearchText <> "")
         butt_setenabled(tsed, "findnext", b)
         set_undoredo()

@@ -374,7 +374,7 @@ Partial Class dbachart
     Private Sub chkother_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkother.Click
         Try
             chart.ExcludeUseOther = Me.chkother.Checked
-            do_chart(, True)
+            do_chart(False, True, False)
 
         Catch ex As Exception
             err_msg_simple("chkother", ex.Message, "")
@@ -390,7 +390,7 @@ Partial Class dbachart
                 ' raises its own change handler.
                 If chkdatanull.Checked = True Then chkdataavg.Checked = False
                 ' No redraw while a series is being loaded into the controls.
-                If Not loading_series Then do_chart(, True)
+                If Not loading_series Then do_chart(False, True, False)
             End If
         Catch
         End Try
@@ -439,7 +439,7 @@ Partial Class dbachart
             aqs2.SeqNo = t
             selected_series = Nothing
             load_lstseries(Me.lstSeries, sq)
-            do_chart(, , True, , True)
+            do_chart(False, False, True, False, True)
             SetTbSeriesChk(GetChartType)
 
         Catch ex As Exception
@@ -507,7 +507,7 @@ Partial Class dbachart
             End If
             chart.saveFileName = SaveFileName
             chart.ChartCaption = sbutt.Text
-            GetChartScript = chart.ToScript(xc, , True, SaveFileName)
+            GetChartScript = chart.ToScript(xc, False, True, SaveFileName)
         Catch ex As Exception
             ' On failure the script is empty, and menscript shows an empty box.
             GetChartScript = ""
@@ -548,7 +548,7 @@ Partial Class dbachart
 
     Private Sub chkScaling_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkScaling.CheckedChanged
         chart.ScalingSelected = chkScaling.Checked
-        do_chart(, , , , , True)
+        do_chart(False, False, False, False, False, True)
 
     End Sub
 

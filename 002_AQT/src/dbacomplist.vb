@@ -339,7 +339,7 @@ ctrap:
 
         ' Printing errors are ignored.
         On Error Resume Next
-        ok = Grid_Print(xgcomp)
+        Grid_Print(xgcomp)
         Exit Sub
     End Sub
 

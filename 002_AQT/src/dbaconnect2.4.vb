@@ -222,7 +222,7 @@ error_:
             Dim fname As String = "", filters As String = "", startdir As String
             'if we don't have a cached drivers collection try and cache one now
             If drivers Is Nothing Then
-                drivers = Database.GetDrivers()
+                drivers = AQT.Database.GetDrivers()
             End If
             Dim mdb = Get_Driver_Name_for_File(".mdb", drivers) <> ""
             Dim accdb = Get_Driver_Name_for_File(".accdb", drivers) <> ""
@@ -271,7 +271,7 @@ error_:
         Dim fext As String = file_ext(fname)
         'if we don't have a cached drivers collection try and cache one now
         If drivers Is Nothing Then
-            drivers = Database.GetDrivers()
+            drivers = AQT.Database.GetDrivers()
         End If
         dname = Get_Driver_Name_for_File(fext, drivers)
         ' A missing driver is only reported. The connection string is still built with an empty

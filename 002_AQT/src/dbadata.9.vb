@@ -40,12 +40,12 @@ Partial Friend Class dbadata
     init_ts_simple(tsfindc)
 
     rc = "close"
-    setup_toolbar_ts(tsparms, "tsparms", rc)
-    setup_toolbar_ts(tsfindc, "tsparms", rc)
+    setup_toolbar_ts(tsparms, "tsparms", rc, 0)
+    setup_toolbar_ts(tsfindc, "tsparms", rc, 0)
 
     init_ts_simple(tsfind)
     rc = "left,right,find:l"
-    setup_toolbar_ts(tsfind, "tsfind", rc)
+    setup_toolbar_ts(tsfind, "tsfind", rc, 0)
 
     tsfind.Items("left").Margin = New System.Windows.Forms.Padding(0, 0, 0, 0)
     tsfind.Items("right").Margin = New System.Windows.Forms.Padding(0, 0, 0, 0)
@@ -159,7 +159,7 @@ Partial Friend Class dbadata
     Exit Sub
 
 errhand:
-    err_msg_simple("data_load", System.Err.Description)
+    err_msg_simple("data_load", Err.Description)
     Exit Sub
 
   End Sub
@@ -189,7 +189,7 @@ errhand:
         .btngo = btngo
       End With
 
-      aqtp.LoadParmsIntoPanel(queryparms, panelparms, False, btngo, tsparms, True, False, False, 350)
+      aqtp.LoadParmsIntoPanel(queryparms, panelparms, False, btngo, tsparms, True, False, False, 350, False)
 
       '' reset width of panel + button in case loaded 
       aqtp.set_widths2(panelparms, btngo)
@@ -256,9 +256,9 @@ errhand:
       ' Clearing first stops repeated calls from stacking items. Handlers go only on the new
       ' items, so each click is handled once.
       sb.DropDownItems.Clear()
-      add_toolbar_dropdownitem(sb, "Save Layout", "save", "save")
-      add_toolbar_dropdownitem(sb, "Load Layout", "open", "open")
-      add_toolbar_dropdownitem(sb, "Highlight Cells", "cellhigh", "cellhigh")
+      add_toolbar_dropdownitem(sb, "Save Layout", "save", "save", False)
+      add_toolbar_dropdownitem(sb, "Load Layout", "open", "open", False)
+      add_toolbar_dropdownitem(sb, "Highlight Cells", "cellhigh", "cellhigh", False)
 
       ' try moving this into here so dont have to duplicate for each menu item
       For Each menu_item As ToolStripMenuItem In sb.DropDownItems
@@ -273,8 +273,8 @@ errhand:
     If Not ts.Items("more") Is Nothing Then
       dd = DirectCast(ts.Items("more"), ToolStripDropDownItem)
       dd.DropDownItems.Clear()
-      add_toolbar_dropdownitem(dd, "Get More Rows (adding rows to grid)", "moreA", "moreA")
-      add_toolbar_dropdownitem(dd, "Get More Rows (starting with an empty grid)", "moreR", "moreR")
+      add_toolbar_dropdownitem(dd, "Get More Rows (adding rows to grid)", "moreA", "moreA", False)
+      add_toolbar_dropdownitem(dd, "Get More Rows (starting with an empty grid)", "moreR", "moreR", False)
       For Each menu_item As ToolStripMenuItem In dd.DropDownItems
         AddHandler menu_item.Click, AddressOf MenuItemClicked
       Next menu_item

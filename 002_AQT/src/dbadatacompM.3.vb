@@ -229,12 +229,12 @@ Partial Class dbadatacompM
             MsgBox("Cannot close the window while the compare is running")
             e.Cancel = True
         Else
-            window_savepos_simple(Me, , 36)
+            window_savepos_simple(Me, 3, 36)
         End If
     End Sub
 
     Private Sub dbadatacompM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        window_setpos_simple(Me, , 36, "CompMult")
+        window_setpos_simple(Me, 3, 36, "CompMult")
         initialise_form(Me)
         Label16.Text = Label15.Text
         If Not IsLicensedExtended() And msgflag(4) Then ShowExtendedEvalMsg()

@@ -11,7 +11,7 @@ On Error GoTo savekosmod_error
 
         Dim rt As String
 
-        fname = get_open_file_name(datacomp_filename)
+        fname = get_open_file_name(datacomp_filename, "All Files (*.*)|*.*|Text Files (*.txt)|*.txt|csv Files (*.csv)|*.csv")
         If fname = "" Then Exit Sub
 
         ' The name is kept even if the load below fails, so it becomes the default for the next
@@ -50,7 +50,7 @@ On Error GoTo savekosmod_error
         ' Screen values are copied into the options before they are serialized.
         set_options()
 
-        fname = get_save_file_name(datacomp_filename)
+        fname = get_save_file_name(datacomp_filename, "All Files (*.*)|*.*|Text Files (*.txt)|*.txt|csv Files (*.csv)|*.csv")
         If fname = "" Then Exit Sub
         datacomp_filename = fname
 

@@ -29,7 +29,7 @@ Friend Class dbadatacomprow
         End If
         load_grid(rowno)
 
-        GridSetColWidth(xg)
+        GridSetColWidth(xg, 1000)
 
     End Sub
     Private Sub setup_grid()
@@ -252,7 +252,7 @@ Friend Class dbadatacomprow
         errloc = "datacomprow>btnresync"
 
         sql = btnresync.Tag
-        sqlcoll = splitup_line_coll(sql)
+        sqlcoll = splitup_line_coll(sql, ChrW(1))
         msg = ""
         If sqlcoll.Count = 0 Then Exit Sub
 

@@ -85,7 +85,7 @@ get_cost_err:
             sql = Replace(sql, "?", "'" & Replace(id, "'", "''") & "'")
             sql = replace_sql_parms(db, sql, id)
             If dbug Then mod_trace("explain", "---------->")
-            do_sql_new(db, sql, proc_name, 100, 100, xgex, "Y", error_occurred, dummy, , , ToolStripStatusLabel1, comabort)
+            do_sql_new(db, sql, proc_name, 100, 100, xgex, "Y", error_occurred, dummy, 0, False, ToolStripStatusLabel1, comabort)
             If Len(dummy) > 0 Then ToolStripStatusLabel1.Text = dummy
 
         Catch ex As System.Exception
@@ -285,7 +285,7 @@ ByRef expsource As String) As String
         expl_numrows = db.db_group.expl_queries(optexplq + 1)
         sql = Get_System_Query_Text(db, expl_numrows)
         sql = replace_sql_parms(db, sql, id)
-        do_sql_new(db, sql, proc_name, 100, 100, xgex, "Y", success, dummy, , , ToolStripStatusLabel1, comabort)
+        do_sql_new(db, sql, proc_name, 100, 100, xgex, "Y", success, dummy, 0, False, ToolStripStatusLabel1, comabort)
         xgex.BorderStyle = BorderStyle.FixedSingle
         If Len(dummy) > 0 Then
             ToolStripStatusLabel1.Text = dummy
@@ -512,8 +512,8 @@ comadv_err:
             txtcost.Visible = showcost
             Label2.Visible = showcost
             window_setpos_simple(Me, 3, 11)
-            grid_setup_xg(xgex, sort:=True, can_sort:=True, mode:="simple")
-            grid_setup_xg(xgdet, sort:=True, can_sort:=True, mode:="simple")
+            grid_setup_xg(xgex, True, True, "simple")
+            grid_setup_xg(xgdet, True, True, "simple")
             grid_setcols_xg(xgdet, "Column,Value", "160,160", False)
 
             ' The plan table must be resolved before load_cmbexpl, which uses db2390_plan_table

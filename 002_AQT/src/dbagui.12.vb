@@ -773,7 +773,7 @@ errhandler:
 
         Dim pt As System.Drawing.Point
         Dim origin As System.Drawing.Point
-        Dim rect As Rectangle
+        Dim rect As System.Drawing.Rectangle
         Dim mxa As Short
         Dim normal_text As TabPage
 

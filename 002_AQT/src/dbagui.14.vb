@@ -295,7 +295,7 @@ Partial Friend Class dbagui
 
             ' The statement added by splitsql_union becomes the last entry, so it is made current.
             QBAll_current = QBall.NumQBs
-            Dim newqb As AQTADO.aqtQB = GetQB(QBAll_current)
+            Dim newqb As aqtQB = GetQB(QBAll_current)
             setgui(newqb)
             ' When the new statement has no tables, it is discarded and the previous statement is
             ' shown again, so no empty part is left behind.
@@ -438,7 +438,7 @@ Partial Friend Class dbagui
     Private Sub build_unioncolsgrid()
         Dim qbu As aqtQBall.aqtQB_one
         Dim dr As Xceed.Grid.DataRow
-        Dim colqb As AQTADO.aqtQB
+        Dim colqb As aqtQB
         Try
 
             xgunioncols.DataRowTemplate.FitHeightToEditors = True

@@ -110,7 +110,7 @@ Partial Friend Class dbaload
             ' row, with Index 0, is passed as 1.
             Dim mdata As String = load_setvalue(spec, source_data, source_data_size, dr.Index + 1)
 
-            mdata = load_setvalue2(mdata, load_options, IsNumeric(mdata))
+            mdata = load_setvalue2(mdata, load_options, IsNumeric(mdata), False, False, "", 0)
 
             dr.Cells.Item(3).Value = mdata
             ' Without headings only the sample column is refreshed, and the name and type
@@ -201,7 +201,7 @@ Partial Friend Class dbaload
                 ' rowindex + 1 gives the 1-based position load_setvalue expects. The first
                 ' grid row is position 1.
                 Mdata = load_setvalue(Mes, source_data, source_data_size, rowindex + 1)
-                Mdata = load_setvalue2(Mdata, load_options, IsNumeric(Mdata))
+                Mdata = load_setvalue2(Mdata, load_options, IsNumeric(Mdata), False, False, "", 0)
                 xgSource.DataRows(rowindex).Cells.Item(3).Value = Mdata
             Next
         Catch excep As System.Exception

@@ -259,7 +259,7 @@ Partial Friend Class dbaload
 							timestamp_value = New Database.timestamp_type()
 							timestamp_value.yy = CShort(Year(Now))
 							timestamp_value.mm = CShort(Month(Now))
-							timestamp_value.dd = CShort(Day(Now))
+							timestamp_value.dd = CShort(DateAndTime.Day(Now))
 							timestamp_value.hh = CShort(Hour(Now))
 							timestamp_value.nn = CShort(Minute(Now))
 							timestamp_value.ss = CShort(Second(Now))

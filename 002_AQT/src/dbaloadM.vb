@@ -729,7 +729,7 @@ Resume L0
                 SaveCheckedItems(xg)
             End If
             running_load = True
-            load_data_mult(n, load_options_mult, statmsg, target_coll, statload)
+            load_data_mult(n, load_options_mult, statmsg, target_coll, statload, Nothing)
             r1 = xg.CurrentRow
             xg.CurrentRow = Nothing
             menlast.Enabled = True              'allow the user to select the tables last loaded
@@ -1386,7 +1386,7 @@ L0:
                     sdb = load_options_mult.source_db
                 End If
             End If
-            ShowBatchAdd(load_options_mult.db, sdb, s)
+            ShowBatchAdd(load_options_mult.db, sdb, s, "")
         Catch ex As Exception
         End Try
     End Sub

@@ -79,7 +79,7 @@ L1:
                 If recdbs.connect_string = "" Then
                     msg = do_connect("", recdbs.dbs, recdbs.uid, do_dec(recdbs.pwd), recdbs.database, recdbs.prompt_type, Me, , , , recdbs.oracle_priv)
                 Else
-                    msg = do_connect(recdbs.connect_string, recdbs.database, , , , recdbs.prompt_type, Me)
+                    msg = do_connect(recdbs.connect_string, recdbs.database, "", "", "", recdbs.prompt_type, Me)
                 End If
                 ' A non-empty message from do_connect means the connection failed.
                 If msg <> "" Then MsgBox("Error connecting to " & recdbs.dbs & vbCrLf & msg)
@@ -189,7 +189,7 @@ L1:
             ' height is always 20.
             btag.originalsize = 20 + btag.textsize
             If opt.WindowListBarCloseButton.value Then btag.originalsize += 20
-            sbutt.Size = New Drawing.Size(btag.originalsize, 20)
+            sbutt.Size = New System.Drawing.Size(btag.originalsize, 20)
             set_button_widths()
         End If
     End Sub

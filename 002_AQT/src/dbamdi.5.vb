@@ -245,7 +245,7 @@ Partial Friend Class dbamdi
                 Dim db As AQTDatabase
                 db = CType(f, dbatab).db
                 db.name = dbarename_file
-                f.Text = get_window_caption(db)
+                f.Text = get_window_caption(db, CType(f, dbatab).ObjTree.query, "", "")
 
                 'Refresh SQL Windows
                 Dim c As Collection

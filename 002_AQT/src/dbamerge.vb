@@ -45,7 +45,6 @@ Partial Friend Class dbamerge
     ''' Both names take Boolean from the single As clause, and both start False, so until they are
     ''' assigned the form treats the database as neither kind.
     ''' </summary>
-    Dim is_sqlserver As Boolean
     Dim loading_grid As Boolean
     Dim setting_up As Boolean
     Dim has_colnames As Boolean

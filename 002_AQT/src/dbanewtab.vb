@@ -1274,7 +1274,7 @@ err_handler:
                 Exit Sub
             Else
                 setting_up = False
-                qrystr = get_system_info_xg(xgNewTab, 1, ObjTree.query, db, dbgerror, , , newdbs, showpref, ToolStripStatusLabel1, comabort, , , , ObjTree.type, node)
+                qrystr = get_system_info_xg(xgNewTab, 1, ObjTree.query, db, dbgerror, "", "", newdbs, showpref, ToolStripStatusLabel1, comabort, , , , ObjTree.type, node)
                 ToolStripStatusLabel1.Text = dbgerror
                 node.ExpandAll()
                 If node.GetNodeCount(False) = 1 Then

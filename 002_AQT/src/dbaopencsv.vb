@@ -19,9 +19,9 @@ Public Class dbaopencsv
             initialise_form(Me, False)
             window_setpos_simple(Me, 3, 46, "OpenCSV")
             setup_grid()
-            set_backcolor(Me)
+            set_backcolor(Me, Nothing)
             set_menu_image(menh, "help")
-            ModString.LoadEncoding(cmbencoding)
+            ModString.LoadEncoding(cmbencoding, "")
             filename = ""                                'initialise
             ' Every clipboard preview overwrites this file.
             tempfilename = opt.defdir.value & "\tempcsv.txt"

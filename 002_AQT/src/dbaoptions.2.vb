@@ -317,7 +317,7 @@ Partial Friend Class dbaoptions
         End If
 
         If opt.SQL_HighlightTableCols.changed Then
-            Dim sqlfm As dbasql, sqlfms(-1) As dbasql
+            Dim sqlfm As dbasql, sqlfms As Collection
             sqlfms = dbamdi.GetSQLForms
             For Each sqlfm In sqlfms
                 If opt.SQL_HighlightTableCols.value Then
@@ -363,7 +363,7 @@ Partial Friend Class dbaoptions
 
         opt.dbasql_use_queryname_in_toolbar.value = chksqlcaption.Checked
         If opt.dbasql_use_queryname_in_toolbar.changed Then
-            Dim sqlfm As dbasql, sqlfms(-1) As dbasql
+            Dim sqlfm As dbasql, sqlfms As Collection
             sqlfms = dbamdi.GetSQLForms
             For Each sqlfm In sqlfms
                 sqlfm.set_caption(False)

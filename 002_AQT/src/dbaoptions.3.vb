@@ -1,7 +1,6 @@
 Partial Friend Class dbaoptions
     Inherits System.Windows.Forms.Form
 
-    Private Property xgconfig As Xceed.Grid.GridControl
 
     Private Function save_options_v8() As Boolean
         On Error GoTo L1

@@ -136,7 +136,7 @@ Partial Friend Class dbaoptions
     ''' </summary>
     Private Sub chkassxcf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkassxcf.Click
 
-        set_file_association("xcf", chkassxcf.Checked)
+        set_file_association("xcf", chkassxcf.Checked, "")
         show_file_associations()
 
     End Sub

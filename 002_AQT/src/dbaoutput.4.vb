@@ -57,7 +57,7 @@ Partial Friend Class dbaoutput
 
         ' The returned index selects this table's column list in tabinfo, and the loop below walks
         ' those columns in order.
-        tabinfo_num = get_colinfo(db, "", schema, tab)
+        tabinfo_num = get_colinfo(db, "", schema, tab, "", "", "", statmsg, Nothing)
         If stringdel = "" Then
             key = ""
             newcom2 = coldel
@@ -217,7 +217,7 @@ L5:
                 MsgBox(err_msg)
                 Exit Sub
             End If
-            err_msg = export_set_options(export_options, s, export_all_tables_in_schema) 'Re-read in options
+            err_msg = export_set_options(export_options, s, export_all_tables_in_schema, False) 'Re-read in options
             If err_msg <> "" Then
                 MsgBox(err_msg)
                 Exit Sub

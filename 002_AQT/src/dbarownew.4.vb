@@ -168,7 +168,7 @@ get_row_new_err:
                         used_timestamp = New Database.timestamp_type
                         used_timestamp.yy = Year(Now)
                         used_timestamp.mm = Month(Now)
-                        used_timestamp.dd = Day(Now)
+                        used_timestamp.dd = DateAndTime.Day(Now)
                         used_timestamp.hh = Hour(Now)
                         used_timestamp.nn = Minute(Now)
                         used_timestamp.ss = Second(Now)

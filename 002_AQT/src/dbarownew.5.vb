@@ -112,7 +112,7 @@ Partial Friend Class dbarownew
 			Case "C"
 				'lookup the type of the column so we can get the constants
 				
-				coll = build_constants_coll(db, stype)
+				coll = build_constants_coll(db, stype, False)
 		End Select
 jump_to_next: 
 		load_grid_combo(dr, coll)
@@ -243,12 +243,12 @@ err_:
 				
 			Case "X"
 				
-				get_vals_extended(db, colname, Nothing, statupd, comabort, dbarow_tabname_quoted, Me, ComboBox, stype)
+				get_vals_extended(db, colname, CType(Nothing, ListBox), statupd, comabort, dbarow_tabname_quoted, Me, ComboBox, stype)
 				GoTo jump_to_next
 			Case "C"
 				'lookup the type of the column so we can get the constants
 				
-				build_constants_xg(db, ComboBox, colname)
+				build_constants_xg(db, ComboBox, colname, False)
 		End Select
 jump_to_next: 
 		
@@ -599,7 +599,7 @@ after_sql_string:
 		statupd.Text = "Running SQL..."
 		' Parameter lines are split on CR LF and each one runs on its own before the main
 		' statement.
-		splitup_line(dosql_parms, Chr(13) & Chr(10))
+		splitup_line(dosql_parms, Chr(13) & Chr(10), True, False)
 		
 		For i = 1 To words_count
 			

@@ -327,7 +327,7 @@ Partial Friend Class dbasql
         End Select
 
         For Each Item As Syncfusion.Windows.Forms.Edit.Interfaces.IContextChoiceItem In ec.ContextChoiceController.Items
-            Item.BackColor = Drawing.Color.LightSkyBlue
+            Item.BackColor = System.Drawing.Color.LightSkyBlue
         Next
 
         Dim max As Integer = 0
@@ -458,9 +458,9 @@ err_:
                 Dim singleLineFormat As ISnippetFormat = lang.Add("PreprocessorKeyword")
                 singleLineFormat.FontColor = Color.DarkSlateGray
                 If sql_fontbold = True Then
-                    singleLineFormat.Font = New Drawing.Font(sql_fontname, sql_fontsize, FontStyle.Bold)
+                    singleLineFormat.Font = New System.Drawing.Font(sql_fontname, sql_fontsize, FontStyle.Bold)
                 Else
-                    singleLineFormat.Font = New Drawing.Font(sql_fontname, sql_fontsize, FontStyle.Regular)
+                    singleLineFormat.Font = New System.Drawing.Font(sql_fontname, sql_fontsize, FontStyle.Regular)
                 End If
 
 

@@ -493,9 +493,9 @@ Partial Friend Class dbasql
             Case 0
                 Return tab.Cols
             Case 1
-                Return tab(True, True)
+                Return tab.ColsSorted(True, True)
             Case Else
-                Return tab(True, False)
+                Return tab.ColsSorted(True, False)
         End Select
     End Function
     Private Sub mengby_Click(sender As Object, e As EventArgs) Handles mengby.Click

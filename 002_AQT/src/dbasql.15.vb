@@ -178,9 +178,9 @@ Partial Friend Class dbasql
         Try
             UseBlocksel = Not UseBlocksel
             If UseBlocksel = True Then
-                ec.SelectionMode = SelectionModes.Block
+                ec.SelectionMode = Syncfusion.Windows.Forms.Edit.Enums.SelectionModes.Block
             Else
-                ec.SelectionMode = SelectionModes.Normal
+                ec.SelectionMode = Syncfusion.Windows.Forms.Edit.Enums.SelectionModes.Normal
             End If
             butt_setchecked(tsed, "blocksel", UseBlocksel)
             menblocksel.Checked = UseBlocksel
@@ -288,7 +288,7 @@ Partial Friend Class dbasql
             fname = sql_session.GetSQLGridFileName(grid_sqlinfo.session_gridno)
             fname_layout = sql_session.GetSQLGridLayoutFileName(grid_sqlinfo.session_gridno)
 
-            fmsg = ModGrid.grid_export_to_file(grid_sqlinfo.grid_dbname, xg, 0, fname, fname_layout, grid_sqlinfo.stylesheet, statsql, aqtd, False, grid_sqlinfo.grid_queryinfo, grid_sqlinfo.grid_querytime, numtoexport, exported, grid_sqlinfo.button_caption, grid_sqlinfo.search1, grid_sqlinfo.search2, False, "0.00", True, Nothing)
+            fmsg = ModGrid.grid_export_to_file(grid_sqlinfo.grid_dbname, xg, 0, fname, fname_layout, grid_sqlinfo.stylesheet, statsql, Nothing, False, grid_sqlinfo.grid_queryinfo, grid_sqlinfo.grid_querytime, numtoexport, exported, grid_sqlinfo.button_caption, grid_sqlinfo.search1, grid_sqlinfo.search2, False, "0.00", True, Nothing)
 
             ' A failed export is only logged and the save carries on with the next tab.
             If exported Then

@@ -101,7 +101,7 @@ err_filter:
 			Next 
 			' The before text holds every line above the selection, plus the first startpos
 			' characters of its first line.
-			beforetext = beforetext & Left(ec.GetLineText(startline), startpos)
+			beforetext = beforetext & Strings.Left(ec.GetLineText(startline), startpos)
 			
 			' Mid is 1-based, so upto_pos = 3 keeps the end line from its 4th character on.
 			aftertext = Mid(ec.GetLineText(upto_line), upto_pos + 1) & vbCrLf

@@ -725,10 +725,10 @@ err_comret_click:
         On Error Resume Next
         ' Timer counts seconds, so focus goes to the editor only when more than one second has
         ' passed since the previous activation.
-        If Timer - lastactivate > 1 Then
+        If DateAndTime.Timer - lastactivate > 1 Then
             ec.Focus()
         End If
-        lastactivate = Timer
+        lastactivate = DateAndTime.Timer
         CheckRedoParms()
         Exit Sub
 err_dbasql_activated:

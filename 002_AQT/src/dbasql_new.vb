@@ -156,7 +156,7 @@ Partial Friend Class dbasql
             If (db.db2type And opt.uncommitted_read.Item(db)) Then
                 s = s & " with UR"
             End If
-            do_sql(s, "S", , , True)
+            do_sql(s, "S", "", "", True)
         Catch ex As Exception
 
 
@@ -183,9 +183,9 @@ Partial Friend Class dbasql
                 dbsql.setvars("", db, "", "", "", "", "", False, , True)
             Else
                 If dbasql_tab IsNot Nothing Then
-                    dbsql.setvars(ec.Text, db, dbasql_tab.tabname_quoted, dbasql_tab.Schema, dbasql_tab.tname)
+                    dbsql.setvars(ec.Text, db, dbasql_tab.tabname_quoted, dbasql_tab.Schema, dbasql_tab.tname, "", "")
                 Else
-                    dbsql.setvars(ec.Text, db)
+                    dbsql.setvars(ec.Text, db, "", "", "", "", "")
                 End If
             End If
 
@@ -237,7 +237,7 @@ err_begin:
         ' A True result from check_file_save stops the clear and leaves the editor text unchanged.
         If check_file_save() Then Exit Sub
         set_edit_control_text("")
-        set_query()
+        set_query("", "")
 
 
 
@@ -572,7 +572,7 @@ err_copy:
             If (db.db2type And opt.uncommitted_read.Item(db)) Then
                 s = s & " with UR"
             End If
-            do_sql(s, "S", , , True)
+            do_sql(s, "S", "", "", True)
         Catch ex As Exception
 
         End Try
@@ -603,7 +603,7 @@ err_copy:
             If (db.db2type And opt.uncommitted_read.Item(db)) Then
                 s = s & " with UR"
             End If
-            do_sql(s, "S", , , True)
+            do_sql(s, "S", "", "", True)
         Catch ex As Exception
 
 
@@ -623,7 +623,7 @@ err_copy:
         Dim s As String
 
         s = GetSQLText_Net(Me.ec, get_sql_text_partial)
-        do_sql(s, "X", , , False)
+        do_sql(s, "X", "", "", False)
 
     End Sub
 

@@ -246,7 +246,7 @@ Friend Class dbasqlcase
         coltype = wc.col.coltype
         ' The function list depends on the selected column's type, so it is rebuilt on every
         ' column change.
-        build_func_combobox(db, cmbsfunc, coltype)
+        build_func_combobox(db, cmbsfunc, coltype, False, "", False)
 
         Exit Sub
 err_handler:

@@ -32,10 +32,10 @@ Partial Friend Class dbatab
         ' A second close within one second of the last save skips every settings write and jumps
         ' straight to disconnecting. This happens, for example, when several windows close
         ' together.
-        If Timer - last_save_time < 1 Then
+        If DateAndTime.Timer - last_save_time < 1 Then
             GoTo closeit
         End If
-        last_save_time = Timer
+        last_save_time = DateAndTime.Timer
 
         ' A session is removed only when neither this window nor application exit is saving it.
         ' Its tabs must use session-only windows because those are deleted along with it.

@@ -132,7 +132,7 @@ Partial Friend Class dbatab
     Public Sub setup_objsearch()
 
         Try
-            Dim objinfo As Aqtdbinterface.AQTCfgObjectSearch
+            Dim objinfo As AQTCfgObjectSearch
             Dim obj As ListItemObj
 
             chkobjs.Items.Clear()
@@ -179,7 +179,7 @@ Partial Friend Class dbatab
     End Sub
 
     Private Sub SearchObjects()
-        Dim objinfo As Aqtdbinterface.AQTCfgObjectSearch
+        Dim objinfo As AQTCfgObjectSearch
         Dim obj As ListItemObj
         Dim schemaCol As String = ""
         Dim srch_text As String

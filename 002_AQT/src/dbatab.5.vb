@@ -350,13 +350,13 @@ mu3errproc:
                 ' Temporary table names are cut at the last underscore and then stripped of
                 ' trailing underscores. For example, "#tmp____0001" becomes "#tmp___" and then
                 ' "#tmp".
-                If switchdb = "tempdb" And Left(Tname, 1) = "#" And db.aqt_type = "E" Then
+                If switchdb = "tempdb" And Strings.Left(Tname, 1) = "#" And db.aqt_type = "E" Then
                     l = InStrRev(Tname, "_")
                     If l > 1 Then
-                        Tname = Left(Tname, l - 1)
+                        Tname = Strings.Left(Tname, l - 1)
                         While True
-                            If Right(Tname, 1) = "_" Then
-                                Tname = Left(Tname, Len(Tname) - 1)
+                            If Strings.Right(Tname, 1) = "_" Then
+                                Tname = Strings.Left(Tname, Len(Tname) - 1)
                             Else
                                 Exit While
                             End If

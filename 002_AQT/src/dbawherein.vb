@@ -6,7 +6,7 @@ Friend Class dbawherein
     Friend f As dbawhere
     Friend do_quotes As Boolean
     Friend do_todate As Boolean
-    Friend db As AQTAdapters.AQTDatabase
+    Friend db As AQTDatabase
     Friend coltype As String
     Friend colname As String
     Friend tabname As String
@@ -236,7 +236,7 @@ vals_err:
 
 
     Private Sub comabort_Click(sender As System.Object, e As System.EventArgs) Handles comabort.Click
-        AQTAdapters.Database.AbortQuery(db, comabort.Tag)
+        Database.AbortQuery(db, comabort.Tag)
     End Sub
 
     Private Sub comed_Click(sender As System.Object, e As System.EventArgs) Handles comed.Click

@@ -80,7 +80,7 @@ Friend Class dbawheresub
         If cmbscol.SelectedItem Is Nothing Then Exit Sub
         o = cmbscol.SelectedItem
         colname = o.Data
-        Call build_func_combobox(db, cmbsfunc, colname, True)
+        Call build_func_combobox(db, cmbsfunc, colname, True, "")
         Exit Sub
 errorh:
         Call err_msg_simple("cmbscol_sic", Err.Description)

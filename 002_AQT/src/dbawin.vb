@@ -142,7 +142,7 @@ errhand:
             next_index = next_index + 1
         Next
 
-        load_cmbdbs(cmbdbs)
+        load_cmbdbs(cmbdbs, Nothing)
 
         Exit Sub
 format_error:

@@ -175,7 +175,7 @@ err_label:
 
             ' For "A to D" the two ends are unformatted separately and used in a between clause.
             ' eachword is still unformatted below, but neither between branch uses it.
-            If findstring(eachword, 1, outlen, " to ") > 0 Then
+            If findstring(eachword, 1, outlen, " to ", True) > 0 Then
                 split_two(eachword, " to ", whatfor_lit1, whatfor_lit2)
                 whatfor_lit1 = unformat_literal(db, col_cbase, whatfor_lit1)
                 whatfor_lit2 = unformat_literal(db, col_cbase, whatfor_lit2)
@@ -428,7 +428,7 @@ err_label:
                              False, "s,s,s", "t,f,f", "t,f,f")
 
             Me.xg.Columns("Column").BackColor = Color.FromArgb(214, 219, 231)
-            Me.ColumnManagerRow1.Font = GetFont(opt.dbadata_fontname.value, opt.dbadata_fontsize.value, opt.dbadata_fontscript.value)
+            Me.ColumnManagerRow1.Font = GetFont(opt.dbadata_fontname.value, opt.dbadata_fontsize.value, opt.dbadata_fontscript.value, False)
             Me.xg.Font = GetFont(opt.dbadata_fontname.value, opt.dbadata_fontsize.value, opt.dbadata_fontscript.value, False)
             xg.ScrollBars = GridScrollBars.None  'no scrollbars
 

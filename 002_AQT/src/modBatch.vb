@@ -471,7 +471,7 @@ Module Modbatch
             End If
             Dim msg As String
             ExitCode = 0
-            msg = "-----" + AQT_Version() + " started. " + aqt_edition() + "."
+            msg = "-----" + AQT_Version() + " started. " + aqt_edition(True) + "."
             emsg = ""
             batch_message(msg, emsg)
             outseq = 0
@@ -503,7 +503,7 @@ Module Modbatch
                 emsg = ""
                 batch_message(msg, emsg)
                 If regtdays = 0 Then
-                    get_trial_days()
+                    get_trial_days(True)
                 End If
                 If regtdays > 0 Then
                     msg = "Day " + regtdays.ToString + " of your 30-day trial period"
@@ -1354,7 +1354,7 @@ Module Modbatch
                     ' log file includes a wildcard
                     If bj.log_filename.Contains("<") Then
                         Dim jh As Collection
-                        jh = history_read_jobs_coll(job_history_filename, bj.bat_filename)
+                        jh = history_read_jobs_coll(job_history_filename, bj.bat_filename, "")
                         For Each b2 As Job_History In jh
                             DeleteFile(b2.logfile)
                         Next
@@ -1384,7 +1384,7 @@ Module Modbatch
             Dim jh_deleting As Collection
             jh_new = New Collection
             jh_deleting = New Collection
-            jh = history_read_jobs_coll(history_filename)
+            jh = history_read_jobs_coll(history_filename, "", "")
             For Each j As Job_History In jh
                 Dim to_be_deleted As Boolean = False
                 If coll Is Nothing Then

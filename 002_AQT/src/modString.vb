@@ -426,7 +426,7 @@ Partial Module ModString
     End Function
 
 
-    Public Function enquote(ByRef s As String, ByRef delim As String,
+    Public Function enquote(ByRef s As String, Optional ByRef delim As String = ",",
             Optional ByRef sdelim As String = """", Optional ByRef edelim As String = """") As String
         Dim rc As String
         If InStr(s, delim) > 0 Then

@@ -109,9 +109,9 @@ Partial Module ModString
 
         ' Trim runs before the replacements, so tabs or line breaks at either end become spaces
         ' that stay in the result.
-        Dim s2 As String = VB.Replace(VB.Trim(s), Constants.vbTab, Constants.vbSpace)
-        s2 = VB.Replace(s2, Constants.vbCr, Constants.vbSpace)
-        s2 = VB.Replace(s2, Constants.vbLf, Constants.vbSpace)
+        Dim s2 As String = VB.Replace(VB.Trim(s), Constants.vbTab, " ")
+        s2 = VB.Replace(s2, Constants.vbCr, " ")
+        s2 = VB.Replace(s2, Constants.vbLf, " ")
         ' Truncation counts characters after the replacements. A maxlen of 0 or less keeps the
         ' whole string.
         If maxlen > 0 Then
@@ -267,7 +267,7 @@ skipchar:
         Do
             If i > VB.Len(s) Then Return ""
             Select Case VB.Mid(s, i, 1)
-                Case Constants.vbTab, Constants.vbSpace, Constants.vbCr, Constants.vbLf
+                Case Constants.vbTab, " ", Constants.vbCr, Constants.vbLf
                 Case Else
                     Exit Do
             End Select
@@ -283,7 +283,7 @@ skipchar:
         i = VB.Len(s)
         Do While i <> 0
             Select Case VB.Mid(s, i, 1)
-                Case Constants.vbTab, Constants.vbSpace, Constants.vbCr, Constants.vbLf
+                Case Constants.vbTab, " ", Constants.vbCr, Constants.vbLf
                 Case Else
                     Exit Do
             End Select
@@ -325,9 +325,9 @@ skipchar:
         'DESCRIPTION: return cleaned text as in 'clean_text' but truncate at maxlen by making the string into a single
         '             block of human readable text
 
-        Dim s2 As String = VB.Replace(s, Constants.vbCr, Constants.vbSpace)
+        Dim s2 As String = VB.Replace(s, Constants.vbCr, " ")
         ' Unlike clean_text, tabs and outer blanks stay, and each vbCrLf becomes two spaces.
-        s2 = VB.Replace(s2, Constants.vbLf, Constants.vbSpace)
+        s2 = VB.Replace(s2, Constants.vbLf, " ")
 
         If maxlen = 0 Then
             clean_text2 = s2
@@ -382,7 +382,7 @@ skipchar:
 
     Function is_ctl_char(ByRef s As String) As Boolean
         'DESCRIPTION:  is character a tab or space or carriage return or line feed
-        is_ctl_char = s = Constants.vbSpace Or s = Constants.vbCr Or s = Constants.vbLf Or s = Constants.vbTab
+        is_ctl_char = s = " " Or s = Constants.vbCr Or s = Constants.vbLf Or s = Constants.vbTab
 
     End Function
 

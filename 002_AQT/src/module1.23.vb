@@ -4,33 +4,6 @@ Partial Module Module1
 
 
 
-    ''' <summary>
-    ''' ODBC SQLGetInfo information type codes.
-    ''' </summary>
-    Public Const SQL_ODBC_VER As Integer = &HA
-    Public Const SQL_SERVER_NAME As Integer = &HD
-    Public Const SQL_SEARCH_PATTERN_ESCAPE As Integer = &HE
-    Public Const SQL_DBMS_VER As Integer = &H12
-    Public Const SQL_ACCESSIBLE_TABLES As Integer = &H13
-    Public Const SQL_ACCESSIBLE_PROCEDURES As Integer = &H14
-    Public Const SQL_PROCEDURES As Integer = &H15
-    Public Const SQL_CONCAT_NULL_BEHAVIOR As Integer = &H16
-    Public Const SQL_CURSOR_COMMIT_BEHAVIOR As Integer = &H17
-    Public Const SQL_CURSOR_ROLLBACK_BEHAVIOR As Integer = &H18
-    Public Const SQL_DATA_SOURCE_READ_ONLY As Integer = &H19
-    Public Const SQL_DEFAULT_TXN_ISOLATION As Integer = &H1A
-    Public Const SQL_EXPRESSIONS_IN_ORDERBY As Integer = &H1B
-    Public Const SQL_IDENTIFIER_CASE As Integer = &H1C
-    Public Const SQL_IDENTIFIER_QUOTE_CHAR As Integer = &H1D
-    Public Const SQL_MAX_COLUMN_NAME_LEN As Integer = &H1E
-    Public Const SQL_MAX_CURSOR_NAME_LEN As Integer = &H1F
-    Public Const SQL_OUTER_JOINS As Integer = &H26
-    Public Const SQL_QUALIFIER_TERM As Integer = &H2A
-    Public Const SQL_SCROLL_CONCURRENCY As Integer = &H2B
-    Public Const SQL_SCROLL_OPTIONS As Integer = &H2C
-    Public Const SQL_TABLE_TERM As Integer = &H2D
-    Public Const SQL_TXN_CAPABLE As Integer = &H2E
-    Public Const SQL_USER_NAME As Integer = &H2F
 
 
     ''' <summary>

@@ -239,7 +239,7 @@ processnext:
         Next
         Exit Function
 err_handler:
-        err_msg_simple("flatten_entry")
+        err_msg_simple("flatten_entry", Err.Description)
         Exit Function
     End Function
     Public Function grid_export_xg(ByRef xg As GridControl, ByRef adm As admobj, ByRef coldelim As String, ByRef rowdelim As String, ByVal db As AQTDatabase, ByVal mode As String) As String
@@ -313,7 +313,7 @@ err_handler:
         grid_export_xg = onerow
         Exit Function
 err_handler:
-        err_msg_simple("grid_export")
+        err_msg_simple("grid_export", Err.Description)
         Exit Function
     End Function
     Public Function adm_get_action_for_obj(ByRef db As AQTDatabase, ByRef dbg As AQTDBGroup, ByRef o As String) As Short
@@ -351,7 +351,7 @@ err_handler:
             mod_trace("adm_get_action_for_obj", "object=" & o, "entry=" & CType(lc, String))
         Return (lc)
 err_handler:
-        err_msg_simple("adm_get_act_for_obj", , o)
+        err_msg_simple("adm_get_act_for_obj", Err.Description, o)
         Exit Function
     End Function
     Function adm_get_sql_obj(ByRef dbg As AQTDBGroup, sql As String, ByRef adm As admobj) As String
@@ -418,7 +418,7 @@ err_handler:
         End If
         Exit Function
 err_handler:
-        err_msg_simple("adm_get_sql_obj", , sql)
+        err_msg_simple("adm_get_sql_obj", Err.Description, sql)
         Exit Function
     End Function
     Function adm_get_ddl(dbg As AQTDBGroup, ByVal ddlno As Short) As admddlobj

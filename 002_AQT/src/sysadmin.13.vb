@@ -97,12 +97,12 @@ Partial Module sysadmin
                 Else
                     If db.is_oracle Then sql = amend_oracle_system_query(db, sql)
                     ' Execute data query here
-                    If dbug Then jtimer = Timer
+                    If dbug Then jtimer = DateAndTime.Timer
                     Cursor.Current = Cursors.WaitCursor
 
                     do_sql_new(db, sql, dbgname, 1000, 10000, Nothing, "P", stats, queryerr, cols, False, Stat, Ca, q, True, False, False, True, False, Nothing, Nothing, True, False, 1, False, 1, False, False, True, True, True, False, False, False, Nothing, False, False, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "", Nothing, True)
 
-                    If dbug Then fetchtime = fetchtime + (Timer - jtimer)
+                    If dbug Then fetchtime = fetchtime + (DateAndTime.Timer - jtimer)
                     If Not stats Or cols = 0 Then
                         errmsg = "Query failed with: " & queryerr
                         ' A failure comes back as a single record holding the message.
@@ -115,14 +115,14 @@ Partial Module sysadmin
                     Next
                     query_results_cols = cols
 
-                    If dbug Then jtimer = Timer
+                    If dbug Then jtimer = DateAndTime.Timer
 
                     Cursor.Current = Cursors.WaitCursor
                     ' Fetch first: nextq only runs once FetchOne has filled newresults, and a
                     ' nonzero return ends the loop at endq.
                     GoTo skipq
 nextq:
-                    If dbug Then fetchtime = fetchtime + (Timer - jtimer)
+                    If dbug Then fetchtime = fetchtime + (DateAndTime.Timer - jtimer)
                     rows = rows + 1  ' Increment row number
                     lastcol = 1     ' Reset max column
                     ' Column 1 of the first row only: the text between its first "(" and the next
@@ -184,7 +184,7 @@ splitloop:
 
                             Qcomplete = ""
 
-                            If dbug Then jtimer = Timer
+                            If dbug Then jtimer = DateAndTime.Timer
 
                             i = 0
                             ' Do all the parameters for the user prompt
@@ -237,14 +237,14 @@ splitloop:
                             Next admp
 
                             If dbug Then
-                                fmttime = fmttime + (Timer - jtimer)
+                                fmttime = fmttime + (DateAndTime.Timer - jtimer)
                             End If
                             ' One record holds one value per parameter in parameter order, joined
                             ' by Chr(3).
                             querylist(numqueries) = querylist(numqueries) & Qcomplete & Chr(4)
                         Next
                     End If
-                    If dbug Then jtimer = Timer
+                    If dbug Then jtimer = DateAndTime.Timer
 skipq:
                     If q.FetchOne(newresults, 10000, Nothing, False, False, True, False, normal_log, True, "", "", "", False, False) = 0 And numqueries < 200 Then GoTo nextq
 
@@ -442,7 +442,7 @@ cont:
                 ' Here datatype is reused as the count of fixed values.
                 datatype = admp.num_datavals
                 For t1 = 1 To datatype
-                    cmb.Items.Add(admp.get_dataval_array_dispval(t1))
+                    cmb.Items.Add(admp.dataval_array_dispval(t1))
                 Next
             End If
         End If

@@ -117,7 +117,7 @@ Partial Module sysadmin
                         ' A "<b>" entry matches an empty dataval.
                         If p = "<b>" Then p = ""
                         If StrComp(dataval, p, CompareMethod.Text) = 0 Then
-                            Return admp.get_dataval_array_passval(i)
+                            Return admp.dataval_array_passval(i)
                         End If
                     Next
                     ' This second pass runs only after no exact match was found, so a "*" entry
@@ -125,7 +125,7 @@ Partial Module sysadmin
                     e = admp.num_datavals
                     For i = 1 To e
                         If admp(i) = "*" Then
-                            Return admp.get_dataval_array_passval(i)
+                            Return admp.dataval_array_passval(i)
                         End If
                     Next
                 End If
@@ -458,7 +458,7 @@ again2:
                     pdate = CDate(dataval)
                     str_val = pdate.ToString("HH:mm:ss")
                     ' Only the day number is compared with today's.
-                    If Day(pdate) <> Day(Now()) Then
+                    If DateAndTime.Day(pdate) <> DateAndTime.Day(Now()) Then
                         Return str_val & " (" & pdate.ToString("dd MMM") & ")"
                     End If
                 End If

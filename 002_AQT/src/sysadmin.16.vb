@@ -238,7 +238,7 @@ erh:
                 If can_set_ro And has_enabler Then
                     If ap.Enabled <> "" Then
 
-                        cond_generated = adm_gen_sql_obj(db, ap.Enabled, adm)
+                        cond_generated = adm_gen_sql_obj(db, ap.Enabled, adm, False, False)
                         can_set_ro = adm_check_condition(cond_generated, True)
                         var_enabled = can_set_ro
                         samevalue = True
@@ -249,7 +249,7 @@ erh:
                 If can_set_ro And has_enabler And Not new_row And Mode = "alt" Then
                     If ap.Alt_Enabled <> "" Then
 
-                        cond_generated = adm_gen_sql_obj(db, ap.Alt_Enabled, adm)
+                        cond_generated = adm_gen_sql_obj(db, ap.Alt_Enabled, adm, False, False)
                         can_set_ro = adm_check_condition(cond_generated, True)
                         var_enabled = can_set_ro
                         samevalue = True
@@ -310,7 +310,7 @@ erh:
             GoTo out
         End If
         For i = 1 To 4
-            sql_parms_value(i) = adm_gen_sql_obj(db, admr.get_get_list_parm(i), adm)
+            sql_parms_value(i) = adm_gen_sql_obj(db, admr.get_list_parm(i), adm, False, False)
         Next i
         ' A leading "O" marks an ODBC query; all four resolved parameters go only to that path.
         If Left(sqls, 1) = "O" Then
@@ -322,8 +322,8 @@ erh:
 out:
         If dbug Then
             mod_trace(RO_ProcName, "RelObj=" & admr.obj_name, " Rows=" & query_results_rows, _
-            "InParms=" & admr.get_get_list_parm(1) & " " & admr.get_get_list_parm(2) & " " & _
-            admr.get_get_list_parm(3), "SQLParms=" & sql_parms_value(1) & " " & _
+            "InParms=" & admr.get_list_parm(1) & " " & admr.get_list_parm(2) & " " & _
+            admr.get_list_parm(3), "SQLParms=" & sql_parms_value(1) & " " & _
             sql_parms_value(2) & " " & sql_parms_value(3), "Sql=" & clean_text(sqls, 50), "", "", "")
         End If
         Exit Sub

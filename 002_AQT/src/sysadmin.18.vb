@@ -148,7 +148,7 @@ Partial Module sysadmin
         ' path.
         If xg IsNot Nothing Then xg.Visible = False
 
-        do_sql_new(db, op_sql, FUNCNAME, DLIM, opt.maxcol(db), Nothing, "P", sql_ok, sqlstring, maxrow, , stat, comabort, qn, True, False, False, False, True)
+        do_sql_new(db, op_sql, FUNCNAME, DLIM, opt.maxcol(db), Nothing, "P", sql_ok, sqlstring, maxrow, False, stat, comabort, qn, True, False, False, False, True)
 
         ' maxrow is the number of result columns, so a query returning no columns is reported as a
         ' failure too.
@@ -403,7 +403,7 @@ errhandler:
 110:    If Len(source_recipient_obj) <> 0 Then
             'substitute the key value(s) into the objtarg object
 112:        For c = 1 To 4
-114:            sql_parms_value(c) = adm_gen_sql_obj(db, admrel.get_get_list_parm(c), adm, gen_flag1, gen_flag2)
+114:            sql_parms_value(c) = adm_gen_sql_obj(db, admrel.get_list_parm(c), adm, gen_flag1, gen_flag2)
 116:        Next
 
 118:        If Microsoft.VisualBasic.Left(source_recipient_obj, 1) = "O" Then
@@ -427,7 +427,7 @@ errhandler:
         End If
 144:    If dbug Then
             ' Only the first three of the four parameters appear in the trace.
-            mod_trace(FUNCNAME, "RelObj=" & admrel.obj_name, " Rows=" & numrows & " Cols=" & numcols, "InParms=" & admrel.get_get_list_parm(1) & " " & admrel.get_get_list_parm(2) & " " & admrel.get_get_list_parm(3), "SQLParms=" & sql_parms_value(1) & " " & sql_parms_value(2) & " " & sql_parms_value(3), "Query=" & sourceno, "Sql=" & clean_text(source_recipient_obj, 50))
+            mod_trace(FUNCNAME, "RelObj=" & admrel.obj_name, " Rows=" & numrows & " Cols=" & numcols, "InParms=" & admrel.get_list_parm(1) & " " & admrel.get_list_parm(2) & " " & admrel.get_list_parm(3), "SQLParms=" & sql_parms_value(1) & " " & sql_parms_value(2) & " " & sql_parms_value(3), "Query=" & sourceno, "Sql=" & clean_text(source_recipient_obj, 50))
         End If
         Exit Function
 errhandler:

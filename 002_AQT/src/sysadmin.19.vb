@@ -49,7 +49,7 @@ Partial Module sysadmin
             If admo.user_entry Then
                 ' A user entry is skipped when adm_compare_action_obj against its system entry
                 ' returns True, so it is not written twice.
-                If adm_compare_action_obj(admo, admo.system_entry) Then
+                If adm_compare_action_obj(admo, admo.system_entry, False) Then
                     Continue For
                 End If
             End If

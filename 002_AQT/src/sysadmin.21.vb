@@ -554,7 +554,7 @@ wout:
             sql_section_query = Replace(sql_section_query, "?", "'" & Replace(pack, "'", "''") & "'", 1, 1)
             sql_section_query = Replace(sql_section_query, "?", "'" & Replace(ver, "'", "''") & "'", 1, 1)
 
-            coll_rows = disp_colinfo_collection(db, sql_section_query, , , rownum, ret, ok, True)
+            coll_rows = disp_colinfo_collection(db, sql_section_query, Nothing, Nothing, rownum, ret, ok, True)
 
             If ok = False Then
                 result = "Unable to get information on the package " & errmsg
@@ -590,7 +590,7 @@ wout:
                     gensql = gensql.Replace("<section>", v2)
                     gensql = gensql.Replace("<schema>", sch)
 
-                    do_sql_new(db, gensql, mod_trace, , , , , ok, v, ret)
+                    do_sql_new(db, gensql, mod_trace, 0, opt.maxcol(db), Nothing, "N", ok, v, ret, False, Nothing, Nothing)
 
                     ' A statement whose message contains SQL20503N counts as successful and does
                     ' not stop the explain run.

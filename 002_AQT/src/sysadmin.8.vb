@@ -379,7 +379,7 @@ adm_flatten_subobjects_obj_error:
 
 106:        If subobject Is Nothing Then
 108:            For i = 1 To 5
-110:                sub_entry.set_genned_sql(i, "")
+110:                sub_entry.genned_sql(i) = ""
 112:            Next i
 114:            Continue For
             End If
@@ -432,7 +432,7 @@ next_skel:
 150:        Next i
 
 152:        For i = 1 To 5
-154:            sub_entry.set_genned_sql(i, sql(i))
+154:            sub_entry.genned_sql(i) = sql(i)
 156:        Next i
 
 158:        If (dbug) Then

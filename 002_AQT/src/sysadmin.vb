@@ -277,17 +277,17 @@ errhand:
 
     End Function
 
-    Public Sub adm_copy_entry_obj(ByRef db_from As AQTDatabase, ByRef db_to As AQTDatabase, ByRef adm_from As admobj, ByRef adm_to As AQTAdmin.admobj, Optional ByVal type_mapping As String = "")
+    Public Sub adm_copy_entry_obj(ByRef db_from As AQTDatabase, ByRef db_to As AQTDatabase, ByRef adm_from As admobj, ByRef adm_to As admobj, Optional ByVal type_mapping As String = "")
         'Given two admin objects of the same type copy the entries from one to the other
         'This is done when loading objects from aqt_config/system tables or loading from a file so do it in a separate pass
         Dim parmn, parmnsource As Short
-        Dim adm_parm_to As AQTAdmin.admparm
-        Dim adm_parm_from As AQTAdmin.admparm
+        Dim adm_parm_to As admparm
+        Dim adm_parm_from As admparm
         Dim subobj_to, subobj_from As admsubobj
         Dim itstr As String
         Dim methodname As String = "adm_copy_entry"
-        Dim adm_subobj As AQTAdmin.admobj
-        Dim adm_subobj_from As AQTAdmin.admobj
+        Dim adm_subobj As admobj
+        Dim adm_subobj_from As admobj
         Dim subobj_name As String
         Dim flat_obj_from As String
 
@@ -360,11 +360,11 @@ errhand:
         Resume Next
     End Sub
 
-    Public Function adm_copy_entry_subobj_obj(ByRef adm_from As admobj, ByRef adm_to As AQTAdmin.admobj, ByRef flattenedobj As String, ByRef db_from As AQTDatabase, ByRef db_to As AQTDatabase, type_mapping As String) As String
+    Public Function adm_copy_entry_subobj_obj(ByRef adm_from As admobj, ByRef adm_to As admobj, ByRef flattenedobj As String, ByRef db_from As AQTDatabase, ByRef db_to As AQTDatabase, type_mapping As String) As String
         Dim parmn As Short
         Dim parmname As String
-        Dim adm_parm_to As AQTAdmin.admparm
-        Dim adm_parm_from As AQTAdmin.admparm
+        Dim adm_parm_to As admparm
+        Dim adm_parm_from As admparm
         Const methodname As String = "adm_copy_entry_subobj"
         Dim parmno() As Short
         Dim fromparm, toparm, this_entry, allentries As String

@@ -61,7 +61,7 @@ Partial Module sysadmin
             Dim sct As Short = admp.num_datavals
 
             For sqli = 1 To sct
-                cmb.Items.Add(admp.get_dataval_array_dispval(sqli))
+                cmb.Items.Add(admp.dataval_array_dispval(sqli))
             Next
         ElseIf datas = "coltype" Then
             ' From here on errors are skipped, so a failure leaves whatever items were already
@@ -312,7 +312,7 @@ err_trap:
             Call split_two(c, "<>", partsx(1), partsx(2))
             cmd = "ne" : cmdnum = 2
         Else
-            Call splitup_function(c, cmd, cmdnum, partsx, 4)
+            Call splitup_function(c, cmd, cmdnum, partsx, 4, False)
             ' A function with one argument is compared against a blank second part.
             If cmdnum = 1 Then
                 cmdnum = 2

@@ -4,7 +4,6 @@ Option Explicit On
 Imports AQT
 Imports Xceed.Editors
 
-Namespace Global.DALVOLOR
 Partial Friend Class admsing
     Inherits System.Windows.Forms.Form
 	'Possible Modes:
@@ -20,38 +19,11 @@ Partial Friend Class admsing
 	'mode (see above).
     'then call show with true if modal form.
     'NOT using combo_listindex
-    Dim db As DALVOLORDatabase
     Dim dbg As AQTDBGroup
-    Dim Mode As String  'current mode - if input is prop, this stores new, data, or redef
-    Dim maxtxtwidth As Integer 'maximum width allowed for drop-down combo
-    Public settingup As Boolean
-    Dim constraint_display As Boolean
-    Dim trigger_display As Boolean
-    Dim view_display As Boolean
-    Dim modeindex As Short 'index:1=new 2=data 3=redef 4=alt 5=prop (not yet used)
-    Dim help_id As Integer
-    Dim section_xref() As Short
 
-    Dim adm As admobj
 
     'dropdown controls for data defns
-    Dim col_dropdown As WinComboBox
-    Private col_dropdown_grid As Xceed.Grid.GridControl
 
-    Public WithEvents comabort As System.Windows.Forms.Button
-    Public WithEvents comdelcol As System.Windows.Forms.Button
-    Public WithEvents comcolref As System.Windows.Forms.Button
-    Public WithEvents lblvcols As System.Windows.Forms.Label
-    Public WithEvents picttext As System.Windows.Forms.Panel
-    Friend WithEvents statm As System.Windows.Forms.ToolStripStatusLabel
-    Friend WithEvents ec As Syncfusion.Windows.Forms.Edit.EditControl
-    Friend WithEvents sctext As System.Windows.Forms.SplitContainer
-    Public WithEvents comaddcol As System.Windows.Forms.Button
-    Public WithEvents comgup As System.Windows.Forms.Button
-    Public WithEvents comgdown As System.Windows.Forms.Button
-    Private WithEvents xgcols As Xceed.Grid.GridControl
-    Private WithEvents xgcols_cmr As Xceed.Grid.ColumnManagerRow
-    Private WithEvents xgindcol As Xceed.Grid.GridControl
 
 #Region " Subroutines and Functions "
     '------------------------------------------------------------------
@@ -147,8 +119,8 @@ Partial Friend Class admsing
                                 .ReadOnly = False
                                 ' In alt mode adding needs AddSQL. Deleting is allowed with either
                                 ' DelSQL or AddSQL. Reordering is always off.
-                                comaddcol.Enabled = (Len(subobj.AddSQL) > 0)
-                                comdelcol.Enabled = (Len(subobj.DelSQL) > 0 Or Len(subobj.AddSQL) > 0)
+                                comaddcol.Enabled = (Len(subobj.AddSQL(1)) > 0)
+                                comdelcol.Enabled = (Len(subobj.DelSQL) > 0 Or Len(subobj.AddSQL(1)) > 0)
                                 comgup.Enabled = False
                                 comgdown.Enabled = False
                         End Select
@@ -375,7 +347,7 @@ set_view_error:
 
             ElseIf param.num_datavals > 0 Then
                 ' The dataval array is one-based, so list index 2 returns pass value 3.
-                value = param.get_dataval_array_passval(CShort(CDbl(temp_val) + 1))
+                value = param.dataval_array_passval(CShort(CDbl(temp_val) + 1))
             Else
                 value = cmbStr.Text
             End If
@@ -486,9 +458,9 @@ cmb_Change_Error:
         settingup = True
         populate_window_data((Mode = "new"), True, "")
 
-        ' Only for dalvolor_type "O" with CopyFrom "B" is the copied text reformatted with the
+        ' Only for aqt_type "O" with CopyFrom "B" is the copied text reformatted with the
         ' "oraproc2" format.
-        If db.dalvolor_type = "O" And adm.CopyFrom = "B" Then
+        If db.aqt_type = "O" And adm.CopyFrom = "B" Then
             objname = DirectCast(ec.Text, String)
             objname = adm_format_value_obj(db, objname, "oraproc2", Nothing)
             ec.Text = objname
@@ -566,4 +538,3 @@ view_cols_err:
 
 #End Region
 End Class
-End Namespace

@@ -11,7 +11,6 @@ Imports Syncfusion.DiagramCommand
 Imports Xceed.Chart.Core
 
 
-Namespace Global.DALVOLOR
 Partial Friend Class dbachart
 	Inherits System.Windows.Forms.Form
 	
@@ -621,7 +620,7 @@ Partial Friend Class dbachart
             If selected_series Is Nothing Then
                 Exit Sub
             End If
-            Dim c As DALVOLORChartSeries
+            Dim c As AQTChartSeries
             For Each c In chart.chart_series_active()
                 With c
                     .ShowNulls = selected_series.ShowNulls
@@ -718,4 +717,3 @@ Partial Friend Class dbachart
     End Function
 
 End Class
-End Namespace

@@ -1,5 +1,4 @@
 Imports AQT
-Namespace Global.DALVOLOR
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class dbacols
 #Region "Windows Form Designer generated code "
@@ -123,4 +122,3 @@ Partial Class dbacols
     Friend WithEvents Button1btnok As Button
 #End Region
 End Class
-End Namespace

@@ -4,7 +4,6 @@ Imports AQT
 Imports Xceed.Grid
 
 #End Region
-Namespace Global.DALVOLOR
 Friend Class dbacols
     Inherits System.Windows.Forms.Form
 
@@ -22,4 +21,3 @@ Friend Class dbacols
         Me.Close()
     End Sub
 End Class
-End Namespace

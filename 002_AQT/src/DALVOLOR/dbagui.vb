@@ -5,7 +5,6 @@ Imports Syncfusion.XlsIO
 Imports Xceed.Grid
 Imports System.Runtime.InteropServices
 
-Namespace Global.DALVOLOR
 Partial Friend Class dbagui
     Inherits System.Windows.Forms.Form
 
@@ -410,7 +409,7 @@ L0:
                 parms_changed = True
             End If
             If OnlySaveChanges And parms_changed Then
-                DALVOLORSession.CheckSessionExists(statmsg) 'check session exists
+                AQTSession.CheckSessionExists(statmsg) 'check session exists
             End If
             If parms_changed Then
                 qb_session.SaveSessionParms()
@@ -566,7 +565,7 @@ L0:
         Dim xg As Xceed.Grid.GridControl
         Dim gridsel As Integer
         Dim FreezeFormulas As Boolean
-        Dim sqlinfo As aqtutils.aqtsqlgridinfo
+        Dim sqlinfo As aqtsqlgridinfo
 
         Try
             'get grid associated with tab
@@ -576,9 +575,9 @@ L0:
             sqlinfo = xg.Tag
             ' The trimmed tab caption is stored with the grid so SessionImportGrid can rename the
             ' restored tab from it.
-            sqlinfo.button_caption = tp.Text.Trim.remove_last_char("x").Trim
+            sqlinfo.button_caption = remove_last_char(tp.Text.Trim, "x").Trim
             current_grdSel = sqlinfo.grdsel
-            If check_sessiondir_exists Then DALVOLORSession.CheckSessionExists(statmsg) 'check session dir exists and is opened 
+            If check_sessiondir_exists Then AQTSession.CheckSessionExists(statmsg) 'check session dir exists and is opened 
             ' A session_gridno of 0 means the grid has no files yet. It takes the next counter
             ' value once, so each grid keeps its own file pair across saves; with gridno at 2, a
             ' new grid becomes 3.
@@ -606,7 +605,7 @@ L0:
         Dim returncode As String
         Dim xg As Xceed.Grid.GridControl
         Dim params As Collection
-        Dim sql_grid_info As aqtutils.aqtsqlgridinfo
+        Dim sql_grid_info As aqtsqlgridinfo
         Dim qb_data As dbadata
         Try
             ' A missing grid file is skipped silently, so no tab is created for it.
@@ -639,7 +638,7 @@ L0:
     
     Private Sub SessionDeleteGrid(xg As Xceed.Grid.GridControl)
         Try
-            Dim sql_grid_info As aqtutils.aqtsqlgridinfo
+            Dim sql_grid_info As aqtsqlgridinfo
             Dim gridno As Short
             Dim fname, fname_fmt As String
             sql_grid_info = xg.Tag
@@ -661,7 +660,7 @@ L0:
     ''' opt.maxrows(rundb); "No limit" gives 0, and text that is not a positive number keeps the
     ''' default. If the toolbar has no mrows item, the default is returned with no cap.
     ''' </summary>
-    Private Function GetMaxRows(ByVal db As DALVOLORDatabase) As Integer
+    Private Function GetMaxRows(ByVal db As AQTDatabase) As Integer
         Dim tbmaxrows As String
         GetMaxRows = opt.maxrows(rundb)
         Try
@@ -721,7 +720,7 @@ L0:
     ''' not it changed.
     ''' </summary>
     Private Sub btnmodparm_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnmodparm.Click
-        Dim qp As dalvolor_query_parm
+        Dim qp As aqt_query_parm
         Try
             If xgparms.CurrentRow Is Nothing Then Exit Sub
             qp = xgparms.CurrentRow.Tag
@@ -741,7 +740,7 @@ L0:
     End Sub
 
     Private Sub btndelparm_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btndelparm.Click
-        Dim qp As dalvolor_query_parm
+        Dim qp As aqt_query_parm
         Dim i, pos As Short
         Try
             If xgparms.CurrentRow IsNot Nothing Then
@@ -767,7 +766,7 @@ L0:
     ''' Each row's Tag holds its parameter object, which the modify and delete buttons read back.
     ''' </summary>
     Sub build_parmsgrid()
-        Dim qp As dalvolor_query_parm
+        Dim qp As aqt_query_parm
         Dim xrow As Xceed.Grid.DataRow
         Try
             CType(xgparms.DataRowTemplate, CellRow).FitHeightToEditors = True
@@ -799,4 +798,3 @@ L0:
     End Sub
 
 End Class
-End Namespace

@@ -1,7 +1,6 @@
 Imports AQT
 Imports Xceed.Grid
 
-Namespace Global.DALVOLOR
 Partial Friend Class dbajobs
     Inherits System.Windows.Forms.Form
 
@@ -45,7 +44,7 @@ Partial Friend Class dbajobs
         Dim selrow As Xceed.Grid.DataRow = Nothing
         Dim ts As Sched_Task_Info
         Try
-            Text = "DALVOLOR Scheduled Tasks"
+            Text = "AQT Scheduled Tasks"
             Label2.Text = Text
             Dim cols As Collection = Nothing
             xg.DataRows.Clear()
@@ -106,7 +105,7 @@ Partial Friend Class dbajobs
             xg.CurrentRow = Nothing
 
             gridloading = False
-            GridApplyStyle(xg, "", "DALVOLOR1")
+            GridApplyStyle(xg, "", "AQT1")
             GridSetColWidth(xg, 500, False, -1, False, Nothing)
             SetRowSelectorWidth(xg)
             ' Sorting after the rows are added does not lose selrow, which holds the row object
@@ -706,4 +705,3 @@ Partial Friend Class dbajobs
     End Function
 
 End Class
-End Namespace

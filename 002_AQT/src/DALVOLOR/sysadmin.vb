@@ -7,19 +7,15 @@ Imports Microsoft.Win32
 Imports Xceed.Editors
 Imports Xceed.Chart
 Imports System.Management
-Imports DALVOLORModDoc
+Imports AQTModDoc
 
-Namespace Global.DALVOLOR
 Partial Module sysadmin
 
-    Public Const ADM_MODE_PROP = "prop"
-    Public Const ADM_MODE_REDEF = "redef"
-    Public Const ADM_MODE_OTHER = "oth"
 
     'main setup routine for loading objects for advanced editing - sets flags to work with advedit.dll class objects
 
     Public Sub load_admin_info(ByRef dbg As AQTDBGroup, ByRef fname As String, _
-                                    ByRef db As DALVOLORDatabase, ByRef userfile As Boolean) ' a holdover from sysadmin file format
+                                    ByRef db As AQTDatabase, ByRef userfile As Boolean) ' a holdover from sysadmin file format
 
         Dim fline As String = ""
         Dim getnextline As Boolean = False
@@ -32,7 +28,7 @@ Partial Module sysadmin
         Dim addaction As admactionobj
         Dim queryn, ddln As Short
         Dim newold As Short
-        Dim aqtcfg As DALVOLORCfgActions
+        Dim aqtcfg As AQTCfgActions
         Dim s, en, pba, lin, par1, valu, siz, desc As String
         On Error GoTo Err_Renamed
         If dbug Then
@@ -155,7 +151,7 @@ Partial Module sysadmin
                     addquery.userentry = userfile
                     ' This applies only to database TEST390 of type "3". The replacement ignores
                     ' case.
-                    If db.name = "TEST390" And db.dalvolor_type = "3" Then 'special case to handle old-style sql which has SYSIBM references
+                    If db.name = "TEST390" And db.aqt_type = "3" Then 'special case to handle old-style sql which has SYSIBM references
                         addquery.sql = Replace(addquery.sql, "SYSIBM", "DB2390V6", , , CompareMethod.Text)
                     End If
 
@@ -221,7 +217,7 @@ Err_Renamed:
         End With
     End Sub
 
-    Public Sub adm_setup_grid_mult_xg(ByRef db As DALVOLORDatabase, ByRef xg As Xceed.Grid.GridControl, ByRef adm As admobj, ByRef modeindex As Short, _
+    Public Sub adm_setup_grid_mult_xg(ByRef db As AQTDatabase, ByRef xg As Xceed.Grid.GridControl, ByRef adm As admobj, ByRef modeindex As Short, _
         ByRef stat As System.Windows.Forms.ToolStripStatusLabel, _
         ByRef ca As System.Windows.Forms.Button, _
         Optional ByRef limit_to_list As Boolean = True, _
@@ -358,7 +354,7 @@ Err_Renamed:
         End Select
     End Function
 
-    Public Sub adm_populate_users_xg(ByRef db As DALVOLORDatabase, ByRef xg As Xceed.Grid.GridControl, ByRef sql As String, _
+    Public Sub adm_populate_users_xg(ByRef db As AQTDatabase, ByRef xg As Xceed.Grid.GridControl, ByRef sql As String, _
                 ByRef adm As admobj, _
                 ByRef stat As System.Windows.Forms.ToolStripStatusLabel, _
                             ByRef ca As System.Windows.Forms.Button, _
@@ -430,7 +426,7 @@ err_renamed:
         err_msg_simple(procname, Err.Description, "")
     End Sub
 
-    Public Sub adm_populate_tables_xg(ByRef db As DALVOLORDatabase, ByRef xg As Xceed.Grid.GridControl, ByRef Schema As String, _
+    Public Sub adm_populate_tables_xg(ByRef db As AQTDatabase, ByRef xg As Xceed.Grid.GridControl, ByRef Schema As String, _
                     ByRef tablelist As Collection, ByRef adm As admobj, _
                     ByRef stat As System.Windows.Forms.ToolStripStatusLabel, _
                             ByRef ca As System.Windows.Forms.Button, _
@@ -523,4 +519,3 @@ err_renamed:
     End Sub
 
 End Module
-End Namespace

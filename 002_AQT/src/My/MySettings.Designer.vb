@@ -43,7 +43,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://www.service.example/aqtserv/aqtservice.asmx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8731/aqtserv/aqtservice.asmx")>  _
         Public ReadOnly Property Advanced_Query_Tool_v9_aqtservice_aqtserv() As String
             Get
                 Return CType(Me("Advanced_Query_Tool_v9_aqtservice_aqtserv"),String)
@@ -53,7 +53,7 @@ Namespace My
         <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.SpecialSettingAttribute(Global.System.Configuration.SpecialSetting.WebServiceUrl),  _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://licensehost.example/LicenseServer/LicenseServer.asmx")>  _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8732/LicenseServer/LicenseServer.asmx")>  _
         Public ReadOnly Property aqtv11_LicenseServer_LicenseServer() As String
             Get
                 Return CType(Me("aqtv11_LicenseServer_LicenseServer"),String)

@@ -773,9 +773,6 @@ Namespace Syncfusion.Windows.Forms.Diagram
         Private ReadOnly _shadow As New Model_ShadowStyle()
         Friend Event Changed As System.EventHandler
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
         End Sub
 
@@ -986,10 +983,6 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         Private _dragging As Boolean
         Private ReadOnly _tip As New System.Windows.Forms.ToolTip()
         Private _tipNode As Syncfusion.Windows.Forms.Diagram.Node
-
-        Public Sub New()
-            Me.New(Nothing)
-        End Sub
 
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
             _view = New Diagram_View(Me)
@@ -1336,6 +1329,10 @@ Namespace Syncfusion.Windows.Forms.Diagram.Controls
         Inherits System.Windows.Forms.Control
 
         Private _diagram As Diagram
+
+        Public Sub New()
+            Me.New(Nothing)
+        End Sub
 
         Public Sub New(ByVal container As System.ComponentModel.IContainer)
             Me.DoubleBuffered = True

@@ -306,17 +306,38 @@ Namespace Syncfusion.Windows.Forms.Edit
             lens.Add(t.Length - s)
         End Sub
 
-        Private Function AllLines() As String()
-            Dim t As String = Me.Text
-            Dim starts As System.Collections.Generic.List(Of Integer) = Nothing
-            Dim lens As System.Collections.Generic.List(Of Integer) = Nothing
-            LineTable(t, starts, lens)
-            Dim r(starts.Count - 1) As String
-            For i As Integer = 0 To starts.Count - 1
-                r(i) = t.Substring(starts(i), lens(i))
+        ' the line table of the text, made again only after the text changed
+        Private _ver As Integer
+        Private _cVer As Integer = -1
+        Private _cText As String
+        Private _cStarts As System.Collections.Generic.List(Of Integer)
+        Private _cLens As System.Collections.Generic.List(Of Integer)
+        Private _cLines As String()
+
+        Private Sub EnsureLineTable()
+            If _cVer = _ver AndAlso _cText IsNot Nothing Then Return
+            _cText = MyBase.Text
+            LineTable(_cText, _cStarts, _cLens)
+            Dim r(_cStarts.Count - 1) As String
+            For i As Integer = 0 To _cStarts.Count - 1
+                r(i) = _cText.Substring(_cStarts(i), _cLens(i))
             Next
-            Return r
+            _cLines = r
+            _cVer = _ver
+        End Sub
+
+        ''' <summary>The lines of the text (a copy).</summary>
+        Private Function AllLines() As String()
+            EnsureLineTable()
+            Return DirectCast(_cLines.Clone(), String())
         End Function
+
+        Private ReadOnly Property LineCount As Integer
+            Get
+                EnsureLineTable()
+                Return _cLines.Length
+            End Get
+        End Property
 
         ''' <summary>The lines of the text (split at CR LF, LF or CR).</summary>
         Public Shadows Property Lines As String()
@@ -339,9 +360,9 @@ Namespace Syncfusion.Windows.Forms.Edit
 
         ''' <summary>Offset in Text of a line and column (1-based), kept inside the text.</summary>
         Friend Function OffsetOf(ByVal line As Integer, ByVal col As Integer) As Integer
-            Dim starts As System.Collections.Generic.List(Of Integer) = Nothing
-            Dim lens As System.Collections.Generic.List(Of Integer) = Nothing
-            LineTable(Me.Text, starts, lens)
+            EnsureLineTable()
+            Dim starts As System.Collections.Generic.List(Of Integer) = _cStarts
+            Dim lens As System.Collections.Generic.List(Of Integer) = _cLens
             If line < 1 Then line = 1
             If line > starts.Count Then
                 line = starts.Count
@@ -354,18 +375,19 @@ Namespace Syncfusion.Windows.Forms.Edit
 
         ''' <summary>Line and column (1-based) of an offset in Text.</summary>
         Friend Sub LineColOf(ByVal offset As Integer, ByRef line As Integer, ByRef col As Integer)
-            Dim starts As System.Collections.Generic.List(Of Integer) = Nothing
-            Dim lens As System.Collections.Generic.List(Of Integer) = Nothing
-            LineTable(Me.Text, starts, lens)
+            EnsureLineTable()
+            Dim starts As System.Collections.Generic.List(Of Integer) = _cStarts
+            Dim lens As System.Collections.Generic.List(Of Integer) = _cLens
             If offset < 0 Then offset = 0
-            line = starts.Count
-            For i As Integer = 0 To starts.Count - 1
-                If offset <= starts(i) + lens(i) Then
-                    line = i + 1
-                    Exit For
-                End If
-            Next
-            col = Math.Min(offset - starts(line - 1), lens(line - 1)) + 1
+            ' last line whose start is at or before the offset
+            Dim lo As Integer = 0
+            Dim hi As Integer = starts.Count - 1
+            While lo < hi
+                Dim m As Integer = (lo + hi + 1) \ 2
+                If starts(m) <= offset Then lo = m Else hi = m - 1
+            End While
+            line = lo + 1
+            col = Math.Max(0, Math.Min(offset - starts(lo), lens(lo))) + 1
         End Sub
 
         ''' <summary>The caret offset: the end of a selection unless it was made backwards.</summary>
@@ -451,10 +473,10 @@ Namespace Syncfusion.Windows.Forms.Edit
 
         ''' <summary>Offset of a place when every line break counts as two characters (CR LF).</summary>
         Private Function CrLfOffset(ByVal line As Integer, ByVal col As Integer) As Integer
-            Dim lines() As String = AllLines()
+            EnsureLineTable()
             Dim o As Integer = 0
-            For i As Integer = 0 To Math.Min(line - 1, lines.Length) - 1
-                o += lines(i).Length + 2
+            For i As Integer = 0 To Math.Min(line - 1, _cLines.Length) - 1
+                o += _cLines(i).Length + 2
             Next
             Return o + col - 1
         End Function
@@ -473,9 +495,9 @@ Namespace Syncfusion.Windows.Forms.Edit
             Catch
                 Return ""
             End Try
-            Dim lines() As String = AllLines()
-            If n < 1 OrElse n > lines.Length Then Return ""
-            Return lines(n - 1)
+            EnsureLineTable()
+            If n < 1 OrElse n > _cLines.Length Then Return ""
+            Return _cLines(n - 1)
         End Function
 
         Public Function GetLine(ByVal line As Integer) As EditControl_GetLine
@@ -607,7 +629,7 @@ Namespace Syncfusion.Windows.Forms.Edit
 #Region "Comments"
         Public Sub CommentLine(ByVal line As Long)
             Dim l As Integer = CInt(line)
-            If l < 1 OrElse l > AllLines().Length Then Return
+            If l < 1 OrElse l > LineCount Then Return
             Dim o As Integer = OffsetOf(l, 1)
             ReplaceRange(o, o, "--")
         End Sub
@@ -759,6 +781,7 @@ Namespace Syncfusion.Windows.Forms.Edit
         End Property
 
         Protected Overrides Sub OnTextChanged(ByVal e As System.EventArgs)
+            _ver += 1
             If Not _restoring Then
                 Dim now As DateTime = DateTime.Now
                 Dim cur As String = Me.Text
@@ -767,7 +790,9 @@ Namespace Syncfusion.Windows.Forms.Edit
                     Dim merge As Boolean = GroupUndo AndAlso typingNow AndAlso _lastWasTyping AndAlso (now - _lastPush).TotalMilliseconds < 1500 AndAlso _undo.Count > 0
                     If Not merge Then
                         _undo.Add(_last)
-                        If _undo.Count > 500 Then _undo.RemoveAt(0)
+                        While _undo.Count > If(cur.Length > 200000, 20, 500)
+                            _undo.RemoveAt(0)
+                        End While
                     End If
                     _lastPush = now
                     _lastWasTyping = typingNow
@@ -776,7 +801,9 @@ Namespace Syncfusion.Windows.Forms.Edit
                     If _focusedEdit() Then _modified = True
                     RaiseEvent CanUndoRedoChanged(Me, System.EventArgs.Empty)
                 End If
-                _last = CurrentState()
+                _last.Text = cur
+                _last.SelStart = Me.SelectionStart
+                _last.SelLength = Me.SelectionLength
             End If
             MyBase.OnTextChanged(e)
             If _gutter IsNot Nothing Then _gutter.Invalidate()
@@ -819,6 +846,14 @@ Namespace Syncfusion.Windows.Forms.Edit
             If ListKey(keyData) Then Return True
             If _keys.Removed.Contains(keyData) Then Return MyBase.ProcessCmdKey(msg, keyData)
             Select Case keyData
+                Case System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Y,
+                     System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.F, System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.H,
+                     System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.G, System.Windows.Forms.Keys.F3,
+                     System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Space
+                    ' a menu item of the form with this shortcut comes before the editor's own binding
+                    If FormShortcut(keyData) Then Return True
+            End Select
+            Select Case keyData
                 Case System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Z
                     Undo()
                     Return True
@@ -842,6 +877,44 @@ Namespace Syncfusion.Windows.Forms.Edit
                     Return True
             End Select
             Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+
+        ''' <summary>Clicks the form's enabled menu item that has this shortcut; True when there was one.</summary>
+        Private Function FormShortcut(ByVal keyData As System.Windows.Forms.Keys) As Boolean
+            Dim f As System.Windows.Forms.Form = Me.FindForm()
+            If f Is Nothing Then Return False
+            Dim item As System.Windows.Forms.ToolStripMenuItem = FindShortcut(f.Controls, keyData)
+            If item Is Nothing AndAlso f.MdiParent IsNot Nothing Then item = FindShortcut(f.MdiParent.Controls, keyData)
+            If item Is Nothing Then Return False
+            item.PerformClick()
+            Return True
+        End Function
+
+        Private Shared Function FindShortcut(ByVal controls As System.Windows.Forms.Control.ControlCollection, ByVal keyData As System.Windows.Forms.Keys) As System.Windows.Forms.ToolStripMenuItem
+            For Each c As System.Windows.Forms.Control In controls
+                Dim ts As System.Windows.Forms.ToolStrip = TryCast(c, System.Windows.Forms.ToolStrip)
+                If ts IsNot Nothing AndAlso Not TypeOf ts Is System.Windows.Forms.ToolStripDropDown Then
+                    Dim found As System.Windows.Forms.ToolStripMenuItem = FindShortcutItem(ts.Items, keyData)
+                    If found IsNot Nothing Then Return found
+                ElseIf c.HasChildren AndAlso Not TypeOf c Is System.Windows.Forms.Form Then
+                    Dim found As System.Windows.Forms.ToolStripMenuItem = FindShortcut(c.Controls, keyData)
+                    If found IsNot Nothing Then Return found
+                End If
+            Next
+            Return Nothing
+        End Function
+
+        Private Shared Function FindShortcutItem(ByVal items As System.Windows.Forms.ToolStripItemCollection, ByVal keyData As System.Windows.Forms.Keys) As System.Windows.Forms.ToolStripMenuItem
+            For Each it As System.Windows.Forms.ToolStripItem In items
+                Dim mi As System.Windows.Forms.ToolStripMenuItem = TryCast(it, System.Windows.Forms.ToolStripMenuItem)
+                If mi Is Nothing Then Continue For
+                If mi.ShortcutKeys = keyData AndAlso mi.Enabled Then Return mi
+                If mi.HasDropDownItems Then
+                    Dim found As System.Windows.Forms.ToolStripMenuItem = FindShortcutItem(mi.DropDownItems, keyData)
+                    If found IsNot Nothing Then Return found
+                End If
+            Next
+            Return Nothing
         End Function
 
         ''' <summary>Keys that work the open context-choice list; True when the key was used.</summary>
@@ -966,6 +1039,7 @@ Namespace Syncfusion.Windows.Forms.Edit
             Dim t As String = Me.Text
             Dim o As Integer = CaretOffset()
             Dim dropper As Object = Nothing
+            Dim wordStart As Integer = o
             If o > 0 AndAlso o <= t.Length Then
                 Dim prev As String = t(o - 1).ToString()
                 Dim lex As Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem = Nothing
@@ -978,12 +1052,14 @@ Namespace Syncfusion.Windows.Forms.Edit
                         s -= 1
                     End While
                     dropper = New TextLexem(If(s < o, t.Substring(s, o - s), prev), Nothing)
+                    wordStart = s
                 End If
             End If
-            OpenContextChoice(dropper)
+            OpenContextChoice(dropper, wordStart)
         End Sub
 
-        Private Sub OpenContextChoice(ByVal dropper As Object)
+        ''' <summary>Opens the list; the text from start to the caret is what a chosen item replaces.</summary>
+        Private Sub OpenContextChoice(ByVal dropper As Object, Optional ByVal start As Integer = -1)
             CloseContextChoice()
             _controller.Dropper = dropper
             Dim ce As New System.ComponentModel.CancelEventArgs(False)
@@ -992,7 +1068,7 @@ Namespace Syncfusion.Windows.Forms.Edit
             _controller.Items.Clear()
             RaiseEvent ContextChoiceOpen(_controller)
             If _controller.Items.Count = 0 Then Return
-            _ccStart = CaretOffset()
+            _ccStart = If(start >= 0 AndAlso start <= CaretOffset(), start, CaretOffset())
             ShowList()
         End Sub
 
@@ -1006,7 +1082,12 @@ Namespace Syncfusion.Windows.Forms.Edit
             lb.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
             For Each it As ContextChoiceItem In _controller.ItemList
                 lb.Items.Add(it)
+                If TypeOf it.BackColor Is System.Drawing.Color Then lb.BackColor = DirectCast(it.BackColor, System.Drawing.Color)
             Next
+            ' items are drawn with their image (when they have one) before the text
+            lb.DrawMode = System.Windows.Forms.DrawMode.OwnerDrawFixed
+            lb.ItemHeight = Math.Max(18, Me.Font.Height + 2)
+            AddHandler lb.DrawItem, AddressOf DrawChoiceItem
             Dim sz As System.Drawing.Size = ContextChoiceSize
             If sz.Width < 50 Then sz.Width = 200
             If sz.Height < 40 Then sz.Height = 200
@@ -1033,6 +1114,31 @@ Namespace Syncfusion.Windows.Forms.Edit
             End Try
             host.Controls.Add(lb)
             lb.BringToFront()
+        End Sub
+
+        Private Sub DrawChoiceItem(ByVal sender As Object, ByVal e As System.Windows.Forms.DrawItemEventArgs)
+            Dim lb As System.Windows.Forms.ListBox = DirectCast(sender, System.Windows.Forms.ListBox)
+            e.DrawBackground()
+            If e.Index < 0 OrElse e.Index >= lb.Items.Count Then Return
+            Dim it As ContextChoiceItem = TryCast(lb.Items(e.Index), ContextChoiceItem)
+            Dim x As Integer = e.Bounds.X + 2
+            Dim img As System.Drawing.Image = If(it Is Nothing, Nothing, TryCast(it.Image, System.Drawing.Image))
+            If img IsNot Nothing Then
+                Dim h As Integer = Math.Min(16, e.Bounds.Height - 2)
+                e.Graphics.DrawImage(img, x, e.Bounds.Y + (e.Bounds.Height - h) \ 2, h, h)
+            End If
+            x += 20
+            Dim fore As System.Drawing.Color = If((e.State And System.Windows.Forms.DrawItemState.Selected) <> 0, System.Drawing.SystemColors.HighlightText, lb.ForeColor)
+            System.Windows.Forms.TextRenderer.DrawText(e.Graphics, lb.Items(e.Index).ToString(), lb.Font, New System.Drawing.Point(x, e.Bounds.Y + 1), fore)
+        End Sub
+
+        Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
+            MyBase.OnLostFocus(e)
+            If _ccList IsNot Nothing AndAlso IsHandleCreated Then
+                BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub()
+                                                                       If _ccList IsNot Nothing AndAlso Not _ccList.Focused AndAlso Not Me.Focused Then CloseContextChoice()
+                                                                   End Sub))
+            End If
         End Sub
 
         ''' <summary>The word typed since the list opened; the first item starting with it is selected.</summary>
@@ -1194,7 +1300,7 @@ Namespace Syncfusion.Windows.Forms.Edit
 
         Public Sub ShowGoToDialog()
             Using f As New System.Windows.Forms.Form()
-                Dim count As Integer = AllLines().Length
+                Dim count As Integer = LineCount
                 f.Text = "Go To Line"
                 f.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
                 f.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
@@ -1544,9 +1650,8 @@ Namespace Syncfusion.Windows.Forms.Edit
             Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
                 e.Graphics.Clear(System.Drawing.SystemColors.Control)
                 Dim fnt As System.Drawing.Font = If(_ed.LineNumbersFont, _ed.Font)
-                Dim starts As System.Collections.Generic.List(Of Integer) = Nothing
-                Dim lens As System.Collections.Generic.List(Of Integer) = Nothing
-                _ed.LineTable(_ed.Text, starts, lens)
+                _ed.EnsureLineTable()
+                Dim starts As System.Collections.Generic.List(Of Integer) = _ed._cStarts
                 Using br As New System.Drawing.SolidBrush(_ed.LineNumbersColor)
                     For i As Integer = 0 To starts.Count - 1
                         Dim p As System.Drawing.Point

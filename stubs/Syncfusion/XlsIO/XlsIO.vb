@@ -175,10 +175,13 @@ Namespace Syncfusion.XlsIO
             End Get
         End Property
 
+        ''' <summary>When set, disposing the engine while a workbook has unsaved changes is an error.</summary>
         Public Property ThrowNotSavedOnDestroy As Boolean
 
         Public Sub Dispose() Implements IDisposable.Dispose
+            Dim unsaved As Boolean = m_app.Workbooks.Any(Function(wb) Not wb.Saved)
             m_app.CloseAll()
+            If ThrowNotSavedOnDestroy AndAlso unsaved Then Throw New InvalidOperationException("A workbook was closed without saving its changes")
         End Sub
     End Class
 

@@ -1,0 +1,234 @@
+''' <summary>
+''' Script log window: holds a list of SQL statements (from a file, from script text or from a
+''' collection), runs them one by one on the database through do_sql_new and shows each
+''' statement's result. setvars gives the database and the caller, loadgrid_xg the statements.
+''' </summary>
+Friend Class dbalog
+    Inherits Form
+
+    Private db As AQTDatabase
+    Private smode As String = "S"
+    Private parent_sql As dbasql
+    Private button_id As String = ""
+    Private short_qname As String = ""
+    Private qname As String = ""
+    Private sql_syntax As Boolean
+    Private qr As AQTQueryReq
+    Private parent_admtab As admtab
+    Private parent_admsing As admsing
+    Private parent_admmult As admmult
+    Private parent_admauth As admauth
+    Private run_when_shown As Boolean
+    Private running As Boolean
+    Private abort_run As Boolean
+
+    Private WithEvents dg As New DataGridView
+    Private WithEvents comrun As New Button
+    Private WithEvents comrunsel As New Button
+    Private WithEvents comabort As New Button
+    Private WithEvents comclose As New Button
+    Private WithEvents chkstop As New CheckBox
+    Private ss As New StatusStrip
+    Private WithEvents stat As New ToolStripStatusLabel
+
+    Public Sub New()
+        MyBase.New()
+        Text = "Run SQL Statements"
+        ClientSize = New Size(760, 460)
+        StartPosition = FormStartPosition.CenterParent
+        ShowInTaskbar = False
+
+        Dim pnl As New Panel With {.Dock = DockStyle.Bottom, .Height = 40}
+        comrun.Text = "Run All"
+        comrun.SetBounds(8, 8, 90, 25)
+        comrunsel.Text = "Run Selected"
+        comrunsel.SetBounds(104, 8, 100, 25)
+        comabort.Text = "Abort"
+        comabort.Enabled = False
+        comabort.SetBounds(210, 8, 80, 25)
+        chkstop.Text = "Stop on error"
+        chkstop.Checked = True
+        chkstop.SetBounds(300, 11, 120, 22)
+        comclose.Text = "Close"
+        comclose.SetBounds(660, 8, 90, 25)
+        comclose.Anchor = AnchorStyles.Right Or AnchorStyles.Top
+        pnl.Controls.AddRange(New Control() {comrun, comrunsel, comabort, chkstop, comclose})
+
+        dg.Dock = DockStyle.Fill
+        dg.AllowUserToAddRows = False
+        dg.AllowUserToDeleteRows = True
+        dg.RowHeadersVisible = False
+        dg.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+        dg.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+        dg.Columns.Add("no", "#")
+        dg.Columns.Add("sql", "Statement")
+        dg.Columns.Add("result", "Result")
+        dg.Columns(0).Width = 40
+        dg.Columns(0).ReadOnly = True
+        dg.Columns(1).Width = 420
+        dg.Columns(1).DefaultCellStyle.WrapMode = DataGridViewTriState.True
+        dg.Columns(2).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
+        dg.Columns(2).ReadOnly = True
+        dg.Columns(2).DefaultCellStyle.WrapMode = DataGridViewTriState.True
+
+        ss.Items.Add(stat)
+        Controls.Add(dg)
+        Controls.Add(pnl)
+        Controls.Add(ss)
+        CancelButton = comclose
+    End Sub
+
+    ''' <summary>
+    ''' The database to run on, the run mode and the window that asked for the run.
+    ''' </summary>
+    Public Sub setvars(ByVal db As AQTDatabase, ByVal smode As String, Optional ByVal dbasql_form As dbasql = Nothing,
+                       Optional ByVal button_id As String = "", Optional ByVal short_qname As String = "",
+                       Optional ByVal qname As String = "", Optional ByVal sql_syntax As Boolean = False,
+                       Optional ByVal qr As AQTQueryReq = Nothing, Optional ByVal admtab_form As admtab = Nothing,
+                       Optional ByVal admsing_form As admsing = Nothing, Optional ByVal admmult_form As admmult = Nothing,
+                       Optional ByVal admauth_form As admauth = Nothing)
+        Me.db = db
+        Me.smode = IIf(smode = "", "S", smode)
+        parent_sql = dbasql_form
+        Me.button_id = button_id
+        Me.short_qname = short_qname
+        Me.qname = qname
+        Me.sql_syntax = sql_syntax
+        Me.qr = qr
+        parent_admtab = admtab_form
+        parent_admsing = admsing_form
+        parent_admmult = admmult_form
+        parent_admauth = admauth_form
+        If db IsNot Nothing Then Text = "Run SQL Statements on " & db.name
+        If qname <> "" Then Text = Text & " - " & qname
+    End Sub
+
+    ''' <summary>
+    ''' Loads the statements. With fromtext, delim_or_text is the script itself, split at the
+    ''' database's statement delimiter; otherwise delim_or_text is the delimiter and the script
+    ''' is the file filename from line startline on, or the collection coll (one statement an
+    ''' entry). append keeps the statements already loaded; runnow runs them when the window is
+    ''' shown.
+    ''' </summary>
+    Public Sub loadgrid_xg(ByVal delim_or_text As String, Optional ByVal append As Boolean = False,
+                           Optional ByVal fromtext As Boolean = False, Optional ByVal filename As String = "",
+                           Optional ByVal startline As Integer = 1, Optional ByVal coll As Collection = Nothing,
+                           Optional ByVal runnow As Boolean = False)
+        Dim stmts As New Collection
+        Dim delim As String = delim_or_text
+        Try
+            If Not append Then dg.Rows.Clear()
+            run_when_shown = runnow
+            If coll IsNot Nothing Then
+                For Each s As Object In coll
+                    If s IsNot Nothing AndAlso CStr(s).Trim <> "" Then stmts.Add(CStr(s).Trim)
+                Next
+            Else
+                Dim text As String
+                If fromtext Then
+                    text = delim_or_text
+                    delim = IIf(db Is Nothing, ";", opt.semidelim(db))
+                ElseIf filename <> "" Then
+                    Dim errmsg As String = ""
+                    Dim lines As Collection = read_file_lines(filename, errmsg)
+                    If errmsg <> "" Then
+                        stat.Text = errmsg
+                        Exit Sub
+                    End If
+                    Dim sb As New System.Text.StringBuilder
+                    Dim n As Integer = 0
+                    For Each l As String In lines
+                        n += 1
+                        If n >= startline Then sb.Append(l).Append(vbCrLf)
+                    Next
+                    text = sb.ToString
+                Else
+                    text = ""
+                End If
+                If delim = "" Then delim = ";"
+                For Each s As String In splitup_line_coll(text, delim, True, True)
+                    If s.Trim <> "" Then stmts.Add(s.Trim)
+                Next
+            End If
+            For Each s As String In stmts
+                Dim i As Integer = dg.Rows.Add()
+                dg.Rows(i).Cells(0).Value = (i + 1).ToString
+                dg.Rows(i).Cells(1).Value = s
+                dg.Rows(i).Cells(2).Value = ""
+            Next
+            stat.Text = format_word("statement", dg.Rows.Count) & " loaded"
+        Catch ex As Exception
+            err_msg_simple("dbalog > loadgrid_xg", ex.Message, "")
+        End Try
+    End Sub
+
+    Private Sub dbalog_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        If run_when_shown Then run_rows(False)
+    End Sub
+
+    ''' <summary>
+    ''' Runs the statements in grid order (only the selected rows with onlyselected), writing each
+    ''' result in its row. Returns the number that failed.
+    ''' </summary>
+    Public Function run_rows(ByVal onlyselected As Boolean) As Integer
+        Dim failed As Integer = 0, ran As Integer = 0
+        If db Is Nothing Then
+            stat.Text = "No database"
+            Return 0
+        End If
+        running = True
+        abort_run = False
+        set_buttons()
+        For Each r As DataGridViewRow In dg.Rows
+            If abort_run Then Exit For
+            If onlyselected And Not r.Selected Then Continue For
+            Dim sql As String = CStr(r.Cells(1).Value)
+            If sql Is Nothing OrElse sql.Trim = "" Then Continue For
+            Dim procok As Boolean = False
+            Dim result As String = ""
+            Dim ncols As Integer = 0
+            stat.Text = "Running statement " & (r.Index + 1).ToString
+            do_sql_new(db, sql, "dbalog", opt.maxrows(db), opt.maxcol(db), Nothing, "N", procok, result, ncols, False, Nothing, Nothing,
+                       Nothing, False, False, False, False, True, Nothing, Nothing, False, False, 1, False, 1, False, False, False, False, True, False, False, False,
+                       Nothing, False, True, Nothing, Nothing, Nothing, Nothing, Nothing, qr)
+            ran += 1
+            If procok Then
+                r.Cells(2).Value = IIf(result = "", "OK", result)
+                r.Cells(2).Style.ForeColor = Color.DarkGreen
+            Else
+                failed += 1
+                r.Cells(2).Value = "Error: " & result
+                r.Cells(2).Style.ForeColor = Color.Red
+                If chkstop.Checked Then Exit For
+            End If
+            Application.DoEvents()
+        Next
+        running = False
+        set_buttons()
+        stat.Text = format_word("statement", ran) & " run, " & failed.ToString & " failed" & IIf(abort_run, " (aborted)", "")
+        Return failed
+    End Function
+
+    Private Sub set_buttons()
+        comrun.Enabled = Not running
+        comrunsel.Enabled = Not running
+        comclose.Enabled = Not running
+        comabort.Enabled = running
+    End Sub
+
+    Private Sub comrun_Click(ByVal sender As Object, ByVal e As EventArgs) Handles comrun.Click
+        run_rows(False)
+    End Sub
+
+    Private Sub comrunsel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles comrunsel.Click
+        run_rows(True)
+    End Sub
+
+    Private Sub comabort_Click(ByVal sender As Object, ByVal e As EventArgs) Handles comabort.Click
+        abort_run = True
+    End Sub
+
+    Private Sub comclose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles comclose.Click
+        Close()
+    End Sub
+End Class
