@@ -507,6 +507,7 @@ Namespace Syncfusion.XlsIO.Implementation
 
         Public ReadOnly Property DisplayText As String Implements IRange.DisplayText
             Get
+                If TypeOf Raw Is Boolean Then Return If(CBool(Raw), "TRUE", "FALSE")
                 Return If(First.Text, "")
             End Get
         End Property
@@ -600,6 +601,7 @@ Namespace Syncfusion.XlsIO.Implementation
                 Dim v As Object = Raw
                 If v Is Nothing Then Return ""
                 If HasFormula Then Return "=" & First.Formula
+                If TypeOf v Is Boolean Then Return If(CBool(v), "TRUE", "FALSE")
                 If TypeOf v Is Date Then Return CDate(v).ToString()
                 If IsNumber(v) Then Return Convert.ToDouble(v).ToString(Globalization.CultureInfo.InvariantCulture)
                 Return Convert.ToString(v)
