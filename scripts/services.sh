@@ -3,7 +3,7 @@
 # creates the sample database "aqtsample" and user "aqt" (password "aqt") in each, registers the ODBC
 # data sources "AQTMariaDB" and "AQTPostgres", and starts Xvfb on display :99.
 set -e
-pkgs="mono-complete xvfb mariadb-server postgresql unixodbc odbc-mariadb odbc-postgresql xdotool imagemagick"
+pkgs="mono-complete libsdl2-2.0-0 xvfb mariadb-server postgresql unixodbc odbc-mariadb odbc-postgresql xdotool imagemagick"
 missing=""
 for p in $pkgs; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
 if [ -n "$missing" ]; then

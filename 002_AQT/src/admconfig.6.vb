@@ -1,4 +1,3 @@
-#If Win32 Then
 Imports VB = Microsoft.VisualBasic
 Imports Xceed.Grid
 Imports Xceed.Grid.Printing
@@ -14,45 +13,6 @@ Imports System.ComponentModel
 Partial Friend Class admconfig
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Window for editing the configured entries. xgact lists the entries, and the other per-entry
-    ''' grids show the details of the entry selected there. actionid is the entry whose pending
-    ''' edits save_changes writes.
-    ''' </summary>
-    Public WithEvents statmsg As System.Windows.Forms.StatusStrip
-    Public WithEvents txtquery As System.Windows.Forms.TextBox
-    Public WithEvents txtsquery As System.Windows.Forms.TextBox
-    Public WithEvents txtddl As System.Windows.Forms.TextBox
-    Public WithEvents mengen As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents mencopy As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents comadd As System.Windows.Forms.Button
-    Private WithEvents xginfo As Xceed.Grid.GridControl
-    Private WithEvents xgact As Xceed.Grid.GridControl
-    Private WithEvents xgquery As Xceed.Grid.GridControl
-    Private WithEvents xgsquery As Xceed.Grid.GridControl
-    Private WithEvents xgddl As Xceed.Grid.GridControl
-    Private WithEvents xgparm As Xceed.Grid.GridControl
-    Private WithEvents xgmon As Xceed.Grid.GridControl
-    Private WithEvents xgcols As Xceed.Grid.GridControl
-    Private WithEvents xgqueries As Xceed.Grid.GridControl
-    Private WithEvents xgsql As Xceed.Grid.GridControl
-    Private WithEvents xgsect As Xceed.Grid.GridControl
-    Private WithEvents xgsub As Xceed.Grid.GridControl
-    Private WithEvents xgrel As Xceed.Grid.GridControl
-
-    Public dlgSave As System.Windows.Forms.SaveFileDialog
-    Public db As AQTDatabase
-    Dim dbg As AQTDBGroup
-    Public somethingchanged As Boolean
-    Dim filechanged As Boolean
-    Dim actionid As Short
-    Dim objtype As String
-    'The 'current' grid - the one with the focus
-    Dim currentgrid As Xceed.Grid.GridControl
-    ''' <summary>
-    ''' While set, moving between rows in xgact does not load or save any entry details.
-    ''' </summary>
-    Dim loading_act As Boolean
 
     Private Sub admconfig_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
@@ -672,5 +632,3 @@ err_init:
         somethingchanged = True
     End Sub
 End Class
-
-#End If

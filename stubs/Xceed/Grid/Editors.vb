@@ -131,8 +131,14 @@ Namespace Xceed.Editors
         Inherits WinTextBox
 
         Private ReadOnly m_items As New WinComboBox_Items()
-        Private ReadOnly m_button As New Button()
-        Private m_dropDown As ToolStripDropDown
+        Private ReadOnly m_button As New DropButton()
+
+        Private Class DropButton
+            Inherits Button
+            Public Sub New()
+                SetStyle(ControlStyles.Selectable, False)
+            End Sub
+        End Class
         Private m_list As ListBox
 
         Public Event SelectedIndexChanged As EventHandler
@@ -183,43 +189,83 @@ Namespace Xceed.Editors
 
         Public ReadOnly Property DroppedDown As Boolean
             Get
-                Return m_dropDown IsNot Nothing AndAlso m_dropDown.Visible
+                Return m_list IsNot Nothing AndAlso m_list.Visible
             End Get
         End Property
 
+        ''' <summary>A list that never takes the focus, so the text box keeps it while the list is open.</summary>
+        Private Class DropList
+            Inherits ListBox
+            Public Sub New()
+                SetStyle(ControlStyles.Selectable, False)
+                IntegralHeight = False
+            End Sub
+        End Class
+
+        ''' <summary>Shows the items in a list under the box, on the form the box sits on.</summary>
         Public Sub OpenDropDown()
             If DroppedDown Then Return
-            m_list = New ListBox()
-            m_list.IntegralHeight = False
-            m_list.Size = New Size(Math.Max(DropDownSize.Width, Width), DropDownSize.Height)
+            Dim host As Control = If(CType(FindForm(), Control), Parent)
+            If host Is Nothing Then Return
+            Dim l As New DropList()
+            l.Size = New Size(Math.Max(DropDownSize.Width, Width), DropDownSize.Height)
             For i As Integer = 0 To m_items.Count - 1
-                m_list.Items.Add(m_items(i).ToString())
+                l.Items.Add(m_items(i).ToString())
             Next
             Dim si As Integer = SelectedIndex
-            If si >= 0 AndAlso si < m_list.Items.Count Then m_list.SelectedIndex = si
-            AddHandler m_list.MouseClick, Sub(s, e) PickFromList()
-            AddHandler m_list.KeyDown, Sub(s, e)
-                                           If e.KeyCode = Keys.Enter Then PickFromList()
-                                           If e.KeyCode = Keys.Escape Then m_dropDown.Close()
-                                       End Sub
-            Dim host As New ToolStripControlHost(m_list)
-            host.Margin = Padding.Empty
-            host.Padding = Padding.Empty
-            host.AutoSize = False
-            host.Size = m_list.Size
-            m_dropDown = New ToolStripDropDown()
-            m_dropDown.Padding = Padding.Empty
-            m_dropDown.Items.Add(host)
-            m_dropDown.Show(Me, New Point(0, Height))
-            m_list.Focus()
+            If si >= 0 AndAlso si < l.Items.Count Then l.SelectedIndex = si
+            AddHandler l.MouseClick, Sub(s, e) PickFromList()
+            Dim p As Point = host.PointToClient(PointToScreen(New Point(0, Height)))
+            If p.Y + l.Height > host.ClientSize.Height Then p.Y = Math.Max(0, p.Y - Height - l.Height)
+            l.Location = p
+            host.Controls.Add(l)
+            l.BringToFront()
+            m_list = l
+            TextBoxArea.Focus()
+        End Sub
+
+        Private Sub CloseDropDown()
+            If m_list Is Nothing Then Return
+            Dim l As ListBox = m_list
+            m_list = Nothing
+            If l.Parent IsNot Nothing Then l.Parent.Controls.Remove(l)
+            l.Dispose()
         End Sub
 
         Private Sub PickFromList()
             If m_list Is Nothing Then Return
             Dim i As Integer = m_list.SelectedIndex
-            If m_dropDown IsNot Nothing Then m_dropDown.Close()
+            CloseDropDown()
             If i >= 0 Then SelectedItem = m_items(i)
             TextBoxArea.Focus()
+        End Sub
+
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+            If DroppedDown Then
+                Select Case keyData
+                    Case Keys.Enter
+                        PickFromList()
+                        Return True
+                    Case Keys.Escape
+                        CloseDropDown()
+                        Return True
+                    Case Keys.Up, Keys.Down
+                        Dim i As Integer = m_list.SelectedIndex + If(keyData = Keys.Down, 1, -1)
+                        If i >= 0 AndAlso i < m_list.Items.Count Then m_list.SelectedIndex = i
+                        Return True
+                End Select
+            End If
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
+
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            If m_list IsNot Nothing AndAlso Not m_list.Bounds.Contains(m_list.Parent.PointToClient(Control.MousePosition)) Then CloseDropDown()
+            MyBase.OnLeave(e)
+        End Sub
+
+        Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            If Not Visible Then CloseDropDown()
+            MyBase.OnVisibleChanged(e)
         End Sub
 
         Private Sub Text_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)

@@ -141,6 +141,10 @@ Namespace Xceed.Grid
         Friend Class GridView
             Inherits DataGridView
             Friend Owner As GridControl
+
+            ' The view has no data binding: a new binding context must not move its current cell.
+            Protected Overrides Sub OnBindingContextChanged(ByVal e As EventArgs)
+            End Sub
             Protected Overrides Function ProcessDialogKey(ByVal keyData As Keys) As Boolean
                 If Owner IsNot Nothing AndAlso Owner.m_editedCell IsNot Nothing Then Return False
                 Return MyBase.ProcessDialogKey(keyData)
@@ -777,6 +781,11 @@ Namespace Xceed.Grid
             End Try
         End Sub
 
+        Protected Overrides Sub OnBackColorChanged(ByVal e As EventArgs)
+            MyBase.OnBackColorChanged(e)
+            m_dgv.BackgroundColor = BackColor
+        End Sub
+
         Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
             MyBase.OnGotFocus(e)
             If Not m_dgv.Focused AndAlso m_editedCell Is Nothing Then m_dgv.Focus()
@@ -1126,7 +1135,7 @@ Namespace Xceed.Grid
         Private Sub Dgv_CurrentCellChanged(ByVal sender As Object, ByVal e As EventArgs)
             If m_syncing OrElse m_dgv.CurrentCell Is Nothing Then Return
             ' Only the user moves the current row through the view; the view's own moves are undone.
-            If Not m_dgv.ContainsFocus AndAlso Control.MouseButtons = MouseButtons.None Then
+            If (Not m_dgv.ContainsFocus AndAlso Control.MouseButtons = MouseButtons.None) OrElse (m_editorControl IsNot Nothing AndAlso m_editorControl.ContainsFocus) Then
                 If m_currentRow IsNot Nothing Then BeginInvoke(New MethodInvoker(AddressOf SyncDgvCurrent))
                 Return
             End If
@@ -1429,10 +1438,8 @@ Namespace Xceed.Grid
             ctl.Bounds = rect
             ctl.Visible = True
             ctl.BringToFront()
-            AddHandler ctl.KeyDown, AddressOf Editor_KeyDown
             Dim tb As TextBox = EditorTextBox(ctl)
             If tb IsNot Nothing Then
-                AddHandler tb.KeyDown, AddressOf Editor_KeyDown
                 tb.SelectAll()
                 tb.Focus()
             Else
@@ -1441,31 +1448,31 @@ Namespace Xceed.Grid
             AddHandler ctl.Leave, AddressOf Editor_Leave
         End Sub
 
-        Private Sub Editor_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
-            If m_editedCell Is Nothing Then Return
-            Dim tb As TextBox = TryCast(sender, TextBox)
-            Select Case e.KeyCode
-                Case Keys.Enter
-                    If tb IsNot Nothing AndAlso tb.Multiline AndAlso tb.AcceptsReturn Then Return
-                    Dim row As CellRow = TryCast(m_editedCell.m_row, CellRow)
-                    EndCellEdit(True)
-                    If row IsNot Nothing Then row.EndEdit()
-                    e.Handled = True
-                    e.SuppressKeyPress = True
-                    m_dgv.Focus()
-                Case Keys.Escape
-                    EndCellEdit(False)
-                    e.Handled = True
-                    e.SuppressKeyPress = True
-                    m_dgv.Focus()
-                Case Keys.Tab
-                    EndCellEdit(True)
-                    e.Handled = True
-                    e.SuppressKeyPress = True
-                    m_dgv.Focus()
-                    MoveCurrentColumn(If(e.Shift, -1, 1))
-            End Select
-        End Sub
+        ''' <summary>Enter commits the edit (and the row), Escape cancels it, Tab commits and moves on.</summary>
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+            If m_editedCell IsNot Nothing AndAlso m_editorControl IsNot Nothing AndAlso m_editorControl.ContainsFocus Then
+                Dim tb As TextBox = EditorTextBox(m_editorControl)
+                Select Case keyData
+                    Case Keys.Enter
+                        If tb IsNot Nothing AndAlso tb.Multiline AndAlso tb.AcceptsReturn Then Exit Select
+                        Dim row As CellRow = TryCast(m_editedCell.m_row, CellRow)
+                        EndCellEdit(True)
+                        If row IsNot Nothing Then row.EndEdit()
+                        m_dgv.Focus()
+                        Return True
+                    Case Keys.Escape
+                        EndCellEdit(False)
+                        m_dgv.Focus()
+                        Return True
+                    Case Keys.Tab, Keys.Tab Or Keys.Shift
+                        EndCellEdit(True)
+                        m_dgv.Focus()
+                        MoveCurrentColumn(If(keyData = Keys.Tab, 1, -1))
+                        Return True
+                End Select
+            End If
+            Return MyBase.ProcessCmdKey(msg, keyData)
+        End Function
 
         Private Sub MoveCurrentColumn(ByVal delta As Integer)
             Dim d As List(Of Column) = m_columns.Displayable
@@ -1473,8 +1480,16 @@ Namespace Xceed.Grid
             If i >= 0 AndAlso i < d.Count Then SetCurrent(m_currentRow, d(i), True)
         End Sub
 
+        ''' <summary>Focus that leaves the editor (not for its own drop-down list) commits the edit.</summary>
         Private Sub Editor_Leave(ByVal sender As Object, ByVal e As EventArgs)
-            If m_editedCell IsNot Nothing AndAlso sender Is m_editorControl Then EndCellEdit(True)
+            If m_editedCell IsNot Nothing AndAlso sender Is m_editorControl AndAlso IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf CheckEditorFocus))
+        End Sub
+
+        Private Sub CheckEditorFocus()
+            If m_editedCell Is Nothing OrElse m_editorControl Is Nothing OrElse m_editorControl.ContainsFocus Then Return
+            Dim cb As Xceed.Editors.WinComboBox = TryCast(m_editorControl, Xceed.Editors.WinComboBox)
+            If cb IsNot Nothing AndAlso cb.DroppedDown Then Return
+            EndCellEdit(True)
         End Sub
 
         ''' <summary>Takes the editor away; with commit the edited value goes into the cell.</summary>
@@ -1486,10 +1501,7 @@ Namespace Xceed.Grid
             m_editedCell = Nothing
             m_editorControl = Nothing
             m_editorManager = Nothing
-            RemoveHandler ctl.KeyDown, AddressOf Editor_KeyDown
             RemoveHandler ctl.Leave, AddressOf Editor_Leave
-            Dim tb As TextBox = EditorTextBox(ctl)
-            If tb IsNot Nothing Then RemoveHandler tb.KeyDown, AddressOf Editor_KeyDown
             If commit Then
                 Dim v As Object = mgr.ReadValue(ctl, c.Value)
                 c.OnLeavingEdit(New LeavingEditEventArgs(v))
