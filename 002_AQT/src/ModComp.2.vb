@@ -196,8 +196,8 @@ Partial Module ModComp
                 outstatus = file_open(frpt, co.actual_reportfile, co.appendmode, opt.do_unicode.value)
                 If outstatus <> "" Then compare_rc = 16 : Return finish_compare(co, compare_rc, outstatus, ca, abortbutton)
                 file_write(frpt, "Data compare started " & Now.ToString)
-                file_write(frpt, "Table 1: " & tabname(0) & " in " & db(0).name & IIf(co.whereclause(0) <> "" And co.comp_table(0), " where " & co.whereclause(0), ""))
-                file_write(frpt, "Table 2: " & tabname(1) & " in " & db(1).name & IIf(co.whereclause(1) <> "" And co.comp_table(1), " where " & co.whereclause(1), ""))
+                file_write(frpt, "Table 1: " & tabname(0) & " in " & IIf(db(0).name <> "", db(0).name, db(0).basename) & IIf(co.whereclause(0) <> "" And co.comp_table(0), " where " & co.whereclause(0), ""))
+                file_write(frpt, "Table 2: " & tabname(1) & " in " & IIf(db(1).name <> "", db(1).name, db(1).basename) & IIf(co.whereclause(1) <> "" And co.comp_table(1), " where " & co.whereclause(1), ""))
                 file_write(frpt, "Key: " & String.Join(",", pk1.ToArray) & " / " & String.Join(",", pk2.ToArray))
                 file_write(frpt, New String("-"c, 60))
             End If

@@ -304,41 +304,51 @@ nextrow:
     End Function
 
     ''' <summary>
-    ''' Runs the prepared statement sql with the values 1..n as parameters: the first call
-    ''' prepares it (do_sql_new), later calls re-execute it. Returns False with the error and
-    ''' SQLSTATE when it fails; nrows is the number of rows the statement changed.
+    ''' Runs the statement sql with the values 1..n as its parameters: the first call prepares it
+    ''' (with n text parameters), later calls execute it again with new values. Returns False with
+    ''' the error and SQLSTATE when it fails; nrows is the number of rows the statement changed.
     ''' </summary>
     Private Function load_exec_parms(ByVal db As AQTDatabase, ByRef q As aqtdbinterface.aqtquery, ByVal sql As String, ByVal vals() As String,
                                      ByVal n As Integer, ByVal stat As ToolStripStatusLabel, ByVal ca As Button,
                                      ByRef result As String, ByRef sqlstate As String, ByRef nrows As Integer) As Boolean
-        Dim ok As Boolean = False
+        result = "" : sqlstate = "" : nrows = 0
+        If q Is Nothing Then
+            If db Is Nothing OrElse db.dbobj Is Nothing Then
+                result = "Not connected"
+                Return False
+            End If
+            q = db.dbobj.CreateQuery(-1)
+            If q Is Nothing Then
+                result = db.dbobj.GetError
+                Return False
+            End If
+            Dim rc As Integer = q.Prepare(sql)
+            If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
+                result = q.GetError
+                sqlstate = q.GetSQLState & ""
+                q.CloseQuery("load_data", True)
+                q = Nothing
+                Return False
+            End If
+            q.ClearParms()
+            For i As Integer = 1 To n
+                q.AddParm("p" & i, SQL_VARCHAR, 4000, 0, True, SQL_PARAM_INPUT)
+            Next
+            If ca IsNot Nothing Then ca.Tag = q.GetKey
+        End If
         Dim pv(n) As String
         For i As Integer = 1 To n
             pv(i) = vals(i)
-            sql_parms_value(i) = vals(i)
-            sql_parms_ptype(i) = SQL_PARAM_INPUT
-            sql_parms_dtype(i) = ""
         Next
-        result = "" : sqlstate = ""
-        If q Is Nothing Then
-            Dim nc As Integer = 0
-            sql_gotsomeparms = True
-            do_sql_new(db, sql, "load_data", 0, 10000, Nothing, "P", ok, result, nc, False, stat, ca, q, True, False, False, True, True,
-                       Nothing, Nothing, True, False, 1, False, 1, False, False, True, False, False, False, False, False, Nothing, False, False,
-                       Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, sqlstate, Nothing, True)
-            If ok And q IsNot Nothing Then nrows = q.GetNumRows() Else nrows = 0
-            If Not ok And q IsNot Nothing Then
-                ' keep the prepared statement only when it worked once
-                Try
-                    q.CloseQuery("load_data", True)
-                Catch
-                End Try
-                q = Nothing
-            End If
-        Else
-            Dim severe As Boolean = False
-            do_sql_reexecute(q, ok, result, severe, pv, sqlstate)
-            nrows = sqlexec_numrows
+        Dim ok As Boolean = False
+        Dim severe As Boolean = False
+        do_sql_reexecute(q, ok, result, severe, pv, sqlstate)
+        nrows = sqlexec_numrows
+        ' SQL_NO_DATA (an update or delete that found no row) is not an error
+        If Not ok And Not severe Then
+            ok = True
+            result = ""
+            nrows = 0
         End If
         If sqlstate Is Nothing Then sqlstate = ""
         Return ok

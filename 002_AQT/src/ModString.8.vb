@@ -354,7 +354,7 @@ Partial Module ModString
             keysep = Chr(13) & Chr(10) & Chr(9) & "()[]{}*-+=\|/<>, "
             thispos = spos
             While thispos <> 0
-                thispos = findstring(s, thispos, outlen, keyword, ignore_in_brak, , , , ignoreinsquarebrak)
+                thispos = findstring(s, thispos, outlen, keyword, ignore_in_brak, , , , ignoreinsquarebrak, True)
                 If thispos = 0 Then Return 0
                 If thispos > 1 Then
                     If InStr(keysep, Mid(s, thispos - 1, 1)) = 0 Then

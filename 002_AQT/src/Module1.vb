@@ -280,7 +280,7 @@ Partial Module Module1
     ByVal lpBuffer As String) As Integer
 
     'API call for SQLInstallerError
-    Public Declare Function SQLInstallerError Lib "ODBCCP32.DLL" (iError As Integer, pfErrorCode As Integer, ByVal lpszErrorMsg As String, cbErrorMsgMax As Integer, ByRef pcbErrorMsg As Integer) As Integer
+    Public Declare Function SQLInstallerError Lib "ODBCCP32.DLL" (iError As Integer, ByRef pfErrorCode As Integer, ByVal lpszErrorMsg As String, cbErrorMsgMax As Integer, ByRef pcbErrorMsg As Integer) As Integer
 
 
     'these are arrays of all the lines currently in the SQL box (one for

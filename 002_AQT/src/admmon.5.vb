@@ -313,7 +313,7 @@ Partial Friend Class admmon
         set_database(d)
     End Sub
 
-    Private Sub ToolStripStatusLabel1_Click(eventSender As Object, eventArgs As EventArgs)
+    Private Sub ToolStripStatusLabel1_Click(eventSender As Object, eventArgs As EventArgs) Handles ToolStripStatusLabel1.Click
         ' Status texts longer than 30 characters are shown in full in a message box.
         If VB.Len(ToolStripStatusLabel1.Text) > 30 Then msg_box((ToolStripStatusLabel1.Text), Me, "", True, False, False, False, Nothing, False, Nothing, False, 0, False, False, "", False, False, Nothing)
     End Sub

@@ -2,7 +2,7 @@
 ''' The form's state: the action it shows, its toolbar settings, the SQL file and the ring of
 ''' the last 10 saved window states (save_entries, save_read_pointer, save_write_pointer).
 ''' </summary>
-Partial Friend Class admsing
+Partial Class admsing
     Private action_no As Integer
     Private action_type As String = ""
     Private objtype As String = ""

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Components the designer piece creates but does not declare, and the form's state flags.
 ''' </summary>
-Partial Friend Class admtab
+Partial Class admtab
     Private components As System.ComponentModel.IContainer
     Friend WithEvents dlgOpen As System.Windows.Forms.OpenFileDialog
     Friend WithEvents dlgSave As System.Windows.Forms.SaveFileDialog

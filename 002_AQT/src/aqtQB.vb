@@ -719,7 +719,9 @@ Friend Class aqtQB
             interpret_collist(q.collist)
 
             ' conditions
-            If Trim(q.Where) <> "" Then add_condition(q.Where, False)
+            Dim wtext As String = Trim(q.Where & "")
+            If wtext.StartsWith("where", StringComparison.OrdinalIgnoreCase) AndAlso (wtext.Length = 5 OrElse Not Char.IsLetterOrDigit(wtext(5))) Then wtext = Trim(Mid(wtext, 6))
+            If wtext <> "" Then add_condition(wtext, False)
             If Trim(q.having) <> "" Then add_condition(q.having, True)
 
             ' group by
@@ -1178,7 +1180,7 @@ Friend Class aqtQB
                             usedjoins.Add(j2)
                         End If
                     Next
-                    s &= nl & "  " & kw(jt & " join") & " " & other.SQLName
+                    s &= nl & "  " & kw(LCase(jt) & " join") & " " & other.SQLName
                     If cond <> "" Then
                         s &= " " & kw("on") & " " & cond
                     ElseIf UCase(j.jointype) <> "CROSS" Then

@@ -3,7 +3,7 @@ Imports aqtdbinterface
 Partial Friend Class dbaconnect2
     Inherits System.Windows.Forms.Form
 
-    Private Sub dbaconnect2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dbaconnect2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         On Error GoTo err
         Dim driver, filterstring As String
         Dim n As Short

@@ -384,7 +384,7 @@ Partial Friend Class dbaconnect2
         End Try
     End Sub
 
-    Private Sub lbloracle_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lbloracle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lbloracle.Click
         Try
             ' Oracle defaults are port 1521 and service "XE", each applied only when its field is
             ' empty.
@@ -399,7 +399,7 @@ Partial Friend Class dbaconnect2
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub btncloseother_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btncloseother_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btncloseother.Click
         Try
             pnlother.Visible = False
             pnlother_visible = False
@@ -411,7 +411,7 @@ Partial Friend Class dbaconnect2
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub lblother_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblother_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblother.Click
         Try
             pnlother.Visible = True
             pnlother_visible = True
@@ -445,17 +445,17 @@ Partial Friend Class dbaconnect2
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub txtoratns_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtoratns_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtoratns.TextChanged
         Call SetOracleName()
     End Sub
-    Private Sub cmbdb2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbdb2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbdb2.SelectedIndexChanged
         lbldbtype.Text = cmbdb2.Text
     End Sub
-    Private Sub cmbora_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbora_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbora.SelectedIndexChanged
         lbldbtype.Text = cmbora.Text
     End Sub
 
-    Private Sub lblsqlserver_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lblsqlserver_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblsqlserver.Click
         selectiontype = "sql"
         lbltype.Text = selectiontype
         SetSQLName()
@@ -464,24 +464,24 @@ Partial Friend Class dbaconnect2
         MovePanel(pnlsqlserver, True)
     End Sub
 
-    Private Sub txtsqlmach_Enter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtsqlmach_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtsqlmach.Enter
         lblsqlhint.Visible = True
     End Sub
 
-    Private Sub txtsqlmach_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtsqlmach_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtsqlmach.Leave
         lblsqlhint.Visible = False
     End Sub
 
-    Private Sub txtsqlmach_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtsqlmach_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtsqlmach.TextChanged
         SetSQLName()
     End Sub
 
-    Private Sub txtsqldbs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtsqldbs_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtsqldbs.TextChanged
         SetSQLName()
     End Sub
 
 
-    Private Sub lblmysql_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblmysql_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblmysql.Click
         selectiontype = "mysql"
         ' The MySQL default port is 3306, set only when the field is empty.
         If txtmysqlport.Text = "" Then txtmysqlport.Text = 3306
@@ -491,16 +491,16 @@ Partial Friend Class dbaconnect2
         reset_checked(lblmysql)
         MovePanel(pnlmysql, True)
     End Sub
-    Private Sub txtmysqlhost_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtmysqlhost_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtmysqlhost.TextChanged
         SetMySQLName()
     End Sub
 
-    Private Sub txtmysqldbs_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtmysqldbs_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtmysqldbs.TextChanged
         SetMySQLName()
     End Sub
 
 
-    Private Sub txtdb2alias_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtdb2alias_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtdb2alias.TextChanged
         SetDb2Name()
     End Sub
 

@@ -109,7 +109,7 @@ Partial Friend Class dbaconnect2
 
     End Function
 
-    Private Sub btnshowconn_Click(sender As Object, e As EventArgs)
+    Private Sub btnshowconn_Click(sender As Object, e As EventArgs) Handles btnshowconn.Click
         ' dbs_win_type starts at 0, so the "c" case raises it to 1.
         Dim dbs_win_type As Short = 0, adduserpwd As Boolean = False
         Dim connstring = GenConnectionString(dbs_win_type, adduserpwd)

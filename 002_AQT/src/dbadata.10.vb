@@ -768,6 +768,74 @@ err_menexport_click:
 
     End Sub
 
+    ''' <summary>
+    ''' Searches the grid for the find panel's text in the style its option buttons choose,
+    ''' unless SetFindPanel is filling the panel. The rows and cells an earlier find hid or
+    ''' highlighted are shown plainly again first, so an empty text only clears them.
+    ''' </summary>
+    Private Sub FindFromPanel()
+        If DoNotSearch Then Exit Sub
+        datasearch_string = Trim(txtfind.Text)
+        datasearch2_string = ""
+        If optfind1.Checked Then
+            datasearch_style = 1
+        ElseIf optfind2.Checked Then
+            datasearch_style = 2
+        Else
+            datasearch_style = 0
+        End If
+        If FindHighlight Then UnHideRows()
+        If datasearch_string <> "" Then FindText()
+        set_find_buttons()
+        butt_setenabled(ts, "findnext", datasearch_style = 0)
+    End Sub
+
+    Private Sub menfindp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles menfindp.Click
+        ' CheckOnClick has already turned the check over; the panel follows it.
+        pnlfind.Visible = menfindp.Checked
+        If pnlfind.Visible Then
+            SetFindPanel()
+            txtfind.Focus()
+        End If
+        doresize()
+    End Sub
+
+    Private Sub txtfind_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txtfind.TextChanged
+        FindFromPanel()
+    End Sub
+
+    Private Sub txtfind_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles txtfind.Enter
+        select_text(txtfind)
+    End Sub
+
+    Private Sub txtfind_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles txtfind.Leave
+        ' The text searched for joins the find dialog's list of recent searches.
+        set_list_value(Trim(txtfind.Text), savefind1, 20)
+    End Sub
+
+    Private Sub optfind_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles optfind0.CheckedChanged, optfind1.CheckedChanged, optfind2.CheckedChanged
+        ' The button being unchecked fires too; only the one being checked searches.
+        If CType(sender, RadioButton).Checked Then FindFromPanel()
+    End Sub
+
+    Private Sub tsfind_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles tsfind.ItemClicked
+        Select Case e.ClickedItem.Name
+            Case "left"
+                FindNextPrev(False)
+            Case "right"
+                FindNextPrev(True)
+            Case "find"
+                menfindtext_Click(menfindtext, New System.EventArgs())
+        End Select
+    End Sub
+
+    Private Sub tsfindc_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles tsfindc.ItemClicked
+        If e.ClickedItem.Name = "close" Then
+            menfindp.Checked = False
+            menfindp_Click(menfindp, New System.EventArgs())
+        End If
+    End Sub
+
 #End Region
 
     Private Sub grid_resetBackcolor()

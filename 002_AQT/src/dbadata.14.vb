@@ -35,6 +35,10 @@ ex:
         sorting = True
         grid_style_changed = True
     End Sub
+    Private Sub xgData_Sorted(ByVal sender As Object, ByVal e As System.EventArgs) Handles xgData.Sorted
+        ' The sort is over, so a move to another row reloads the related table again.
+        sorting = False
+    End Sub
     Private Sub ResetSelection(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If Not gridsel Is Nothing Then
             gridsel.ResetSelection()

@@ -230,6 +230,11 @@ Partial Friend Class dbadata
 		ShowHideRows(3)
 	End Sub
 
+	Private Sub menopencsv_Click(ByVal sender As Object, ByVal e As EventArgs) Handles menopencsv.Click
+		' The file chosen in dbaopencsv replaces this window's grid.
+		Open_CSV_File(Me)
+	End Sub
+
 	Private Sub menopenxml_Click(ByVal sender As Object, ByVal e As EventArgs) Handles menopenxml.Click
 		Dim xmlfilename As String
 		Try
@@ -490,6 +495,11 @@ Partial Friend Class dbadata
 		End If
 		dbadatatot.f = Me
 		dbadatatot.ShowDialog()
+	End Sub
+
+	Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick
+		' Autosave writes only what changed, and not while the session is being saved on exit.
+		If Not datasess Is Nothing And Not SavingSessionOnExit Then SessSaveSession(datasess, True, True)
 	End Sub
 
 	Public Sub SessSaveSession(data_session As datasession, ByVal OnlySaveChanges As Boolean, ByVal check_session_exists As Boolean)

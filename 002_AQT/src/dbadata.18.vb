@@ -3,7 +3,7 @@
 ''' text search started from the find dialog, the grid display options and the re-run after a
 ''' change of the query parameters.
 ''' </summary>
-Partial Friend Class dbadata
+Partial Class dbadata
 
     ''' <summary>
     ''' Writes the main grid (grid number 0) or, with linked, the related grid (number 1) with

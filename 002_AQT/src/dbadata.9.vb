@@ -207,6 +207,23 @@ errhand:
 
   End Function
 
+  Private Sub menparms_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles menparms.CheckedChanged
+    ' The View menu's check shows or hides the parameters panel.
+    panelparms.Visible = menparms.Checked
+    doresize()
+  End Sub
+
+  Private Sub btngo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btngo.Click
+    ' The values typed in the panel go into the query parameters before the query runs again.
+    If Not aqtp Is Nothing Then aqtp.SaveParms(panelparms)
+    RunChangedParms()
+  End Sub
+
+  Private Sub tsparms_ItemClicked(ByVal sender As Object, ByVal e As ToolStripItemClickedEventArgs) Handles tsparms.ItemClicked
+    ' "close" clears the menu check, and menparms_CheckedChanged hides the panel.
+    If e.ClickedItem.Name = "close" Then menparms.Checked = False
+  End Sub
+
   Private Sub txtvalue_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
     ' The sender is converted to TextBox, so only TextBox controls may use this handler.
     Dim tb As TextBox = eventSender
@@ -440,6 +457,16 @@ errhand:
       err_msg_simple("dbadata > FormClosed: ", ex.Message)
     End Try
 
+  End Sub
+
+  Private Sub dbadata_Closed(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Closed
+    ' A closed window leaves the session, as the other windows do, unless the session is being
+    ' saved on exit. The autosave timer stops with the window.
+    Timer1.Enabled = False
+    If Not datasess Is Nothing And Not SavingSessionOnExit Then
+      datasess.Remove()
+      datasess = Nothing
+    End If
   End Sub
 
   Private Sub menapply_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menapply.Click

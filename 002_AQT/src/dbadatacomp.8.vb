@@ -1,4 +1,4 @@
-Partial Friend Class dbadatacomp
+Partial Class dbadatacomp
     ''' <summary>
     ''' Puts the key columns found for table index (index slot 3) into its key box.
     ''' </summary>

@@ -222,7 +222,7 @@ Partial Class dbadatacompM
         loading_grid = False
     End Sub
 
-    Private Sub dbadatacompM_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub dbadatacompM_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing is blocked during a compare. The window position is saved only when the close
         ' goes ahead.
         If running_compare Then
@@ -233,7 +233,7 @@ Partial Class dbadatacompM
         End If
     End Sub
 
-    Private Sub dbadatacompM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dbadatacompM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         window_setpos_simple(Me, 3, 36, "CompMult")
         initialise_form(Me)
         Label16.Text = Label15.Text

@@ -398,6 +398,40 @@ comadv_err:
         MsgBox("Error during processing" & Err.Description.ToString)
 
     End Sub
+    Private Sub comex_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comex.Click
+        ' Runs the DB2 explain formatter on the explain chosen in cmbexpl, the way comadv_Click
+        ' runs the index advisor, and opens its output in the editor.
+        Dim a As String
+        Dim outfile As Short
+        Try
+            If cmbexpl.Text = "" Then Exit Sub
+            If db.uid <> "" And opt.disable_save_pwd.value Then
+                MsgBox("For security reasons, this function can not be run")
+                Exit Sub
+            End If
+            ' FormClosed removes the temp files once this is set.
+            doneadv = True
+            fname = wintempdir & "aqtdb2.bat"
+            fname3 = wintempdir & "aqtout.txt"
+            a = db.db_group.db2exfmt
+            If a = "" Then a = "db2exfmt -d <dbname> [-u <uid> <pwd>] -e <expschema> -w <timestamp> -n <expsource> -s % -# 0 -g TIC -o <outfile>"
+            a = "rem Running DB2 Explain Formatter" & vbCrLf & replace_dbparms(a, "", fname3, cmbexpl.Text, IIf(db.ExplainTablesExist, db.dbms_user, "SYSTOOLS"), "%")
+            outfile = FreeFile()
+            FileOpen(outfile, fname, OpenMode.Output)
+            PrintLine(outfile, a)
+            FileClose(outfile)
+            If File.Exists(fname3) Then Kill(fname3)
+            System.Diagnostics.Process.Start(fname).WaitForExit()
+            If File.Exists(fname3) Then
+                System.Diagnostics.Process.Start(opt.EditorProgram.value, fname3)
+            Else
+                MessageBox.Show(fname3 & " does not exist.")
+            End If
+            Kill(fname)
+        Catch ex As Exception
+            err_msg_simple("dbaexpl > comex_Click", ex.Message)
+        End Try
+    End Sub
     Private Sub comdelthis_Click(ByVal index As Integer)
 
         Dim sql As String

@@ -90,6 +90,32 @@ Friend Class dbafavmult
         Me.Close()
     End Sub
 
+    ''' <summary>
+    ''' Adds every ticked row that the filter shows to the favourites folder chosen in cmbfolder,
+    ''' with its description. An object already in that folder is not added twice. Wired by
+    ''' AddHandler in the designer piece.
+    ''' </summary>
+    Private Sub comok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim fn As String, folder As String, objname As String, objtype As String
+        Try
+            fn = db.fav_fname
+            folder = cmbfolder.Text
+            For Each dr As DataRow In xg.DataRows
+                If dr.Visible AndAlso CBool(dr.Cells(0).Value) Then
+                    objname = CStr(dr.Cells(1).Value)
+                    objtype = CStr(dr.Cells(6).Value)
+                    If Not favourites_object_exists(fn, dbname, FAV_OBJ, folder, objname, objtype) Then
+                        favourites_add(fn, folder, dbname, objname, objtype, Replace(CStr(dr.Cells(3).Value), ";", ""), creator_id, CStr(dr.Cells(4).Value), CStr(dr.Cells(5).Value))
+                    End If
+                End If
+            Next
+            If changed_folders Then favourites_changed_folders(fn)
+            Me.Close()
+        Catch ex As Exception
+            err_msg_simple("dbafavmult > comok_Click: ", ex.Message, "")
+        End Try
+    End Sub
+
     Private Sub comrun_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comrun.Click
         Dim st As String, fn As String
         Dim folder_path As String

@@ -790,7 +790,7 @@ savehist_err:
 		If Len(statmsg.Text) > 30 Then msg_box(statmsg.Text, Me, "", True, False, False, False, Nothing, False, Nothing, False, 0, False, False, "", False, False, Nothing)
 	End Sub
 
-	Private Sub ToolStripStatusLabel1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub ToolStripStatusLabel1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolStripStatusLabel1.Click
 		If Len(ToolStripStatusLabel1.Text) > 30 Then msg_box(ToolStripStatusLabel1.Text, Me, "", True, False, False, False, Nothing, False, Nothing, False, 0, False, False, "", False, False, Nothing)
 	End Sub
 

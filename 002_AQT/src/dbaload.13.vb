@@ -1,13 +1,13 @@
 ''' <summary>
 ''' Components the designer piece creates but does not declare, and the scrolling flag.
 ''' </summary>
-Partial Friend Class dbaload
+Partial Class dbaload
     Private components As System.ComponentModel.IContainer
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Private disable_scrolling As Boolean
 End Class
 
-Partial Friend Class dbaload
+Partial Class dbaload
     ''' <summary>
     ''' Puts the key columns found for the target table (index slot 3) into the update key box.
     ''' </summary>

@@ -489,6 +489,24 @@ errhand:
     Private Sub menth_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menth.Click
         LayoutMdi(MdiLayout.TileHorizontal)
     End Sub
+    Private Sub menrepos_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menrepos.Click
+        ' Forgets every saved window position, so each window opens where a first start puts it,
+        ' and puts the active explorer back in its first-start place, size and dividers.
+        Try
+            DeleteSetting(ZALVITRA, SCREENPOS)
+        Catch ex As Exception
+        End Try
+        For Each wi As AQTWindowInfo In window_info
+            If Not wi Is Nothing AndAlso wi.tabkey <> "" Then wi.init()
+        Next
+        If TypeOf ActiveMdiChild Is dbatab Then
+            Dim f As dbatab = CType(ActiveMdiChild, dbatab)
+            window_setpos_simple(f, 2, 5, "DatabaseExplorer")
+            f.sc1.SplitterDistance = f.sc1.Width / 4
+            f.sc2.SplitterDistance = f.sc2.Width * 0.4
+            f.save_splitter_positions()
+        End If
+    End Sub
     Private Sub menst_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menst.Click
         dbawin.f = ActiveMdiChild
         dbawin.Mode = "tile"

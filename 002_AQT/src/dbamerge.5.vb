@@ -1,4 +1,4 @@
-Partial Friend Class dbamerge
+Partial Class dbamerge
     ''' <summary>
     ''' Puts the key columns found for the table (index slot 3) into the columns its rows are
     ''' matched on: txtcols1 for the target (index 0), txtcols2 for the source (index 1).

@@ -802,6 +802,61 @@ err_handler:
         End If
 		Me.Close()
 	End Sub
+
+    ''' <summary>
+    ''' OK (and a double-click in either grid): passes the choice back through the shared
+    ''' dbanewtab_* values, seltabs/seltabsnum and seljoins, and closes. In schema-only mode the
+    ''' chosen schema is the tree's current schema (or the selected row) and goes back in
+    ''' dbanewtab_tabname. With nothing chosen the dialog stays open. Wired by AddHandler in the
+    ''' designer piece.
+    ''' </summary>
+    Private Sub comok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        On Error GoTo err_handler
+
+        Call get_selection_xg()
+
+        dbanewtab_db = db
+        dbanewtab_dbname = newdbs
+        dbanewtab_tablelist = get_tablelist()
+
+        If dbanewtab_schemaonly Then
+            Dim sch As String = newtab_creator
+            Dim sch_id As String = newtab_creator_id
+            If sch = "" And seltabsnum > 0 Then
+                sch = seltabs(1).tabname
+                sch_id = seltabs(1).tabname_id
+            End If
+            If sch = "" Then
+                MsgBox("You have not selected a schema")
+                Exit Sub
+            End If
+            dbanewtab_tabname = sch
+            dbanewtab_schema = sch
+            dbanewtab_schema_id = sch_id
+            dbanewtab_tabname_id = sch_id
+            dbanewtab_query = get_schemaname(db, sch, newdbs)
+        Else
+            If seltabsnum = 0 And seljoins.Count = 0 Then
+                MsgBox("You have not selected a " & objname)
+                Exit Sub
+            End If
+            If seltabsnum > 0 Then
+                dbanewtab_tabname = seltabs(1).Name
+                dbanewtab_tabname_quoted = seltabs(1).tabname_quoted
+                dbanewtab_schema = seltabs(1).Schema
+                dbanewtab_tname = get_tabname(db, "", seltabs(1).tabname, True, "")
+                dbanewtab_schema_id = seltabs(1).schema_id
+                dbanewtab_tabname_id = seltabs(1).tabname_id
+                dbanewtab_type = seltabs(1).objtype
+            End If
+        End If
+
+        sql_newtab_return = 1
+        Me.Close()
+        Exit Sub
+err_handler:
+        err_msg_simple("comok_click", Err.Description)
+    End Sub
 	
 	''' <summary>
 	''' This acts only in table-only mode. The unquoted name of the first selection goes to the

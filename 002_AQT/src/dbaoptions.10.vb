@@ -103,7 +103,7 @@ Partial Friend Class dbaoptions
 
 
 
-    Private Sub btncachepurge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btncachepurge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btncachepurge.Click
 
         Try
 
@@ -145,7 +145,7 @@ Partial Friend Class dbaoptions
 
     End Sub
 
-    Private Sub btncachegoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btncachegoto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btncachegoto.Click
         Try
             ModFile.OpenDirectoryInExplorer(opt.disk_cache_dir.value)
         Catch ex As Exception

@@ -2,7 +2,7 @@
 ''' The controls that dbaoptions' designer pieces create but do not declare, the form's state
 ''' flags, the options tree (build_tv) and the database configuration grid (load_config).
 ''' </summary>
-Partial Friend Class dbaoptions
+Partial Class dbaoptions
     Private components As System.ComponentModel.IContainer
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents dlgSave As System.Windows.Forms.SaveFileDialog

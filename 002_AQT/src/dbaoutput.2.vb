@@ -486,7 +486,7 @@ err1:
         Catch e As Exception
         End Try
     End Sub
-    Private Sub chktunicode_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub chktunicode_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles chktunicode.CheckStateChanged
         Try
             If export_options Is Nothing Then Exit Sub
             export_options.write_as_unicode = chktunicode.CheckState = System.Windows.Forms.CheckState.Checked

@@ -523,7 +523,7 @@ L1:
 
         End Try
     End Sub
-    Private Sub txttname_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txttname_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txttname.TextChanged
 
         Try
             ' Typed names are stored the same way as names picked from the list.

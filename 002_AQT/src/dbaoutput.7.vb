@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Components the designer pieces create but do not declare, and the form's state flags.
 ''' </summary>
-Partial Friend Class dbaoutput
+Partial Class dbaoutput
     Private components As System.ComponentModel.IContainer
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Private doing_nodeclick As Boolean

@@ -162,7 +162,7 @@ err_:
 
     End Sub
 
-    Private Sub txttabid_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub txttabid_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txttabid.DoubleClick
         ' The text goes through the shared txtdetail value. Whatever the dialog leaves there is
         ' written back once it closes.
         txtdetail = txttabid.Text

@@ -5,3 +5,4 @@
 <Assembly: System.Runtime.InteropServices.ComVisible(False)>
 <Assembly: System.Reflection.AssemblyVersion("11.0.8.0")>
 <Assembly: System.Reflection.AssemblyFileVersion("11.0.8.0")>
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("AQT.Tests")>

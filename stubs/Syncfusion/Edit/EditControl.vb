@@ -60,6 +60,7 @@ Namespace Syncfusion.Windows.Forms.Edit
 
         Public Sub New()
             MyBase.New()
+            Me.SetStyle(System.Windows.Forms.ControlStyles.SupportsTransparentBackColor, True)
             _find = New EditControl_FindControl(Me)
             _language = NewLanguage(Syncfusion.Windows.Forms.Edit.Enums.KnownLanguages.SQL)
             Me.AcceptsTab = True

@@ -1,0 +1,3 @@
+Partial Class admcompare
+    Private Const PATH_SEP As String = "\"
+End Class

@@ -1,0 +1,32 @@
+Partial Class dbarunproc
+    ''' <summary>
+    ''' Reads the parameters of the routine (proc_creator.proc_name, or the chosen section of an
+    ''' Oracle package) into parminfo, one aqtparminfo each, in the routine's order.
+    ''' </summary>
+    Private Sub get_proc_info()
+        Try
+            procnamefull = proc_name
+            parminfo = New Collection
+            IsFunction = proc_id2 <> "" AndAlso proc_id2.StartsWith("F", StringComparison.OrdinalIgnoreCase)
+            If db Is Nothing Then Exit Sub
+            Dim tname As String = proc_name
+            If IsOraclePackage And SectionName <> "" Then tname = proc_name & "." & SectionName
+            getODBCProcCols(db, proc_creator, tname, "")
+            For row As Integer = 1 To query_results_rows
+                Dim p As New aqtdbinterface.aqtparminfo
+                p.parmname = query_results(row, 1) & ""
+                p.parmptype = CShort(Val(query_results(row, 2)))
+                p.parmtype = CShort(Val(query_results(row, 3)))
+                p.parmprec = CInt(Val(query_results(row, 4)))
+                p.parmdtype = query_results(row, 5) & ""
+                p.parmscale = CShort(Val(query_results(row, 6)))
+                p.parmnulls = (query_results(row, 7) = "Y")
+                p.parmvalue = ""
+                parminfo.Add(p)
+            Next
+            procparmnum = parminfo.Count
+        Catch ex As Exception
+            err_msg_simple("dbarunproc > get_proc_info", ex.Message, "")
+        End Try
+    End Sub
+End Class

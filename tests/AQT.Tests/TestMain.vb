@@ -1,0 +1,27 @@
+''' <summary>
+''' Runs this assembly's tests in this process, started with no arguments: the program under test
+''' reads the command line at start-up (a test host's own arguments would start it as a batch
+''' command), so it must see the empty command line a user's start gives it. Prints the closing
+''' line "N passed, N failed" and exits non-zero when a test failed.
+''' </summary>
+Module TestMain
+
+    Function Main() As Integer
+        Dim passed, failed, skipped As Integer
+        Dim done As New Threading.ManualResetEvent(False)
+        Dim runner = Xunit.Runners.AssemblyRunner.WithoutAppDomain(GetType(TestMain).Assembly.Location)
+        runner.OnTestPassed = Sub(info) Threading.Interlocked.Increment(passed)
+        runner.OnTestSkipped = Sub(info) Threading.Interlocked.Increment(skipped)
+        runner.OnTestFailed = Sub(info)
+                                            Threading.Interlocked.Increment(failed)
+                                            Console.WriteLine("FAILED " & info.TestDisplayName & ": " & info.ExceptionMessage & vbLf & info.ExceptionStackTrace)
+                                        End Sub
+        runner.OnExecutionComplete = Sub(info) done.Set()
+        runner.Start(parallel:=False)
+        done.WaitOne()
+        Console.WriteLine(passed & " passed, " & failed & " failed" & If(skipped > 0, ", " & skipped & " skipped", ""))
+        Environment.Exit(If(failed = 0 And passed > 0, 0, 1))
+        Return 0
+    End Function
+
+End Module
