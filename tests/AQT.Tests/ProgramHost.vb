@@ -49,7 +49,8 @@ Friend Module ProgramHost
                 Case "dbaabout2" : If f.Modal Then Click(f, "btnok")
                 Case "MessageBoxForm"
                     SyncLock Messages
-                        Messages.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & " " & f.Text)
+                        Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        Messages.Add(f.Text & ": " & CStr(text?.GetValue(f)))
                     End SyncLock
                     f.Close()
             End Select
