@@ -348,7 +348,7 @@ Partial Friend Class dbachart
     ''' </summary>
     Private Sub Chart3d(ByRef threeD As Boolean)
         Try
-            If is_64bit_mode() Then
+            If is_64bit_mode() And threeD Then
                 MsgBox("3D charts are not available in 64-bit AQT")
                 threeD = False
             End If

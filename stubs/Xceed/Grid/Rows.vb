@@ -363,7 +363,18 @@ Namespace Xceed.Grid
         Public Property AllowColumnReorder As Boolean = True
         Public Property AllowColumnResize As Boolean = True
         Public Property AllowSort As Boolean = True
+        Private m_font As Font
+        ''' <summary>The row's own font, or its grid's while none is set.</summary>
         Public Property Font As Font
+            Get
+                If m_font IsNot Nothing Then Return m_font
+                If m_grid IsNot Nothing Then Return m_grid.Font
+                Return Control.DefaultFont
+            End Get
+            Set(ByVal value As Font)
+                m_font = value
+            End Set
+        End Property
         Public Property ShowFixedColumnSplitter As ShowFixedColumnSplitter
 
         Protected Overrides Function CreateCell(ByVal parentColumn As Column) As Cell
