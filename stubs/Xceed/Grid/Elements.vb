@@ -189,7 +189,7 @@ Namespace Xceed.Grid
 
         Public Property CanBeSorted As Boolean = True
         Public Property CellEditorDisplayConditions As CellEditorDisplayConditions
-        Public Property CellEditorManager As Xceed.Grid.Editors.CellEditorManager
+        Public Property CellEditorManager As Xceed.Grid.Editors.CellEditorManager = New Xceed.Grid.Editors.TextEditor()
         Public Property CellViewerManager As Xceed.Grid.Viewers.CellViewerManager
         Public Property Font As Font
         Public Property FormatProvider As System.Globalization.DateTimeFormatInfo
