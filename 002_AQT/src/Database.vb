@@ -753,10 +753,12 @@ err:
         End If
 
         Dim thetables As Microsoft.VisualBasic.Collection
+        ' "(noschema)" marks the tree's node for objects without a schema: the driver is given no schema.
+        Dim odbc_schema As String = If(Schema = "(noschema)", "", Schema)
         If db.ODBCUseCat Then
-            thetables = db.dbobj.GetTables(db.logon_database, Schema, newtabletype, db.aqt_type <> "Y", errmsg)
+            thetables = db.dbobj.GetTables(db.logon_database, odbc_schema, newtabletype, db.aqt_type <> "Y", errmsg)
         Else
-            thetables = db.dbobj.GetTables(Schema, newtabletype, db.aqt_type <> "Y", errmsg)
+            thetables = db.dbobj.GetTables(odbc_schema, newtabletype, db.aqt_type <> "Y", errmsg)
         End If
         Dim colname_temp As String
         For Each c As aqtdbinterface.aqtdb_Table In thetables

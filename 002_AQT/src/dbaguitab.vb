@@ -104,7 +104,7 @@ Friend Class dbaguitab
 
         Dim tt As String
 
-        For Each col1 In tab.Cols(sortbyname)
+        For Each col1 In tab.ColsSorted(sortbyname)
             txt = New System.Windows.Forms.Label
             txt.Top = ypos
             txt.Left = 20

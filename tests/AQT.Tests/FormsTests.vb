@@ -1,0 +1,136 @@
+''' <summary>
+''' Forms opened from the explorer's menus (jobs E19/G1 Build Query, A9 Configure Admin Component,
+''' E17 Merge Table) and the data window's find panel (E11 Display Table, then find), each on a
+''' small MariaDB table of its own chosen in the explorer as a user chooses it.
+''' </summary>
+Public Class FormsTests
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    ''' <summary>A control or field of one of the program's forms that the tests can't name (Private).</summary>
+    Private Shared Function Member(ByVal o As Object, ByVal name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Flags)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Flags).GetValue(o)
+    End Function
+
+    ''' <summary>
+    ''' Creates table name (id, fruit) with the given fruits in aqtsample through the explorer's own
+    ''' connection, values as parameters, then lists the tables again (View > Refresh > Middle Grid)
+    ''' and makes the table's row the current one, as a click on it does.
+    ''' </summary>
+    Private Shared Function ExplorerOnTable(ByVal table As String, ParamArray fruits() As String) As AQT.dbatab
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 Dim db As aqtdbinterface.aqtdb = ex.db.dbobj
+                 db.CreateQuery(-1).ExecDirect("DROP TABLE IF EXISTS " & table)
+                 Assert.Equal(0, db.CreateQuery(-1).ExecDirect("CREATE TABLE " & table & " (id INTEGER PRIMARY KEY, fruit VARCHAR(20))"))
+                 For i = 0 To fruits.Length - 1
+                     Dim q = db.CreateQuery(-1)
+                     Dim severe As Boolean
+                     Assert.Equal(0, q.Prepare("INSERT INTO " & table & " (id, fruit) VALUES (?, ?)"))
+                     q.AddParm("p", 12, 20, 0, True, 1)
+                     q.AddParm("p", 12, 20, 0, True, 1)
+                     Assert.Equal(0, CInt(q.SetParms(New String() {CStr(i + 1), fruits(i)})))
+                     Dim rc = q.Execute(severe)
+                     Assert.True(rc = 0 Or rc = 1, q.GetError)
+                     q.CloseQuery("test")
+                 Next
+                 If db.InTransaction Then db.Commit()
+                 CType(Member(ex, "menrefm"), ToolStripMenuItem).PerformClick()
+             End Sub)
+        Pump()
+        OnUi(Sub()
+                 Dim grid As Xceed.Grid.GridControl = Member(ex, "xgtab")
+                 Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) r.Cells.Cast(Of Xceed.Grid.Cell).Any(Function(c) CStr(c.Value).EndsWith(table)))
+                 Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & CType(Member(ex, "ToolStripStatusLabel1"), ToolStripStatusLabel).Text)
+                 grid.CurrentRow = row
+                 Assert.Equal(table, ex.Tname)
+             End Sub)
+        Return ex
+    End Function
+
+    ''' <summary>The open form of that type that came up last.</summary>
+    Private Shared Function Shown(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T)().LastOrDefault()
+    End Function
+
+    <Fact>
+    Public Sub QueryBuilderAdminConfigAndMergeOpenFromTheExplorerMenus()
+        Dim ex = ExplorerOnTable("forms_merge", "plum", "pear")
+
+        OnUi(Sub() CType(Member(ex, "menqueryb"), ToolStripMenuItem).PerformClick())
+        Pump()
+        OnUi(Sub()
+                 Dim gui = Shown(Of AQT.dbagui)()
+                 Assert.True(gui IsNot Nothing AndAlso gui.Visible, "Build Query did not show the query builder")
+                 Assert.StartsWith("Build Query", gui.Text)
+                 Assert.True(gui.ts.Visible And gui.tc.Visible And gui.sstab.Visible And gui.ec.Visible)
+                 Assert.Contains("from forms_merge", gui.ec.Text)
+                 ' The table's own window in the builder lists its columns, each with its check box.
+                 Dim tab = Application.OpenForms.OfType(Of AQT.dbaguitab)().Last(Function(f) f.Text.StartsWith("forms_merge"))
+                 Dim panel As Panel = Member(tab, "Panel2")
+                 Assert.True(tab.Visible)
+                 Assert.Equal({"id", "fruit"}, panel.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray())
+                 Assert.Equal(2, panel.Controls.OfType(Of CheckBox).Count)
+                 gui.Close()
+             End Sub)
+
+        ' Tools > Configure Admin Component is listed only when the DBMS's admin cfg file exists
+        ' (set_showadm), which this machine lacks; its handler is run as the item runs it.
+        OnUi(Sub() CType(Member(ex, "menconfiga"), ToolStripMenuItem).PerformClick())
+        Pump()
+        OnUi(Sub()
+                 Dim cfg = Shown(Of AQT.admconfig)()
+                 Assert.True(cfg IsNot Nothing AndAlso cfg.Visible, "Configure Admin Component did not show its form")
+                 Assert.True(cfg.SSTab1.Visible And cfg.ss.Visible And cfg.cmbotype.Visible And cfg.comadd.Visible)
+                 Assert.True(cfg.SSTab1.TabPages.Count >= 9 And cfg.xgact.Columns.Count > 0)
+                 cfg.Close()
+             End Sub)
+
+        OnUi(Sub() CType(Member(ex, "menmerge"), ToolStripMenuItem).PerformClick())
+        Pump()
+        OnUi(Sub()
+                 Dim merge = Shown(Of AQT.dbamerge)()
+                 Assert.True(merge IsNot Nothing AndAlso merge.Visible, "Merge Table did not show its form")
+                 Assert.Contains("forms_merge", merge.txtinto.Text)
+                 Assert.True(merge.btnok.Visible And merge.txtfrom.Visible And merge.tc.Visible And merge.cmbdbs.Visible)
+                 Assert.Equal(3, merge.tc.TabPages.Count)
+                 merge.Close()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FindPanelFindsAValueAndStepsThroughItsMatches()
+        Dim ex = ExplorerOnTable("forms_find", "plum", "pear", "fig", "pear")
+        OnUi(Sub() CType(Member(ex, "mendisp"), ToolStripMenuItem).PerformClick())
+        Dim data As AQT.dbadata = Nothing
+        For i = 1 To 40
+            Pump()
+            data = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbadata)().FirstOrDefault(Function(f) CType(Member(f, "xgData"), Xceed.Grid.GridControl).DataRows.Count = 4))
+            If data IsNot Nothing Then Exit For
+        Next
+        Assert.True(data IsNot Nothing, "Display Table did not show the table's 4 rows")
+
+        ' The id of the row and the text of the cell that the find made current.
+        Dim grid As Xceed.Grid.GridControl = OnUi(Function() Member(data, "xgData"))
+        Dim current = Function() OnUi(Function() CStr(CType(grid.CurrentRow, Xceed.Grid.DataRow).Cells(0).Value) & ":" & CStr(grid.CurrentCell.Value))
+        Dim press = Sub(item As String) OnUi(Sub()
+                                                 Dim strip = data.tsfind
+                                                 GetType(ToolStrip).GetMethod("OnItemClicked", Flags).Invoke(strip, {New ToolStripItemClickedEventArgs(strip.Items(item))})
+                                             End Sub)
+
+        OnUi(Sub()
+                 data.menfindp.PerformClick()
+                 Assert.True(data.pnlfind.Visible, "the find panel is not shown")
+                 data.txtfind.Text = "pear"
+             End Sub)
+        Assert.Equal("2:pear", current())
+        press("right")
+        Assert.Equal("4:pear", current())
+        press("left")
+        Assert.Equal("2:pear", current())
+        OnUi(Sub() data.Close())
+    End Sub
+
+End Class
