@@ -520,7 +520,7 @@ L0:
             c = New Collection
             dirnames = Directory.GetDirectories(fdir)
             For Each dirname As String In dirnames
-                c.Add(dirname)
+                c.Add(dirname.Replace("/", "\"))   ' Mono lists with "/": give the "\" paths the program splits on
             Next
             Return c
         Catch ex As Exception
