@@ -36,8 +36,8 @@ Public Class aqtdb
     Public Property batchmode As Boolean
     Public Property connection_id As String = ""
     Public Property db_type As String = ""
-    Public Property format_binstart As String = ""
-    Public Property format_binend As String = ""
+    Public Property format_binstart As String = "x'"
+    Public Property format_binend As String = "'"
     Public Property format_dateformat As String = ""
     Public Property format_timeformat As String = ""
     Public Property format_tsdelim As String = ""

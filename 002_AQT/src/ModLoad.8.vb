@@ -54,6 +54,13 @@ Partial Module ModLoad
             split_tabname(db, lo.Tname, c, t, False, d, srv)
             Dim full_tabname As String = get_tabname(db, c, t, True, d, False, False, srv)
             Dim slot As Short = get_colinfo(db, full_tabname, c, t, d, "", "", stat, ca, True, False, False, fm, abortbutton, True, "T", True, srv)
+            If (slot = 0 OrElse tabinfo(slot).cols.Count = 0) And lo.create_table And Not preview Then
+                Dim made As Boolean, res As String = "", nc As Integer = 0
+                Dim ddl As String = load_gen_table_create(full_tabname, get_db(lo.source_dbname), db, stat, ca, excelFile, made, lo, xa, xw, xs, elements, colinfo)
+                If made Then do_sql_new(db, ddl, fm, 0, 10000, Nothing, "N", made, res, nc, False, stat, ca)
+                If Not made Then Return load_end(IIf(res <> "", res, ddl), ca, abortbutton)
+                slot = get_colinfo(db, full_tabname, c, t, d, "", "", stat, ca, True, False, False, fm, abortbutton, True, "T", True, srv)
+            End If
             If slot = 0 OrElse tabinfo(slot).cols.Count = 0 Then
                 Return load_end("Table " & lo.Tname & " not found" & IIf(colinfo_err <> "", ": " & colinfo_err, ""), ca, abortbutton)
             End If

@@ -70,7 +70,7 @@ Partial Module Module1
         Dim RS As Collection
         ' Tables read before an error are still added, so on failure the caller gets a partial
         ' list with procok False.
-        RS = db.dbobj.GetTables(Schema, tabletype, False, errmsg)
+        RS = db.dbobj.GetTables(Schema, tabletype, db.aqt_type <> "Y", errmsg)
         Dim tbl As aqtdbinterface.aqtdb_Table
         For Each tbl In RS
             coll.Add(tbl.TableName)

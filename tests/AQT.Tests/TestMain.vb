@@ -6,6 +6,12 @@
 ''' </summary>
 Module TestMain
 
+    ''' <summary>
+    ''' Ends the process at once: the program's windows are never disposed, and Mono's finalizers for
+    ''' them fail at a normal shutdown after the run has ended.
+    ''' </summary>
+    Private Declare Sub ExitNow Lib "libc.so.6" Alias "_exit" (ByVal status As Integer)
+
     Function Main() As Integer
         Dim passed, failed, skipped As Integer
         Dim done As New Threading.ManualResetEvent(False)
@@ -20,7 +26,8 @@ Module TestMain
         runner.Start(parallel:=False)
         done.WaitOne()
         Console.WriteLine(passed & " passed, " & failed & " failed" & If(skipped > 0, ", " & skipped & " skipped", ""))
-        Environment.Exit(If(failed = 0 And passed > 0, 0, 1))
+        Console.Out.Flush()
+        ExitNow(If(failed = 0 And passed > 0, 0, 1))
         Return 0
     End Function
 
