@@ -743,6 +743,7 @@ Namespace Xceed.Grid
             Else
                 Repaint()
             End If
+            If TypeOf c.m_row Is DataRow Then RaiseEvent DataRowsChanged(Me, EventArgs.Empty)
         End Sub
 
         Friend Sub SelectionChangedCore()
