@@ -394,7 +394,20 @@ Namespace Xceed.Grid
 
         Public Property CanBeCurrent As Boolean = True
         Public Property ErrorDescription As String = ""
+        Private m_font As Font
+        ''' <summary>The cell's own font; else, as the grid shows it, its data row's or its grid's.</summary>
         Public Property Font As Font
+            Get
+                If m_font IsNot Nothing Then Return m_font
+                Dim dr As DataRow = TryCast(m_row, DataRow)
+                If dr IsNot Nothing AndAlso dr.Font IsNot Nothing Then Return dr.Font
+                If m_row IsNot Nothing AndAlso m_row.m_grid IsNot Nothing Then Return m_row.m_grid.Font
+                Return Control.DefaultFont
+            End Get
+            Set(ByVal value As Font)
+                m_font = value
+            End Set
+        End Property
         Public Property CellViewerManager As Xceed.Grid.Viewers.CellViewerManager
 
         Public Property CellEditorManager As Xceed.Grid.Editors.CellEditorManager
