@@ -118,6 +118,7 @@ Namespace Xceed.Grid
 
         ''' <summary>Commits the row: any cell being edited is committed, then EditEnded is raised.</summary>
         Public Overridable Sub EndEdit()
+            TakeTemplateHandlers()
             Dim e As New System.ComponentModel.CancelEventArgs()
             RaiseEvent EndingEdit(Me, e)
             If e.Cancel Then Return
@@ -129,6 +130,23 @@ Namespace Xceed.Grid
         Friend Overridable Sub OnEndEditCore()
             If m_grid IsNot Nothing Then m_grid.Repaint()
         End Sub
+
+        ''' <summary>A data row also raises the handlers added to its grid's DataRowTemplate after the row was made.</summary>
+        Friend Overridable Sub TakeTemplateHandlers()
+            Dim t As CellRow = If(TypeOf Me Is DataRow AndAlso m_grid IsNot Nothing, m_grid.DataRowTemplate, Nothing)
+            If t Is Nothing OrElse t Is Me Then Return
+            EndingEditEvent = WithTemplate(EndingEditEvent, t.EndingEditEvent)
+            EditEndedEvent = WithTemplate(EditEndedEvent, t.EditEndedEvent)
+        End Sub
+
+        Friend Shared Function WithTemplate(Of T As Class)(ByVal own As T, ByVal template As T) As T
+            Dim d = TryCast(own, [Delegate])
+            If template Is Nothing Then Return own
+            For Each h In DirectCast(CObj(template), [Delegate]).GetInvocationList()
+                If d Is Nothing OrElse Array.IndexOf(d.GetInvocationList(), h) < 0 Then d = [Delegate].Combine(d, h)
+            Next
+            Return DirectCast(CObj(d), T)
+        End Function
     End Class
 
     ''' <summary>The cells of a row, by column index or field name.</summary>
@@ -267,6 +285,7 @@ Namespace Xceed.Grid
         ''' <summary>Starts an edit of the row: its values are kept so that CancelEdit can restore them.</summary>
         Public Sub BeginEdit()
             If m_editing Then Return
+            TakeTemplateHandlers()
             Dim e As New System.ComponentModel.CancelEventArgs()
             RaiseEvent BeginningEdit(Me, e)
             If e.Cancel Then Return
@@ -302,6 +321,15 @@ Namespace Xceed.Grid
                 Return m_editing
             End Get
         End Property
+
+        Friend Overrides Sub TakeTemplateHandlers()
+            MyBase.TakeTemplateHandlers()
+            Dim t = If(m_grid IsNot Nothing, m_grid.DataRowTemplate, Nothing)
+            If t Is Nothing OrElse t Is Me Then Return
+            EditBegunEvent = WithTemplate(EditBegunEvent, t.EditBegunEvent)
+            EditCanceledEvent = WithTemplate(EditCanceledEvent, t.EditCanceledEvent)
+            ValidationErrorEvent = WithTemplate(ValidationErrorEvent, t.ValidationErrorEvent)
+        End Sub
 
         Friend Sub RaiseValidationError(ByVal ex As Exception)
             RaiseEvent ValidationError(Me, New RowValidationErrorEventArgs(ex))
@@ -446,7 +474,19 @@ Namespace Xceed.Grid
     Public Class ValueRow
         Inherits CellRow
         Public Property AccessibleName As String
+        Private m_font As Font
+
+        ''' <summary>Unless set, the font of the grid the row is in.</summary>
         Public Property Font As Font
+            Get
+                If m_font IsNot Nothing Then Return m_font
+                If m_grid IsNot Nothing Then Return m_grid.Font
+                Return Control.DefaultFont
+            End Get
+            Set(ByVal value As Font)
+                m_font = value
+            End Set
+        End Property
 
         Protected Overrides Function CreateCell(ByVal parentColumn As Column) As Cell
             Return New ValueCell(parentColumn)
