@@ -199,7 +199,7 @@ Public Class MainWindowChartTests
     End Function
 
     <Fact>
-    Public Sub Chart_table_from_the_explorer_draws_its_values_and_exports_an_image()
+    Public Sub Chart_table_from_the_explorer_draws_its_values_saves_and_exports_an_image()
         Dim made = TableInExplorer()
         Dim image = IO.Path.Combine(IO.Path.GetTempPath(), made.Item2 & ".png")
         Dim chart As AQT.dbachart = Nothing
@@ -219,6 +219,15 @@ Public Class MainWindowChartTests
                                  Return TypeName(s) & ":" & String.Join(",", s.Values.Cast(Of Object).Select(Function(v) CStr(CDbl(v))))
                              End Function)
             Assert.Equal("BarSeries:10,20,35", drawn)
+            ' File > Save Chart, to a path in the program's own (backslash) form
+            Dim saved = OnUi(Function()
+                                 Dim ch = CType(GetType(AQT.dbachart).GetField("chart", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(chart), AQT.AQTChart)
+                                 ch.saveFileName = "\tmp\" & made.Item2 & ".xcf"
+                                 ch.SaveChart(chart.xc)
+                                 Return IO.File.ReadAllText("/tmp/" & made.Item2 & ".xcf")
+                             End Function)
+            IO.File.Delete("/tmp/" & made.Item2 & ".xcf")
+            Assert.Contains("35", saved)
             ' Save Chart as Image (the export the image dialog runs)
             OnUi(Sub() chart.xc.ImageExport.SaveToImageFile(image, New Size(400, 300), Imaging.PixelFormat.Format32bppArgb, Imaging.ImageFormat.Png, 100, False))
             Using bmp As New Bitmap(image)
