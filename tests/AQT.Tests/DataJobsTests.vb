@@ -70,7 +70,7 @@ Public Class DataJobsTests
     End Sub
 
     Private Shared Function Schema(dsn As String) As String
-        Return If(dsn = "AQTMariaDB", "aqtsample", "public")
+        Return If(dsn = "AQTMariaDB", SampleDb, "public")
     End Function
 
     <Theory>

@@ -48,7 +48,7 @@ Public Class DataWindowTests
                          Dim objtype = GetType(AQT.dbatab).GetField("xgtab_objtype", Flags)
                          Dim saved = {explorer.Tname, explorer.tname_id, explorer.creator, explorer.creator_id, CStr(objtype.GetValue(explorer))}
                          explorer.Tname = table : explorer.tname_id = table
-                         explorer.creator = "aqtsample" : explorer.creator_id = "aqtsample"
+                         explorer.creator = SampleDb : explorer.creator_id = SampleDb
                          objtype.SetValue(explorer, "T")
                          AQT.Module1.last_window_created = Nothing
                          GetType(AQT.dbatab).GetMethod("mendisp_Click", Flags).Invoke(explorer, {explorer.mendisp, EventArgs.Empty})

@@ -9,6 +9,8 @@
 Friend Module ProgramHost
 
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The sample database that the data sources name (MariaDB's schema of the same name).</summary>
+    Public ReadOnly SampleDb As String = If(Environment.GetEnvironmentVariable("AQT_SAMPLEDB"), "aqtsample")
     Private uiThread As Threading.Thread
     Private ReadOnly started As New Threading.ManualResetEvent(False)
     Private mainForm As Form

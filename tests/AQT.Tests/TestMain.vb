@@ -16,6 +16,9 @@ Module TestMain
         Dim passed, failed, skipped As Integer
         Dim done As New Threading.ManualResetEvent(False)
         Dim runner = Xunit.Runners.AssemblyRunner.WithoutAppDomain(GetType(TestMain).Assembly.Location)
+        ' AQT_TESTS runs only the tests whose names hold one of its comma-separated parts.
+        Dim only = Environment.GetEnvironmentVariable("AQT_TESTS")
+        If only <> "" Then runner.TestCaseFilter = Function(tc) only.Split(","c).Any(Function(part) tc.DisplayName.Contains(part))
         runner.OnTestPassed = Sub(info) Threading.Interlocked.Increment(passed)
         runner.OnTestSkipped = Sub(info) Threading.Interlocked.Increment(skipped)
         runner.OnTestFailed = Sub(info)
