@@ -88,7 +88,6 @@ Public Class ExplorerTests
         OnUi(Sub()
                  Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
                  g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
-                 If g.CurrentRow Is Nothing Then Console.WriteLine("DEBUG " & String.Join(" / ", GridRows(g).ToArray) & " node=" & ex.tv.SelectedNode?.FullPath)
              End Sub)
         Pump()
     End Sub
