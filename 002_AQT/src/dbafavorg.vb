@@ -688,7 +688,7 @@ errhand:
             If newnode Is Nothing Then newnode = nd.Parent
 			' Only the tree changes. The saved file is rebuilt from the tree, so the removed nodes
 			' and their subtree are left out of the next save.
-			tv.Nodes.Remove(nd)
+			nd.Remove()
 			tv.SelectedNode = newnode
 			' Need to manually update treenode Properties: not fired in event below
 			Call tv_NodeClick(tv, New System.Windows.Forms.TreeNodeMouseClickEventArgs(newnode, Windows.Forms.MouseButtons.None, 0, 0, 0))
@@ -1062,7 +1062,7 @@ errhand:
             If Not upnode Is Nothing Then
                 Dim prevnode As System.Windows.Forms.TreeNode = upnode.PrevNode
                 If Not prevnode Is Nothing Then
-                    tv.Nodes.Remove(upnode)
+                    upnode.Remove()
                     If Not prevnode.Parent Is Nothing Then
                         ' The moved node has already been taken out, so prevnode keeps its index.
                         ' Inserting there puts the node just before it. For example, A(0), B(1)
@@ -1093,7 +1093,7 @@ errhand:
             If Not upnode Is Nothing Then
                 nextnode = upnode.NextNode
                 If Not nextnode Is Nothing Then
-                    tv.Nodes.Remove(nextnode)
+                    nextnode.Remove()
                     If Not upnode.Parent Is Nothing Then
                         ' The following sibling is taken out and inserted at the selected node's
                         ' index, which puts it in front. For example, A(0), B(1) with A selected

@@ -129,6 +129,10 @@ Partial Friend Class dbamdi
         End If
         dbawin.Mode = "close"
         dbawin.ShowDialog()
+        For Each c As Form In dbawin.closeforms
+            c.Close()
+        Next
+        dbawin.closeforms.Clear()
         ' If no child is active after the dialog, the first entry in MdiChildren is activated.
         If ActiveMdiChild Is Nothing Then
             For Each f As Form In Me.MdiChildren
@@ -344,7 +348,7 @@ Partial Friend Class dbamdi
                 If TypeOf (b.Tag) Is buttontag Then
                     f = CType(b.Tag, buttontag).f
                     set_button_checked_ts(f)
-                    f.Focus()
+                    f.Activate()
                 End If
             End If
         End If
@@ -359,7 +363,8 @@ errhand:
                 Case MouseButtons.Right
                     If TypeOf (sender) Is ToolStripButton Then
                         show_popup_menu(CType(sender, ToolStripButton))
-                    Else
+                    ElseIf ts.GetItemAt(e.Location) Is Nothing Then
+                        ' Mono raises the strip's MouseDown after the button's too; .NET only off the buttons.
                         show_popup_menu(Nothing)
                     End If
                 Case MouseButtons.Middle
@@ -375,10 +380,10 @@ errhand:
             If opt.WindowListBarCloseButton.value Then
                 If TypeOf sender Is ToolStripButton Then
                     Dim b As ToolStripButton = CType(sender, ToolStripButton)
-                    ' The close zone is the top-right 16x16 pixels of a button. For a button 120
-                    ' wide, that is X above 104 and Y below 16. It must match the zone used in
-                    ' tb_MouseMove.
-                    If (b.Width - e.X) < 16 And (e.Y < 16) Then
+                    ' The close zone is the top-right 16x16 pixels of a button. Mono gives e in the
+                    ' strip's coordinates, so it is measured from the button's bounds. It must match
+                    ' the zone used in tb_MouseMove.
+                    If (b.Bounds.Right - e.X) < 16 And (e.Y - b.Bounds.Top < 16) Then
                         button_selected = b
                         menbutclose_Click(Nothing, Nothing)
                     End If
@@ -429,11 +434,11 @@ errhand:
         End Try
     End Sub
     ''' <summary>
-    ''' This also handles ts.MouseDown, so one right click runs both this handler and ts_MouseDown,
-    ''' and both call show_popup_menu. This one always passes Nothing.
+    ''' This also handles ts.MouseDown, so one right click off the buttons runs both this handler and
+    ''' ts_MouseDown, and both call show_popup_menu. This one always passes Nothing.
     ''' </summary>
     Private Sub tsb_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ts.MouseDown
-        If e.Button <> Windows.Forms.MouseButtons.Right Then Exit Sub
+        If e.Button <> Windows.Forms.MouseButtons.Right Or ts.GetItemAt(e.Location) IsNot Nothing Then Exit Sub
         If TypeOf sender Is ToolStripButton Then
             show_popup_menu(Nothing)
         Else

@@ -3,6 +3,7 @@ Partial Class dbamdi
     ''' True while the program has an active window, so a click on the window list acts on it.
     ''' </summary>
     Private Function IsActiveForm() As Boolean
-        Return Form.ActiveForm IsNot Nothing
+        ' Mono with no window manager reports no active form; the active child window stands for it then.
+        Return Form.ActiveForm IsNot Nothing Or ActiveMdiChild IsNot Nothing
     End Function
 End Class

@@ -9,6 +9,7 @@ Friend Class dbawin
 	Inherits System.Windows.Forms.Form
     Private form_array() As Form
     Public f As Form
+    Public closeforms As New List(Of Form)
     ''' <summary>
     ''' Layout chosen with the Tile Mode radio buttons, used only when Mode is "tile".
     ''' </summary>
@@ -82,9 +83,9 @@ errhand:
                         form_array(K).WindowState = System.Windows.Forms.FormWindowState.Normal
                         focusform = form_array(K)
                     Else
-                        ' Closing here is fine while looping, because form_array is a snapshot and
-                        ' does not shrink as windows close.
-                        form_array(K).Close()
+                        ' The caller closes these once the dialog has returned: under Mono a window
+                        ' that this modal dialog has disabled ignores Close.
+                        closeforms.Add(form_array(K))
                     End If
                 End If
             End If
