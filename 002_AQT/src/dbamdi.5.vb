@@ -339,7 +339,7 @@ Partial Friend Class dbamdi
             b = e.ClickedItem
             Dim bname As String = b.Name
             If strLeft(bname, 1) = "x" Then bname = Mid(bname, 2)
-            ' The clicked button is checked and its form focused only when IsActiveForm is true
+            ' The clicked button is checked and its form activated only when IsActiveForm is true
             ' and the button's Tag is a buttontag.
             If IsActiveForm() Then
 
@@ -400,7 +400,7 @@ errhand:
                 Dim b As ToolStripButton = CType(sender, ToolStripButton)
                 If Not TypeOf b.Tag Is buttontag Then Exit Sub
                 Dim t As buttontag = CType(b.Tag, buttontag)
-                Dim ImageHideButton As Boolean = (b.Width - e.X) < 16 And (e.Y < 16)
+                Dim ImageHideButton As Boolean = (b.Bounds.Right - e.X) < 16 And (e.Y - b.Bounds.Top < 16)
 
                 ' The tooltip is swapped only when the hover state changes. Swapping it on every
                 ' move would store "Close" in SaveToolTip and lose the real tooltip.

@@ -98,10 +98,7 @@ Public Class WindowListTests
     Public Sub Window_list_button_click_brings_its_window_to_the_front_and_closes_none()
         Dim w = ThreeWindows()
         Try
-            OnUi(Sub()
-                     Mdi.Activate()
-                     w(0).Activate()
-                 End Sub)
+            OnUi(Sub() w(0).Activate())
             Pump()
             Dim active = OnUi(Function()
                                   Dim b = ButtonOf(w(1))
@@ -172,7 +169,7 @@ Public Class WindowListTests
                    End Sub)
             Assert.Equal({"wl_a,wl_b,wl_c", "wl_b,wl_a,wl_c", "wl_a,wl_b,wl_c", "wl_a,wl_b"}, seen.ToArray())
         Finally
-            OnUi(Sub() ex.db.fav_fname = saved)
+            ex.db.fav_fname = saved
             IO.File.Delete(file)
         End Try
     End Sub
