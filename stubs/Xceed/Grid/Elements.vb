@@ -191,7 +191,18 @@ Namespace Xceed.Grid
         Public Property CellEditorDisplayConditions As CellEditorDisplayConditions
         Public Property CellEditorManager As Xceed.Grid.Editors.CellEditorManager = New Xceed.Grid.Editors.TextEditor()
         Public Property CellViewerManager As Xceed.Grid.Viewers.CellViewerManager
+        Private m_font As Font
+        ''' <summary>The column's own font, or its grid's while none is set.</summary>
         Public Property Font As Font
+            Get
+                If m_font IsNot Nothing Then Return m_font
+                If m_grid IsNot Nothing Then Return m_grid.Font
+                Return Control.DefaultFont
+            End Get
+            Set(ByVal value As Font)
+                m_font = value
+            End Set
+        End Property
         Public Property FormatProvider As System.Globalization.DateTimeFormatInfo
         Public Property FormatSpecifier As String = ""
         Public Property HorizontalAlignment As HorizontalAlignment = HorizontalAlignment.Default

@@ -862,9 +862,12 @@ Namespace Xceed.Grid
                 m_dgv.AllowUserToOrderColumns = cmr Is Nothing OrElse cmr.AllowColumnReorder
                 m_dgv.AllowUserToResizeColumns = cmr Is Nothing OrElse cmr.AllowColumnResize
                 m_dgv.RowHeadersVisible = m_rowSelectorPane.Visible
-                m_dgv.RowTemplate.Height = Math.Max(m_template.Height, 10)
+                ' Rows are as high as the template asks and its font needs; rows made before take the new height too.
+                Dim rh As Integer = Math.Max(Math.Max(m_template.Height, m_template.MinHeight), TextRenderer.MeasureText(" ", If(m_template.Font, Font)).Height + 4)
+                If m_dgv.RowTemplate.Height <> rh Then m_dgv.RowTemplate.Height = rh : m_dgv.RowCount = 0
 
-                m_dgv.RowCount = view.Count
+                ' With no column to show the view shows no rows (it would make a column of its own).
+                m_dgv.RowCount = If(cols.Count = 0, 0, view.Count)
                 LayoutTextRows()
 
                 SyncDgvCurrent()
@@ -1247,9 +1250,10 @@ Namespace Xceed.Grid
             Dim me2 As New MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, e.Delta)
             If el IsNot Nothing Then el.RaiseMouseDown(me2)
             If TypeOf el Is Cell AndAlso DirectCast(el, Cell).m_row IsNot Nothing Then DirectCast(el, Cell).m_row.RaiseMouseDown(me2)
-            If e.Button = MouseButtons.Right AndAlso e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
+            ' A click makes its row current, also the first row, which the view may already hold as its current cell.
+            If e.RowIndex >= 0 Then
                 Dim r As Row = ViewRow(e.RowIndex)
-                If r IsNot Nothing AndAlso r.CanBeCurrent Then SetCurrent(r, ViewColumn(e.ColumnIndex), True)
+                If r IsNot Nothing AndAlso r.CanBeCurrent Then SetCurrent(r, ViewColumn(e.ColumnIndex), e.Button = MouseButtons.Right)
             End If
         End Sub
 

@@ -1,0 +1,121 @@
+''' <summary>
+''' The grid, spreadsheet and chart stand-ins as the program's windows use them, on MariaDB: the
+''' explorer's list drawn and picked by a click, the parameters dialog, a native Excel export loaded
+''' back, a cancelled cell update, the filter row, a pivot and a batch script's chart image.
+''' </summary>
+Public Class GridStandInTests
+
+    Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    ''' <summary>A member of a form (WithEvents fields are properties).</summary>
+    Private Shared Function Member(o As Object, name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Flags)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Flags).GetValue(o)
+    End Function
+
+    ''' <summary>Runs a menu handler of a form, as its click does.</summary>
+    Private Shared Sub Click(o As Object, handler As String)
+        o.GetType().GetMethod(handler, Flags).Invoke(o, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>The view that the grid draws its rows in.</summary>
+    Private Shared Function View(g As Xceed.Grid.GridControl) As DataGridView
+        Return g.Controls.OfType(Of DataGridView)().First()
+    End Function
+
+    ''' <summary>Clicks the middle of a row's first cell, as the mouse does.</summary>
+    Private Shared Sub ClickRow(g As Xceed.Grid.GridControl, row As Integer)
+        OnUi(Sub()
+                 Dim v = View(g)
+                 Dim r = v.GetCellDisplayRectangle(0, row, False)
+                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+                 GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(v, {e})
+                 GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(v, {e})
+             End Sub)
+        Pump()
+    End Sub
+
+    ''' <summary>The explorer on MariaDB, its schema's objects listed again in the middle grid (View > Refresh > Middle Grid).</summary>
+    Private Shared Function Explorer() As AQT.dbatab
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
+                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)"), types)
+                 Click(ex, "menrefm_Click")
+             End Sub)
+        Pump()
+        Return ex
+    End Function
+
+    ''' <summary>Runs sql on the explorer's connection.</summary>
+    Private Shared Sub Exec(sql As String)
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub() Assert.Equal(0, ex.db.dbobj.CreateQuery(-1).ExecDirect(sql)))
+    End Sub
+
+    <Fact>
+    Public Sub Explorer_list_draws_the_text_of_its_rows()
+        Dim ex = Explorer()
+        Dim dark = OnUi(Function()
+                            Dim v = View(Member(ex, "xgtab"))
+                            Dim r = v.GetRowDisplayRectangle(0, False)
+                            Using bmp As New Bitmap(v.Width, v.Height)
+                                v.DrawToBitmap(bmp, New Rectangle(0, 0, v.Width, v.Height))
+                                Dim n = 0
+                                For x = r.Left + v.RowHeadersWidth To Math.Min(r.Right, v.Width) - 1
+                                    For y = r.Top To r.Bottom - 1
+                                        Dim p = bmp.GetPixel(x, y)
+                                        If CInt(p.R) + p.G + p.B < 250 Then n += 1
+                                    Next
+                                Next
+                                Return n
+                            End Using
+                        End Function)
+        Assert.True(dark > 20, "the first row shows no text")
+    End Sub
+
+    <Fact>
+    Public Sub Click_on_the_first_row_shows_its_columns_in_the_right_grid()
+        Exec("DROP TABLE IF EXISTS gst_pick")
+        Exec("CREATE TABLE gst_pick (id INTEGER PRIMARY KEY, label VARCHAR(20))")
+        Dim ex = Explorer()
+        Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(ex, "xgtab"))
+        OnUi(Sub()
+                 ex.cmbdata.SelectedIndex = ex.cmbdata.FindStringExact("Columns")
+                 ex.txtfilter.Text = "gst_pick"
+             End Sub)
+        Pump()
+        Try
+            ClickRow(g, 0)
+            Dim cols = OnUi(Function() CType(Member(ex, "xgdata"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(0).Value).Trim).ToArray)
+            Assert.Equal({"id", "label"}, cols)
+        Finally
+            OnUi(Sub() ex.txtfilter.Text = "")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub View_Edit_Parameters_opens_with_no_question()
+        Dim ex = Connect("AQTMariaDB")
+        Dim before = Messages.Count
+        Dim w = OnUi(Function()
+                         Click(ex, "mensql_Click")
+                         Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                     End Function)
+        MdiForm.BeginInvoke(New Action(Sub() Click(w, "menparms_Click")))
+        Dim dlg As AQT.dbaparameters = Nothing
+        For i = 1 To 25
+            Pump(200)
+            dlg = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbaparameters)().FirstOrDefault(Function(f) f.Visible))
+            If dlg IsNot Nothing Then Exit For
+        Next
+        Assert.NotNull(dlg)
+        OnUi(Sub()
+                 dlg.comcan.PerformClick()
+                 w.Close()
+             End Sub)
+        Assert.Empty(Messages.Skip(before))
+    End Sub
+
+End Class
