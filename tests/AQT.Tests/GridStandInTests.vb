@@ -118,4 +118,77 @@ Public Class GridStandInTests
         Assert.Empty(Messages.Skip(before))
     End Sub
 
+    ''' <summary>Runs a script's statements with the program's script runner, as the SQL window runs them.</summary>
+    Private Shared Sub RunScript(ParamArray statements() As String)
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 Dim stmts As New Collection
+                 For Each s In statements
+                     stmts.Add(s)
+                 Next
+                 Dim result = "", ok As Boolean
+                 AQT.Module1.do_sql_mult(ex.db, stmts, result, ok, "", True, False, False, "", True, 1, False, "", New AQT.AQTQueryReq, Nothing, Nothing, "S")
+                 Assert.True(ok, result)
+             End Sub)
+    End Sub
+
+    ''' <summary>A query's rows, values joined by "|".</summary>
+    Private Shared Function Rows(sql As String) As String()
+        Dim ex = Connect("AQTMariaDB")
+        Return OnUi(Function()
+                        Dim q = ex.db.dbobj.CreateQuery(-1)
+                        Dim r As New List(Of String)
+                        Dim vals() As String = Nothing
+                        Assert.Equal(0, q.ExecDirect(sql))
+                        Do While q.FetchOne(vals, 0) = 0
+                            r.Add(String.Join("|", vals.Skip(1)))
+                        Loop
+                        q.CloseQuery("test")
+                        Return r.ToArray()
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub Native_Excel_export_of_numbers_and_dates_loads_back_every_row()
+        Exec("DROP TABLE IF EXISTS gst_xl")
+        Exec("DROP TABLE IF EXISTS gst_xl_copy")
+        Exec("CREATE TABLE gst_xl (id INTEGER, amount DECIMAL(10,2), born DATE)")
+        Exec("CREATE TABLE gst_xl_copy (id INTEGER, amount DECIMAL(10,2), born DATE)")
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 For Each row In {({"1", "5000.50", "2020-01-31"}), ({"2", "12.25", "1999-12-01"})}
+                     Dim q = ex.db.dbobj.CreateQuery(-1)
+                     Dim severe As Boolean
+                     Assert.Equal(0, q.Prepare("INSERT INTO gst_xl VALUES (?, ?, ?)"))
+                     For Each v In row
+                         q.AddParm("p", 12, 20, 0, True, 1)
+                     Next
+                     Assert.Equal(0, CInt(q.SetParms(row)))
+                     Assert.True(q.Execute(severe) <= 1, q.GetError)
+                     q.CloseQuery("test")
+                 Next
+             End Sub)
+        Dim file = OnUi(Function() AQT.Module1.opt.DefaultExportDirectory & "\gst_xl.xlsx")
+        IO.File.Delete(file.Replace("\", "/"))
+        RunScript("--aqt export,file=gst_xl.xlsx,type=excel,xlnative=yes,xlfiletype=xlsx,sheet=Rows,header=yes,prompt=no",
+                  "SELECT id, amount, born FROM gst_xl ORDER BY id")
+        ' loaded into the copy through the Data Loader's own steps
+        OnUi(Sub()
+                 AQT.ModLoad.load_options = New AQT.AQTLoadOptions(False)
+                 Assert.Equal("", AQT.ModLoad.load_options.FromString("--aqt load,dbs=" & ex.db.name & ",tab=gst_xl_copy,source=excel,filename=" & file & ",sheet=Rows,fileheader=y,xl_native=y,imode=y"))
+                 AQT.ModLoad.load_options.db = ex.db
+                 Dim engine As New Syncfusion.XlsIO.ExcelEngine
+                 Dim wb As Syncfusion.XlsIO.IWorkbook = Nothing
+                 Dim errmsg = ""
+                 wb = AQT.ModLoad.excel_open_workbook(file, engine.Excel, wb, errmsg, Nothing, Nothing, True)
+                 Assert.True(wb IsNot Nothing, errmsg)
+                 Dim worked As Boolean, rc As Object = Nothing
+                 Dim msg = AQT.ModLoad.load_data(Nothing, Nothing, False, {""}, {""}, worked, rc, Nothing, Nothing, Nothing, 0, "", engine, wb, Nothing, Nothing, Nothing)
+                 wb.Close()
+                 Assert.True(worked And CInt(rc) = 0, msg)
+             End Sub)
+        Assert.Equal(Rows("SELECT id, amount, born FROM gst_xl ORDER BY id"), Rows("SELECT id, amount, born FROM gst_xl_copy ORDER BY id"))
+        IO.File.Delete(file.Replace("\", "/"))
+    End Sub
+
 End Class

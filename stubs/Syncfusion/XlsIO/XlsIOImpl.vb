@@ -595,7 +595,7 @@ Namespace Syncfusion.XlsIO.Implementation
             End Set
         End Property
 
-        ' the stored value as text; a value that reads as a number (and gives back the same text) is stored as a number
+        ' the stored value as text; a value that reads as a number or a date is stored as that value
         Public Property Value As String Implements IRange.Value
             Get
                 Dim v As Object = Raw
@@ -610,10 +610,11 @@ Namespace Syncfusion.XlsIO.Implementation
                 If value IsNot Nothing AndAlso value.StartsWith("=") AndAlso value.Length > 1 Then
                     Cells.Formula = value.Substring(1)
                 Else
-                    Dim d As Double
-                    If value IsNot Nothing AndAlso Double.TryParse(value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) AndAlso
-                        d.ToString(Globalization.CultureInfo.InvariantCulture) = value Then
+                    Dim d As Double, dt As Date
+                    If value IsNot Nothing AndAlso Double.TryParse(value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) Then
                         Cells.Value = d
+                    ElseIf value IsNot Nothing AndAlso Date.TryParse(value, dt) Then
+                        Cells.Value = dt
                     Else
                         Cells.Value = value
                     End If
