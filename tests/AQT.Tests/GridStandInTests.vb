@@ -155,19 +155,7 @@ Public Class GridStandInTests
         Exec("CREATE TABLE gst_xl (id INTEGER, amount DECIMAL(10,2), born DATE)")
         Exec("CREATE TABLE gst_xl_copy (id INTEGER, amount DECIMAL(10,2), born DATE)")
         Dim ex = Connect("AQTMariaDB")
-        OnUi(Sub()
-                 For Each row In {({"1", "5000.50", "2020-01-31"}), ({"2", "12.25", "1999-12-01"})}
-                     Dim q = ex.db.dbobj.CreateQuery(-1)
-                     Dim severe As Boolean
-                     Assert.Equal(0, q.Prepare("INSERT INTO gst_xl VALUES (?, ?, ?)"))
-                     For Each v In row
-                         q.AddParm("p", 12, 20, 0, True, 1)
-                     Next
-                     Assert.Equal(0, CInt(q.SetParms(row)))
-                     Assert.True(q.Execute(severe) <= 1, q.GetError)
-                     q.CloseQuery("test")
-                 Next
-             End Sub)
+        Insert("gst_xl", {"1", "5000.50", "2020-01-31"}, {"2", "12.25", "1999-12-01"})
         Dim file = OnUi(Function() AQT.Module1.opt.DefaultExportDirectory & "\gst_xl.xlsx")
         IO.File.Delete(file.Replace("\", "/"))
         RunScript("--aqt export,file=gst_xl.xlsx,type=excel,xlnative=yes,xlfiletype=xlsx,sheet=Rows,header=yes,prompt=no",
@@ -189,6 +177,68 @@ Public Class GridStandInTests
              End Sub)
         Assert.Equal(Rows("SELECT id, amount, born FROM gst_xl ORDER BY id"), Rows("SELECT id, amount, born FROM gst_xl_copy ORDER BY id"))
         IO.File.Delete(file.Replace("\", "/"))
+    End Sub
+
+    ''' <summary>Puts rows into a table, values as parameters.</summary>
+    Private Shared Sub Insert(table As String, ParamArray rows()() As String)
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 For Each row In rows
+                     Dim q = ex.db.dbobj.CreateQuery(-1)
+                     Dim severe As Boolean
+                     Assert.Equal(0, q.Prepare("INSERT INTO " & table & " VALUES (" & String.Join(",", row.Select(Function(v) "?")) & ")"))
+                     For Each v In row
+                         q.AddParm("p", 12, 20, 0, True, 1)
+                     Next
+                     Assert.Equal(0, CInt(q.SetParms(row)))
+                     Assert.True(q.Execute(severe) <= 1, q.GetError)
+                     q.CloseQuery("test")
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>Makes the table gst_data (id, name, amount) again and opens it with the explorer's Display Table.</summary>
+    Private Shared Function DisplayTable() As AQT.dbadata
+        Exec("DROP TABLE IF EXISTS gst_data")
+        Exec("CREATE TABLE gst_data (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
+        Insert("gst_data", {"1", "one", "1.50"}, {"2", "two", "2.00"}, {"3", "one", "3.00"})
+        Dim ex = Explorer()
+        Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(ex, "xgtab"))
+        OnUi(Sub() ex.txtfilter.Text = "gst_data")
+        Pump()
+        Try
+            ClickRow(g, 0)
+            OnUi(Sub()
+                     AQT.Module1.last_window_created = Nothing
+                     Click(ex, "mendisp_Click")
+                 End Sub)
+            Pump(1000)
+        Finally
+            OnUi(Sub() ex.txtfilter.Text = "")
+        End Try
+        Return OnUi(Function() AQT.Module1.last_window_created)
+    End Function
+
+    <Fact>
+    Public Sub Cancelled_bad_cell_update_shows_the_old_value_again()
+        Dim w = DisplayTable()
+        Dim before = Messages.Count
+        Dim shown = OnUi(Function()
+                             w.menemode.PerformClick()
+                             Dim row = CType(w.GetXG().DataRows(1), Xceed.Grid.DataRow)
+                             w.GetXG().CurrentRow = row
+                             row.BeginEdit()
+                             row.Cells(2).Value = "abc"
+                             row.EndEdit()
+                             Dim afterUpdate = CStr(row.Cells(2).Value)
+                             row.BeginEdit()
+                             row.Cells(1).Value = "zwei"
+                             w.meneby.PerformClick()
+                             Return afterUpdate & "|" & CStr(row.Cells(1).Value)
+                         End Function)
+        Assert.Contains(Messages.Skip(before), Function(m) m.Contains("Error updating row"))
+        Assert.Equal("2.00|two", shown)
+        OnUi(Sub() w.Close())
     End Sub
 
 End Class

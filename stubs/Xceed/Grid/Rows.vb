@@ -95,6 +95,7 @@ Namespace Xceed.Grid
 
         Public ReadOnly Property IsBeingEdited As Boolean
             Get
+                If TypeOf Me Is DataRow AndAlso DirectCast(Me, DataRow).IsInEdit Then Return True
                 Return m_grid IsNot Nothing AndAlso m_grid.EditedCell IsNot Nothing AndAlso m_grid.EditedCell.m_row Is Me
             End Get
         End Property
@@ -121,7 +122,11 @@ Namespace Xceed.Grid
             TakeTemplateHandlers()
             Dim e As New System.ComponentModel.CancelEventArgs()
             RaiseEvent EndingEdit(Me, e)
-            If e.Cancel Then Return
+            ' A refused data row raises ValidationError, whose CancelEdit drops the row's changes.
+            If e.Cancel Then
+                If TypeOf Me Is DataRow Then DirectCast(Me, DataRow).RaiseValidationError(Nothing)
+                Return
+            End If
             If m_grid IsNot Nothing AndAlso m_grid.EditedCell IsNot Nothing AndAlso m_grid.EditedCell.m_row Is Me Then m_grid.EndCellEdit(True)
             OnEndEditCore()
             RaiseEvent EditEnded(Me, EventArgs.Empty)
@@ -332,7 +337,9 @@ Namespace Xceed.Grid
         End Sub
 
         Friend Sub RaiseValidationError(ByVal ex As Exception)
-            RaiseEvent ValidationError(Me, New RowValidationErrorEventArgs(ex))
+            Dim e As New RowValidationErrorEventArgs(ex)
+            RaiseEvent ValidationError(Me, e)
+            If e.CancelEdit Then CancelEdit()
         End Sub
 
         Friend Overrides Sub CopyTemplate(ByVal src As GridElement)
