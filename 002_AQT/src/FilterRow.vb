@@ -13,15 +13,6 @@ Friend Class FilterRow
         Return New FilterCell(parentColumn)
     End Function
 
-    ''' <summary>
-    ''' The grid the row sits in, as the group whose data rows are filtered.
-    ''' </summary>
-    Public Shadows ReadOnly Property ParentGroup() As Xceed.Grid.GroupBase
-        Get
-            Return TryCast(CObj(grid()), Xceed.Grid.GroupBase)
-        End Get
-    End Property
-
     Private Function grid() As Xceed.Grid.GridControl
         For Each c As Xceed.Grid.Cell In Me.Cells
             If c.GridControl IsNot Nothing Then Return c.GridControl

@@ -241,4 +241,28 @@ Public Class GridStandInTests
         OnUi(Sub() w.Close())
     End Sub
 
+    <Fact>
+    Public Sub Filter_row_offers_the_column_values_and_filters_by_one()
+        Dim w = DisplayTable()
+        Dim before = Messages.Count
+        Dim r = OnUi(Function()
+                         w.menfilterrow.PerformClick()
+                         Dim xg = w.GetXG()
+                         Dim fr As Xceed.Grid.CellRow = xg.FixedHeaderRows.Cast(Of Xceed.Grid.Row).OfType(Of Xceed.Grid.CellRow).First(Function(x) x.GetType.Name = "FilterRow")
+                         Dim fc As Xceed.Grid.Cell = fr.Cells("name")
+                         fc.EnterEdit()
+                         Dim cb = CType(fc.CellEditorControl, Xceed.Editors.WinComboBox)
+                         Dim offered = Enumerable.Range(0, cb.Items.Count).Select(Function(i) cb.Items(i).ToString).ToArray
+                         cb.SelectedIndex = Array.IndexOf(offered, "one")
+                         fc.LeaveEdit(True)
+                         Dim shown = xg.DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(x) x.Visible).Select(Function(x) CStr(x.Cells(0).Value)).ToArray
+                         w.Close()
+                         Return New With {offered, shown}
+                     End Function)
+        Assert.Empty(Messages.Skip(before))
+        Assert.Contains("one", r.offered)
+        Assert.Contains("two", r.offered)
+        Assert.Equal({"1", "3"}, r.shown)
+    End Sub
+
 End Class

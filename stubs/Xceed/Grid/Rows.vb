@@ -18,6 +18,14 @@ Namespace Xceed.Grid
             If m_grid IsNot Nothing Then m_grid.BringIntoView(Me, Nothing)
         End Sub
 
+        ''' <summary>The group the row sits in: the grid's own rows (fixed header and footer rows) sit in the grid itself.</summary>
+        Public ReadOnly Property ParentGroup As GroupBase
+            Get
+                If m_grid Is Nothing Then Return Nothing
+                Return m_grid.RootGrid
+            End Get
+        End Property
+
         ''' <summary>Takes the row out of the grid (data rows, header or footer rows).</summary>
         Public Sub Remove()
             If m_grid IsNot Nothing Then m_grid.RemoveRow(Me)
@@ -715,6 +723,7 @@ Namespace Xceed.Grid
 
         ''' <summary>The group's data rows in the grid's sort order.</summary>
         Public Function GetSortedDataRows(ByVal recursive As Boolean) As Xceed.Grid.Collections.ReadOnlyDataRowList
+            If TypeOf Me Is DetailGrid AndAlso m_grid IsNot Nothing Then Return m_grid.GetSortedDataRows(recursive)
             Return New Xceed.Grid.Collections.ReadOnlyDataRowList(m_grid, m_rows)
         End Function
 
