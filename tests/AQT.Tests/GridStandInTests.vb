@@ -265,4 +265,41 @@ Public Class GridStandInTests
         Assert.Equal({"1", "3"}, r.shown)
     End Sub
 
+    <Fact>
+    Public Sub Pivot_finishes_with_no_error_box()
+        Dim w = DisplayTable()
+        Dim before = Messages.Count
+        Dim errors As New List(Of String)
+        Dim asked = 0
+        MdiForm.BeginInvoke(New Action(Sub() w.menpiv.PerformClick()))
+        ' the user groups by id, pivots on name and sums amount; error dialogs are answered with OK
+        For i = 1 To 40
+            Pump(200)
+            OnUi(Sub()
+                     For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                         errors.Add(f.lbltext.Text)
+                         f.comok.PerformClick()
+                     Next
+                     Dim d = Application.OpenForms.OfType(Of AQT.dbapiv)().FirstOrDefault(Function(x) x.Visible)
+                     If d Is Nothing OrElse asked > 0 Then Return
+                     asked = i
+                     d.lstgroup.SetSelected(d.lstgroup.Items.IndexOf("id"), True)
+                     d.lstpiv.SelectedItem = "name"
+                     d.lstanal.SelectedItem = "amount"
+                     d.comok.PerformClick()
+                 End Sub)
+            If asked > 0 AndAlso i > asked + 8 Then Exit For
+        Next
+        Dim pivot = OnUi(Function() CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbadata))
+        Dim cols = OnUi(Function() pivot.GetXG().Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title).ToArray)
+        OnUi(Sub()
+                 pivot.Close()
+                 w.Close()
+             End Sub)
+        Assert.True(asked > 0, "no pivot dialog came up")
+        Assert.Empty(errors)
+        Assert.Empty(Messages.Skip(before))
+        Assert.Contains("one", cols)
+    End Sub
+
 End Class
