@@ -302,4 +302,39 @@ Public Class GridStandInTests
         Assert.Contains("one", cols)
     End Sub
 
+    <Fact>
+    Public Sub Chart_command_of_a_batch_script_writes_its_image_at_the_path_given()
+        Exec("DROP TABLE IF EXISTS gst_chart")
+        Exec("CREATE TABLE gst_chart (label VARCHAR(10), amount INTEGER)")
+        Insert("gst_chart", {"a", "10"}, {"b", "20"})
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "gst_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(dir, "charts"))
+        Dim winDir = dir.Replace("/", "\")
+        Dim dbname = OnUi(Function() Connect("AQTMariaDB").db.name)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "chart.sql"),
+            "--aqt chart,dbs=" & dbname & ",sql=""SELECT label, amount FROM gst_chart ORDER BY label"",series=(col=amount),labelcol=label,exportfile=(" & winDir & "\charts\sales.png)" & vbLf)
+        Dim code = OnUi(Function()
+                            Dim parms = AQT.Module1.batch_parms.Count
+                            Try
+                                AQT.Modbatch.check_startup_command("sqlfile=" & winDir & "\chart.sql,logfile=run.log")
+                                AQT.Module1.ExitCode = 0
+                                AQT.Modbatch.process_batch_file(Nothing, AQT.Module1.batchfile, ";", 1, New AQT.ModExport.export_options_type(False), True, Nothing)
+                                Return AQT.Module1.ExitCode
+                            Finally
+                                AQT.Module1.batchmode = False
+                                AQT.Module1.batchfile = ""
+                                AQT.Module1.batchlog = ""
+                                AQT.ModHistory.JobHistory = Nothing
+                                While AQT.Module1.batch_parms.Count > parms
+                                    AQT.Module1.batch_parms.Remove(AQT.Module1.batch_parms.Count)
+                                End While
+                            End Try
+                        End Function)
+        Assert.True(code = 0, IO.File.ReadAllText(IO.Path.Combine(dir, "run.log")))
+        Using img = Image.FromFile(IO.Path.Combine(dir, "charts", "sales.png"))
+            Assert.True(img.Width > 1)
+        End Using
+        IO.Directory.Delete(dir, True)
+    End Sub
+
 End Class

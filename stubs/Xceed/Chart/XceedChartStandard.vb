@@ -135,6 +135,8 @@ Namespace Xceed.Chart.Standard
                 Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(bmp)
                     Xceed.Chart.Renderer.Draw(_owner, g, New System.Drawing.Rectangle(0, 0, w, h))
                 End Using
+                ' Written through a managed stream, so the file's path is mapped as the program's other files are.
+                Using fs As New System.IO.FileStream(fileName, System.IO.FileMode.Create)
                 If format.Equals(System.Drawing.Imaging.ImageFormat.Jpeg) Then
                     Dim codec As System.Drawing.Imaging.ImageCodecInfo = Nothing
                     For Each c As System.Drawing.Imaging.ImageCodecInfo In System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
@@ -143,12 +145,13 @@ Namespace Xceed.Chart.Standard
                     If codec IsNot Nothing Then
                         Using ps As New System.Drawing.Imaging.EncoderParameters(1)
                             ps.Param(0) = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Quality, CLng(Math.Max(0, Math.Min(100, quality))))
-                            bmp.Save(fileName, codec, ps)
+                            bmp.Save(fs, codec, ps)
                         End Using
                         Return
                     End If
                 End If
-                bmp.Save(fileName, format)
+                bmp.Save(fs, format)
+                End Using
             End Using
         End Sub
 
