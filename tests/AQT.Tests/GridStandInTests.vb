@@ -56,6 +56,7 @@ Public Class GridStandInTests
 
     <Fact>
     Public Sub Explorer_list_draws_the_text_of_its_rows()
+        Exec("CREATE TABLE IF NOT EXISTS gst_pick (id INTEGER PRIMARY KEY, label VARCHAR(20))")
         Dim ex = Explorer()
         Dim dark = OnUi(Function()
                             Dim v = View(Member(ex, "xgtab"))
