@@ -18,6 +18,14 @@ Namespace Xceed.Grid
             If m_grid IsNot Nothing Then m_grid.BringIntoView(Me, Nothing)
         End Sub
 
+        ''' <summary>The group the row sits in: the grid's own rows (fixed header and footer rows) sit in the grid itself.</summary>
+        Public ReadOnly Property ParentGroup As GroupBase
+            Get
+                If m_grid Is Nothing Then Return Nothing
+                Return m_grid.RootGrid
+            End Get
+        End Property
+
         ''' <summary>Takes the row out of the grid (data rows, header or footer rows).</summary>
         Public Sub Remove()
             If m_grid IsNot Nothing Then m_grid.RemoveRow(Me)
@@ -95,6 +103,7 @@ Namespace Xceed.Grid
 
         Public ReadOnly Property IsBeingEdited As Boolean
             Get
+                If TypeOf Me Is DataRow AndAlso DirectCast(Me, DataRow).IsInEdit Then Return True
                 Return m_grid IsNot Nothing AndAlso m_grid.EditedCell IsNot Nothing AndAlso m_grid.EditedCell.m_row Is Me
             End Get
         End Property
@@ -121,7 +130,11 @@ Namespace Xceed.Grid
             TakeTemplateHandlers()
             Dim e As New System.ComponentModel.CancelEventArgs()
             RaiseEvent EndingEdit(Me, e)
-            If e.Cancel Then Return
+            ' A refused data row raises ValidationError, whose CancelEdit drops the row's changes.
+            If e.Cancel Then
+                If TypeOf Me Is DataRow Then DirectCast(Me, DataRow).RaiseValidationError(Nothing)
+                Return
+            End If
             If m_grid IsNot Nothing AndAlso m_grid.EditedCell IsNot Nothing AndAlso m_grid.EditedCell.m_row Is Me Then m_grid.EndCellEdit(True)
             OnEndEditCore()
             RaiseEvent EditEnded(Me, EventArgs.Empty)
@@ -332,7 +345,9 @@ Namespace Xceed.Grid
         End Sub
 
         Friend Sub RaiseValidationError(ByVal ex As Exception)
-            RaiseEvent ValidationError(Me, New RowValidationErrorEventArgs(ex))
+            Dim e As New RowValidationErrorEventArgs(ex)
+            RaiseEvent ValidationError(Me, e)
+            If e.CancelEdit Then CancelEdit()
         End Sub
 
         Friend Overrides Sub CopyTemplate(ByVal src As GridElement)
@@ -708,6 +723,7 @@ Namespace Xceed.Grid
 
         ''' <summary>The group's data rows in the grid's sort order.</summary>
         Public Function GetSortedDataRows(ByVal recursive As Boolean) As Xceed.Grid.Collections.ReadOnlyDataRowList
+            If TypeOf Me Is DetailGrid AndAlso m_grid IsNot Nothing Then Return m_grid.GetSortedDataRows(recursive)
             Return New Xceed.Grid.Collections.ReadOnlyDataRowList(m_grid, m_rows)
         End Function
 
