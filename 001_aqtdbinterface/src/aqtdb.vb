@@ -712,12 +712,12 @@ Public Class aqtdb
     End Function
 
     ''' <summary>
-    ''' Foreign keys of the table: fktype "P" gives the keys the table holds (its parent tables),
-    ''' any other value the keys of other tables that point at it (its dependents).
+    ''' Foreign keys of the table: fktype "P" or "F" gives the keys the table holds (its parent
+    ''' tables), any other value the keys of other tables that point at it (its dependents).
     ''' </summary>
     Public Function GetForeignKeys(ByVal creator As String, ByVal Tname As String, ByVal fktype As String, ByRef errtext As String) As Collection
         Dim res As New Collection
-        Dim fkside As Boolean = (fktype = "P")
+        Dim fkside As Boolean = (fktype = "P" Or fktype = "F")
         Dim sch As String = Nz(creator)
         Dim rows As List(Of String()) = CatalogRows("GetForeignKeys", Function(h As IntPtr) As Short
                                                                           Dim ps As String = Nothing, pt As String = Nothing, fs As String = Nothing, ft As String = Nothing

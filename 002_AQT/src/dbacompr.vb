@@ -373,7 +373,9 @@ NextCol:
                         words(j) = Replace(words(j), "<aqtcr>", vbCr)
                         words(j) = Replace(words(j), "<aqtlf>", vbLf)
                     End If
-                    Dim cellValue As String = CStr(cr.Cells(j).Value)
+                    ' The value is turned to text as the saved results file writes it (ToString), so a
+                    ' date keeps its time part as in the file.
+                    Dim cellValue As Object = cr.Cells(j).Value
                     Dim cellValue_tmp As String = cellValue
                     If cellValue_tmp IsNot Nothing Then
                         cellValue_tmp = cellValue.ToString
