@@ -15,6 +15,7 @@ Friend Class aqtQB
     Private vqc As New QueryCommands
     Private vIsUnion As Boolean
     Private vIsWith As Boolean
+    Private vWithExprs As Collection
     Private vorderby As String = ""
 
     Public Comments As String = ""
@@ -709,7 +710,8 @@ Friend Class aqtQB
             StmtType = IIf(q.stmt_type = "" Or q.stmt_type = "UNK", "S", q.stmt_type)
             SQLWrapper = q.wrapper & ""
             vIsUnion = q.is_union
-            vIsWith = False
+            vIsWith = q.is_with
+            vWithExprs = q.tabexpressions
             qc_from_comments()
 
             ' tables, and the joins written in the FROM clause
@@ -902,6 +904,15 @@ Friend Class aqtQB
             name = m.Groups(1).Value
             correl = m.Groups(2).Value
         End If
+        ' a name of the WITH clause is its table expression, known by that name
+        If vIsWith And vWithExprs IsNot Nothing Then
+            For Each w As QWith In vWithExprs
+                If StrComp(w.AliasName, name, CompareMethod.Text) <> 0 Then Continue For
+                Dim tw As QTab = AddTable(db, "(" & w.Expression & ")", True, "", "", correl)
+                If tw IsNot Nothing Then tw.WithID = w.AliasName : tw.WithColList = w.collist : tw.ApplyWithAliases()
+                Return tw
+            Next
+        End If
         Dim c As String = "", n As String = "", d As String = "", srv As String = ""
         split_tabname(db, name, c, n, True, d, srv)
         Dim t As QTab = AddTable(db, srv, d, c, n, correl, True, True)
@@ -916,6 +927,7 @@ Friend Class aqtQB
             t.Correl = correl
             vQTabs.Add(t, t.Key)
         End If
+        If vIsWith Then t.WithID = name
         Return t
     End Function
 
@@ -1103,6 +1115,13 @@ Friend Class aqtQB
             If order <> "" Then sql &= nl & kw("order by") & " " & order
 
             If EndBit <> "" Then sql &= nl & EndBit
+
+            ' the WITH clause: each table expression by its name and column list
+            Dim withs As String = ""
+            For Each t As QTab In vQTabs
+                If vIsWith And t.IsExpression And t.WithID <> "" Then withs = concat(withs, t.WithID & IIf(t.WithColList <> "", " (" & t.WithColList & ")", "") & " " & kw("as") & " (" & t.Expression & ")", ", ")
+            Next
+            If withs <> "" Then sql = kw("with") & " " & withs & nl & sql
 
             Select Case StmtType
                 Case "V"
