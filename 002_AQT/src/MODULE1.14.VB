@@ -1198,6 +1198,25 @@ Finished_SQL_with_msg:
             End If
         End If
 
+        ' A CALL on a MySQL-type database gives its OUT parameters back in the @variables it
+        ' names: their values are read after the call and handed on with their names.
+        If db.is_mysql_type And qinfo IsNot Nothing AndAlso qinfo.procquery Then
+            Dim outvars As New List(Of String)
+            For Each m As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(sqlline, "@\w+")
+                If Not outvars.Contains(m.Value) Then outvars.Add(m.Value)
+            Next
+            If outvars.Count > 0 Then
+                Dim vq As aqtquery = db.dbobj.CreateQuery(-1)
+                Dim vals() As String = Nothing
+                retcode = vq.ExecDirect("select " & String.Join(", ", outvars))
+                If (retcode = 0 Or retcode = 1) AndAlso vq.FetchOne(vals, 0) = 0 Then
+                    For parmno = 1 To outvars.Count
+                        return_parms = concat(return_parms, "parm=" & outvars(parmno - 1) & " value=" & RTrim(vals(parmno)), vbCrLf)
+                    Next
+                End If
+                vq.CloseQuery("do_sql_new")
+            End If
+        End If
         If return_parms <> "" Then
             result_all = result_all & ". Parms returned: " & return_parms
         End If
