@@ -92,7 +92,8 @@ Public Class CompareProcQueryTests
         Dim ex = Connect(dsn)
         Exec(ex, "DROP TABLE IF EXISTS cpq_child", "DROP TABLE IF EXISTS cpq_parent", "CREATE TABLE cpq_parent (id INTEGER NOT NULL PRIMARY KEY)",
              "CREATE TABLE cpq_child (cid INTEGER NOT NULL PRIMARY KEY, pid INTEGER REFERENCES cpq_parent (id))")
-        ' View > Refresh > Tree, then the schema's tables in the middle grid
+        ' View > Refresh > Tree, then the schema's tables in the middle grid; the shared explorer is
+        ' left on its top node, so the next test's choice of the schema lists the schema again
         OnUi(Sub() ex.GetType().GetMethod("menreftv_Click", Flags).Invoke(ex, {Nothing, EventArgs.Empty}))
         Pump()
         OnUi(Sub()
@@ -110,6 +111,7 @@ Public Class CompareProcQueryTests
                              Dim d As Xceed.Grid.GridControl = ex.GetType().GetProperty("xgdata", Flags).GetValue(ex)
                              Return d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim & "|" & CStr(r.Cells(2).Value).Trim & "|" & CStr(r.Cells(3).Value).Trim).ToArray()
                          End Function)
+        OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0))
         Assert.Equal({"cpq_parent|pid|id"}, shown)
     End Sub
 
