@@ -104,11 +104,11 @@ Friend Class dbalog
     End Sub
 
     ''' <summary>
-    ''' Loads the statements. With fromtext, delim_or_text is the script itself, split at the
-    ''' database's statement delimiter; otherwise delim_or_text is the delimiter and the script
-    ''' is the file filename from line startline on, or the collection coll (one statement an
-    ''' entry). append keeps the statements already loaded; runnow runs them when the window is
-    ''' shown.
+    ''' Loads the statements. delim_or_text is the statement delimiter; with fromtext the script
+    ''' is the calling SQL window's text (its selection, if any), split as that window splits it;
+    ''' otherwise the script is the file filename from line startline on, or the collection coll
+    ''' (one statement an entry). append keeps the statements already loaded; runnow runs them
+    ''' when the window is shown.
     ''' </summary>
     Public Sub loadgrid_xg(ByVal delim_or_text As String, Optional ByVal append As Boolean = False,
                            Optional ByVal fromtext As Boolean = False, Optional ByVal filename As String = "",
@@ -121,14 +121,15 @@ Friend Class dbalog
             run_when_shown = runnow
             If coll IsNot Nothing Then
                 For Each s As Object In coll
-                    If s IsNot Nothing AndAlso CStr(s).Trim <> "" Then stmts.Add(CStr(s).Trim)
+                    If s IsNot Nothing AndAlso s.ToString.Trim <> "" Then stmts.Add(s.ToString.Trim)
+                Next
+            ElseIf fromtext Then
+                For Each l As file_sql_line In splitup_sql_ec(db, parent_sql.ec, delim, False, "")
+                    stmts.Add(l.sql)
                 Next
             Else
                 Dim text As String
-                If fromtext Then
-                    text = delim_or_text
-                    delim = IIf(db Is Nothing, ";", opt.semidelim(db))
-                ElseIf filename <> "" Then
+                If filename <> "" Then
                     Dim errmsg As String = ""
                     Dim lines As Collection = read_file_lines(filename, errmsg)
                     If errmsg <> "" Then

@@ -502,9 +502,9 @@ menq_Click_Error:
 			statupd.Text = "Enter a string value or binary value in form 0x303132"
 		End If
 
-		' Cell 0's Tag holds the list of choices for this column, if any. The combo is loaded only
-		' in editable modes.
-		lstcoll = dr.Cells(0).Tag
+		' Cell 0's Tag holds the list of choices for this column, if any; while the cell is selected
+		' it may hold its saved colours instead. The combo is loaded only in editable modes.
+		lstcoll = TryCast(dr.Cells(0).Tag, Collection)
 
 		If Not lstcoll Is Nothing And upmode <> "*" Then
 			load_grid_combo(dr, lstcoll)

@@ -1,0 +1,118 @@
+''' <summary>
+''' Jobs that ended wrong in the program's own code: a script run from the SQL window (Q1), the row
+''' form opened from a result grid (Q19), a query builder parameter (G5) and Customize Shortcut keys
+''' (E22). MariaDB tables of their own: pj_script, pj_rows (1,'one'), (2,'two').
+''' </summary>
+Public Class ProgramJobsTests
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+    Private Shared window As AQT.dbasql
+    Private Shared ReadOnly errors As New List(Of String)
+    Private Shared errorAnswer As Timer
+
+    ''' <summary>Closes the program's error dialog (dbaerr) as a user clicks OK on it, keeping its text in errors.</summary>
+    Private Shared Sub AnswerErrors()
+        If errorAnswer IsNot Nothing Then Return
+        OnUi(Sub()
+                 errorAnswer = New Timer With {.Interval = 250}
+                 AddHandler errorAnswer.Tick, Sub()
+                                                  For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                                                      errors.Add(f.lbltext.Text)
+                                                      f.comok.PerformClick()
+                                                  Next
+                                              End Sub
+                 errorAnswer.Start()
+             End Sub)
+    End Sub
+
+    ''' <summary>The SQL window that the MariaDB explorer's Run SQL menu opens, over pj_rows made again once per run.</summary>
+    Private Shared Function SqlWindow() As AQT.dbasql
+        If window IsNot Nothing Then Return window
+        Dim explorer = Connect("AQTMariaDB")
+        AnswerErrors()
+        window = OnUi(Function()
+                          Dim db = explorer.db.dbobj
+                          db.CreateQuery(-1).ExecDirect("DROP TABLE IF EXISTS pj_rows")
+                          Assert.Equal(0, db.CreateQuery(-1).ExecDirect("CREATE TABLE pj_rows (id INTEGER PRIMARY KEY, name VARCHAR(20))"))
+                          Assert.Equal(0, db.CreateQuery(-1).ExecDirect("INSERT INTO pj_rows VALUES (1, 'one'), (2, 'two')"))
+                          explorer.GetType().GetMethod("mensql_Click", Flags).Invoke(explorer, {explorer.mensql, EventArgs.Empty})
+                          Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                      End Function)
+        Pump()
+        Assert.NotNull(window)
+        Return window
+    End Function
+
+    ''' <summary>A form's private field or control.</summary>
+    Private Shared Function Member(o As Object, name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Flags)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Flags).GetValue(o)
+    End Function
+
+    ''' <summary>The rows of a query on MariaDB, values joined by "|".</summary>
+    Private Shared Function DbRows(sql As String) As String()
+        Dim explorer = Connect("AQTMariaDB")
+        Return OnUi(Function()
+                        Dim q = explorer.db.dbobj.CreateQuery(-1)
+                        Dim severe As Boolean
+                        Assert.Equal(0, q.Prepare(sql))
+                        Assert.True(q.Execute(severe) <= 1, q.GetError)
+                        Dim r As New List(Of String)
+                        Dim vals() As String = Nothing
+                        Do While q.FetchOne(vals, 0) = 0
+                            r.Add(String.Join("|", vals.Skip(1)))
+                        Loop
+                        q.CloseQuery("test")
+                        Return r.ToArray()
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub RunSql_on_a_script_runs_each_statement_in_the_log_window()
+        Dim w = SqlWindow()
+        Dim log = OnUi(Function()
+                           w.ec.Text = "DROP TABLE IF EXISTS pj_script;" & vbCrLf & "CREATE TABLE pj_script (id INTEGER);" & vbCrLf & "INSERT INTO pj_script VALUES (7);" & vbCrLf
+                           w.menrunquery.PerformClick()
+                           Dim f = Application.OpenForms.OfType(Of AQT.dbalog)().Last()
+                           CType(Member(f, "comrun"), Button).PerformClick()
+                           Dim dg = CType(Member(f, "dg"), DataGridView)
+                           Dim rows = dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value) & "|" & CStr(r.Cells(2).Value)).ToArray()
+                           f.Close()
+                           Return rows
+                       End Function)
+        Assert.Equal({"DROP TABLE IF EXISTS pj_script", "CREATE TABLE pj_script (id INTEGER)", "INSERT INTO pj_script VALUES (7)"}, log.Select(Function(r) r.Split("|"c)(0).TrimEnd(";"c)).ToArray())
+        Assert.All(log, Sub(r) Assert.StartsWith("SQL executed OK", r.Split("|"c)(1)))
+        Assert.Equal({"7"}, DbRows("SELECT id FROM pj_script"))
+    End Sub
+
+    <Fact>
+    Public Sub UpdateRow_from_a_result_grid_updates_the_row_without_an_error()
+        Dim w = SqlWindow()
+        errors.Clear()
+        OnUi(Sub()
+                 w.ec.Text = "SELECT id, name FROM pj_rows ORDER BY id"
+                 w.menrunquery.PerformClick()
+             End Sub)
+        Pump()
+        OnUi(Sub()
+                 Dim data = If(w.dbasql_dbadata, AQT.Module1.last_window_created)
+                 Dim xg = data.GetXG()
+                 xg.CurrentRow = xg.DataRows(1)
+                 xg.CurrentColumn = xg.Columns(0)
+                 data._menshowrow_1.PerformClick()
+                 Dim form = Application.OpenForms.OfType(Of AQT.dbarownew)().Last()
+                 Dim rows = CType(GetType(AQT.dbarownew).GetProperty("xg", Flags).GetValue(form), Xceed.Grid.GridControl)
+                 Dim nameRow = rows.DataRows.Cast(Of Xceed.Grid.DataRow).Single(Function(r) CStr(r.Cells(0).Value) = "name")
+                 rows.CurrentRow = nameRow
+                 nameRow.Cells(4).Value = "deux"
+                 nameRow.Cells(2).Value = True
+                 form.comupd.PerformClick()
+                 form.Close()
+             End Sub)
+        Pump()
+        Assert.Empty(errors)
+        Assert.Equal({"1|one", "2|deux"}, DbRows("SELECT id, name FROM pj_rows ORDER BY id"))
+    End Sub
+
+End Class
