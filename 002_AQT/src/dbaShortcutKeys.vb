@@ -89,7 +89,7 @@ Friend Class dbaShortcutKeys
             AddHandler xg.Columns("Key").CellEditorManager.ActivatingControl, AddressOf CellEditorManager_ActivatingControl
             For Each tsmItem As ToolStripMenuItem In tsCol
                 'Shortcut keys are only saved for the items of these Main Menu Headings
-                MainMenuPath = tsmItem.Text.Replace("&", "")
+                MainMenuPath = (tsmItem.Text & "").Replace("&", "")
                 For i = 0 To tsmItem.DropDownItems.Count - 1
                     If (TypeOf tsmItem.DropDownItems(i) Is ToolStripMenuItem) Then
                         scItem = DirectCast(tsmItem.DropDownItems(i), ToolStripMenuItem)

@@ -115,4 +115,43 @@ Public Class ProgramJobsTests
         Assert.Equal({"1|one", "2|deux"}, DbRows("SELECT id, name FROM pj_rows ORDER BY id"))
     End Sub
 
+    ''' <summary>Starts a handler that shows a modal dialog, and gives the dialog once it shows.</summary>
+    Private Shared Function Dialog(Of T As Form)(f As Form, handlerName As String) As T
+        OnUi(Sub() f.BeginInvoke(New Action(Sub() f.GetType().GetMethod(handlerName, Flags).Invoke(f, {Nothing, EventArgs.Empty}))))
+        For i = 1 To 50
+            Pump(200)
+            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
+            If d IsNot Nothing Then Return d
+        Next
+        Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog")
+    End Function
+
+    ''' <summary>The rows of the Customize Shortcut keys dialog as Description|Ctrl|Alt|Shift|Key|Name.</summary>
+    Private Shared Function ShortcutRows(keys As AQT.dbaShortcutKeys) As String()
+        Return OnUi(Function() CType(Member(keys, "xg"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value)))).ToArray())
+    End Function
+
+    <Fact>
+    Public Sub CustomizeShortcutKeys_lists_the_menu_items_and_keeps_a_changed_key()
+        Dim explorer = Connect("AQTMariaDB")
+        AnswerErrors()
+        errors.Clear()
+        Dim dlg = Dialog(Of AQT.dbaShortcutKeys)(explorer, "menshortcut_Click")
+        Assert.Contains("View > Show Menu Map|False|False|False||menmap", ShortcutRows(dlg))
+        Assert.Contains("Help > About|False|False|False||menab", ShortcutRows(dlg))
+        OnUi(Sub()
+                 Dim row = CType(Member(dlg, "xg"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Single(Function(r) CStr(r.Cells("Name").Value) = "menmap")
+                 row.Cells("Ctrl").Value = True
+                 row.Cells("Alt").Value = True
+                 row.Cells("Key").Value = "M"
+                 dlg.btnOK.PerformClick()
+             End Sub)
+        Pump()
+        Assert.Empty(errors)
+        Assert.Equal(Keys.Control Or Keys.Alt Or Keys.M, OnUi(Function() explorer.menmap.ShortcutKeys))
+        dlg = Dialog(Of AQT.dbaShortcutKeys)(explorer, "menshortcut_Click")
+        Assert.Contains("View > Show Menu Map|True|True|False|M|menmap", ShortcutRows(dlg))
+        OnUi(Sub() dlg.btnCancel.PerformClick())
+    End Sub
+
 End Class
