@@ -475,7 +475,7 @@ err_saveas:
 		Dim t As QTab
 		On Error GoTo err_sql
 		newsql = QBall.GenSQL(db, Qopt, 0, 0, 0)
-		passsql = get_tabpos(False) & newsql
+		passsql = get_tabpos(False) & parms_sql() & newsql
 		tablist = ""
 		For Each t In QB.QTabs
 			' Only the first table's quoted name is passed on.

@@ -409,7 +409,7 @@ addcolx_err:
         End If
 
         newsql = If(parent_window IsNot Nothing, "--Note: this is a Table Expression for another Query Builder window" & vbCrLf, "")
-        ec.Text = newsql & sqltext
+        ec.Text = newsql & parms_sql() & sqltext
         ' The comparison leaves out the table-expression note, so adding or dropping that note
         ' does not count as a change. This routine sets sess_sql_changed but never clears it.
         If sqltext <> sql_newsql Then  'sql changed

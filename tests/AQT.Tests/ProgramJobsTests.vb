@@ -126,6 +126,69 @@ Public Class ProgramJobsTests
         Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog")
     End Function
 
+    ''' <summary>Waits for a modal dialog of the program to show and gives it.</summary>
+    Private Shared Function Shown(Of T As Form)() As T
+        For i = 1 To 50
+            Pump(200)
+            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
+            If d IsNot Nothing Then Return d
+        Next
+        Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog")
+    End Function
+
+    ''' <summary>
+    ''' Switches parameters on or off, as OK on the SQL window's Parameters > View/Edit Parameters
+    ''' sets them (that dialog does not open here: its grid fails to create its handle).
+    ''' </summary>
+    Private Shared Sub EnableParameters(enable As Boolean)
+        OnUi(Sub() AQT.Module1.opt_enable_parms = enable)
+    End Sub
+
+    <Fact>
+    Public Sub QueryBuilder_runs_and_sends_a_query_with_the_value_of_its_parameter()
+        Dim w = SqlWindow()
+        EnableParameters(True)
+        OnUi(Sub()
+                 Dim db = Connect("AQTMariaDB").db.dbobj
+                 db.CreateQuery(-1).ExecDirect("DROP TABLE IF EXISTS pj_city")
+                 Assert.Equal(0, db.CreateQuery(-1).ExecDirect("CREATE TABLE pj_city (id INTEGER, city VARCHAR(20))"))
+                 Assert.Equal(0, db.CreateQuery(-1).ExecDirect("INSERT INTO pj_city VALUES (1, 'Oslo'), (2, 'Bergen')"))
+                 w.ec.Text = "SELECT id, city FROM pj_city WHERE city = '$pcity'"
+                 w.mengui.PerformClick()
+             End Sub)
+        Pump()
+        Dim gui = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbagui)().Last())
+        ' Other tab > Add Parameter: a query parameter pcity with the value Oslo
+        OnUi(Sub() gui.BeginInvoke(New Action(Sub() gui.GetType().GetMethod("btnaddparm_Click", Flags).Invoke(gui, {Nothing, EventArgs.Empty}))))
+        Dim add = Shown(Of AQT.dbaaddparm)()
+        OnUi(Sub()
+                 add.rbtype2.Checked = True
+                 add.txtparmname.Text = "pcity"
+                 add.txtvalue.Text = "Oslo"
+                 add.btnsave.PerformClick()
+             End Sub)
+        Pump()
+        ' Run: the parameters dialog asks for the value, OK takes it
+        OnUi(Sub() gui.BeginInvoke(New Action(Sub() gui.menrun_Click(gui.menrun, EventArgs.Empty))))
+        Dim ask = Shown(Of AQT.dbaparms)()
+        OnUi(Sub() ask.comok.PerformClick())
+        Pump(500)
+        Dim rows = OnUi(Function()
+                            Dim xg As Xceed.Grid.GridControl = gui.GetType().GetField("current_xg", Flags).GetValue(gui)
+                            Return xg.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value)))).ToArray()
+                        End Function)
+        Assert.Equal({"1|Oslo"}, rows)
+        ' SQL > Send to SQL window: the statement goes with its parameter
+        Dim sent = OnUi(Function()
+                            gui.mensql_Click(gui.mensql, EventArgs.Empty)
+                            Dim text = Application.OpenForms.OfType(Of AQT.dbasql)().Last().ec.Text
+                            gui.Close()
+                            Return text
+                        End Function)
+        EnableParameters(False)
+        Assert.Matches("(?im)^--aqt queryparm,parm=pcity\b.*value=Oslo", sent)
+    End Sub
+
     ''' <summary>The rows of the Customize Shortcut keys dialog as Description|Ctrl|Alt|Shift|Key|Name.</summary>
     Private Shared Function ShortcutRows(keys As AQT.dbaShortcutKeys) As String()
         Return OnUi(Function() CType(Member(keys, "xg"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value)))).ToArray())

@@ -793,6 +793,18 @@ L0:
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The query's parameters as "--aqt queryparm" lines, as the SQL window puts its own before its
+    ''' SQL, so a run and the SQL window take them with the statement.
+    ''' </summary>
+    Function parms_sql() As String
+        parms_sql = ""
+        If QB.qc.queryparms Is Nothing Then Exit Function
+        For Each qp As aqt_query_parm In QB.qc.queryparms
+            parms_sql &= qp.To_String(False, True) & vbCrLf
+        Next
+    End Function
+
     Private Sub menline_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menline.Click
         ec.ShowLineNumbers = menline.Checked
     End Sub
