@@ -173,6 +173,7 @@ Public Class ProgramJobsTests
         Dim ask = Shown(Of AQT.dbaparms)()
         OnUi(Sub() ask.comok.PerformClick())
         Pump(500)
+        EnableParameters(False)
         Dim rows = OnUi(Function()
                             Dim xg As Xceed.Grid.GridControl = gui.GetType().GetField("current_xg", Flags).GetValue(gui)
                             Return xg.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value)))).ToArray()
@@ -185,7 +186,6 @@ Public Class ProgramJobsTests
                             gui.Close()
                             Return text
                         End Function)
-        EnableParameters(False)
         Assert.Matches("(?im)^--aqt queryparm,parm=pcity\b.*value=Oslo", sent)
     End Sub
 
@@ -199,9 +199,13 @@ Public Class ProgramJobsTests
         Dim explorer = Connect("AQTMariaDB")
         AnswerErrors()
         errors.Clear()
+        ' The main window's menu holds the explorer's menus while the explorer is the active window.
+        OnUi(Sub() explorer.Activate())
         Dim dlg = Dialog(Of AQT.dbaShortcutKeys)(explorer, "menshortcut_Click")
-        Assert.Contains("View > Show Menu Map|False|False|False||menmap", ShortcutRows(dlg))
-        Assert.Contains("Help > About|False|False|False||menab", ShortcutRows(dlg))
+        Dim listed = ShortcutRows(dlg)
+        If Not listed.Contains("View > Show Menu Map|False|False|False||menmap") Then OnUi(Sub() dlg.btnCancel.PerformClick())
+        Assert.Contains("View > Show Menu Map|False|False|False||menmap", listed)
+        Assert.Contains("Help > About|False|False|False||menab", listed)
         OnUi(Sub()
                  Dim row = CType(Member(dlg, "xg"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Single(Function(r) CStr(r.Cells("Name").Value) = "menmap")
                  row.Cells("Ctrl").Value = True
