@@ -115,19 +115,9 @@ Public Class ProgramJobsTests
         Assert.Equal({"1|one", "2|deux"}, DbRows("SELECT id, name FROM pj_rows ORDER BY id"))
     End Sub
 
-    ''' <summary>Starts a handler that shows a modal dialog, and gives the dialog once it shows.</summary>
+    ''' <summary>Starts a form's handler that shows a modal dialog, and gives the dialog once it shows.</summary>
     Private Shared Function Dialog(Of T As Form)(f As Form, handlerName As String) As T
         OnUi(Sub() f.BeginInvoke(New Action(Sub() f.GetType().GetMethod(handlerName, Flags).Invoke(f, {Nothing, EventArgs.Empty}))))
-        For i = 1 To 50
-            Pump(200)
-            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
-            If d IsNot Nothing Then Return d
-        Next
-        Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog")
-    End Function
-
-    ''' <summary>Waits for a modal dialog of the program to show and gives it.</summary>
-    Private Shared Function Shown(Of T As Form)() As T
         For i = 1 To 50
             Pump(200)
             Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
@@ -159,8 +149,7 @@ Public Class ProgramJobsTests
         Pump()
         Dim gui = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbagui)().Last())
         ' Other tab > Add Parameter: a query parameter pcity with the value Oslo
-        OnUi(Sub() gui.BeginInvoke(New Action(Sub() gui.GetType().GetMethod("btnaddparm_Click", Flags).Invoke(gui, {Nothing, EventArgs.Empty}))))
-        Dim add = Shown(Of AQT.dbaaddparm)()
+        Dim add = Dialog(Of AQT.dbaaddparm)(gui, "btnaddparm_Click")
         OnUi(Sub()
                  add.rbtype2.Checked = True
                  add.txtparmname.Text = "pcity"
@@ -169,8 +158,7 @@ Public Class ProgramJobsTests
              End Sub)
         Pump()
         ' Run: the parameters dialog asks for the value, OK takes it
-        OnUi(Sub() gui.BeginInvoke(New Action(Sub() gui.menrun_Click(gui.menrun, EventArgs.Empty))))
-        Dim ask = Shown(Of AQT.dbaparms)()
+        Dim ask = Dialog(Of AQT.dbaparms)(gui, "menrun_Click")
         OnUi(Sub() ask.comok.PerformClick())
         Pump(500)
         EnableParameters(False)
