@@ -427,7 +427,7 @@ procparms_error:
         If db.aqt_type = "Y" Then
             is_ytype = True
         End If
-        Do While qry.FetchOne(vals, 10000, "", False, False, False, use_editor, is_ytype, False, "", "", "", True, False) = 0 And nlines < DLIM
+        Do While qry.FetchOne(vals, 10000, "", False, False, False, use_editor, is_ytype, False, "", "", "", False, False) = 0 And nlines < DLIM
             nlines = nlines + 1
             If second_col_only Then
                 text &= vals(2)
