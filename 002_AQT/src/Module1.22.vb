@@ -129,10 +129,13 @@ Partial Module Module1
             indnum(j) = 0
             Exit Sub
         End If
+        ' A MySQL-type driver takes the database (the schema here) as the catalog.
+        Dim pk_cat As String = dbname, pk_schema As String = creator
+        If db.is_mysql_type And pk_cat = "" Then pk_cat = pk_schema : pk_schema = ""
         If db.UseSQLPrimaryKey Then
-            LIndexes = db.dbobj.GetPrimaryKey(dbname, creator, Tname, perrmsg)
+            LIndexes = db.dbobj.GetPrimaryKey(pk_cat, pk_schema, Tname, perrmsg)
         Else
-            LIndexes = db.dbobj.GetPrimaryIndex(dbname, creator, Tname, perrmsg)
+            LIndexes = db.dbobj.GetPrimaryIndex(pk_cat, pk_schema, Tname, perrmsg)
         End If
         If perrmsg <> "" Then
             err_msg_simple(e1, perrmsg)

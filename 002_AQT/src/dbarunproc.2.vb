@@ -11,7 +11,16 @@ Partial Class dbarunproc
             If db Is Nothing Then Exit Sub
             Dim tname As String = proc_name
             If IsOraclePackage And SectionName <> "" Then tname = proc_name & "." & SectionName
-            getODBCProcCols(db, proc_creator, tname, "")
+            ' The catalogue file's parameter query (procparms) is used when it has one, else the driver's list.
+            Dim pq As ExSysQuery = Get_System_Query(db, db.db_group.proc_query)
+            If pq IsNot Nothing Then
+                sql_parms_value(1) = proc_creator
+                sql_parms_value(2) = tname
+                disp_colinfo_array_new(db, amend_system_query(db, pq.text, "", ""), statlabel, comabort, True, "", "", "", Nothing, Nothing, -1, "", False, False, Nothing, False)
+                procparmnum_disp = query_results_rows
+            Else
+                getODBCProcCols(db, proc_creator, tname, "")
+            End If
             For row As Integer = 1 To query_results_rows
                 Dim p As New aqtdbinterface.aqtparminfo
                 p.parmname = query_results(row, 1) & ""

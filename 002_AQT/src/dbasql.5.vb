@@ -186,9 +186,9 @@ Partial Friend Class dbasql
               ss = "SELECT ""tdm: sql " & ss & """"
               smode = "S"
             End If
-            ' For database types Y and R, EXPLAIN is sent as an ordinary statement and shown as a
+            ' For MySQL types (Y, YY) and R, EXPLAIN is sent as an ordinary statement and shown as a
             ' result set. Other types go through do_expl.
-            If smode = "X" And (DisplayDB.aqt_type = "Y" Or DisplayDB.aqt_type = "R") Then
+            If smode = "X" And (DisplayDB.MySQLType Or DisplayDB.aqt_type = "R") Then
               ss = "explain " & ss
               smode = "S"
             End If

@@ -112,4 +112,108 @@ Public Class CatalogueTests
         Assert.Matches("(?is)select.*cat_items", OnUi(Function() If(ex.ec.Visible, ex.ec.Text, "")))
     End Sub
 
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Find_Objects_finds_a_table_by_part_of_its_name(dsn As String)
+        Dim ex = Explorer(dsn)
+        Dim found = OnUi(Function()
+                             Click(ex, "menobjsearch_Click")
+                             ex.txtsearch.Text = "at_ite"
+                             ex.cmbsearch.Text = "Contains"
+                             Click(ex, "btnsearch_Click")
+                             Dim rows = GridRows(Member(ex, "xgtab"))
+                             Click(ex, "menobjsearch_Click")
+                             Return rows
+                         End Function)
+        Assert.Contains(Schema(dsn) & "|cat_items|TABLE", found)
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Run_Procedure_runs_a_procedure_with_an_in_parameter(dsn As String)
+        Dim ex = Explorer(dsn)
+        Browse(ex, "Procedures", Schema(dsn))
+        SelectObject(ex, "cat_double")
+        Dim f = OnUi(Function()
+                         Click(ex, "menrunproc_Click")
+                         Return AQT.My.MyProject.Forms.dbarunproc
+                     End Function)
+        Pump()
+        OnUi(Sub()
+                 Dim g As Xceed.Grid.GridControl = Member(f, "xgParms")
+                 g.DataRows(0).Cells(1).Value = "21"
+                 If g.DataRows.Count > 1 Then g.DataRows(1).Cells(1).Value = "0" ' PostgreSQL gives the result back in the INOUT parameter
+                 Click(f, "comrun_Click")
+             End Sub)
+        Pump(1000)
+        Dim rows = OnUi(Function()
+                            Dim g As Xceed.Grid.GridControl = Member(f, "last_xg")
+                            Return If(g Is Nothing, New List(Of String), GridRows(g))
+                        End Function)
+        OnUi(Sub() f.Close())
+        Assert.Equal({"42"}, rows.ToArray)
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Explain_shows_a_plan_for_a_select(dsn As String)
+        Dim ex = Explorer(dsn)
+        Browse(ex, "Tables", Schema(dsn))
+        SelectObject(ex, "cat_items")
+        Dim before = OnUi(Function() AQT.Module1.last_window_created)
+        Dim w = OnUi(Function()
+                         Click(ex, "mensql_Click")
+                         Dim sqlw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                         sqlw.ec.Text = "SELECT name FROM cat_items WHERE id = 1"
+                         sqlw.BeginInvoke(Sub() Click(sqlw, "menexpl_Click"))
+                         Return sqlw
+                     End Function)
+        ' PostgreSQL shows the plan in the Explain window (cfg explain entries), MariaDB as the result of EXPLAIN.
+        Dim plan As List(Of String) = Nothing
+        For i = 1 To 30
+            Pump(300)
+            plan = OnUi(Function()
+                            Dim d = Application.OpenForms.OfType(Of AQT.dbaexpl).FirstOrDefault(Function(x) x.Visible)
+                            If d IsNot Nothing Then
+                                Dim r = GridRows(Member(d, "xgex"))
+                                d.Close()
+                                Return r
+                            End If
+                            Dim lw = AQT.Module1.last_window_created
+                            If lw Is Nothing OrElse lw Is before Then Return Nothing
+                            Dim rows = GridRows(lw.GetXG())
+                            lw.Close()
+                            Return rows
+                        End Function)
+            If plan IsNot Nothing Then Exit For
+        Next
+        OnUi(Sub() w.Close())
+        Assert.Contains(plan, Function(r) r.Contains("cat_items"))
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Compare_all_Tables_in_Schema_lists_and_compares_the_tables(dsn As String)
+        Dim ex = Explorer(dsn)
+        Browse(ex, "Tables", Schema(dsn))
+        SelectObject(ex, "cat_items")
+        Dim rows = OnUi(Function()
+                            ' The target the schema dialog would give: the same schema.
+                            AQT.ModComp.datacomp_options_mult = New AQT.AQTCompOptionsM With {.dbs2 = ex.db, .dbname2 = ex.db.name, .schema2 = Schema(dsn)}
+                            Click(ex, "mencompM_Click")
+                            Dim f = AQT.My.MyProject.Forms.dbadatacompM
+                            Click(f, "menselall_Click")
+                            Click(f, "btncomp_Click")
+                            Dim r = GridRows(Member(f, "xg"))
+                            f.Close()
+                            Return r
+                        End Function)
+        Assert.Contains(rows, Function(r) r.Contains("|cat_items|cat_items|Compared OK|1|1|1|0|0|0"))
+        Assert.DoesNotContain(rows, Function(r) r.Contains("|cat_view|"))
+    End Sub
+
 End Class
