@@ -1,5 +1,5 @@
 ''' <summary>
-''' The database explorer (dbatab) on MariaDB and PostgreSQL, with no cfg files (the ODBC catalogue
+''' The database explorer (dbatab) on MariaDB and PostgreSQL, with the cfg catalogue files (the catalogue
 ''' path): the object tree and middle grid (E1, E8), filter objects (E3), the right grid's details (E2), display table
 ''' (E11), Run SQL (E18), add a row (E15), summarise (E13), find text (E16), search table (E12),
 ''' and the connection's reconnect (C10), commit/rollback (C12) and database details (C13).
@@ -76,7 +76,8 @@ Public Class ExplorerTests
         End If
         OnUi(Sub()
                  Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
-                 Dim schema = types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "public" Or n.Text = "(noschema)")
+                 ex.tv.SelectedNode = types
+                 Dim schema = types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "public" Or n.Text = "(noschema)" Or n.Text = SampleDb)
                  ex.tv.SelectedNode = If(schema, types)
                  Click(ex, "menrefm_Click")
              End Sub)

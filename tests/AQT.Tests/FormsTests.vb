@@ -37,6 +37,9 @@ Public Class FormsTests
                      q.CloseQuery("test")
                  Next
                  If db.InTransaction Then db.Commit()
+                 Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
+                 ex.tv.SelectedNode = types
+                 ex.tv.SelectedNode = types.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = SampleDb)
                  CType(Member(ex, "menrefm"), ToolStripMenuItem).PerformClick()
              End Sub)
         Pump()
@@ -66,9 +69,9 @@ Public Class FormsTests
                  Assert.True(gui IsNot Nothing AndAlso gui.Visible, "Build Query did not show the query builder")
                  Assert.StartsWith("Build Query", gui.Text)
                  Assert.True(gui.ts.Visible And gui.tc.Visible And gui.sstab.Visible And gui.ec.Visible)
-                 Assert.Contains("from forms_merge", gui.ec.Text)
+                 Assert.Matches("from (\w+\.)?forms_merge", gui.ec.Text)
                  ' The table's own window in the builder lists its columns, each with its check box.
-                 Dim tab = Application.OpenForms.OfType(Of AQT.dbaguitab)().Last(Function(f) f.Text.StartsWith("forms_merge"))
+                 Dim tab = Application.OpenForms.OfType(Of AQT.dbaguitab)().Last(Function(f) f.Text.Contains("forms_merge"))
                  Dim panel As Panel = Member(tab, "Panel2")
                  Assert.True(tab.Visible)
                  Assert.Equal({"id", "fruit"}, panel.Controls.OfType(Of Label).Select(Function(l) l.Text).ToArray())

@@ -123,7 +123,7 @@ Public Class SqlWindowJobsTests
                               Handler(w, "item_clicked", "table1", table)
                               Return {w.ec.Text.Trim(), String.Join(",", w.lstcol.Items.Cast(Of Object))}
                           End Function)
-        Assert.Equal("select * from aqt." & table, result(0).ToLower())
+        Assert.Equal("select * from " & table, result(0).ToLower())
         Assert.Equal("id,name", result(1))
     End Sub
 
