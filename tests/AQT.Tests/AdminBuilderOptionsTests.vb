@@ -44,6 +44,7 @@ Public Class AdminBuilderOptionsTests
                      made = True
                  End If
                  ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "public")
+                 Handler(ex, "menrefm_Click")
              End Sub)
         Pump()
         OnUi(Sub()
