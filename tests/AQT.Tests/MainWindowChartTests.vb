@@ -185,7 +185,8 @@ Public Class MainWindowChartTests
                      q.CloseQuery("test")
                  Next
                  Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
-                 Dim schema = types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "public" Or n.Text = "(noschema)")
+                 ex.tv.SelectedNode = types
+                 Dim schema = types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "public" Or n.Text = "(noschema)" Or n.Text = SampleDb)
                  ex.tv.SelectedNode = If(schema, types)
                  Click(ex, "menrefm_Click")
              End Sub)
