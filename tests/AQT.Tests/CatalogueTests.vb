@@ -137,6 +137,8 @@ Public Class CatalogueTests
         Dim ex = Explorer(dsn)
         Browse(ex, "Procedures", Schema(dsn))
         SelectObject(ex, "cat_double")
+        Details(ex, "Procedure Text")
+        Assert.Contains("n * 2", OnUi(Function() If(ex.ec.Visible, ex.ec.Text, "")))
         Dim f = OnUi(Function()
                          Click(ex, "menrunproc_Click")
                          Return AQT.My.MyProject.Forms.dbarunproc
