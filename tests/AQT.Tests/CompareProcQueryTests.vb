@@ -98,7 +98,8 @@ Public Class CompareProcQueryTests
         Pump()
         OnUi(Sub()
                  Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
-                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "public" Or n.Text = "(noschema)"), types)
+                 ex.tv.SelectedNode = types
+                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "public" Or n.Text = SampleDb), types)
                  ex.GetType().GetMethod("menrefm_Click", Flags).Invoke(ex, {Nothing, EventArgs.Empty})
              End Sub)
         Pump()
@@ -109,10 +110,13 @@ Public Class CompareProcQueryTests
                              ex.cmbdata.SelectedIndex = ex.cmbdata.FindString("Referenced Tables")
                              Application.DoEvents()
                              Dim d As Xceed.Grid.GridControl = ex.GetType().GetProperty("xgdata", Flags).GetValue(ex)
-                             Return d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim & "|" & CStr(r.Cells(2).Value).Trim & "|" & CStr(r.Cells(3).Value).Trim).ToArray()
+                             Dim fromcfg = d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim).ToArray()
+                             ' the same list as a database with no catalogue file gets it (ODBC catalogue, Module1.11's "R" entry)
+                             AQT.Module1.get_odbc_fk_xg(ex.db, d, If(dsn = "AQTMariaDB", SampleDb, "public"), "cpq_child", "F", 0)
+                             Return {String.Join(",", fromcfg)}.Concat(d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim & "|" & CStr(r.Cells(2).Value).Trim & "|" & CStr(r.Cells(3).Value).Trim)).ToArray()
                          End Function)
         OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0))
-        Assert.Equal({"cpq_parent|pid|id"}, shown)
+        Assert.Equal({"cpq_parent", "cpq_parent|pid|id"}, shown)
     End Sub
 
     <Fact>

@@ -41,7 +41,8 @@ Public Class GridStandInTests
         Dim ex = Connect("AQTMariaDB")
         OnUi(Sub()
                  Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
-                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)"), types)
+                 ex.tv.SelectedNode = types
+                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)" Or n.Text = SampleDb), types)
                  Click(ex, "menrefm_Click")
              End Sub)
         Pump()
