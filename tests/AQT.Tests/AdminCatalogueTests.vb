@@ -106,17 +106,32 @@ Public Class AdminCatalogueTests
         AdminClick(ex, "Create Table")
         OnUi(Sub()
                  Dim f = Application.OpenForms.OfType(Of AQT.admtab)().Last()
-                 Console.WriteLine("FORM " & f.Text)
-                 Dim dump As Action(Of Control, String) = Nothing
-                 dump = Sub(c, ind)
-                            If c.Visible Then Console.WriteLine(ind & c.Name & " " & c.GetType().Name & " [" & c.Text & "]")
-                            For Each cc As Control In c.Controls
-                                dump(cc, ind & "  ")
-                            Next
-                        End Sub
-                 dump(f, "")
-                 Console.WriteLine(String.Join(vbLf, Messages))
+                 For Each t In f.Controls.OfType(Of TextBox)()
+                     Dim p = TryCast(t.Tag, AQT.admparm)
+                     Console.WriteLine("TB " & If(p Is Nothing, "?" & CStr(t.Tag), p.parmname) & " = " & t.Text)
+                     If p IsNot Nothing AndAlso p.parmname = "Schema" Then t.Text = sch
+                     If p IsNot Nothing AndAlso p.parmname = "Name" Then t.Text = "acat_new"
+                 Next
+                 Dim g As Xceed.Grid.GridControl = f.GetType().GetField("_xgcol_0", Priv)?.GetValue(f)
+                 If g Is Nothing Then g = f.GetType().GetProperty("xgcol_0", Priv).GetValue(f)
+                 Console.WriteLine("COLS " & String.Join(",", g.Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title)))
+                 For Each col In {({"id", "integer", "", "not null", "Y"}), ({"label", "varchar", "20", "null", ""})}
+                     Dim r = g.DataRows.AddNew()
+                     For Each c As Xceed.Grid.Column In g.Columns
+                         Dim i = Array.IndexOf({"Name", "Type", "Length", "Nulls", "Key"}, c.Title)
+                         If i >= 0 Then r.Cells(c.Index).Value = col(i)
+                     Next
+                     r.EndEdit()
+                 Next
+                 f.GetType().GetMethod("comrun_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
+                 Console.WriteLine("STATUS " & CType(f.GetType().GetProperty("tsstatmsg", Priv)?.GetValue(f), ToolStripItem)?.Text)
+                 For Each e In AQT.sysadmin.adm_sql_entries
+                     Console.WriteLine("SQL " & e.sql)
+                 Next
+                 f.Close()
              End Sub)
+        Console.WriteLine(String.Join(vbLf, Messages))
+        Assert.Equal({"id|Y", "label|N"}, Values(ex, "select column_name, case when exists (select 1 from information_schema.key_column_usage k where k.table_schema = c.table_schema and k.table_name = c.table_name and k.column_name = c.column_name) then 'Y' else 'N' end from information_schema.columns c where c.table_schema = '" & sch & "' and c.table_name = 'acat_new' order by ordinal_position"))
     End Sub
 
 End Class
