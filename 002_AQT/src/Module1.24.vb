@@ -552,7 +552,7 @@ Optional appendmode As Boolean = False) As Short
             num_cols = xg.Columns.Count
         End If
 
-        Do While q.FetchOne(ObjInfo, opt.maxcol(db), Nothing, False, False, True, False, ascii_conv, True, "", "", "", True, False) = 0 And idx < DLIM
+        Do While q.FetchOne(ObjInfo, opt.maxcol(db), Nothing, False, False, True, False, ascii_conv, True, "", "", "", opt.ebcdic.value, False) = 0 And idx < DLIM
 
             If q.IsAborted() Then
                 ' The global abort flag is reset so the next query does not start out aborted.
