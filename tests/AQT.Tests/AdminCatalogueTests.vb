@@ -61,11 +61,13 @@ Public Class AdminCatalogueTests
                  ex.tv.SelectedNode = node
              End Sub)
         Pump()
+        OnUi(Sub() ex.GetType().GetMethod("menrefm_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
+        Pump()
         If table <> "" Then
             OnUi(Sub()
                      Dim grid = ex.getxgtab
                      Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value).Trim = table)
-                     Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text)
+                     Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text & " filter " & ex.txtfilter.Text & " creator " & CStr(ex.GetType().GetField("creator", Priv)?.GetValue(ex)) & " entry " & CStr(ex.GetType().GetField("ObjListEntry", Priv)?.GetValue(ex)?.title) & "/" & CStr(ex.GetType().GetField("ObjListEntry", Priv)?.GetValue(ex)?.query) & " func " & CType(AQT.Get_System_Query(ex.db, 2).cols(1), AQT.ExSysQueryCol).func & "/" & CType(AQT.Get_System_Query(ex.db, 2).cols(1), AQT.ExSysQueryCol).title & " q2 " & String.Join(",", Values(ex, AQT.Get_System_Query_Text(ex.db, 2).Replace("?", "'" & sch & "'"))) & " rows " & String.Join(",", grid.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(0).Value))))
                      grid.CurrentRow = Nothing
                      grid.CurrentRow = row
                  End Sub)
@@ -86,11 +88,45 @@ Public Class AdminCatalogueTests
                              Console.WriteLine("DD " & it.Name & ": " & sub1.Text & " tag " & CStr(sub1.Tag))
                          Next
                      End If
-                     If it.Available And (it.ToolTipText = title Or it.Text = title) Then it.PerformClick() : Return
+                     If it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = title Then
+                         ex.GetType().GetMethod("tsadmin_ItemClicked", Priv).Invoke(ex, {ts, New ToolStripItemClickedEventArgs(it)})
+                         Return
+                     End If
                  Next
                  Assert.True(False, "no admin entry " & title & " objtype " & CStr(ex.GetType().GetField("xgtab_objtype", Priv)?.GetValue(ex)) & " msgs " & String.Join("/", Messages) & ": " & String.Join(",", ts.Items.Cast(Of ToolStripItem).Select(Function(i) i.Name & "=" & i.ToolTipText & "/" & i.Visible)))
              End Sub)
         Pump()
+    End Sub
+
+
+    ''' <summary>Types values into the form's parameter fields (controls tagged with their admparm), as a user does.</summary>
+    Private Shared Sub Fill(f As Form, values As Dictionary(Of String, String))
+        Dim walk As Action(Of Control) = Nothing
+        walk = Sub(c)
+                   Dim label = ""
+                   For Each cc As Control In c.Controls
+                       If TypeOf cc Is Label Then label = cc.Text.Trim().TrimEnd("*"c, ":"c).Trim()
+                       If (TypeOf cc Is TextBox Or TypeOf cc Is ComboBox) And cc.Name = "" Then
+                           Console.WriteLine("CTL " & label & " " & cc.GetType().Name & " " & CStr(cc.Tag))
+                           If values.ContainsKey(label) Then cc.Text = values(label)
+                       End If
+                       walk(cc)
+                   Next
+               End Sub
+        walk(f)
+    End Sub
+
+    Private Shared Function Grid(f As Form, name As String) As Xceed.Grid.GridControl
+        Dim p = f.GetType().GetProperty(name, Priv)
+        If p IsNot Nothing Then Return p.GetValue(f)
+        Return f.GetType().GetField(name, Priv).GetValue(f)
+    End Function
+
+    Private Shared Sub Run(f As Form)
+        f.GetType().GetMethod("comrun_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
+        For Each e In AQT.sysadmin.adm_sql_entries
+            Console.WriteLine("SQL " & e.sql & " => " & e.result)
+        Next
     End Sub
 
     <Theory>
@@ -132,6 +168,99 @@ Public Class AdminCatalogueTests
              End Sub)
         Console.WriteLine(String.Join(vbLf, Messages))
         Assert.Equal({"id|Y", "label|N"}, Values(ex, "select column_name, case when exists (select 1 from information_schema.key_column_usage k where k.table_schema = c.table_schema and k.table_name = c.table_name and k.column_name = c.column_name) then 'Y' else 'N' end from information_schema.columns c where c.table_schema = '" & sch & "' and c.table_name = 'acat_new' order by ordinal_position"))
+    End Sub
+
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub CreateIndex_on_a_table(dsn As String)
+        Dim ex = Connect(dsn)
+        Dim sch = Schema(dsn)
+        Exec(ex, "drop table if exists " & sch & ".acat_ix")
+        Assert.Equal("", Exec(ex, "create table " & sch & ".acat_ix (id int not null primary key, code varchar(10))"))
+        ex = ExplorerOn(dsn, "acat_ix")
+        AdminClick(ex, "Create Index")
+        OnUi(Sub()
+                 Dim f = Application.OpenForms.OfType(Of AQT.admsing)().Last()
+                 Fill(f, New Dictionary(Of String, String) From {{"Index Name", "acat_ix_code"}, {"Columns", "code"}, {"Unique", "Yes"}})
+                 Run(f)
+                 f.Close()
+             End Sub)
+        Console.WriteLine(String.Join(vbLf, Messages))
+        Assert.Equal({"acat_ix_code"}, Values(ex, If(dsn = "AQTPostgres", "select indexname from pg_catalog.pg_indexes where schemaname = 'public' and tablename = 'acat_ix' and indexdef like 'CREATE UNIQUE%' and indexname <> 'acat_ix_pkey'", "select distinct index_name from information_schema.statistics where table_schema = '" & sch & "' and table_name = 'acat_ix' and index_name <> 'PRIMARY' and non_unique = 0")))
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub DropTables_drops_the_ticked_table(dsn As String)
+        Dim ex = Connect(dsn)
+        Dim sch = Schema(dsn)
+        Exec(ex, "drop table if exists " & sch & ".acat_drop")
+        Assert.Equal("", Exec(ex, "create table " & sch & ".acat_drop (id int)"))
+        ex = ExplorerOn(dsn, "acat_drop")
+        AdminClick(ex, "Drop Tables")
+        OnUi(Sub()
+                 Dim f = Application.OpenForms.OfType(Of AQT.admmult)().Last()
+                 Dim g = Grid(f, "xg")
+                 For Each r As Xceed.Grid.DataRow In g.DataRows
+                     Console.WriteLine("ROW " & String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value))))
+                 Next
+                 Run(f)
+                 f.Close()
+             End Sub)
+        Pump()
+        Console.WriteLine(String.Join(vbLf, Messages))
+        Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = '" & sch & "' and table_name = 'acat_drop'"))
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Grant_select_on_a_table(dsn As String)
+        Dim ex = Connect(dsn)
+        Dim sch = Schema(dsn)
+        Exec(ex, "drop table if exists " & sch & ".acat_auth")
+        Assert.Equal("", Exec(ex, "create table " & sch & ".acat_auth (id int)"))
+        ex = ExplorerOn(dsn, "acat_auth")
+        AdminClick(ex, "Table Privileges")
+        OnUi(Sub()
+                 Dim f = Application.OpenForms.OfType(Of AQT.admauth)().Last()
+                 Dim g = Grid(f, "xg")
+                 Console.WriteLine("COLS " & String.Join(",", g.Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title)))
+                 For Each r As Xceed.Grid.DataRow In g.DataRows
+                     Console.WriteLine("ROW " & String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value))))
+                 Next
+                 Dim row = g.DataRows.AddNew()
+                 row.Cells(0).Value = "PUBLIC"
+                 row.EndEdit()
+                 g.CurrentCell = row.Cells(1)
+                 f.GetType().GetMethod("_comgrant_0_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
+                 Run(f)
+                 f.Close()
+             End Sub)
+        Console.WriteLine(String.Join(vbLf, Messages))
+        Assert.Equal({"PUBLIC|SELECT"}, Values(ex, "select grantee, privilege_type from information_schema.table_privileges where table_schema = '" & sch & "' and table_name = 'acat_auth' and grantee = 'PUBLIC'"))
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub SystemMonitor_lists_the_sessions(dsn As String)
+        Dim ex = ExplorerOn(dsn, "")
+        OnUi(Sub() ex.GetType().GetMethod("menmon_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
+        Pump(1000)
+        OnUi(Sub()
+                 Dim f = Application.OpenForms.OfType(Of AQT.admmon)().Last()
+                 Dim g = Grid(f, "xgMon")
+                 Console.WriteLine("COLS " & String.Join(",", g.Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title)))
+                 For Each r As Xceed.Grid.DataRow In g.DataRows
+                     Console.WriteLine("ROW " & String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value))))
+                 Next
+                 f.Close()
+             End Sub)
+        Console.WriteLine(String.Join(vbLf, Messages))
     End Sub
 
 End Class
