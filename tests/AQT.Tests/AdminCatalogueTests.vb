@@ -205,7 +205,7 @@ Public Class AdminCatalogueTests
                  Dim f = Application.OpenForms.OfType(Of AQT.admmult)().Last()
                  Dim g = Grid(f, "xg")
                  For Each r As Xceed.Grid.DataRow In g.DataRows
-                     Console.WriteLine("ROW " & String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value))))
+                     If CStr(r.Cells(2).Value).Trim = "acat_drop" Then r.Cells(0).Value = True
                  Next
                  Run(f)
                  f.Close()
@@ -235,8 +235,10 @@ Public Class AdminCatalogueTests
                  Dim row = g.DataRows.AddNew()
                  row.Cells(0).Value = "PUBLIC"
                  row.EndEdit()
-                 g.CurrentCell = row.Cells(1)
-                 f.GetType().GetMethod("_comgrant_0_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
+                 g.CurrentRow = row
+                 g.CurrentColumn = g.Columns(1)
+                 row.Cells(1).Value = "Y"
+                 Console.WriteLine("TAG " & CStr(row.Tag))
                  Run(f)
                  f.Close()
              End Sub)
