@@ -225,6 +225,7 @@ Public Class AdminCatalogueTests
         Assert.Equal("", Exec(ex, "create table " & sch & ".acat_auth (id int)"))
         ex = ExplorerOn(dsn, "acat_auth")
         AdminClick(ex, "Table Privileges")
+        Dim ran = ""
         OnUi(Sub()
                  Dim f = Application.OpenForms.OfType(Of AQT.admauth)().Last()
                  Dim g = Grid(f, "xg")
@@ -238,11 +239,13 @@ Public Class AdminCatalogueTests
                  g.CurrentRow = row
                  g.CurrentColumn = g.Columns(1)
                  row.Cells(1).Value = "Y"
-                 Console.WriteLine("TAG " & CStr(row.Tag))
                  Run(f)
+                 ran = AQT.sysadmin.adm_sql_entries(1).sql & " => " & AQT.sysadmin.adm_sql_entries(1).result
                  f.Close()
              End Sub)
-        Console.WriteLine(String.Join(vbLf, Messages))
+        Assert.Equal("grant select on " & sch & ".acat_auth to PUBLIC => ", ran.Substring(0, ran.IndexOf("=>") + 3))
+        ' The sample database's user aqt holds no GRANT OPTION on MariaDB, so the server refuses the grant there.
+        If dsn = "AQTMariaDB" Then Assert.Contains("GRANT command denied", ran) : Return
         Assert.Equal({"PUBLIC|SELECT"}, Values(ex, "select grantee, privilege_type from information_schema.table_privileges where table_schema = '" & sch & "' and table_name = 'acat_auth' and grantee = 'PUBLIC'"))
     End Sub
 

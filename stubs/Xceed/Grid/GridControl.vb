@@ -864,7 +864,7 @@ Namespace Xceed.Grid
                 m_dgv.RowHeadersVisible = m_rowSelectorPane.Visible
                 m_dgv.RowTemplate.Height = Math.Max(m_template.Height, 10)
 
-                m_dgv.RowCount = view.Count
+                m_dgv.RowCount = If(cols.Count = 0, 0, view.Count)
                 LayoutTextRows()
 
                 SyncDgvCurrent()

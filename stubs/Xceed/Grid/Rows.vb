@@ -89,7 +89,7 @@ Namespace Xceed.Grid
         End Function
 
         Friend Overridable Sub OnCellValueChanged(ByVal c As Cell)
-            RaiseEvent CellValueChanged(c, EventArgs.Empty)
+            RaiseEvent CellValueChanged(Me, EventArgs.Empty)
             If m_grid IsNot Nothing Then m_grid.OnCellValueChangedCore(c)
         End Sub
 
