@@ -268,4 +268,42 @@ Public Class AdminCatalogueTests
         Console.WriteLine(String.Join(vbLf, Messages))
     End Sub
 
+    ''' <summary>
+    ''' Compares all tables of the data source's schema with the PostgreSQL schema acat_cmp (on MariaDB
+    ''' the user aqt can reach no second database, so the second schema is taken from the other open
+    ''' connection, as the compare window's database list offers).
+    ''' </summary>
+    <Theory>
+    <InlineData("AQTPostgres")>
+    <InlineData("AQTMariaDB")>
+    Public Sub CompareTables_lists_the_differences_of_two_schemas(dsn As String)
+        Dim pg = Connect("AQTPostgres")
+        Exec(pg, "drop schema if exists acat_cmp cascade")
+        Assert.Equal("", Exec(pg, "create schema acat_cmp"))
+        Assert.Equal("", Exec(pg, "create table acat_cmp.acat_c1 (id int, label varchar(20), note varchar(5))"))
+        Dim ex = Connect(dsn)
+        Dim sch = Schema(dsn)
+        Exec(ex, "drop table if exists " & sch & ".acat_c1")
+        Assert.Equal("", Exec(ex, "create table " & sch & ".acat_c1 (id int, label varchar(10))"))
+        ex = ExplorerOn(dsn, "acat_c1")
+        AdminClick(ex, "Compare Tables")
+        Dim rows = OnUi(Function()
+                            Dim f = Application.OpenForms.OfType(Of AQT.admcompare)().Last()
+                            CType(f.GetType().GetProperty("_optcomp_1", Priv).GetValue(f), RadioButton).Checked = True
+                            Dim dbs As ComboBox = f.GetType().GetProperty("cmbdbs", Priv).GetValue(f)
+                            dbs.SelectedIndex = Enumerable.Range(0, dbs.Items.Count).First(Function(i) dbs.GetItemText(dbs.Items(i)).StartsWith("AQTPostgres"))
+                            ' The schemas as the Select buttons' schema dialog hands them back.
+                            Dim creator As String() = f.GetType().GetField("creator", Priv).GetValue(f)
+                            creator(0) = sch : creator(1) = "acat_cmp"
+                            CType(f.GetType().GetProperty("_txtschema_0", Priv).GetValue(f), TextBox).Text = sch
+                            CType(f.GetType().GetProperty("_txtschema_1", Priv).GetValue(f), TextBox).Text = "acat_cmp"
+                            f.GetType().GetMethod("comcomp_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
+                            Dim r = Grid(f, "xgresults").DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(x) x.Cells(0).Value & "|" & x.Cells(1).Value & "|" & String.Join(",", x.Cells.Cast(Of Xceed.Grid.Cell).Skip(2).Select(Function(c) CStr(TryCast(c.Value, Drawing.Bitmap)?.Tag)))).ToList()
+                            f.Close()
+                            Return r
+                        End Function)
+        Assert.Contains("acat_c1|acat_c1|OK,Difference", rows)
+        Assert.Contains("acat_base||Not Compared,Not Compared", rows)
+    End Sub
+
 End Class
