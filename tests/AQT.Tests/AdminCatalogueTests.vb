@@ -56,7 +56,7 @@ Public Class AdminCatalogueTests
                                                              End Sub
                  walk(ex.tv.Nodes)
                  Dim node = all.FirstOrDefault(Function(n) n.Text.Trim = sch)
-                 Assert.True(node IsNot Nothing, "no tree node " & sch & " in " & String.Join(",", all.Select(Function(n) n.Text)) & " q1 " & AQT.Get_System_Query_Text(ex.db, 1) & " vals " & String.Join(",", Values(ex, AQT.Get_System_Query_Text(ex.db, 1))) & " useodbc " & CStr(ex.db.useodbc) & " owner " & ex.db.dbms_owner & " parent " & CStr(CType(ex.tv.Nodes(0).Nodes(0).Tag, AQT.aqt_objtree).is_parentitem) & " sch " & CStr(ex.GetType().GetField("ObjTree", Priv)?.GetValue(ex)?.Schema) & " status " & ex.ToolStripStatusLabel1.Text & " title " & ex.Text & " loadingtv " & CStr(ex.GetType().GetField("loadingtv", Priv)?.GetValue(ex)) & " sel " & ex.tv.SelectedNode?.Text & " ob " & CStr(ex.tv.Nodes(0).Nodes(0).Tag IsNot Nothing) & " msgs " & String.Join(" / ", Messages))
+                 Assert.True(node IsNot Nothing, "no tree node " & sch & ": " & ex.ToolStripStatusLabel1.Text)
                  ex.tv.SelectedNode = Nothing
                  ex.tv.SelectedNode = node
              End Sub)
@@ -67,7 +67,7 @@ Public Class AdminCatalogueTests
             OnUi(Sub()
                      Dim grid = ex.getxgtab
                      Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value).Trim = table)
-                     Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text & " filter " & ex.txtfilter.Text & " creator " & CStr(ex.GetType().GetField("creator", Priv)?.GetValue(ex)) & " entry " & CStr(ex.GetType().GetField("ObjListEntry", Priv)?.GetValue(ex)?.title) & "/" & CStr(ex.GetType().GetField("ObjListEntry", Priv)?.GetValue(ex)?.query) & " func " & CType(AQT.Get_System_Query(ex.db, 2).cols(1), AQT.ExSysQueryCol).func & "/" & CType(AQT.Get_System_Query(ex.db, 2).cols(1), AQT.ExSysQueryCol).title & " q2 " & String.Join(",", Values(ex, AQT.Get_System_Query_Text(ex.db, 2).Replace("?", "'" & sch & "'"))) & " rows " & String.Join(",", grid.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(0).Value))))
+                     Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text)
                      grid.CurrentRow = Nothing
                      grid.CurrentRow = row
                  End Sub)
@@ -85,7 +85,6 @@ Public Class AdminCatalogueTests
                      If dd IsNot Nothing Then
                          For Each sub1 As ToolStripItem In dd.DropDownItems
                              If sub1.Text = title Then sub1.PerformClick() : Return
-                             Console.WriteLine("DD " & it.Name & ": " & sub1.Text & " tag " & CStr(sub1.Tag))
                          Next
                      End If
                      If it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = title Then
@@ -93,13 +92,13 @@ Public Class AdminCatalogueTests
                          Return
                      End If
                  Next
-                 Assert.True(False, "no admin entry " & title & " objtype " & CStr(ex.GetType().GetField("xgtab_objtype", Priv)?.GetValue(ex)) & " msgs " & String.Join("/", Messages) & ": " & String.Join(",", ts.Items.Cast(Of ToolStripItem).Select(Function(i) i.Name & "=" & i.ToolTipText & "/" & i.Visible)))
+                 Assert.True(False, "no admin entry " & title & " for object type " & CStr(ex.GetType().GetField("xgtab_objtype", Priv).GetValue(ex)))
              End Sub)
         Pump()
     End Sub
 
 
-    ''' <summary>Types values into the form's parameter fields (controls tagged with their admparm), as a user does.</summary>
+    ''' <summary>Types values into the form's parameter fields (each tagged with its parameter or after the label with its name), as a user does.</summary>
     Private Shared Sub Fill(f As Form, values As Dictionary(Of String, String))
         Dim walk As Action(Of Control) = Nothing
         walk = Sub(c)
@@ -107,8 +106,8 @@ Public Class AdminCatalogueTests
                    For Each cc As Control In c.Controls
                        If TypeOf cc Is Label Then label = cc.Text.Trim().TrimEnd("*"c, ":"c).Trim()
                        If (TypeOf cc Is TextBox Or TypeOf cc Is ComboBox) And cc.Name = "" Then
-                           Console.WriteLine("CTL " & label & " " & cc.GetType().Name & " " & CStr(cc.Tag))
-                           If values.ContainsKey(label) Then cc.Text = values(label)
+                           Dim key = If(TypeOf cc.Tag Is AQT.admparm, CType(cc.Tag, AQT.admparm).parmname, label)
+                           If values.ContainsKey(key) Then cc.Text = values(key)
                        End If
                        walk(cc)
                    Next
@@ -122,11 +121,9 @@ Public Class AdminCatalogueTests
         Return f.GetType().GetField(name, Priv).GetValue(f)
     End Function
 
+    ''' <summary>The form's Run button.</summary>
     Private Shared Sub Run(f As Form)
         f.GetType().GetMethod("comrun_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
-        For Each e In AQT.sysadmin.adm_sql_entries
-            Console.WriteLine("SQL " & e.sql & " => " & e.result)
-        Next
     End Sub
 
     <Theory>
@@ -142,15 +139,8 @@ Public Class AdminCatalogueTests
         AdminClick(ex, "Create Table")
         OnUi(Sub()
                  Dim f = Application.OpenForms.OfType(Of AQT.admtab)().Last()
-                 For Each t In f.Controls.OfType(Of TextBox)()
-                     Dim p = TryCast(t.Tag, AQT.admparm)
-                     Console.WriteLine("TB " & If(p Is Nothing, "?" & CStr(t.Tag), p.parmname) & " = " & t.Text)
-                     If p IsNot Nothing AndAlso p.parmname = "Schema" Then t.Text = sch
-                     If p IsNot Nothing AndAlso p.parmname = "Name" Then t.Text = "acat_new"
-                 Next
-                 Dim g As Xceed.Grid.GridControl = f.GetType().GetField("_xgcol_0", Priv)?.GetValue(f)
-                 If g Is Nothing Then g = f.GetType().GetProperty("xgcol_0", Priv).GetValue(f)
-                 Console.WriteLine("COLS " & String.Join(",", g.Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title)))
+                 Fill(f, New Dictionary(Of String, String) From {{"Schema", sch}, {"Name", "acat_new"}})
+                 Dim g = Grid(f, "xgcol_0")
                  For Each col In {({"id", "integer", "", "not null", "Y"}), ({"label", "varchar", "20", "null", ""})}
                      Dim r = g.DataRows.AddNew()
                      For Each c As Xceed.Grid.Column In g.Columns
@@ -159,14 +149,9 @@ Public Class AdminCatalogueTests
                      Next
                      r.EndEdit()
                  Next
-                 f.GetType().GetMethod("comrun_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
-                 Console.WriteLine("STATUS " & CType(f.GetType().GetProperty("tsstatmsg", Priv)?.GetValue(f), ToolStripItem)?.Text)
-                 For Each e In AQT.sysadmin.adm_sql_entries
-                     Console.WriteLine("SQL " & e.sql)
-                 Next
+                 Run(f)
                  f.Close()
              End Sub)
-        Console.WriteLine(String.Join(vbLf, Messages))
         Assert.Equal({"id|Y", "label|N"}, Values(ex, "select column_name, case when exists (select 1 from information_schema.key_column_usage k where k.table_schema = c.table_schema and k.table_name = c.table_name and k.column_name = c.column_name) then 'Y' else 'N' end from information_schema.columns c where c.table_schema = '" & sch & "' and c.table_name = 'acat_new' order by ordinal_position"))
     End Sub
 
@@ -187,7 +172,6 @@ Public Class AdminCatalogueTests
                  Run(f)
                  f.Close()
              End Sub)
-        Console.WriteLine(String.Join(vbLf, Messages))
         Assert.Equal({"acat_ix_code"}, Values(ex, If(dsn = "AQTPostgres", "select indexname from pg_catalog.pg_indexes where schemaname = 'public' and tablename = 'acat_ix' and indexdef like 'CREATE UNIQUE%' and indexname <> 'acat_ix_pkey'", "select distinct index_name from information_schema.statistics where table_schema = '" & sch & "' and table_name = 'acat_ix' and index_name <> 'PRIMARY' and non_unique = 0")))
     End Sub
 
@@ -211,7 +195,6 @@ Public Class AdminCatalogueTests
                  f.Close()
              End Sub)
         Pump()
-        Console.WriteLine(String.Join(vbLf, Messages))
         Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = '" & sch & "' and table_name = 'acat_drop'"))
     End Sub
 
@@ -229,10 +212,6 @@ Public Class AdminCatalogueTests
         OnUi(Sub()
                  Dim f = Application.OpenForms.OfType(Of AQT.admauth)().Last()
                  Dim g = Grid(f, "xg")
-                 Console.WriteLine("COLS " & String.Join(",", g.Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title)))
-                 For Each r As Xceed.Grid.DataRow In g.DataRows
-                     Console.WriteLine("ROW " & String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value))))
-                 Next
                  Dim row = g.DataRows.AddNew()
                  row.Cells(0).Value = "PUBLIC"
                  row.EndEdit()
@@ -256,16 +235,14 @@ Public Class AdminCatalogueTests
         Dim ex = ExplorerOn(dsn, "")
         OnUi(Sub() ex.GetType().GetMethod("menmon_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
         Pump(1000)
-        OnUi(Sub()
-                 Dim f = Application.OpenForms.OfType(Of AQT.admmon)().Last()
-                 Dim g = Grid(f, "xgMon")
-                 Console.WriteLine("COLS " & String.Join(",", g.Columns.Cast(Of Xceed.Grid.Column).Select(Function(c) c.Title)))
-                 For Each r As Xceed.Grid.DataRow In g.DataRows
-                     Console.WriteLine("ROW " & String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(c.Value))))
-                 Next
-                 f.Close()
-             End Sub)
-        Console.WriteLine(String.Join(vbLf, Messages))
+        Dim sessions = OnUi(Function()
+                                Dim f = Application.OpenForms.OfType(Of AQT.admmon)().Last()
+                                Dim r = Grid(f, "xgMon").DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(x) CStr(x.Cells(1).Value) & "|" & CStr(x.Cells(3).Value)).ToList()
+                                f.Close()
+                                Return r
+                            End Function)
+        ' The monitor's own session, of user aqt on the sample database, is among them.
+        Assert.Contains("aqt|" & SampleDb, sessions)
     End Sub
 
     ''' <summary>
@@ -284,7 +261,9 @@ Public Class AdminCatalogueTests
         Dim ex = Connect(dsn)
         Dim sch = Schema(dsn)
         Exec(ex, "drop table if exists " & sch & ".acat_c1")
+        Exec(ex, "drop table if exists " & sch & ".acat_c2")
         Assert.Equal("", Exec(ex, "create table " & sch & ".acat_c1 (id int, label varchar(10))"))
+        Assert.Equal("", Exec(ex, "create table " & sch & ".acat_c2 (id int)"))
         ex = ExplorerOn(dsn, "acat_c1")
         AdminClick(ex, "Compare Tables")
         Dim rows = OnUi(Function()
@@ -303,7 +282,7 @@ Public Class AdminCatalogueTests
                             Return r
                         End Function)
         Assert.Contains("acat_c1|acat_c1|OK,Difference", rows)
-        Assert.Contains("acat_base||Not Compared,Not Compared", rows)
+        Assert.Contains("acat_c2||Not Compared,Not Compared", rows)
     End Sub
 
 End Class
