@@ -66,10 +66,10 @@ Partial Module ModExport
             Select Case LCase(parmname)
 
                 Case "file"
-                    ' A drive letter ("C:\out.csv"), a UNC path ("\\srv\out.csv") or a DL file is
-                    ' kept as given. Anything else is placed in the default export directory, so
-                    ' "out.csv" becomes "<dir>\out.csv".
-                    If Mid(parmvalue, 2, 1) <> ":" And Left(parmvalue, 2) <> "\\" And (Not IsDLFile(parmvalue)) Then
+                    ' A drive letter ("C:\out.csv"), a UNC path ("\\srv\out.csv"), a rooted path
+                    ' ("/home/out.csv") or a DL file is kept as given. Anything else is placed in the
+                    ' default export directory, so "out.csv" becomes "<dir>\out.csv".
+                    If Mid(parmvalue, 2, 1) <> ":" And Left(parmvalue, 2) <> "\\" And Left(parmvalue, 1) <> "/" And (Not IsDLFile(parmvalue)) Then
                         export_options.filename = opt.DefaultExportDirectory & "\" & parmvalue
                     Else
                         export_options.filename = parmvalue

@@ -112,7 +112,7 @@ Public Class CompareProcQueryTests
                              Dim d As Xceed.Grid.GridControl = ex.GetType().GetProperty("xgdata", Flags).GetValue(ex)
                              Dim fromcfg = d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim).ToArray()
                              ' the same list as a database with no catalogue file gets it (ODBC catalogue, Module1.11's "R" entry)
-                             AQT.Module1.get_odbc_fk_xg(ex.db, d, If(dsn = "AQTMariaDB", SampleDb, "public"), "cpq_child", "F", 0)
+                             AQT.Module1.get_odbc_fk_xg(ex.db, d, If(dsn = "AQTMariaDB", "", "public"), "cpq_child", "F", 0)
                              Return {String.Join(",", fromcfg)}.Concat(d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim & "|" & CStr(r.Cells(2).Value).Trim & "|" & CStr(r.Cells(3).Value).Trim)).ToArray()
                          End Function)
         OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0))
