@@ -322,7 +322,7 @@ L0:
     End Function
     Public Function file_fname(ByRef fname As String) As String
         'gets filename no directory
-        Dim pos1 As Short = InStrRev(fname, "\")
+        Dim pos1 As Short = Math.Max(InStrRev(fname, "\"), InStrRev(fname, "/"))
         If pos1 > 0 Then
             Return Mid(fname, pos1 + 1)
         Else
@@ -362,8 +362,8 @@ L0:
     End Function
 
     Public Sub split_filename(ByRef fullname As String, ByRef fname As String, ByRef fdir As String)
-        Dim pos1 As Short = InStrRev(fullname, "\")
-        ' When there is no backslash, pos1 is 0, so fname is the whole name and fdir is "".
+        Dim pos1 As Short = Math.Max(InStrRev(fullname, "\"), InStrRev(fullname, "/"))
+        ' When there is no separator, pos1 is 0, so fname is the whole name and fdir is "".
         fname = Mid(fullname, pos1 + 1)
         If pos1 > 0 Then
             fdir = Left(fullname, pos1 - 1)

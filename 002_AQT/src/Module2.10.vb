@@ -300,7 +300,7 @@ ErrAlpha:
 
 
                     If newcode Then
-                        get_usercode_new = reg_get_user_uniqueid_sid()
+                        get_usercode_new = reg_get_user_uniqueid_current()
 
                         ichr = "1234567890."
                         test_hostname = "mpWq6I9rTw2"

@@ -597,9 +597,8 @@ skipchar:
     Public Function file_dir(ByRef fname As String) As String
         'DESCRIPTION: Get the directory part of a full path and filename
         Dim pos As Short
-        pos = VB.InStrRev(fname, "\")
-        ' The trailing backslash is kept: "C:\x\y.sql" gives "C:\x\". Forward slashes are not
-        ' treated as separators.
+        pos = Math.Max(VB.InStrRev(fname, "\"), VB.InStrRev(fname, "/"))
+        ' The trailing separator is kept: "C:\x\y.sql" gives "C:\x\", "/x/y.sql" gives "/x/".
         If pos > 0 Then
             file_dir = VB.Left(fname, pos)
         Else

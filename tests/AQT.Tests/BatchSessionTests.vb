@@ -176,7 +176,7 @@ Public Class BatchSessionTests
         Assert.Equal({"5"}, run.Rows.ToArray())
     End Sub
 
-    ''' <summary>S6: one command as "AQT.exe -verb,parms" passes it (run_startup_command ends the process, so its call is made here).</summary>
+    ''' <summary>S6: one command as "aqtv11_x64.exe -verb,parms" passes it (run_startup_command ends the process, so its call is made here).</summary>
     <Fact>
     Public Sub One_command_gives_an_empty_message_when_processed_and_the_error_otherwise()
         Dim answers = OnUi(Function()
