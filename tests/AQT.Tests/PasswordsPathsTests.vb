@@ -125,32 +125,48 @@ Public Class PasswordsPathsTests
     Public Sub SavePwd_connect_shows_no_error_and_the_recent_connection_reconnects_with_it()
         FreeConnections()
         Dim before = Messages.Count
-        Dim first = SignOn(False)
-        Assert.True(first IsNot Nothing, String.Join(" / ", Messages.Skip(before)))
-        OnUi(Sub() first.Close())
-        Pump()
-        Dim again = SignOn(True)
-        Assert.True(again IsNot Nothing, String.Join(" / ", Messages.Skip(before)))
-        Assert.Equal({"1"}, Sql(again, "SELECT 1"))
-        OnUi(Sub() again.Close())
-        Assert.Empty(Messages.Skip(before).Where(Function(m) Not m.Contains("Could not find database config file")))
+        Try
+            Dim first = SignOn(False)
+            Assert.True(first IsNot Nothing, String.Join(" / ", Messages.Skip(before)))
+            OnUi(Sub() first.Close())
+            Pump()
+            Dim again = SignOn(True)
+            Assert.True(again IsNot Nothing, String.Join(" / ", Messages.Skip(before)))
+            Assert.Equal({"1"}, Sql(again, "SELECT 1"))
+            OnUi(Sub() again.Close())
+            Assert.Empty(Messages.Skip(before).Where(Function(m) Not m.Contains("Could not find database config file")))
+        Finally
+            OnUi(Sub() Mdi.database_connect(Nothing, False, True))   ' the connect dialog as the start leaves it
+        End Try
     End Sub
 
     <Fact>
     Public Sub Session_saved_with_an_explorer_reopens_it_connected()
         FreeConnections()
-        Dim ex = SignOn(False)
-        Assert.NotNull(ex)
-        Dim reopened = OnUi(Function()
-                                AQT.Module1.sess.SaveSession("pp_sess", "explorer", False, New ToolStripStatusLabel)
-                                ex.Close()
-                                Application.DoEvents()
-                                Dim ok = AQT.Module1.sess.OpenSavedSession("pp_sess", Nothing, New ToolStripStatusLabel, False)
-                                Return Mdi.MdiChildren.OfType(Of AQT.dbatab).Where(Function(f) f.db IsNot Nothing AndAlso f.db.dbobj IsNot Nothing).ToList()
-                            End Function)
-        Assert.Single(reopened)
-        Assert.Equal({"1"}, Sql(reopened(0), "SELECT 1"))
-        OnUi(Sub() reopened(0).Close())
+        Try
+            Dim ex = SignOn(False)
+            Assert.NotNull(ex)
+            Dim opened = OnUi(Function()
+                                  AQT.Module1.sess.SaveSession("pp_sess", "explorer", False, New ToolStripStatusLabel)
+                                  ex.Close()
+                                  Application.DoEvents()
+                                  Dim before = Mdi.MdiChildren.ToList()
+                                  AQT.Module1.sess.OpenSavedSession("pp_sess", Nothing, New ToolStripStatusLabel, False)
+                                  Return Mdi.MdiChildren.Where(Function(f) Not before.Contains(f)).ToList()
+                              End Function)
+            Try
+                Dim explorer = opened.OfType(Of AQT.dbatab).Single(Function(f) f.db IsNot Nothing AndAlso f.db.dbobj IsNot Nothing)
+                Assert.Equal({"1"}, Sql(explorer, "SELECT 1"))
+            Finally
+                OnUi(Sub()
+                         For Each f In opened
+                             f.Close()   ' the session's windows, the explorer's connection with them
+                         Next
+                     End Sub)
+            End Try
+        Finally
+            OnUi(Sub() Mdi.database_connect(Nothing, False, True))
+        End Try
     End Sub
 
     <Fact>
@@ -244,13 +260,13 @@ Public Class PasswordsPathsTests
         Dim shown = OnUi(Function()
                              Dim jobs = AQT.My.MyProject.Forms.dbajobs
                              jobs.Show()
-                             Application.DoEvents()
-                             Dim row = jobs.xgJobs.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "pp_job")
-                             Dim s = CStr(row.Cells(2).Value)
+                             jobs.menref.PerformClick()   ' View > Refresh, for a window that another job left open
+                             Dim row = jobs.xgJobs.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = "pp_job")
+                             Dim s = If(row Is Nothing, "no row in " & jobdir & ": " & String.Join(",", jobs.xgJobs.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(0).Value))) & " / " & String.Join(" / ", Messages), CStr(row.Cells(2).Value))
                              jobs.Close()
                              Return s
                          End Function)
-        Assert.Equal("pp_job", shown)
+        Assert.True(shown = "pp_job", shown)
     End Sub
 
     <Fact>
