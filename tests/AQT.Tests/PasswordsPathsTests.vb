@@ -29,7 +29,23 @@ Public Class PasswordsPathsTests
                  End Sub)
             hosted.Clear()
         End SyncLock
+        Disconnect()
         Pump()
+    End Sub
+
+    ''' <summary>
+    ''' Disconnects every database left connected (a restored session connects the databases of
+    ''' other windows too), as the disconnect command does, and shows the connect dialog as the
+    ''' start leaves it.
+    ''' </summary>
+    Private Shared Sub Disconnect()
+        OnUi(Sub()
+                 For Each db In AQT.Module1.Databases.Databases.Cast(Of AQT.AQTDatabase).ToList()
+                     Dim d As AQT.AQTDatabase = Nothing, n As AQT.AQTDatabase = Nothing
+                     AQT.Module2.interpret_aqtcomm("--aqt disconnect,dbs=" & db.dsn_name, d, n)
+                 Next
+                 Mdi.database_connect(Nothing, False, True)
+             End Sub)
     End Sub
 
     Private Shared Function WaitForForm(Of T As Form)() As T
@@ -136,7 +152,7 @@ Public Class PasswordsPathsTests
             OnUi(Sub() again.Close())
             Assert.Empty(Messages.Skip(before).Where(Function(m) Not m.Contains("Could not find database config file")))
         Finally
-            OnUi(Sub() Mdi.database_connect(Nothing, False, True))   ' the connect dialog as the start leaves it
+            Disconnect()
         End Try
     End Sub
 
@@ -165,7 +181,7 @@ Public Class PasswordsPathsTests
                      End Sub)
             End Try
         Finally
-            OnUi(Sub() Mdi.database_connect(Nothing, False, True))
+            Disconnect()
         End Try
     End Sub
 
