@@ -159,6 +159,11 @@ Public Class PasswordsPathsTests
     <Fact>
     Public Sub Session_saved_with_an_explorer_reopens_it_connected()
         FreeConnections()
+        OnUi(Sub()
+                 For Each f In Mdi.MdiChildren
+                     f.Close()   ' windows other tests left: the session is to hold the explorer alone
+                 Next
+             End Sub)
         Try
             Dim ex = SignOn(False)
             Assert.NotNull(ex)
