@@ -43,7 +43,7 @@ Public Class AdminCatalogueTests
         Dim ex = Connect(dsn)
         Dim sch = Schema(dsn)
         OnUi(Sub()
-                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Schemas")
+                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
                  If top.Nodes.Count = 0 Then ex.tv.SelectedNode = Nothing : ex.tv.SelectedNode = top
              End Sub)
         Pump()
