@@ -104,7 +104,8 @@ Public Class PasswordsPathsTests
             "INSERT INTO " & table & " VALUES ('a', 10), ('b', 20), ('c', 35)")
         OnUi(Sub()
                  Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
-                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)"), types)
+                 ex.tv.SelectedNode = types
+                 ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)" Or n.Text = SampleDb), types)
                  ex.GetType().GetMethod("menrefm_Click", Flags).Invoke(ex, {Nothing, EventArgs.Empty})
              End Sub)
         Pump()
@@ -242,6 +243,14 @@ Public Class PasswordsPathsTests
             Assert.StartsWith("Completed after processing 2 tables. All tables exported successfully", status)
             Assert.Equal("name" & vbLf & """x""" & vbLf, IO.File.ReadAllText(dir & "/pp_xb.csv").Replace(vbCr, ""))
             Assert.StartsWith("label,amount" & vbLf & """a"",10", IO.File.ReadAllText(dir & "/pp_xa.csv").Replace(vbCr, ""))
+            ' an export script's file= with a rooted path is written there, not under the Exports folder
+            OnUi(Sub()
+                     Dim stmts As New Collection From {"--aqt export,file=" & dir & "/script.csv,type=csv,prompt=no", "SELECT name FROM pp_xb"}
+                     Dim result = "", ok As Boolean
+                     AQT.Module1.do_sql_mult(ex.db, stmts, result, ok, "", True, False, False, "", True, 1, False, "", New AQT.AQTQueryReq, Nothing, Nothing, "S")
+                     Assert.True(ok, result)
+                 End Sub)
+            Assert.True(IO.File.Exists(dir & "/script.csv"), "the script's export file is not at its path")
         Finally
             IO.Directory.Delete(dir, True)
         End Try
