@@ -40,7 +40,8 @@ Public Class GridStandInTests
     Private Shared Function Explorer() As AQT.dbatab
         Dim ex = Connect("AQTMariaDB")
         OnUi(Sub()
-                 ex.WindowState = FormWindowState.Normal ' another test may have minimised it
+                 ex.WindowState = FormWindowState.Normal ' another test may have minimised or shrunk it
+                 ex.Size = New Size(1000, 700)
                  Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
                  ex.tv.SelectedNode = types
                  ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)" Or n.Text = SampleDb), types)

@@ -95,7 +95,18 @@ Friend Module ProgramHost
     Public Function Connect(dsn As String) As AQT.dbatab
         Unlock()
         SyncLock explorers
+            If explorers.ContainsKey(dsn) AndAlso explorers(dsn).IsDisposed Then explorers.Remove(dsn)
             If Not explorers.ContainsKey(dsn) Then
+                ' Databases that other tests left signed on (scripts, sessions, the connect dialog) are
+                ' disconnected first, as the disconnect command does: the evaluation allows two.
+                OnUi(Sub()
+                         For Each db In AQT.Module1.Databases.Databases.Cast(Of AQT.AQTDatabase).ToList()
+                             If Not explorers.Values.Any(Function(e) e.db Is db) Then
+                                 db.dbobj.Disconnect()
+                                 AQT.Module1.Databases.Databases.Remove(db.key)
+                             End If
+                         Next
+                     End Sub)
                 explorers(dsn) = OnUi(Function()
                                           Dim dbs = dsn, uid = "aqt", pwd = "aqt", database = ""
                                           Dim prompt As Integer = 0

@@ -1,3 +1,5 @@
+<Assembly: Xunit.TestCollectionOrderer("AQT.Tests.ByNameOrderer", "AQT.Tests")>
+<Assembly: Xunit.TestCaseOrderer("AQT.Tests.ByNameOrderer", "AQT.Tests")>
 ''' <summary>
 ''' Runs this assembly's tests in this process, started with no arguments: the program under test
 ''' reads the command line at start-up (a test host's own arguments would start it as a batch
@@ -35,3 +37,20 @@ Module TestMain
     End Function
 
 End Module
+
+''' <summary>
+''' Runs the test classes and their tests in the order of their names, so that every machine runs
+''' them in the same order (the runner's own order follows the assembly's path).
+''' </summary>
+Public Class ByNameOrderer
+    Implements Xunit.ITestCollectionOrderer, Xunit.Sdk.ITestCaseOrderer
+
+    Public Function OrderTestCollections(collections As IEnumerable(Of Xunit.Abstractions.ITestCollection)) As IEnumerable(Of Xunit.Abstractions.ITestCollection) Implements Xunit.ITestCollectionOrderer.OrderTestCollections
+        Return collections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+    End Function
+
+    Public Function OrderTestCases(Of TTestCase As Xunit.Abstractions.ITestCase)(testCases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements Xunit.Sdk.ITestCaseOrderer.OrderTestCases
+        Return testCases.OrderBy(Function(t) t.DisplayName, StringComparer.Ordinal)
+    End Function
+
+End Class
