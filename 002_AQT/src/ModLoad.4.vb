@@ -328,6 +328,8 @@ Partial Module ModLoad
                 Else
                     ' default - just read in the value from the file with no transformations
                     cellval(colno) = fileval(colno)
+                    ' a file header row names the column
+                    If load_options.fileheader And lno = 1 Then DataNames(colno) = fileval(colno)
                 End If
             Next colno
 

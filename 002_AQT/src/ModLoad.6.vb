@@ -472,6 +472,7 @@ Partial Module ModLoad
     Public Sub load_data_set_load_options(ByVal loadmult As AQTLoadOptionsMult, _
                                         ByVal lo As AQTLoadOptions, ByVal objname As String, ByVal target_coll As Collection)
         lo.dbname = loadmult.dbname
+        lo.db = loadmult.db
         lo.source_type = loadmult.source_type
         Dim tablemask As String = load_replace_mask(loadmult.match_tables, loadmult.schema, objname)
         Dim target_tabname As String
@@ -501,6 +502,7 @@ Partial Module ModLoad
                 lo.sheetname = source_tabname
                 lo.fileheader = loadmult.first_line_has_colnames
         End Select
+        lo.local_filename = lo.filename
         ' If the target already exists it is recreated only when drop_table is set. A new target
         ' is always created, and there is nothing to delete.
         If loadmult.create_table_mode Then

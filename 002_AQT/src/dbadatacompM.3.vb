@@ -513,7 +513,7 @@ Partial Class dbadatacompM
             LoadOptionGridOne(xgopts, "Maximum rows to compare (0=all)", base_compopt.maxrows, 9)
             LoadOptionGridOne(xgopts, "Stop after number of differences (0=no limit)", base_compopt.maxdiffs, 10)
             LoadOptionGridOne(xgopts, "Compare full LOB value?", base_compopt.compare_blobs, 6, tc)
-            LoadOptionGridOne(xgopts, "Ignore case?", base_compopt.matchcase, 7, tc)
+            LoadOptionGridOne(xgopts, "Ignore case?", Not base_compopt.matchcase, 7, tc)
             LoadOptionGridOne(xgopts, "Treat zero-length strings as nulls?", base_compopt.matchnulls, 8, tc)
             LoadOptionGridOne(xgopts, "Ignore difference in timestamp scale?", base_compopt.ignore_diff_in_tstamp_scale, 11, tc)
             LoadOptionGridOne(xgopts, "Numeric compare option", base_compopt.numeric_compare, 12)

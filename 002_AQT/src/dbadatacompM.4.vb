@@ -148,7 +148,7 @@ savekosmod_error:
                     Case 4 : base_compopt.do_report = CBool(v)
                     Case 5 : base_compopt.report_filename = v
                     Case 6 : base_compopt.compare_blobs = CBool(v)
-                    Case 7 : base_compopt.matchcase = CBool(v)
+                    Case 7 : base_compopt.matchcase = Not CBool(v)
                     Case 8 : base_compopt.matchnulls = CBool(v)
                     Case 9 : base_compopt.maxrows = CInt(v)
                     ' Val gives 0 for non-numeric text. The CBool and CInt cases throw instead,

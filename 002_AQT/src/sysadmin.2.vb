@@ -146,7 +146,7 @@ err_handler:
             Else
                 line = title2 + fixedlen(name1, col) + " is not present in schema2"
             End If
-            Call save_file(report_file, line)
+            Call save_file(report_file, line, True, True, False, False, False, False)
         Else
             For i = 1 To 20
                 If compare_obj(i) Is Nothing Then Exit For
@@ -169,7 +169,7 @@ show_diffs:
             ' show different and details
             line = title2 + fixedlen(name1, col) + " is different from " + name2 & IIf(detailed_report, "", " - details follow")
 
-            Call save_file(report_file, line)
+            Call save_file(report_file, line, True, True, False, False, False, False)
 show_details:
             Dim t As String
             For i = 1 To 20
@@ -193,7 +193,7 @@ show_details:
                     End If
 
                     If Len(line) > 0 Then
-                        Call save_file(report_file, line)
+                        Call save_file(report_file, line, True, True, False, False, False, False)
                     End If
 
                 Else
@@ -232,7 +232,7 @@ show_details:
                     End If
 
                     If Len(report_line) > 0 Then
-                        Call save_file(report_file, report_line)
+                        Call save_file(report_file, report_line, True, True, False, False, False, False)
                     End If
                 End If
             Next
@@ -290,7 +290,7 @@ err_handler:
                 If filt <> "" Then
                     line += vbCrLf + "Filter:    " + filt
                 End If
-                Call save_file(report_file, line)
+                Call save_file(report_file, line, True, True, False, False, False, False)
                 If objcomp.gen_resync Then
                     line = vbCrLf + "Generating script to resync schema"
                     If objcomp.resync_schema1 Then
@@ -322,7 +322,7 @@ err_handler:
 
                 End If
                 line = "Note: this report is best viewed using a non-proportional font such as Courier New or Fixedsys"
-                Call save_file(report_file, line)
+                Call save_file(report_file, line, True, True, False, False, False, False)
                 line = StrDup(50, "=")
                 Call save_file(report_file, line, True, True, False, False, False, False)
             End If
