@@ -645,7 +645,8 @@ Friend Class aqtQB
     End Function
 
     ''' <summary>
-    ''' The table column that a name ([correl.|table.]col, quoted or not) stands for, or Nothing.
+    ''' The table column that a name ([correl.|table.|withname.]col, quoted or not) stands for, or
+    ''' Nothing. A WITH table's columns go by the names of its WITH column list.
     ''' </summary>
     Private Function find_tabcol(ByVal name As String) As QTabCol
         Dim n As String = Trim(name)
@@ -662,10 +663,10 @@ Friend Class aqtQB
                 Dim tq As String = LCase(qual)
                 Dim tqlast As String = tq
                 If tq.Contains(".") Then tqlast = Mid(tq, InStrRev(tq, ".") + 1)
-                If Not (LCase(t.Correl & "") = tq Or LCase(t.tname & "") = tqlast Or LCase(t.TabName & "") = tq) Then Continue For
+                If Not (LCase(t.Correl & "") = tq Or LCase(t.tname & "") = tqlast Or LCase(t.TabName & "") = tq Or LCase(t.WithID & "") = tq) Then Continue For
             End If
             For Each c As QTabCol In t.Cols
-                If String.Compare(c.Colname, n, True) = 0 Then Return c
+                If String.Compare(IIf(vIsWith And c.AliasName & "" <> "", c.AliasName, c.Colname), n, True) = 0 Then Return c
             Next
         Next
         Return Nothing

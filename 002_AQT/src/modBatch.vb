@@ -930,7 +930,8 @@ Module Modbatch
 
 
     ''' <summary>
-    ''' This returns one Batch_Job per .bat file in d, or Nothing on any error. Running state and
+    ''' This returns one Batch_Job per .bat file in d (none when d can't be listed, as before the
+    ''' first job makes it), or Nothing on any other error. Running state and
     ''' last run are looked up only when GetLastRun is True. A job whose name matches an earlier one
     ''' is dropped; when the name is empty, the SQL file is compared instead.
     ''' </summary>
@@ -939,6 +940,7 @@ Module Modbatch
             Dim sjs As Collection
 
             sjs = ModFile.GetFilesInDir(d, "*.bat")
+            If sjs Is Nothing Then Return New Collection
             Dim jh_lines As Collection = Nothing
             ' Lines from the job history file
             Dim prl As Collection = Nothing
@@ -1349,7 +1351,8 @@ Module Modbatch
         Try
             If bj IsNot Nothing Then
                 DeleteFile(bj.bat_filename)
-                DeleteFile(bj.sql_filename)
+                ' A SQL file named without a folder sits beside the .bat file.
+                DeleteFile(IIf(file_dir(bj.sql_filename) = "", file_dir(bj.bat_filename), "") + bj.sql_filename)
                 If delete_log_files Then
                     ' log file includes a wildcard
                     If bj.log_filename.Contains("<") Then

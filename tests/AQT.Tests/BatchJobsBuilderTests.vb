@@ -1,0 +1,144 @@
+''' <summary>
+''' Tools > Manage Batch Jobs (J2) on a new install and its Delete Job, and the query builder's
+''' WITH column list renamed (G4), on MariaDB tables of their own (prefix bjb_).
+''' </summary>
+Public Class BatchJobsBuilderTests
+
+    Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    ''' <summary>Runs work and gives back the texts of the program's error dialogs (dbaerr) it showed, each closed with OK.</summary>
+    Private Shared Function ErrorsOf(ByVal work As Action) As List(Of String)
+        Dim errors As New List(Of String)
+        Dim answer As Timer = Nothing
+        OnUi(Sub()
+                 answer = New Timer With {.Interval = 250}
+                 AddHandler answer.Tick, Sub()
+                                             For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                                                 errors.Add(f.lbltext.Text)
+                                                 f.comok.PerformClick()
+                                             Next
+                                         End Sub
+                 answer.Start()
+             End Sub)
+        work()
+        OnUi(Sub() answer.Stop())
+        Return errors
+    End Function
+
+    ''' <summary>Opens Tools > Manage Batch Jobs of the explorer and gives the job names it lists.</summary>
+    Private Shared Function OpenJobs(ByVal ex As AQT.dbatab) As String()
+        Return OnUi(Function()
+                        ex.menbatch.PerformClick()
+                        Dim jobs = AQT.My.MyProject.Forms.dbajobs
+                        jobs.menref.PerformClick()   ' View > Refresh, for a window that another test left open
+                        Return jobs.xgJobs.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                    End Function)
+    End Function
+
+    <Fact>
+    Public Sub ManageBatchJobs_opens_empty_before_any_job_exists()
+        Dim ex = Connect("AQTMariaDB")
+        Dim dir = OnUi(Function() AQT.Module1.opt.job_directory.value).Replace("\", "/")
+        ' a new install has no batch folder yet: one that other tests made is put aside meanwhile
+        Dim aside = dir & "_bjb_aside"
+        If IO.Directory.Exists(dir) Then IO.Directory.Move(dir, aside)
+        Try
+            Dim listed As String() = Nothing
+            Dim errors = ErrorsOf(Sub()
+                                      listed = OpenJobs(ex)
+                                      OnUi(Sub() AQT.My.MyProject.Forms.dbajobs.Close())
+                                  End Sub)
+            Assert.Empty(errors)
+            Assert.Empty(listed)
+        Finally
+            If IO.Directory.Exists(aside) Then
+                If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
+                IO.Directory.Move(aside, dir)
+            End If
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ManageBatchJobs_DeleteJob_removes_the_bat_and_sql_files()
+        Dim ex = Connect("AQTMariaDB")
+        Dim jobdir = OnUi(Function() AQT.Module1.opt.job_directory.value)
+        Dim bat As String = ""
+        Assert.Equal("", OnUi(Function() AQT.Modbatch.SaveJob(jobdir, "bjb_job", "", "SELECT 1", bat, jobdir & "\bjb_job.sql", "", New Collection, "")))
+        Dim dir = jobdir.Replace("\", "/")
+        ' the job as the program writes it names its own file; in this test process the running file is the test assembly
+        IO.File.WriteAllText(dir & "/bjb_job.bat", IO.File.ReadAllText(dir & "/bjb_job.bat").Replace(Application.ExecutablePath, GetType(AQT.dbajobs).Assembly.Location))
+        Assert.True(IO.File.Exists(dir & "/bjb_job.sql"))
+        Assert.Contains("bjb_job", OpenJobs(ex))
+        ' Delete Job, answered Yes to deleting the job and No to its logs: the row's job goes to DeleteJob
+        OnUi(Sub()
+                 Dim jobs = AQT.My.MyProject.Forms.dbajobs
+                 Dim row = jobs.xgJobs.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "bjb_job")
+                 Dim history = CStr(jobs.GetType().GetField("job_history_filename", Flags).GetValue(jobs))
+                 AQT.Modbatch.DeleteJob(row.Tag, False, history)
+                 jobs.Close()
+             End Sub)
+        Assert.False(IO.File.Exists(dir & "/bjb_job.bat"), "the .bat file is left")
+        Assert.False(IO.File.Exists(dir & "/bjb_job.sql"), "the .sql file is left")
+    End Sub
+
+    <Fact>
+    Public Sub QueryBuilder_renaming_a_with_column_renames_it_in_the_select_list()
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 For Each s In {"DROP TABLE IF EXISTS bjb_sales", "CREATE TABLE bjb_sales (id INTEGER, amt INTEGER)", "INSERT INTO bjb_sales VALUES (1, 5), (1, 7), (2, 3)"}
+                     ex.db.dbobj.CreateQuery(-1).ExecDirect(s)
+                 Next
+                 If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
+             End Sub)
+        Dim sw = OnUi(Function()
+                          ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
+                          Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                      End Function)
+        Dim gui = OnUi(Function()
+                           sw.ec.Text = "WITH t (k, total) AS (SELECT id, SUM(amt) FROM bjb_sales GROUP BY id) SELECT t.k, t.total FROM t"
+                           sw.mengui.PerformClick()
+                           Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
+                       End Function)
+        Pump()
+        ' Edit WITH on the table's row, answered with the new column list
+        OnUi(Sub()
+                 Dim xgtabs As Xceed.Grid.GridControl = gui.GetType().GetProperty("xgtabs", Flags).GetValue(gui)
+                 gui.sstab.SelectedIndex = 1
+                 xgtabs.CurrentRow = xgtabs.DataRows(0)
+                 ' the Edit WITH button stands on the page of the statement type
+                 Dim page As Control = gui.btneditwith
+                 Do Until TypeOf page Is TabPage
+                     page = page.Parent
+                 Loop
+                 gui.sstab.SelectedTab = CType(page, TabPage)
+                 Application.DoEvents()
+                 Dim t As New Timer With {.Interval = 300}
+                 AddHandler t.Tick, Sub()
+                                        Dim d = Application.OpenForms.OfType(Of AQT.dbatxtdetail)().FirstOrDefault(Function(f) f.Visible)
+                                        If d Is Nothing Then Return
+                                        t.Stop()
+                                        d.txtvalue.Text = "k, tot"
+                                        d.comok.PerformClick()
+                                    End Sub
+                 t.Start()
+             End Sub)
+        Dim sql = OnUi(Function()
+                           gui.btneditwith.PerformClick()
+                           Return gui.ec.Text
+                       End Function)
+        Dim ran = OnUi(Function()
+                            Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                            Dim rc = q.ExecDirect(sql)
+                            Dim r = If(rc = 0 Or rc = 1, "ran", q.GetError)
+                            q.CloseQuery("test")
+                            Return r
+                        End Function)
+        OnUi(Sub()
+                 gui.Close()
+                 sw.Close()
+             End Sub)
+        Assert.Matches("(?is)select\s+(t\.)?k, (t\.)?tot\s+from t", sql)
+        Assert.True(ran = "ran", ran & vbLf & sql)
+    End Sub
+
+End Class
