@@ -421,7 +421,7 @@ Partial Friend Class dbatab
     End Sub
     Private Sub menxml_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menxml.Click
         Try
-            msg_box(ec.Text, Me, "XML Value", True, True, False, True, xgdata, False, Nothing, False, 0, False, True, "", False, False, Nothing)
+            msg_box(ec.Text, Me, "XML Value", True, True, False, True, Nothing, False, Nothing, False, 0, False, True, "", False, False, Nothing)
 
         Catch ex As Exception
             err_msg_simple("menxml", ex.Message, "")
