@@ -5,7 +5,7 @@ Partial Class dbarunproc
     ''' </summary>
     Private Sub get_proc_info()
         Try
-            procnamefull = proc_name
+            procnamefull = get_tabname(db, proc_creator, proc_name, True)
             parminfo = New Collection
             IsFunction = proc_id2 <> "" AndAlso proc_id2.StartsWith("F", StringComparison.OrdinalIgnoreCase)
             If db Is Nothing Then Exit Sub
