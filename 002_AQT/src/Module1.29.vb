@@ -380,6 +380,39 @@ L0:
 
     End Sub
 
+    ''' <summary>Fills recentdbs from the saved entries, as each start does.</summary>
+    Public Sub read_recentdbs()
+        Dim str1 As String
+        On Error GoTo L0
+        Dim s2 As String
+        Dim i As Short
+        s2 = ""
+        recentdbs = New Collection
+        Dim rk As String
+        Dim db As DB_list_type
+        ' Entries are read from keys dbs1 to dbsN; empty keys are skipped, so gaps in the
+        ' numbering are allowed.
+        For i = 1 To opt_num_recent_databases
+            rk = "dbs" & CStr(CInt(i))
+            str1 = Get_Setting(recent_signon_entry, rk, "", False, False)
+            If str1 <> "" Then
+                db = New DB_list_type
+                db.FromString(str1)
+                db.registry_key = rk 'switch to storing this, always having it globally
+                db.driver = get_driver_for_dbs(db.dbs)
+                ' A duplicate db.key makes Add fail; the handler resumes at the next statement, so
+                ' that entry is left out of recentdbs but still traced.
+                recentdbs.Add(db, db.key)
+                s2 = s2 & db.dbs & ";"
+            End If
+        Next
+        If dbug Then mod_trace("init_AQT", s2)
+        Exit Sub
+L0:
+        If dbug Then mod_trace("Init_AQT", Err.Description)
+        Resume Next
+    End Sub
+
     Public Sub init_AQT()   'moved to own file
         'get and set global values - this should be done once at start up - to (a) improve speed (regkeys can be slow)
         'and each of these vars should be set once only at start up immediately hereafter - this can be simplified/cleaned up
@@ -415,29 +448,7 @@ L0:
         If opt_num_recent_databases < 1 Then opt_num_recent_databases = 1
         If opt_num_recent_databases > 100 Then opt_num_recent_databases = 100
 
-        Dim s2 As String
-        Dim i As Short
-        s2 = ""
-        recentdbs = New Collection
-        Dim rk As String
-        Dim db As DB_list_type
-        ' Entries are read from keys dbs1 to dbsN; empty keys are skipped, so gaps in the
-        ' numbering are allowed.
-        For i = 1 To opt_num_recent_databases
-            rk = "dbs" & CStr(CInt(i))
-            str1 = Get_Setting(recent_signon_entry, rk, "", False, False)
-            If str1 <> "" Then
-                db = New DB_list_type
-                db.FromString(str1)
-                db.registry_key = rk 'switch to storing this, always having it globally
-                db.driver = get_driver_for_dbs(db.dbs)
-                ' A duplicate db.key makes Add fail; the handler resumes at the next statement, so
-                ' that entry is left out of recentdbs but still traced.
-                recentdbs.Add(db, db.key)
-                s2 = s2 & db.dbs & ";"
-            End If
-        Next
-        If dbug Then mod_trace("init_AQT", s2)
+        read_recentdbs()
 
         get_options_hist()
 

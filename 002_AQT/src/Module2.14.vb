@@ -427,6 +427,7 @@ derr:
         For j = recentdbs.Count To opt_num_recent_databases + 1 Step -1
             recentdbs.Remove(j)
         Next
+        dbaconnect2.save_recent(False)
         Exit Sub
 derr:
         err_msg_simple("database_history", Err.Description)

@@ -174,7 +174,7 @@ error_:
         err_msg_simple("purge", Err.Description, "")
     End Sub
     'Saves the recent database list
-    Private Sub save_recent(ByRef purge_extra As Boolean)
+    Friend Shared Sub save_recent(ByRef purge_extra As Boolean)
         On Error GoTo error_
         Dim x As Short
         Dim oDB As DB_list_type
@@ -394,6 +394,7 @@ error_:
             ' Changes the shared DB_list_type from the item's Tag in place. Blue marks
             ' connect-on-start entries.
             recdbs.connect_on_start = chkconn.Checked
+            save_recent(False)
             If recdbs.connect_on_start Then
                 lvi.ForeColor = Color.Blue
             Else
@@ -431,6 +432,7 @@ error_:
             ' is still held elsewhere.
             recdb.dbs = ""
             recentdbs.Remove(recdb.key)
+            save_recent(True)
             lvi.Remove()
         Catch ex As Exception
             err_msg_ixsafen("lblrecdel_Click", ex.Message, "")

@@ -145,6 +145,7 @@ Partial Friend Class dbaconnect2
             End If
             li.SubItems(1).Text = dbarename_file
             dbs.Desc = dbarename_file
+            save_recent(False)
         Catch ex As Exception
         End Try
     End Sub
