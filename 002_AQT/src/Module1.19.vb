@@ -361,7 +361,7 @@ ErrorHandler:
         For Each s In fproc
             If Left(s, 1) = "'" Then Continue For
             If Trim(s) = "" Then Continue For
-            splitup_line_simple(s, Chr(3), 11, words, True, True, False, False, "", False, False, False)
+            splitup_line_simple(s, vbTab, 11, words, True, True, False, False, "", False, False, False)
             If Trim(words(5)) = "" Then Continue For
             ' Skipping non-dates here keeps CDate below from ending the whole load.
             If IsDate(words(1)) = False Then Continue For

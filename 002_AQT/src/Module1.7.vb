@@ -358,29 +358,29 @@ errhandler:
         If Len(ProcHistory.pname) = 0 Then Exit Function
 
         Dim s, r As String
-        ' Fields are Chr(3)-separated, as the reader splits them, in this fixed order, so
-        ' reordering them changes the record layout.
+        ' Fields are tab-separated in this fixed order, so reordering them changes the record
+        ' layout.
         s = ProcHistory.time
 
-        s = s & Chr(3) & ProcHistory.elapsed
+        s = s & vbTab & ProcHistory.elapsed
 
         ' CR and LF are swapped for cntlA and chr2 so a multi-line result stays on one line of the
         ' history file.
         r = Replace(ProcHistory.result, vbCr, cntlA)
         r = Replace(r, vbLf, chr2)
-        s = s & Chr(3) & r
+        s = s & vbTab & r
 
-        s = s & Chr(3) & ProcHistory.pcreator
-        s = s & Chr(3) & ProcHistory.pname
+        s = s & vbTab & ProcHistory.pcreator
+        s = s & vbTab & ProcHistory.pname
         r = Replace(ProcHistory.Parms, vbCr, cntlA)
         r = Replace(r, vbLf, chr2)
-        s = s & Chr(3) & r
+        s = s & vbTab & r
 
-        s = s & Chr(3) & ProcHistory.dbs
-        s = s & Chr(3) & ProcHistory.pname_id
+        s = s & vbTab & ProcHistory.dbs
+        s = s & vbTab & ProcHistory.pname_id
 
-        s = s & Chr(3) & ProcHistory.SectionName
-        s = s & Chr(3) & ProcHistory.Overload
+        s = s & vbTab & ProcHistory.SectionName
+        s = s & vbTab & ProcHistory.Overload
 
         history_proc_record_to_string = s
 
