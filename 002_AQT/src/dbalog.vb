@@ -169,7 +169,8 @@ Friend Class dbalog
 
     ''' <summary>
     ''' Runs the statements in grid order (only the selected rows with onlyselected), writing each
-    ''' result in its row. Returns the number that failed.
+    ''' result in its row; rows a statement returns are shown as the run mode shows them (a data
+    ''' window for "S"). Returns the number that failed.
     ''' </summary>
     Public Function run_rows(ByVal onlyselected As Boolean) As Integer
         Dim failed As Integer = 0, ran As Integer = 0
@@ -189,7 +190,7 @@ Friend Class dbalog
             Dim result As String = ""
             Dim ncols As Integer = 0
             stat.Text = "Running statement " & (r.Index + 1).ToString
-            do_sql_new(db, sql, "dbalog", opt.maxrows(db), opt.maxcol(db), Nothing, "N", procok, result, ncols, False, Nothing, Nothing,
+            do_sql_new(db, sql, "dbalog", opt.maxrows(db), opt.maxcol(db), Nothing, smode, procok, result, ncols, False, stat, Nothing,
                        Nothing, False, False, False, False, True, Nothing, Nothing, False, False, 1, False, 1, False, False, False, False, True, False, False, False,
                        Nothing, False, True, Nothing, Nothing, Nothing, Nothing, Nothing, qr)
             ran += 1
