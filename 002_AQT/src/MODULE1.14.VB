@@ -895,6 +895,12 @@ Getsqlinfo:
             End If
             result_all = concat(result_all, result_msg, vbCrLf)
             time_elapsed = (q.GetQueryTime() - connection_lost_sec).ToString("F2")
+            ' MariaDB's ODBC driver (3.1) runs OPTIMIZE and REPAIR as statements without a result and
+            ' leaves the result set the server sends unread, so the connection is made again.
+            If db.is_mysql_type And (StrComp(Strings.Left(sqlline, 9), "optimize ", CompareMethod.Text) = 0 Or StrComp(Strings.Left(sqlline, 7), "repair ", CompareMethod.Text) = 0) Then
+                db.dbobj.ReConnect(My.Forms.dbamdi, db.logon_database)
+                SetConnectionOptions(db)
+            End If
             GoTo Finished_SQL_with_msg
         End If
         retcode = q.BindCols("do_sql_new", maxcollen, showblobsasfiles, lobs_this_time, always_show_blobs_as_files, Strings.Left(showgrid, 1) = "F")
