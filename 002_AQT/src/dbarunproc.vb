@@ -749,8 +749,9 @@ err_label:
         '
         Dim p1, p2, p3 As String
         ' Routines come from the object list grid of the owning tab window, taking only visible
-        ' rows whose Tag passes is_proctype. p1 is the first column and p2 the last. p3 is the
-        ' column before the last when the row has more than two cells.
+        ' rows whose Tag passes is_proctype. p1 is the first column (the second in a Find Objects
+        ' result, whose first is the schema) and p2 the last. p3 is the column before the last when
+        ' the row has more than two cells.
         Dim xg As GridControl = f.getxgtab
         Dim item As ListItemObj
         '
@@ -758,7 +759,7 @@ err_label:
         For Each dr As DataRow In xg.DataRows
             If dr.Visible Then
                 If Not is_proctype(db, CStr(dr.Tag)) Then Continue For
-                p1 = Trim(CStr(dr.Cells.Item(0).Value))
+                p1 = Trim(CStr(dr.Cells.Item(IIf(f.middle_grid_display_type = 3, 1, 0)).Value))
                 p2 = Trim(CStr(dr.Cells.Item(xg.Columns.Count - 1).Value))
                 If dr.Cells.Count > 2 Then
                     p3 = Trim(CStr(dr.Cells.Item(xg.Columns.Count - 2).Value))
