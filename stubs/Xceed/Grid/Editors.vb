@@ -464,13 +464,18 @@ Namespace Xceed.Grid.Editors
             End If
         End Sub
 
+        ''' <summary>Whether text that is none of the combo's items can become the cell's value.</summary>
+        Friend Overridable Function TakesFreeText() As Boolean
+            Return True
+        End Function
+
         Friend Function ReadValue(ByVal ctl As Control, ByVal oldValue As Object) As Object
             If TypeOf ctl Is CheckBox Then Return DirectCast(ctl, CheckBox).Checked
             Dim text As String
             If TypeOf ctl Is Xceed.Editors.WinComboBox Then
                 Dim cb As Xceed.Editors.WinComboBox = DirectCast(ctl, Xceed.Editors.WinComboBox)
                 If cb.SelectedItem IsNot Nothing Then Return cb.SelectedValue
-                If Not cb.AllowFreeText Then Return oldValue
+                If Not cb.AllowFreeText OrElse Not TakesFreeText() Then Return oldValue
                 text = cb.TextBoxArea.Text
             ElseIf TypeOf ctl Is Xceed.Editors.WinTextBoxBase Then
                 text = DirectCast(ctl, Xceed.Editors.WinTextBoxBase).TextBoxArea.Text
@@ -537,6 +542,11 @@ Namespace Xceed.Grid.Editors
             m_binding.Source = dataSource
             Refill()
         End Sub
+
+        ''' <summary>Bound to a list, the cell takes only the value of one of its items.</summary>
+        Friend Overrides Function TakesFreeText() As Boolean
+            Return m_binding.Source Is Nothing
+        End Function
 
         Public Property ValueMember As String
             Get

@@ -655,7 +655,21 @@ Namespace Xceed.Grid
             MyBase.New(parentColumn)
         End Sub
 
+        Private m_idleValue As Object
+
+        ''' <summary>The value the cell holds while its insertion row is not being edited.</summary>
         Public Property IdleValue As Object
+            Get
+                Return m_idleValue
+            End Get
+            Set(ByVal value As Object)
+                m_idleValue = value
+                Dim r As InsertionRow = TryCast(m_row, InsertionRow)
+                If r Is Nothing OrElse r.EditOpen() Then Return
+                SetValueSilently(value)
+                If r.m_grid IsNot Nothing Then r.m_grid.Repaint()
+            End Set
+        End Property
 
         Public Event LeavingEdit As LeavingEditEventHandler
 

@@ -127,9 +127,12 @@ Namespace Xceed.Grid
 
         ''' <summary>Commits the row: any cell being edited is committed, then EditEnded is raised.</summary>
         Public Overridable Sub EndEdit()
+            If Not EditOpen() Then Return
             TakeTemplateHandlers()
             Dim e As New System.ComponentModel.CancelEventArgs()
             RaiseEvent EndingEdit(Me, e)
+            ' A CancelEdit called from EndingEdit has ended the edit: nothing is left to commit.
+            If Not EditOpen() Then Return
             ' A refused data row raises ValidationError, whose CancelEdit drops the row's changes.
             If e.Cancel Then
                 If TypeOf Me Is DataRow Then DirectCast(Me, DataRow).RaiseValidationError(Nothing)
@@ -143,6 +146,11 @@ Namespace Xceed.Grid
         Friend Overridable Sub OnEndEditCore()
             If m_grid IsNot Nothing Then m_grid.Repaint()
         End Sub
+
+        ''' <summary>Whether EndEdit has an edit to end (an insertion row only while it is being edited).</summary>
+        Friend Overridable Function EditOpen() As Boolean
+            Return True
+        End Function
 
         ''' <summary>A data row also raises the handlers added to its grid's DataRowTemplate after the row was made.</summary>
         Friend Overridable Sub TakeTemplateHandlers()
@@ -453,6 +461,10 @@ Namespace Xceed.Grid
             m_begun = True
             RaiseEvent EditBegun(Me, EventArgs.Empty)
         End Sub
+
+        Friend Overrides Function EditOpen() As Boolean
+            Return m_begun
+        End Function
 
         Friend Overrides Sub OnEndEditCore()
             If m_grid Is Nothing Then Return
