@@ -60,7 +60,7 @@ Partial Module sysadmin
             ' For each row in the grid
             sortedrows = xg.GetSortedDataRows(True)
             For Each dr In sortedrows
-                z = dr.Index
+                z = dr.Index + 1
                 ' Without a generate mode, only visible rows tagged as altered become SQL. Modes 1
                 ' and 2 go through every row.
                 If (dr.Tag = "alt" And dr.Visible) Or gen_mode > 0 Then
