@@ -1,0 +1,263 @@
+''' <summary>
+''' Admin actions of the catalogue files mariadb_adm.cfg and postgresql_adm.cfg: Authorities' Add to
+''' grid > Users and a grant to a chosen user (A4), revoke then grant back without Refresh (A4),
+''' the DDL generator for two tables (A6) and the toolbar's Alter button adding a column (A2).
+''' They run with the Extended edition's check passed as tests begin behind licence checks: the
+''' module's regtype is "X" after sign-on, and is given back afterwards. Tables of their own: aact_*.
+''' </summary>
+Public Class AdminActionsTests
+
+    Private Const Priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    Private Shared Function Schema(dsn As String) As String
+        Return If(dsn = "AQTPostgres", "public", SampleDb)
+    End Function
+
+    ''' <summary>Runs sql on the explorer's connection; errors are given back.</summary>
+    Private Shared Function Exec(ex As AQT.dbatab, sql As String) As String
+        Return OnUi(Function()
+                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                        Dim rc = q.ExecDirect(sql)
+                        Dim e = If(rc = 0 Or rc = 1, "", q.GetError)
+                        q.CloseQuery("test")
+                        If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
+                        Return e
+                    End Function)
+    End Function
+
+    Private Shared Function Values(ex As AQT.dbatab, sql As String) As List(Of String)
+        Return OnUi(Function()
+                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                        Dim r As New List(Of String)
+                        Assert.Equal(0, q.ExecDirect(sql))
+                        Dim vals() As String = Nothing
+                        Do While q.FetchOne(vals, 0) = 0
+                            r.Add(String.Join("|", vals.Skip(1)))
+                        Loop
+                        q.CloseQuery("test")
+                        Return r
+                    End Function)
+    End Function
+
+    ''' <summary>Signs on to dsn with the Extended edition's check passed, runs the test, and gives the check back.</summary>
+    Private Shared Sub Extended(dsn As String, test As Action(Of AQT.dbatab))
+        Dim ex = Connect(dsn)
+        Dim saved = OnUi(Function() AQT.ModLicense.regtype)
+        OnUi(Sub() AQT.ModLicense.regtype = "X")
+        Try
+            test(ex)
+        Finally
+            OnUi(Sub() AQT.ModLicense.regtype = saved)
+        End Try
+    End Sub
+
+    ''' <summary>The explorer with its schema chosen in the tree and table as the current row of the tables list.</summary>
+    Private Shared Sub Choose(ex As AQT.dbatab, sch As String, table As String, Optional list As String = "Tables")
+        OnUi(Sub()
+                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = list)
+                 If top.Nodes.Count = 0 Then ex.tv.SelectedNode = Nothing : ex.tv.SelectedNode = top
+             End Sub)
+        Pump()
+        OnUi(Sub()
+                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = list)
+                 Dim node = top_nodes(top.Nodes).FirstOrDefault(Function(n) n.Text.Trim = sch)
+                 Assert.True(node IsNot Nothing, "no tree node " & sch & ": " & ex.ToolStripStatusLabel1.Text)
+                 ex.tv.SelectedNode = Nothing
+                 ex.tv.SelectedNode = node
+             End Sub)
+        Pump()
+        OnUi(Sub() ex.GetType().GetMethod("menrefm_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
+        Pump()
+        OnUi(Sub()
+                 Dim grid = ex.getxgtab
+                 Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value).Trim = table)
+                 Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text)
+                 grid.CurrentRow = Nothing
+                 grid.CurrentRow = row
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function top_nodes(ns As TreeNodeCollection) As List(Of TreeNode)
+        Dim all As New List(Of TreeNode)
+        For Each n As TreeNode In ns
+            all.Add(n) : all.AddRange(top_nodes(n.Nodes))
+        Next
+        Return all
+    End Function
+
+    ''' <summary>Clicks the admin toolbar entry titled title (a drop-down item, or a button that runs one action), as a user does.</summary>
+    Private Shared Sub AdminClick(ex As AQT.dbatab, title As String)
+        OnUi(Sub()
+                 Dim ts As ToolStrip = ex.GetType().GetProperty("tsadmin", Priv).GetValue(ex)
+                 For Each it As ToolStripItem In ts.Items
+                     Dim dd = TryCast(it, ToolStripDropDownButton)
+                     If dd IsNot Nothing And it.Available Then
+                         For Each sub1 As ToolStripItem In dd.DropDownItems
+                             If sub1.Text = title Then sub1.PerformClick() : Return
+                         Next
+                     End If
+                     If it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = title Then
+                         ex.GetType().GetMethod("tsadmin_ItemClicked", Priv).Invoke(ex, {ts, New ToolStripItemClickedEventArgs(it)})
+                         Return
+                     End If
+                 Next
+                 Assert.True(False, "no admin entry " & title)
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function Grid(f As Form, name As String) As Xceed.Grid.GridControl
+        Dim p = f.GetType().GetProperty(name, Priv)
+        If p IsNot Nothing Then Return p.GetValue(f)
+        Return f.GetType().GetField(name, Priv).GetValue(f)
+    End Function
+
+    Private Shared Sub Click(f As Form, handler As String)
+        f.GetType().GetMethod(handler, Priv).Invoke(f, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Sets the Select authority of grantee's row to value, as a user picks it, and runs the form.</summary>
+    Private Shared Function SetAndRun(f As AQT.admauth, grantee As String, value As String) As String
+        Dim g = Grid(f, "xg")
+        Dim row = g.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = grantee)
+        Assert.True(row IsNot Nothing, "no row " & grantee & " in " & String.Join(",", g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(0).Value))))
+        g.CurrentRow = row
+        g.CurrentColumn = g.Columns(1)
+        row.Cells(1).Value = value
+        AQT.sysadmin.adm_sql_entries.Clear()
+        Click(f, "comrun_Click")
+        Return String.Join("; ", AQT.sysadmin.adm_sql_entries.Cast(Of AQT.sysadmin.AQT_adm_sql).Select(Function(e) e.sql & " => " & e.result))
+    End Function
+
+    ''' <summary>Add to grid > Users fills the grid with the database's users; Select for a chosen one generates the grant (run on PostgreSQL).</summary>
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Authorities_Users_list_fills_and_a_grant_to_a_chosen_user_is_generated(dsn As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Dim user = If(dsn = "AQTPostgres", "postgres", "'aqt'@'localhost'")
+                          Exec(ex, "drop table if exists " & sch & ".aact_users")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".aact_users (id int)"))
+                          Choose(ex, sch, "aact_users")
+                          AdminClick(ex, "Table Privileges")
+                          Dim ran = OnUi(Function()
+                                             Dim f = Application.OpenForms.OfType(Of AQT.admauth)().Last()
+                                             Click(f, "_comshow_0_Click")
+                                             Return SetAndRun(f, user, "Y")
+                                         End Function)
+                          OnUi(Sub() Application.OpenForms.OfType(Of AQT.admauth)().Last().Close())
+                          Assert.StartsWith("grant select on " & sch & ".aact_users to " & user & " => ", ran)
+                          ' The sample database's user aqt holds no GRANT OPTION on MariaDB, so the server refuses the grant there.
+                          If dsn = "AQTMariaDB" Then Assert.Contains("GRANT command denied", ran) : Return
+                          Assert.Equal({"postgres|SELECT"}, Values(ex, "select grantee, privilege_type from information_schema.table_privileges where table_schema = 'public' and table_name = 'aact_users' and grantee = 'postgres'"))
+                      End Sub)
+    End Sub
+
+    ''' <summary>After a run the values just run are the grid's new baseline: revoke, then grant back, each generates and runs its statement without a Refresh.</summary>
+    <Fact>
+    Public Sub Authorities_revoke_then_grant_back_without_Refresh()
+        Extended("AQTPostgres", Sub(ex)
+                                    Exec(ex, "drop table if exists public.aact_regrant")
+                                    Assert.Equal("", Exec(ex, "create table public.aact_regrant (id int)"))
+                                    Assert.Equal("", Exec(ex, "grant select on public.aact_regrant to postgres"))
+                                    Choose(ex, "public", "aact_regrant")
+                                    AdminClick(ex, "Table Privileges")
+                                    Dim ran = OnUi(Function()
+                                                       Dim f = Application.OpenForms.OfType(Of AQT.admauth)().Last()
+                                                       Return {SetAndRun(f, "postgres", "N"), SetAndRun(f, "postgres", "Y")}
+                                                   End Function)
+                                    OnUi(Sub() Application.OpenForms.OfType(Of AQT.admauth)().Last().Close())
+                                    Assert.Equal({"revoke select on public.aact_regrant from postgres => OK", "grant select on public.aact_regrant to postgres => OK"}, ran)
+                                    Assert.Equal({"postgres|SELECT"}, Values(ex, "select grantee, privilege_type from information_schema.table_privileges where table_schema = 'public' and table_name = 'aact_regrant' and grantee = 'postgres'"))
+                                End Sub)
+    End Sub
+
+    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it.</summary>
+    Private Shared Function ShownText(f As Form, handler As String) As String
+        MdiForm.BeginInvoke(Sub() Click(f, handler))
+        For i = 1 To 100
+            Pump(200)
+            Dim shown = OnUi(Function()
+                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
+                                 If m Is Nothing Then Return Nothing
+                                 Dim t = m.txtmsg.Text
+                                 m.Close()
+                                 Return t
+                             End Function)
+            If shown IsNot Nothing Then Return shown
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>The admin toolbar's DDL button opens the generator, which writes the DDL of two chosen tables to text and to a file.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB", "id int not null primary key, label varchar(20) null")>
+    <InlineData("AQTPostgres", "id integer not null primary key, label character varying(20) null")>
+    Public Sub DDL_button_generates_the_DDL_of_two_tables_to_text_and_to_a_file(dsn As String, columns As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "aact_ddl_" & dsn & ".sql")
+                          IO.File.Delete(file)
+                          For Each t In {"aact_ddl1", "aact_ddl2"}
+                              Exec(ex, "drop table if exists " & sch & "." & t)
+                              Assert.Equal("", Exec(ex, "create table " & sch & "." & t & " (id int not null primary key, label varchar(20))"))
+                          Next
+                          Choose(ex, sch, "aact_ddl1")
+                          AdminClick(ex, "Generate DDL")
+                          Dim f = OnUi(Function()
+                                           Dim d = Application.OpenForms.OfType(Of AQT.admddl)().Last()
+                                           CType(d.GetType().GetProperty("_optsend_0", Priv).GetValue(d), RadioButton).Checked = True
+                                           For Each r As Xceed.Grid.DataRow In Grid(d, "xg").DataRows
+                                               r.Cells(0).Value = {"aact_ddl1", "aact_ddl2"}.Contains(CStr(r.Cells(1).Value))
+                                           Next
+                                           Return d
+                                       End Function)
+                          Dim text = ShownText(f, "comgen_Click")
+                          OnUi(Sub()
+                                   CType(f.GetType().GetProperty("_optsend_1", Priv).GetValue(f), RadioButton).Checked = True
+                                   CType(f.GetType().GetProperty("txtfile", Priv).GetValue(f), TextBox).Text = file
+                                   Click(f, "comgen_Click")
+                                   f.Close()
+                               End Sub)
+                          For Each t In {"aact_ddl1", "aact_ddl2"}
+                              Dim ddl = "create table " & sch & "." & t & " (" & columns & ");"
+                              Assert.Contains(ddl, text)
+                              Assert.Contains(ddl, IO.File.ReadAllText(file))
+                          Next
+                      End Sub)
+    End Sub
+
+    ''' <summary>The admin toolbar's Alter button opens the table form in alter mode, where a column typed into the columns grid's insertion row is added to the table by Run.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Alter_button_adds_a_column_to_the_table(dsn As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Exec(ex, "drop table if exists " & sch & ".aact_alt")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".aact_alt (id int not null primary key)"))
+                          Choose(ex, sch, "aact_alt")
+                          AdminClick(ex, "Alter Table")
+                          OnUi(Sub()
+                                   Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
+                                   Dim ins As Xceed.Grid.InsertionRow = t.GetType().GetProperty("InsertionRow1", Priv).GetValue(t)
+                                   Assert.True(ins.Visible, "no insertion row in " & t.Text)
+                                   ' Typed through each cell's editor and left (as Tab does), then the row ended as Enter does.
+                                   For Each c As Xceed.Grid.Column In Grid(t, "xgcol_0").Columns
+                                       Dim i = Array.IndexOf({"Name", "Type", "Length", "Nulls", "Key"}, c.Title)
+                                       If i < 0 Then Continue For
+                                       ins.Cells(c.Index).EnterEdit()
+                                       ins.Cells(c.Index).CellEditorControl.Text = {"note", "varchar", "30", "null", "N"}(i)
+                                       ins.Cells(c.Index).LeaveEdit(True)
+                                   Next
+                                   ins.EndEdit()
+                                   Click(t, "comrun_Click")
+                                   t.Close()
+                               End Sub)
+                          Assert.Equal({"id", "note|30"}, Values(ex, "select column_name, character_maximum_length from information_schema.columns where table_schema = '" & sch & "' and table_name = 'aact_alt' order by ordinal_position").Select(Function(v) v.TrimEnd("|"c)))
+                      End Sub)
+    End Sub
+
+End Class
