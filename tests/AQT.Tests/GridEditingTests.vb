@@ -96,16 +96,16 @@ Public Class GridEditingTests
                                                                     Next
                                                                 End Sub
                                walk(f)
-                               ' the key left empty: the program's own message, no row added, the typed values kept
-                               EnterColumn(ins, "id", "int", "11", "not null")
+                               ' the type left empty: the program's own message, no row added, the typed values kept
+                               EnterColumn(ins, "id", Nothing, "11", "not null", "Y")
                                Dim shown = CType(Member(f, "tsstatmsg"), ToolStripItem).Text & "|" & CType(Member(f, "xgcol_0"), Xceed.Grid.GridControl).DataRows.Count & "|" & CStr(ins.Cells(0).Value)
-                               ' the key typed (Nulls again, which the program sets to N when the row's edit begins again)
-                               EnterColumn(ins, Nothing, Nothing, Nothing, "not null", "Y")
+                               ' the type typed (Nulls again, which the program sets to N when the row's edit begins again)
+                               EnterColumn(ins, Nothing, "int", Nothing, "not null")
                                EnterColumn(ins, "label", "varchar", "20", "null", "N")
                                EnterColumn(ins, "amount", "decimal", "10,2", "null", "N")
                                Return shown
                            End Function)
-        Assert.Equal("Warning: you must supply a value for the following parameters: Key|0|id", refused)
+        Assert.Equal("Warning: you must supply a value for the following parameters: Type|0|id", refused)
         MdiForm.BeginInvoke(New Action(Sub() f.GetType().GetMethod("comprev_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})))
         Dim sql As String = Nothing
         For i = 1 To 25
