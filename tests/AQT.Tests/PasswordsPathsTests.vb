@@ -97,13 +97,13 @@ Public Class PasswordsPathsTests
                     End Function)
     End Function
 
-    ''' <summary>The MariaDB explorer with table (label, amount; a 10, b 20, c 35) made and current in its object list.</summary>
+    ''' <summary>The MariaDB explorer with table (label, amount; a 10, b 20, c 35) made and current in its Tables list, the list whose refresh renews the program's table list.</summary>
     Private Shared Function ExplorerOn(ByVal table As String) As AQT.dbatab
         Dim ex = Connect("AQTMariaDB")
         Sql(ex, "DROP TABLE IF EXISTS " & table, "CREATE TABLE " & table & " (label VARCHAR(10), amount INTEGER)",
             "INSERT INTO " & table & " VALUES ('a', 10), ('b', 20), ('c', 35)")
         OnUi(Sub()
-                 Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables and Views")
+                 Dim types = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Tables")
                  ex.tv.SelectedNode = types
                  ex.tv.SelectedNode = If(types.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = "(noschema)" Or n.Text = SampleDb), types)
                  ex.GetType().GetMethod("menrefm_Click", Flags).Invoke(ex, {Nothing, EventArgs.Empty})
