@@ -188,6 +188,8 @@ Public Class CatalogueTests
                             Dim lw = AQT.Module1.last_window_created
                             If lw Is Nothing OrElse lw Is before Then Return Nothing
                             Dim rows = GridRows(lw.GetXG())
+                            ' The result window shows before its rows are fetched.
+                            If rows.Count = 0 Then Return Nothing
                             lw.Close()
                             Return rows
                         End Function)
