@@ -175,9 +175,15 @@ rownum = r.source_num1 - 1
 colnum = r.source_num2 - 1
 If rownum >= 0 And rownum < xg.DataRows.Count And colnum >= 0 And colnum < xg.Columns.Count Then
   ' Copying Value into Tag makes the value just run the new baseline, so the cell is no longer
-  ' highlighted or restored by Reset.
-  xg.DataRows(rownum).Cells(colnum).Tag = xg.DataRows(rownum).Cells(colnum).Value
-  xg.DataRows(rownum).Cells(colnum).ResetBackColor()
+  ' highlighted or restored by Reset. The statement also holds the row's later authority columns
+  ' that went from the same value to the same value (gen_sql merges them), so they move too.
+  Dim oldv As String = authvalue(xg.DataRows(rownum).Cells(colnum).Tag), newv As String = authvalue(xg.DataRows(rownum).Cells(colnum).Value)
+  For c As Short = colnum To xg.Columns.Count - 1
+    If adm.Parameters(c + 1).Special_Type = "a" And authvalue(xg.DataRows(rownum).Cells(c).Tag) = oldv And authvalue(xg.DataRows(rownum).Cells(c).Value) = newv Then
+      xg.DataRows(rownum).Cells(c).Tag = xg.DataRows(rownum).Cells(c).Value
+      xg.DataRows(rownum).Cells(c).ResetBackColor()
+    End If
+  Next
 End If
 End If
 Next
@@ -519,8 +525,8 @@ err_setvars:
         process_results()
 
       Else
-        ' Several statements are handed to the log window with their entries; process_results is
-        ' not called on this path.
+        ' Several statements are handed to the log window with their entries; it hands their
+        ' results back to process_results after its run.
         Dim dbalog As New dbalog
         dbalog.setvars(db, "S", Nothing, "", "", "", False, Nothing, Nothing, Nothing, Nothing, Me)
         dbalog.loadgrid_xg(";", False, False, "", 1, adm_sql_entries, True)

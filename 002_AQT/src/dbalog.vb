@@ -2,6 +2,7 @@
 ''' Script log window: holds a list of SQL statements (from a file, from script text or from a
 ''' collection), runs them one by one on the database through do_sql_new and shows each
 ''' statement's result. setvars gives the database and the caller, loadgrid_xg the statements.
+''' An admin form that handed its statements over gets their results back after each run.
 ''' </summary>
 Friend Class dbalog
     Inherits Form
@@ -121,7 +122,7 @@ Friend Class dbalog
             run_when_shown = runnow
             If coll IsNot Nothing Then
                 For Each s As Object In coll
-                    If s IsNot Nothing AndAlso s.ToString.Trim <> "" Then stmts.Add(s.ToString.Trim)
+                    If s IsNot Nothing AndAlso s.ToString.Trim <> "" Then stmts.Add(s)
                 Next
             ElseIf fromtext Then
                 For Each l As file_sql_line In splitup_sql_ec(db, parent_sql.ec, delim, False, "")
@@ -151,10 +152,12 @@ Friend Class dbalog
                     If s.Trim <> "" Then stmts.Add(s.Trim)
                 Next
             End If
-            For Each s As String In stmts
+            ' Each row keeps its entry (an admin form's AQT_adm_sql) in its Tag, for the results.
+            For Each s As Object In stmts
                 Dim i As Integer = dg.Rows.Add()
                 dg.Rows(i).Cells(0).Value = (i + 1).ToString
-                dg.Rows(i).Cells(1).Value = s
+                dg.Rows(i).Cells(1).Value = s.ToString.Trim
+                dg.Rows(i).Tag = s
                 dg.Rows(i).Cells(2).Value = ""
             Next
             stat.Text = format_word("statement", dg.Rows.Count) & " loaded"
@@ -170,10 +173,13 @@ Friend Class dbalog
     ''' <summary>
     ''' Runs the statements in grid order (only the selected rows with onlyselected), writing each
     ''' result in its row; rows a statement returns are shown as the run mode shows them (a data
-    ''' window for "S"). Returns the number that failed.
+    ''' window for "S"). Each entry's result ("OK" for a statement that ran) goes back to the
+    ''' admin form that handed the statements over, which processes them as after a single
+    ''' statement (admmult takes a Y/N per row). Returns the number that failed.
     ''' </summary>
     Public Function run_rows(ByVal onlyselected As Boolean) As Integer
         Dim failed As Integer = 0, ran As Integer = 0
+        Dim yn As String = ""
         If db Is Nothing Then
             stat.Text = "No database"
             Return 0
@@ -194,6 +200,8 @@ Friend Class dbalog
                        Nothing, False, False, False, False, True, Nothing, Nothing, False, False, 1, False, 1, False, False, False, False, True, False, False, False,
                        Nothing, False, True, Nothing, Nothing, Nothing, Nothing, Nothing, qr)
             ran += 1
+            If TypeOf r.Tag Is AQT_adm_sql Then CType(r.Tag, AQT_adm_sql).result = IIf(procok, "OK", result)
+            yn = yn.PadRight(r.Index) & IIf(procok, "Y", "N")
             If procok Then
                 r.Cells(2).Value = IIf(result = "", "OK", result)
                 r.Cells(2).Style.ForeColor = Color.DarkGreen
@@ -207,6 +215,10 @@ Friend Class dbalog
         Next
         running = False
         set_buttons()
+        If parent_admtab IsNot Nothing Then parent_admtab.process_results()
+        If parent_admsing IsNot Nothing Then parent_admsing.process_results()
+        If parent_admmult IsNot Nothing Then parent_admmult.process_results(yn)
+        If parent_admauth IsNot Nothing Then parent_admauth.process_results()
         stat.Text = format_word("statement", ran) & " run, " & failed.ToString & " failed" & IIf(abort_run, " (aborted)", "")
         Return failed
     End Function

@@ -1,0 +1,236 @@
+''' <summary>
+''' Admin forms' runs of several statements, which go to the log window (dbalog): each statement's
+''' result comes back to the form that handed them over, as after a run of one statement.
+''' Authorities (admauth) on PostgreSQL: a revoke and a grant in one Run leave nothing to Preview,
+''' and a privilege set back generates its revoke. Drop Tables (admmult): both tables dropped and
+''' both rows unticked. They run with the Extended edition's check passed as tests begin behind
+''' licence checks. Tables of their own: l33_*.
+''' </summary>
+Public Class AdminLogResultsTests
+
+    Private Const Priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    Private Shared ReadOnly errors As New List(Of String)
+    Private Shared errorAnswer As Timer
+
+    ''' <summary>Closes the program's error dialog (dbaerr) as a user clicks OK on it, keeping its text in errors.</summary>
+    Private Shared Sub AnswerErrors()
+        errors.Clear()
+        If errorAnswer IsNot Nothing Then Return
+        OnUi(Sub()
+                 errorAnswer = New Timer With {.Interval = 250}
+                 AddHandler errorAnswer.Tick, Sub()
+                                                  For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                                                      errors.Add(f.lbltext.Text)
+                                                      f.comok.PerformClick()
+                                                  Next
+                                              End Sub
+                 errorAnswer.Start()
+             End Sub)
+    End Sub
+
+    ''' <summary>Runs sql on the explorer's connection; errors are given back.</summary>
+    Private Shared Function Exec(ex As AQT.dbatab, sql As String) As String
+        Return OnUi(Function()
+                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                        Dim rc = q.ExecDirect(sql)
+                        Dim e = If(rc = 0 Or rc = 1, "", q.GetError)
+                        q.CloseQuery("test")
+                        If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
+                        Return e
+                    End Function)
+    End Function
+
+    Private Shared Function Values(ex As AQT.dbatab, sql As String) As List(Of String)
+        Return OnUi(Function()
+                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                        Dim r As New List(Of String)
+                        Assert.Equal(0, q.ExecDirect(sql))
+                        Dim vals() As String = Nothing
+                        Do While q.FetchOne(vals, 0) = 0
+                            r.Add(String.Join("|", vals.Skip(1)))
+                        Loop
+                        q.CloseQuery("test")
+                        Return r
+                    End Function)
+    End Function
+
+    ''' <summary>Signs on to dsn with the Extended edition's check passed, runs the test, and gives the check back.</summary>
+    Private Shared Sub Extended(dsn As String, test As Action(Of AQT.dbatab))
+        Dim ex = Connect(dsn)
+        Dim saved = OnUi(Function() AQT.ModLicense.regtype)
+        OnUi(Sub() AQT.ModLicense.regtype = "X")
+        Try
+            test(ex)
+        Finally
+            OnUi(Sub() AQT.ModLicense.regtype = saved)
+        End Try
+    End Sub
+
+    ''' <summary>The explorer with its schema chosen in the tree and table as the current row of the tables list.</summary>
+    Private Shared Sub Choose(ex As AQT.dbatab, sch As String, table As String)
+        OnUi(Sub()
+                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
+                 If top.Nodes.Count = 0 Then ex.tv.SelectedNode = Nothing : ex.tv.SelectedNode = top
+             End Sub)
+        Pump()
+        OnUi(Sub()
+                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
+                 Dim node = top_nodes(top.Nodes).FirstOrDefault(Function(n) n.Text.Trim = sch)
+                 Assert.True(node IsNot Nothing, "no tree node " & sch & ": " & ex.ToolStripStatusLabel1.Text)
+                 ex.tv.SelectedNode = Nothing
+                 ex.tv.SelectedNode = node
+             End Sub)
+        Pump()
+        OnUi(Sub() ex.GetType().GetMethod("menrefm_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
+        Pump()
+        OnUi(Sub()
+                 Dim grid = ex.getxgtab
+                 Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value).Trim = table)
+                 Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text)
+                 grid.CurrentRow = Nothing
+                 grid.CurrentRow = row
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function top_nodes(ns As TreeNodeCollection) As List(Of TreeNode)
+        Dim all As New List(Of TreeNode)
+        For Each n As TreeNode In ns
+            all.Add(n) : all.AddRange(top_nodes(n.Nodes))
+        Next
+        Return all
+    End Function
+
+    ''' <summary>Clicks the admin toolbar entry titled title (a drop-down item, or a button that runs one action), as a user does.</summary>
+    Private Shared Sub AdminClick(ex As AQT.dbatab, title As String)
+        OnUi(Sub()
+                 Dim ts As ToolStrip = ex.GetType().GetProperty("tsadmin", Priv).GetValue(ex)
+                 For Each it As ToolStripItem In ts.Items
+                     Dim dd = TryCast(it, ToolStripDropDownButton)
+                     If dd IsNot Nothing And it.Available Then
+                         For Each sub1 As ToolStripItem In dd.DropDownItems
+                             If sub1.Text = title Then sub1.PerformClick() : Return
+                         Next
+                     End If
+                     If it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = title Then
+                         ex.GetType().GetMethod("tsadmin_ItemClicked", Priv).Invoke(ex, {ts, New ToolStripItemClickedEventArgs(it)})
+                         Return
+                     End If
+                 Next
+                 Assert.True(False, "no admin entry " & title)
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function Grid(f As Form, name As String) As Xceed.Grid.GridControl
+        Dim p = f.GetType().GetProperty(name, Priv)
+        If p IsNot Nothing Then Return p.GetValue(f)
+        Return f.GetType().GetField(name, Priv).GetValue(f)
+    End Function
+
+    Private Shared Sub Click(f As Form, handler As String)
+        f.GetType().GetMethod(handler, Priv).Invoke(f, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Sets grantee's cell in column title to value, as a user picks it.</summary>
+    Private Shared Sub SetCell(f As AQT.admauth, grantee As String, title As String, value As String)
+        Dim g = Grid(f, "xg")
+        Dim row = g.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value) = grantee)
+        Assert.True(row IsNot Nothing, "no row " & grantee)
+        Dim col = g.Columns.Cast(Of Xceed.Grid.Column).First(Function(c) c.Title = title)
+        g.CurrentRow = row
+        g.CurrentColumn = col
+        row.Cells(col.Index).Value = value
+    End Sub
+
+    ''' <summary>Clicks Run and gives back the log window's results, closing it as a user does.</summary>
+    Private Shared Function RunToLog(f As Form) As String()
+        OnUi(Sub() Click(f, "comrun_Click"))
+        Pump(1000)
+        Return OnUi(Function()
+                        Dim d = Application.OpenForms.OfType(Of AQT.dbalog)().Last()
+                        Dim dg As DataGridView = d.GetType().GetProperty("dg", Priv).GetValue(d)
+                        Dim rows = dg.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value) & " => " & CStr(r.Cells(2).Value)).ToArray()
+                        d.Close()
+                        Return rows
+                    End Function)
+    End Function
+
+    ''' <summary>Clicks Preview and gives back the text of the window it shows, closed as a user closes it ("" when none shows).</summary>
+    Private Shared Function Preview(f As Form) As String
+        MdiForm.BeginInvoke(Sub() Click(f, "comprev_Click"))
+        For i = 1 To 10
+            Pump(200)
+            Dim shown = OnUi(Function()
+                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
+                                 If m Is Nothing Then Return Nothing
+                                 Dim t = m.txtmsg.Text
+                                 m.Close()
+                                 Return t
+                             End Function)
+            If shown IsNot Nothing Then Return shown
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>A revoke from one grantee and a grant of two privileges to another in one Run: afterwards Preview finds nothing changed, and Insert set back generates its revoke.</summary>
+    <Fact>
+    Public Sub Authorities_two_statement_run_makes_the_new_baseline()
+        Extended("AQTPostgres", Sub(ex)
+                                    AnswerErrors()
+                                    Exec(ex, "drop table if exists public.l33_auth")
+                                    Assert.Equal("", Exec(ex, "create table public.l33_auth (id int)"))
+                                    Assert.Equal("", Exec(ex, "grant select on public.l33_auth to postgres"))
+                                    Assert.Equal("", Exec(ex, "grant update on public.l33_auth to public"))
+                                    Choose(ex, "public", "l33_auth")
+                                    AdminClick(ex, "Table Privileges")
+                                    Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admauth)().Last())
+                                    OnUi(Sub()
+                                             SetCell(f, "postgres", "Select", "N")
+                                             SetCell(f, "PUBLIC", "Select", "Y")
+                                             SetCell(f, "PUBLIC", "Insert", "Y")
+                                         End Sub)
+                                    Dim log = RunToLog(f)
+                                    Dim ran = OnUi(Function() AQT.sysadmin.adm_sql_entries.Cast(Of AQT.sysadmin.AQT_adm_sql).Select(Function(e) e.sql & " => " & e.result).ToArray())
+                                    Dim unchanged = Preview(f)
+                                    Dim said = OnUi(Function() CType(f.GetType().GetProperty("ToolStripStatusLabel1", Priv).GetValue(f), ToolStripStatusLabel).Text)
+                                    OnUi(Sub() SetCell(f, "PUBLIC", "Insert", "N"))
+                                    Dim setback = Preview(f)
+                                    OnUi(Sub() f.Close())
+                                    Assert.All(log, Sub(l) Assert.Contains(" => SQL executed OK", l))
+                                    Assert.Equal({"grant select, insert on public.l33_auth to PUBLIC => OK", "revoke select on public.l33_auth from postgres => OK"}, ran)
+                                    Assert.Equal("", unchanged)
+                                    Assert.Equal("No entries generated", said)
+                                    Assert.Equal("revoke insert on public.l33_auth from PUBLIC", setback.Trim().TrimEnd(";"c))
+                                    Assert.Empty(errors)
+                                End Sub)
+    End Sub
+
+    ''' <summary>Drop Tables with two tables ticked: the log runs both and hands their results back, which unticks both rows.</summary>
+    <Fact>
+    Public Sub DropTables_two_statement_run_unticks_the_dropped_rows()
+        Extended("AQTPostgres", Sub(ex)
+                                    AnswerErrors()
+                                    Dim names = {"l33_drop1", "l33_drop2"}
+                                    For Each t In names
+                                        Exec(ex, "drop table if exists public." & t)
+                                        Assert.Equal("", Exec(ex, "create table public." & t & " (id int)"))
+                                    Next
+                                    Choose(ex, "public", "l33_drop1")
+                                    AdminClick(ex, "Drop Tables")
+                                    Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admmult)().Last())
+                                    Dim rows = OnUi(Function() Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(r) names.Contains(CStr(r.Cells(2).Value).Trim)).ToList())
+                                    OnUi(Sub() rows.ForEach(Sub(r) r.Cells(0).Value = True))
+                                    Dim log = RunToLog(f)
+                                    Dim ticked = OnUi(Function() rows.Select(Function(r) CBool(r.Cells(0).Value)).ToArray())
+                                    OnUi(Sub() f.Close())
+                                    Assert.Equal(2, log.Length)
+                                    Assert.All(log, Sub(l) Assert.Contains(" => SQL executed OK", l))
+                                    Assert.Equal({False, False}, ticked)
+                                    Assert.Empty(errors)
+                                    Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = 'public' and table_name like 'l33_drop%'"))
+                                End Sub)
+    End Sub
+
+End Class
