@@ -328,7 +328,7 @@ error_handler:
             If out <> "" Then
                 out &= vbCrLf
                 adm_write_resync_header(objcomp)
-                save_file(resyncfile, out)
+                save_file(resyncfile, out, True, True, False, False, False, False)
             End If
         Catch ex As Exception
         End Try

@@ -101,6 +101,7 @@ Partial Module sysadmin
             ' If either side has no object name, every object of the type is compared. Otherwise
             ' only the named pair is compared.
             If (objcomp.obj(0) = "") Or (objcomp.obj(1) = "") Then
+                objcomp.Init_Compare(objcomp.schema(0), "")
                 adm_compare_mult_xg(db, action_codes, a, Nothing, ca, stat, cl, objcomp)
             Else
                 Dim objid As String

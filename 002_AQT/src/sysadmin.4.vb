@@ -432,7 +432,6 @@ Partial Module sysadmin
                                     adm(0).Set_Schema_Name(db(0), objschema1, objname1)
                                     adm_compare_generate_resync("d", db(0), adm(0), objcomp, Nothing,
                                     "", "", Nothing, True, True)
-                                    objcomp.genned_drops = objcomp.genned_drops + 1
                                 End If
                             Else
                                 If objcomp.resync_create Then
@@ -457,7 +456,6 @@ Partial Module sysadmin
 
                                     adm_compare_generate_resync("c", db(1), adm_object_temp, objcomp, Nothing,
                                     "", "", db(0), True, True)
-                                    objcomp.genned_created = objcomp.genned_created + 1
 
                                 End If
                             End If
@@ -497,7 +495,6 @@ Partial Module sysadmin
                                     adm_object_temp.Set_Schema_Name(db(0), objschema1, objname2)
                                     adm_compare_generate_resync("c", db(1), adm_object_temp, objcomp, Nothing,
                                     "", "", db(0), True, True)
-                                    objcomp.genned_created = objcomp.genned_created + 1
 
                                 End If
                             Else
@@ -506,7 +503,6 @@ Partial Module sysadmin
                                     adm(1).Set_Schema_Name(db(0), objschema2, objname2)
                                     adm_compare_generate_resync("d", db(1), adm(1), objcomp, Nothing,
                                     "", "", db(1), True, True)
-                                    objcomp.genned_drops = objcomp.genned_drops + 1
                                 End If
                             End If
 
