@@ -249,7 +249,7 @@ Public Class AdminActionsTests
                                        Dim i = Array.IndexOf({"Name", "Type", "Length", "Nulls", "Key"}, c.Title)
                                        If i < 0 Then Continue For
                                        ins.Cells(c.Index).EnterEdit()
-                                       ins.Cells(c.Index).CellEditorControl.Text = {"note", "varchar", "30", "null", "N"}(i)
+                                       ins.Cells(c.Index).CellEditorControl.Text = {"note", "varchar", "30", "Y", "N"}(i)
                                        ins.Cells(c.Index).LeaveEdit(True)
                                    Next
                                    ins.EndEdit()

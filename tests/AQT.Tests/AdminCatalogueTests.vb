@@ -141,7 +141,7 @@ Public Class AdminCatalogueTests
                  Dim f = Application.OpenForms.OfType(Of AQT.admtab)().Last()
                  Fill(f, New Dictionary(Of String, String) From {{"Schema", sch}, {"Name", "acat_new"}})
                  Dim g = Grid(f, "xgcol_0")
-                 For Each col In {({"id", "integer", "", "not null", "Y"}), ({"label", "varchar", "20", "null", ""})}
+                 For Each col In {({"id", "integer", "", "N", "Y"}), ({"label", "varchar", "20", "Y", ""})}
                      Dim r = g.DataRows.AddNew()
                      For Each c As Xceed.Grid.Column In g.Columns
                          Dim i = Array.IndexOf({"Name", "Type", "Length", "Nulls", "Key"}, c.Title)

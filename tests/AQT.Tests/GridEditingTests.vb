@@ -97,12 +97,12 @@ Public Class GridEditingTests
                                                                 End Sub
                                walk(f)
                                ' the type left empty: the program's own message, no row added, the typed values kept
-                               EnterColumn(ins, "id", Nothing, "11", "not null", "Y")
+                               EnterColumn(ins, "id", Nothing, "11", Nothing, "N", Nothing, "Y")
                                Dim shown = CType(Member(f, "tsstatmsg"), ToolStripItem).Text & "|" & CType(Member(f, "xgcol_0"), Xceed.Grid.GridControl).DataRows.Count & "|" & CStr(ins.Cells(0).Value)
                                ' the type typed (Nulls again, which the program sets to N when the row's edit begins again)
-                               EnterColumn(ins, Nothing, "int", Nothing, "not null")
-                               EnterColumn(ins, "label", "varchar", "20", "null", "N")
-                               EnterColumn(ins, "amount", "decimal", "10,2", "null", "N")
+                               EnterColumn(ins, Nothing, "int", Nothing, Nothing, "N")
+                               EnterColumn(ins, "label", "varchar", "20", Nothing, "Y", Nothing, "N")
+                               EnterColumn(ins, "amount", "decimal", "10", "2", "Y", Nothing, "N")
                                Return shown
                            End Function)
         Assert.Equal("Warning: you must supply a value for the following parameters: Type|0|id", refused)
@@ -120,7 +120,7 @@ Public Class GridEditingTests
             If sql IsNot Nothing Then Exit For
         Next
         OnUi(Sub() f.Close())
-        Assert.Contains("create table " & SampleDb & ".gedit_new (id int(11) not null primary key, label varchar(20) null, amount decimal(10,2) null)", sql)
+        Assert.Contains("create table " & SampleDb & ".gedit_new (id int not null primary key, label varchar(20) null, amount decimal(10,2) null)", sql)
     End Sub
 
     <Fact>

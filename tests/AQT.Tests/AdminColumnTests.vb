@@ -1,0 +1,259 @@
+''' <summary>
+''' The column object of mariadb_adm.cfg and postgresql_adm.cfg (issue 32): its Nulls is the Y/N flag
+''' the table form sets (Y = nulls allowed) and a column keeps its precision, scale and default.
+''' Create Table after a refused row with the form's own Nulls values (A1), Alter adding a column
+''' with the row's own Nulls value (A1), Generate DDL of a decimal(9,2) column with a default, run
+''' under another name (A6). With the Extended edition's check passed as tests begin behind licence
+''' checks (regtype "X" after sign-on, given back afterwards). Tables of their own: n32_*.
+''' </summary>
+Public Class AdminColumnTests
+
+    Private Const Priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    Private Shared Function Schema(dsn As String) As String
+        Return If(dsn = "AQTPostgres", "public", SampleDb)
+    End Function
+
+    ''' <summary>Runs sql on the explorer's connection; errors are given back.</summary>
+    Private Shared Function Exec(ex As AQT.dbatab, sql As String) As String
+        Return OnUi(Function()
+                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                        Dim rc = q.ExecDirect(sql)
+                        Dim e = If(rc = 0 Or rc = 1, "", q.GetError)
+                        q.CloseQuery("test")
+                        If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
+                        Return e
+                    End Function)
+    End Function
+
+    Private Shared Function Values(ex As AQT.dbatab, sql As String) As List(Of String)
+        Return OnUi(Function()
+                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
+                        Dim r As New List(Of String)
+                        Assert.Equal(0, q.ExecDirect(sql))
+                        Dim vals() As String = Nothing
+                        Do While q.FetchOne(vals, 0) = 0
+                            r.Add(String.Join("|", vals.Skip(1)))
+                        Loop
+                        q.CloseQuery("test")
+                        Return r
+                    End Function)
+    End Function
+
+    ''' <summary>The columns of table as information_schema.columns tells them: name, nullable, type, length, precision, scale, default.</summary>
+    Private Shared Function Columns(ex As AQT.dbatab, sch As String, table As String) As List(Of String)
+        Return Values(ex, "select column_name, is_nullable, data_type, character_maximum_length, numeric_precision, numeric_scale, column_default from information_schema.columns where table_schema = '" & sch & "' and table_name = '" & table & "' order by ordinal_position")
+    End Function
+
+    ''' <summary>Signs on to dsn with the Extended edition's check passed, runs the test, and gives the check back.</summary>
+    Private Shared Sub Extended(dsn As String, test As Action(Of AQT.dbatab))
+        Dim ex = Connect(dsn)
+        Dim saved = OnUi(Function() AQT.ModLicense.regtype)
+        OnUi(Sub() AQT.ModLicense.regtype = "X")
+        Try
+            test(ex)
+        Finally
+            OnUi(Sub() AQT.ModLicense.regtype = saved)
+        End Try
+    End Sub
+
+    ''' <summary>The explorer with its schema chosen in the tree and table as the current row of the tables list.</summary>
+    Private Shared Sub Choose(ex As AQT.dbatab, sch As String, table As String)
+        OnUi(Sub()
+                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
+                 If top.Nodes.Count = 0 Then ex.tv.SelectedNode = Nothing : ex.tv.SelectedNode = top
+             End Sub)
+        Pump()
+        OnUi(Sub()
+                 Dim all As New List(Of TreeNode)
+                 Dim walk As Action(Of TreeNodeCollection) = Sub(ns)
+                                                                 For Each n As TreeNode In ns
+                                                                     all.Add(n) : walk(n.Nodes)
+                                                                 Next
+                                                             End Sub
+                 walk(ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables").Nodes)
+                 Dim node = all.FirstOrDefault(Function(n) n.Text.Trim = sch)
+                 Assert.True(node IsNot Nothing, "no tree node " & sch & ": " & ex.ToolStripStatusLabel1.Text)
+                 ex.tv.SelectedNode = Nothing
+                 ex.tv.SelectedNode = node
+             End Sub)
+        Pump()
+        OnUi(Sub() ex.GetType().GetMethod("menrefm_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
+        Pump()
+        OnUi(Sub()
+                 Dim grid = ex.getxgtab
+                 Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value).Trim = table)
+                 Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text)
+                 grid.CurrentRow = Nothing
+                 grid.CurrentRow = row
+             End Sub)
+        Pump()
+    End Sub
+
+    ''' <summary>Clicks the admin toolbar entry titled title (a drop-down item, or a button that runs one action), as a user does.</summary>
+    Private Shared Sub AdminClick(ex As AQT.dbatab, title As String)
+        OnUi(Sub()
+                 Dim ts As ToolStrip = ex.GetType().GetProperty("tsadmin", Priv).GetValue(ex)
+                 For Each it As ToolStripItem In ts.Items
+                     Dim dd = TryCast(it, ToolStripDropDownButton)
+                     If dd IsNot Nothing And it.Available Then
+                         For Each sub1 As ToolStripItem In dd.DropDownItems
+                             If sub1.Text = title Then sub1.PerformClick() : Return
+                         Next
+                     End If
+                     If it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = title Then
+                         ex.GetType().GetMethod("tsadmin_ItemClicked", Priv).Invoke(ex, {ts, New ToolStripItemClickedEventArgs(it)})
+                         Return
+                     End If
+                 Next
+                 Assert.True(False, "no admin entry " & title)
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function Member(o As Object, name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Priv)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Priv).GetValue(o)
+    End Function
+
+    Private Shared Sub Click(f As Form, handler As String)
+        f.GetType().GetMethod(handler, Priv).Invoke(f, {Nothing, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Types values into the table form's Schema and Name fields, as a user does.</summary>
+    Private Shared Sub Fill(f As Control, values As Dictionary(Of String, String))
+        For Each c As Control In f.Controls
+            Dim p = TryCast(c.Tag, AQT.admparm)
+            If TypeOf c Is TextBox AndAlso p IsNot Nothing AndAlso values.ContainsKey(p.parmname) Then c.Text = values(p.parmname)
+            Fill(c, values)
+        Next
+    End Sub
+
+    ''' <summary>Types a column's values (by column title) into the columns grid's insertion row, each through its editor and left as Tab does, then ends the row as Enter does.</summary>
+    Private Shared Sub EnterColumn(t As AQT.admtab, values As Dictionary(Of String, String))
+        Dim ins As Xceed.Grid.InsertionRow = Member(t, "InsertionRow1")
+        For Each c As Xceed.Grid.Column In CType(Member(t, "xgcol_0"), Xceed.Grid.GridControl).Columns
+            If Not values.ContainsKey(c.Title) Then Continue For
+            ins.Cells(c.Index).EnterEdit()
+            ins.Cells(c.Index).CellEditorControl.Text = values(c.Title)
+            ins.Cells(c.Index).LeaveEdit(True)
+        Next
+        ins.EndEdit()
+    End Sub
+
+    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it.</summary>
+    Private Shared Function ShownText(f As Form, handler As String) As String
+        MdiForm.BeginInvoke(Sub() Click(f, handler))
+        For i = 1 To 100
+            Pump(200)
+            Dim shown = OnUi(Function()
+                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
+                                 If m Is Nothing Then Return Nothing
+                                 Dim text = m.txtmsg.Text
+                                 m.Close()
+                                 Return text
+                             End Function)
+            If shown IsNot Nothing Then Return shown
+        Next
+        Return ""
+    End Function
+
+    Private Shared Function NewMessages(before As Integer) As String
+        SyncLock Messages
+            Return String.Join(" / ", Messages.Skip(before))
+        End SyncLock
+    End Function
+
+    ''' <summary>Create Table with three columns typed into the insertion row, the first refused for its empty Type, the Nulls left as the form sets them: Run makes the table.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub CreateTable_after_a_refused_row_with_the_forms_own_Nulls_runs(dsn As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Exec(ex, "drop table if exists " & sch & ".n32_new")
+                          Exec(ex, "drop table if exists " & sch & ".n32_base")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_base (id int)"))
+                          Choose(ex, sch, "n32_base")
+                          Dim before = Messages.Count
+                          AdminClick(ex, "Create Table")
+                          Dim refused = OnUi(Function()
+                                                 Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
+                                                 Fill(t, New Dictionary(Of String, String) From {{"Schema", sch}, {"Name", "n32_new"}})
+                                                 EnterColumn(t, New Dictionary(Of String, String) From {{"Name", "id"}, {"Key", "Y"}})
+                                                 Dim shown = CType(Member(t, "tsstatmsg"), ToolStripItem).Text
+                                                 EnterColumn(t, New Dictionary(Of String, String) From {{"Type", "int"}})
+                                                 EnterColumn(t, New Dictionary(Of String, String) From {{"Name", "label"}, {"Type", "varchar"}, {"Length", "20"}, {"Key", ""}})
+                                                 EnterColumn(t, New Dictionary(Of String, String) From {{"Name", "amount"}, {"Type", "decimal"}, {"Length", "9"}, {"Scale", "2"}, {"Default", "0.00"}, {"Key", ""}})
+                                                 Click(t, "comrun_Click")
+                                                 t.Close()
+                                                 Return shown
+                                             End Function)
+                          Assert.Equal("Warning: you must supply a value for the following parameters: Type", refused)
+                          Assert.Equal("", NewMessages(before))
+                          Assert.Equal({"id|NO", "label|YES", "amount|NO|9|2|0.00"}, Values(ex, "select column_name, is_nullable, numeric_precision, numeric_scale, column_default from information_schema.columns where table_schema = '" & sch & "' and table_name = 'n32_new' order by ordinal_position").Select(Function(v) If(v.StartsWith("amount"), v, String.Join("|", v.Split("|"c).Take(2)))))
+                          Assert.Equal({"id"}, Values(ex, "select k.column_name from information_schema.table_constraints c join information_schema.key_column_usage k on k.constraint_name = c.constraint_name and k.table_schema = c.table_schema and k.table_name = c.table_name where c.constraint_type = 'PRIMARY KEY' and c.table_schema = '" & sch & "' and c.table_name = 'n32_new'"))
+                      End Sub)
+    End Sub
+
+    ''' <summary>Alter Table shows a column's precision, scale and default, and adds a column typed into the insertion row with the Nulls value the form gives it.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Alter_adds_a_column_with_the_rows_own_Nulls_value(dsn As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Exec(ex, "drop table if exists " & sch & ".n32_alt")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_alt (id int not null primary key, amount decimal(9,2) default 0.00)"))
+                          Choose(ex, sch, "n32_alt")
+                          Dim before = Messages.Count
+                          AdminClick(ex, "Alter Table")
+                          Dim shown = OnUi(Function()
+                                               Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
+                                               Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
+                                               Dim amount = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "amount")
+                                               Dim cells = String.Join("|", g.Columns.Cast(Of Xceed.Grid.Column).Where(Function(c) {"Length", "Scale", "Nulls", "Default"}.Contains(c.Title)).Select(Function(c) c.Title & "=" & CStr(amount.Cells(c.Index).Value)))
+                                               EnterColumn(t, New Dictionary(Of String, String) From {{"Name", "note"}, {"Type", "varchar"}, {"Length", "30"}, {"Default", ""}})
+                                               Click(t, "comrun_Click")
+                                               t.Close()
+                                               Return cells
+                                           End Function)
+                          Assert.Equal("Length=9|Scale=2|Nulls=Y|Default=0.00", shown)
+                          Assert.Equal("", NewMessages(before))
+                          Assert.StartsWith("note|YES|" & If(dsn = "AQTPostgres", "character varying", "varchar") & "|30|", Columns(ex, sch, "n32_alt").Last())
+                      End Sub)
+    End Sub
+
+    ''' <summary>Generate DDL of a table with a decimal(9,2) column with a default writes that type and default; run under another name it makes the same columns.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB", "amount decimal(9,2) not null default 0.00")>
+    <InlineData("AQTPostgres", "amount numeric(9,2) not null default 0.00")>
+    Public Sub DDL_keeps_precision_scale_and_default(dsn As String, amount As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Exec(ex, "drop table if exists " & sch & ".n32_ddl")
+                          Exec(ex, "drop table if exists " & sch & ".n32_copy")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_ddl (id int not null primary key, label varchar(20), amount decimal(9,2) not null default 0.00, code varchar(5) default 'x')"))
+                          Choose(ex, sch, "n32_ddl")
+                          AdminClick(ex, "Generate DDL")
+                          Dim f = OnUi(Function()
+                                           Dim d = Application.OpenForms.OfType(Of AQT.admddl)().Last()
+                                           CType(Member(d, "_optsend_0"), RadioButton).Checked = True
+                                           For Each r As Xceed.Grid.DataRow In CType(Member(d, "xg"), Xceed.Grid.GridControl).DataRows
+                                               r.Cells(0).Value = CStr(r.Cells(1).Value) = "n32_ddl"
+                                           Next
+                                           Return d
+                                       End Function)
+                          Dim text = ShownText(f, "comgen_Click")
+                          OnUi(Sub() f.Close())
+                          Assert.Contains(", " & amount & ", ", text)
+                          Dim start = text.IndexOf("create table " & sch & ".n32_ddl (")
+                          Assert.True(start >= 0, text)
+                          Dim ddl = text.Substring(start, text.IndexOf(");", start) + 1 - start)
+                          Assert.Equal("", Exec(ex, ddl.Replace(".n32_ddl (", ".n32_copy (")))
+                          Assert.Equal(Columns(ex, sch, "n32_ddl"), Columns(ex, sch, "n32_copy"))
+                      End Sub)
+    End Sub
+
+End Class
