@@ -76,6 +76,7 @@ Module ModHistory
         Public Parms As String
         Public result As String
         Public pname_id As String
+        Public pname_id2 As String
         Public SectionName As String
         Public Overload As String
     End Class

@@ -398,6 +398,7 @@ ErrorHandler:
             z.Cells(12).Value = words(8)
             z.Cells(13).Value = words(9)
             z.Cells(14).Value = words(10)
+            z.Cells(15).Value = words(11)
             z.EndEdit()
             z = Nothing
         Next

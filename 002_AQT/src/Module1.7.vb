@@ -381,6 +381,7 @@ errhandler:
 
         s = s & vbTab & ProcHistory.SectionName
         s = s & vbTab & ProcHistory.Overload
+        s = s & vbTab & ProcHistory.pname_id2
 
         history_proc_record_to_string = s
 

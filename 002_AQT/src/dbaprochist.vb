@@ -33,6 +33,7 @@ Friend Class dbaprochist
 
         ProcHistory.SectionName = CStr(dr.Cells.Item("sect").Value)
         ProcHistory.Overload = CStr(dr.Cells.Item("ov").Value)
+        ProcHistory.pname_id2 = CStr(dr.Cells.Item("nameid2").Value)
 
     End Sub
 
@@ -84,8 +85,8 @@ Friend Class dbaprochist
             xgHist.Visible = False
             grid_setup_xg(xgHist, True, True, "simple")
             ' The first seven columns are visible. The hidden ones (creator, name, parms, date,
-            ' nameid, sect, ov) hold the values Set_ProcHist reads by name.
-            grid_setcols_xg(xgHist, "Date,Time,Database,Procedure,Parms,Elapsed,Result (click to expand),creator,name,parms,date,seq,nameid,sect,ov", "80,50,80,180,140,60,200,10", False, "", "t,t,t,t,t,t,t,f,f,f,f,f,f,f,f", "", True, "", False, "")
+            ' nameid, sect, ov, nameid2) hold the values Set_ProcHist reads by name.
+            grid_setcols_xg(xgHist, "Date,Time,Database,Procedure,Parms,Elapsed,Result (click to expand),creator,name,parms,date,seq,nameid,sect,ov,nameid2", "80,50,80,180,140,60,200,10", False, "", "t,t,t,t,t,t,t,f,f,f,f,f,f,f,f,f", "", True, "", False, "")
 
             ' This always resets history_file to the default file, so a purge after opening
             ' another file reloads the default.

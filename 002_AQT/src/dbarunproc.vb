@@ -487,6 +487,7 @@ err_label:
         ProcHistory.Parms = parmstr
         ProcHistory.result = ""
         ProcHistory.pname_id = proc_id
+        ProcHistory.pname_id2 = proc_id2
         ProcHistory.SectionName = SectionName
         ProcHistory.Overload = SectionOverload
         Exit Sub
@@ -1329,6 +1330,7 @@ err_label:
                 proc_creator = ProcHistory.pcreator
                 proc_name = ProcHistory.pname
                 proc_id = ProcHistory.pname_id
+                proc_id2 = ProcHistory.pname_id2
                 SectionName = ProcHistory.SectionName
                 SectionOverload = ProcHistory.Overload
                 ' A history entry is treated as a package section only when aqt_type is "O" and a

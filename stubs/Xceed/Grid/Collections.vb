@@ -92,8 +92,9 @@ Namespace Xceed.Grid
             If TypeOf index Is Column Then Return DirectCast(index, Column)
             If TypeOf index Is String Then
                 Dim s As String = DirectCast(index, String)
+                ' A key matches in its own case only: "parms" and "Parms" are two columns.
                 For Each c As Column In List
-                    If String.Equals(c.FieldName, s, StringComparison.OrdinalIgnoreCase) Then Return c
+                    If String.Equals(c.FieldName, s, StringComparison.Ordinal) Then Return c
                 Next
                 Return Nothing
             End If

@@ -1,0 +1,151 @@
+''' <summary>
+''' Run Procedure's history, Retrieve (E20, issues 33 item 5 and 34 item 1): a PostgreSQL procedure's
+''' run picked from the history comes back with each stored value in its own parameter, and as a
+''' procedure after a function has run. Objects of their own: PostgreSQL schema h34_sch with
+''' h34_addp (procedure) and h34_mulf (function).
+''' </summary>
+Public Class RunProcHistoryTests
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    Private Shared Function Member(o As Object, name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Flags)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Flags).GetValue(o)
+    End Function
+
+    Private Shared Sub Click(o As Object, handler As String)
+        o.GetType().GetMethod(handler, Flags).Invoke(o, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function GridRows(g As Xceed.Grid.GridControl) As String()
+        Return g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(If(c.Value, "")).Trim).ToArray)).ToArray()
+    End Function
+
+    Private Shared Sub Sql(ex As AQT.dbatab, ParamArray stmts As String())
+        OnUi(Sub()
+                 For Each s In stmts
+                     Dim q = ex.db.dbobj.CreateQuery(-1)
+                     Dim rc = q.ExecDirect(s)
+                     Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
+                     q.CloseQuery("test")
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>Shows the objects of type in schema in the middle grid (the tree read again when the schema is new) and makes name current.</summary>
+    Private Shared Sub SelectObject(ex As AQT.dbatab, type As String, schema As String, name As String)
+        For attempt = 1 To 2
+            OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = type))
+            Pump()
+            Dim found = OnUi(Function()
+                                 Dim node = ex.tv.SelectedNode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
+                                 If node Is Nothing Then ex.RefreshExplorer() : Return False
+                                 ex.tv.SelectedNode = node
+                                 Click(ex, "menrefm_Click")
+                                 Return True
+                             End Function)
+            Pump()
+            If found Then Exit For
+        Next
+        OnUi(Sub()
+                 Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
+                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function WaitForDialog(Of T As Form)() As T
+        For i = 1 To 50
+            Pump(200)
+            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
+            If d IsNot Nothing Then Return d
+        Next
+        Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog: " & String.Join(" / ", Messages))
+    End Function
+
+    ''' <summary>Opens Run Procedure on the routine made current in the explorer (Procedures or Functions of h34_sch) and runs it with values.</summary>
+    Private Shared Function OpenAndRun(ex As AQT.dbatab, type As String, name As String, ParamArray values As String()) As AQT.dbarunproc
+        SelectObject(ex, type, "h34_sch", name)
+        Dim f = OnUi(Function()
+                         Click(ex, "menrunproc_Click")
+                         Return AQT.My.MyProject.Forms.dbarunproc
+                     End Function)
+        Pump()
+        OnUi(Sub()
+                 Dim g As Xceed.Grid.GridControl = Member(f, "xgParms")
+                 For i = 0 To values.Length - 1
+                     g.DataRows(i).Cells(1).Value = values(i)
+                 Next
+             End Sub)
+        Return Run(f)
+    End Function
+
+    Private Shared Function Run(f As AQT.dbarunproc) As AQT.dbarunproc
+        OnUi(Sub() Click(f, "comrun_Click"))
+        Pump(1000)
+        Return f
+    End Function
+
+    ''' <summary>The run's result rows as the result pane shows them, or the result text when there are none.</summary>
+    Private Shared Function Result(f As AQT.dbarunproc) As String
+        Return OnUi(Function()
+                        Dim g As Xceed.Grid.GridControl = Member(f, "last_xg")
+                        Return If(g Is Nothing, CStr(Member(f, "comresult")), String.Join(",", GridRows(g)))
+                    End Function)
+    End Function
+
+    ''' <summary>Opens the history from the Run Procedure window, picks the latest run of h34_sch.h34_addp with parms (as shown), and Retrieves it.</summary>
+    Private Shared Sub Retrieve(f As AQT.dbarunproc, parms As String)
+        OnUi(Sub() f.BeginInvoke(New Action(Sub() Click(f, "menhist_Click"))))
+        Dim hist = WaitForDialog(Of AQT.dbaprochist)()
+        OnUi(Sub()
+                 Dim g As Xceed.Grid.GridControl = Member(hist, "xgHist")
+                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).Last(Function(r) CStr(r.Cells(3).Value) = "h34_sch.h34_addp" AndAlso CStr(r.Cells(4).Value) = parms)
+                 Click(hist, "comret_Click")
+             End Sub)
+        Pump()
+    End Sub
+
+    Private Shared Function Setup() As AQT.dbatab
+        Dim ex = Connect("AQTPostgres")
+        Sql(ex, "DROP SCHEMA IF EXISTS h34_sch CASCADE", "CREATE SCHEMA h34_sch",
+            "CREATE PROCEDURE h34_sch.h34_addp(IN a INTEGER, INOUT b INTEGER) LANGUAGE plpgsql AS $$ BEGIN b := a + b; END $$",
+            "CREATE FUNCTION h34_sch.h34_mulf(a INTEGER, b INTEGER) RETURNS INTEGER LANGUAGE sql AS 'SELECT a * b'")
+        Return ex
+    End Function
+
+    <Fact>
+    Public Sub History_retrieve_puts_each_stored_value_in_its_parameter_and_reruns()
+        Dim ex = Setup()
+        Dim before = Messages.Count
+        Dim f = OpenAndRun(ex, "Procedures", "h34_addp", "2", "5")
+        Dim first = Result(f)
+        Retrieve(f, "2,5,")
+        Dim values = OnUi(Function() CType(Member(f, "xgParms"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
+        Dim again = Result(Run(f))
+        OnUi(Sub() f.Close())
+        Assert.Empty(Messages.Skip(before))
+        Assert.Equal({"2", "5"}, values)
+        Assert.Equal("7", first)
+        Assert.Equal("7", again)
+    End Sub
+
+    <Fact>
+    Public Sub History_retrieve_after_a_function_runs_the_procedure_as_a_procedure()
+        Dim ex = Setup()
+        Dim before = Messages.Count
+        OpenAndRun(ex, "Procedures", "h34_addp", "3", "4")
+        Dim f = OpenAndRun(ex, "Functions", "h34_mulf", "6", "7")
+        Dim func = Result(f)
+        Retrieve(f, "3,4,")
+        Dim title = OnUi(Function() f.Text)
+        Dim proc = Result(Run(f))
+        OnUi(Sub() f.Close())
+        Assert.Empty(Messages.Skip(before))
+        Assert.Equal("42", func)
+        Assert.Contains("Run Procedure", title)
+        Assert.Equal("7", proc)
+    End Sub
+
+End Class
