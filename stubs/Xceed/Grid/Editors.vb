@@ -14,6 +14,7 @@ Namespace Xceed.Editors
         Public Sub New()
             m_textBox.BorderStyle = System.Windows.Forms.BorderStyle.None
             m_textBox.Dock = DockStyle.Fill
+            BackColor = SystemColors.Window
             Controls.Add(m_textBox)
             Height = m_textBox.PreferredHeight + 2
             AddHandler m_textBox.TextChanged, Sub(s, e) OnTextChanged(e)
@@ -40,7 +41,7 @@ Namespace Xceed.Editors
             MyBase.OnControlAdded(e)
             If TypeOf e.Control Is ButtonBase Then
                 e.Control.Dock = DockStyle.Right
-                e.Control.Width = Math.Min(e.Control.Width, Math.Max(Height, 18))
+                e.Control.Width = Math.Min(e.Control.Width, Math.Max(Height, 20))
                 e.Control.SendToBack()
             End If
         End Sub

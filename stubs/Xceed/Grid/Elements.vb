@@ -38,7 +38,19 @@ Namespace Xceed.Grid
         End Sub
 
         Public Property AllowRowResize As Boolean = True
+
+        Private m_readOnly As Boolean
+        Friend m_readOnlySet As Boolean
+        ''' <summary>Set (True or False) on a cell, row or column, it holds there over the grid's own ReadOnly.</summary>
         Public Property [ReadOnly] As Boolean
+            Get
+                Return m_readOnly
+            End Get
+            Set(ByVal value As Boolean)
+                m_readOnly = value
+                m_readOnlySet = True
+            End Set
+        End Property
         Public Property Tag As Object
         Public Overridable Property Width As Integer = 100
 
@@ -74,7 +86,8 @@ Namespace Xceed.Grid
         Friend Overridable Sub CopyTemplate(ByVal src As GridElement)
             m_backColor = src.m_backColor
             m_foreColor = src.m_foreColor
-            [ReadOnly] = src.ReadOnly
+            m_readOnly = src.m_readOnly
+            m_readOnlySet = src.m_readOnlySet
             VisibleChangedEvent = src.VisibleChangedEvent
         End Sub
     End Class
@@ -575,7 +588,9 @@ Namespace Xceed.Grid
             If m_column IsNot Nothing AndAlso m_column.ReadOnly Then Return False
             If m_row IsNot Nothing AndAlso m_row.ReadOnly Then Return False
             Dim g As GridControl = GridControl
-            If g IsNot Nothing AndAlso g.ReadOnly AndAlso TypeOf m_row Is DataRow Then Return False
+            ' A read-only grid's data cells are read-only unless the cell, its row or its column was set otherwise.
+            Dim setHere As Boolean = m_readOnlySet OrElse (m_column IsNot Nothing AndAlso m_column.m_readOnlySet) OrElse (m_row IsNot Nothing AndAlso m_row.m_readOnlySet)
+            If g IsNot Nothing AndAlso g.ReadOnly AndAlso TypeOf m_row Is DataRow AndAlso Not setHere Then Return False
             Return True
         End Function
     End Class
