@@ -122,11 +122,9 @@ Public Class RunProcEditTests
         TypeKeys(f, "21", Keys.Enter)
         ClickCell(g, 1, 1)
         TypeKeys(f, "2")
-        If dsn = "AQTPostgres" Then Process.Start("import", "-window root /tmp/procedit/edit.png").WaitForExit()
         ClickCell(g, 2, 1)
         Assert.False(OnUi(Function() g.DataRows(2).Cells(1).IsBeingEdited), "the OUT parameter's cell took an edit")
-        Dim values = Function() OnUi(Function() g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
-        Assert.Equal({"21", "2", ""}, values())
+        Assert.Equal({"21", "2", ""}, OnUi(Function() g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()))
         OnUi(Sub() Click(f, "comrun_Click"))
         Pump(1000)
         ' The run's result grid: PostgreSQL gives b and c back as a row, MariaDB its OUT parameter c.
