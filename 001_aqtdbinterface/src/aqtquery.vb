@@ -456,6 +456,13 @@ Public Class aqtquery
         If parmno < 1 Or k + 1 >= parmbufs.Count Then Return Nothing
         Dim n As Long = System.Runtime.InteropServices.Marshal.ReadInt64(parmbufs(k + 1))
         If n = SQL_NULL_DATA Then Return Nothing
+        ' Driver fault: MariaDB Connector/ODBC (seen in 3.1.15) writes an output parameter bound as
+        ' SQL_C_WCHAR as the server's UTF-8 bytes, n being their byte count.
+        If InStr(1, mvarDb.Properties.Driver_name, "maodbc", CompareMethod.Text) > 0 Then
+            Dim b(CInt(n) - 1) As Byte
+            System.Runtime.InteropServices.Marshal.Copy(parmbufs(k), b, 0, CInt(n))
+            Return System.Text.Encoding.UTF8.GetString(b)
+        End If
         Return System.Runtime.InteropServices.Marshal.PtrToStringUni(parmbufs(k))
     End Function
 

@@ -1,0 +1,78 @@
+''' <summary>
+''' Run Procedure (E20) on MariaDB: the values of INOUT and OUT parameters come back into their
+''' parameter cells after the run. Objects: MariaDB procedure o35_calc.
+''' </summary>
+Public Class RunProcOutParmTests
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    Private Shared Function Member(o As Object, name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Flags)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Flags).GetValue(o)
+    End Function
+
+    Private Shared Sub Click(o As Object, handler As String)
+        o.GetType().GetMethod(handler, Flags).Invoke(o, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Sub Sql(ex As AQT.dbatab, ParamArray stmts As String())
+        OnUi(Sub()
+                 For Each s In stmts
+                     Dim q = ex.db.dbobj.CreateQuery(-1)
+                     Dim rc = q.ExecDirect(s)
+                     Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
+                     q.CloseQuery("test")
+                 Next
+             End Sub)
+    End Sub
+
+    ''' <summary>Shows the procedures of schema in the middle grid, as clicks on the tree do, and makes name current.</summary>
+    Private Shared Sub SelectObject(ex As AQT.dbatab, schema As String, name As String)
+        OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures"))
+        Pump()
+        OnUi(Sub()
+                 If ex.tv.SelectedNode.Text <> schema Then
+                     Dim node = ex.tv.SelectedNode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
+                     If node Is Nothing Then ex.RefreshExplorer() : node = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures").Nodes.Cast(Of TreeNode).First(Function(n) n.Text = schema)
+                     ex.tv.SelectedNode = node
+                 End If
+                 Click(ex, "menrefm_Click")
+             End Sub)
+        Pump()
+        OnUi(Sub()
+                 Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
+                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
+             End Sub)
+        Pump()
+    End Sub
+
+    <Fact>
+    Public Sub MariaDB_inout_and_out_values_come_back_into_their_cells()
+        Dim ex = Connect("AQTMariaDB")
+        Sql(ex, "DROP PROCEDURE IF EXISTS o35_calc",
+            "CREATE PROCEDURE o35_calc(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) BEGIN SET c = a * b; SET b = a + b; END")
+        SelectObject(ex, SampleDb, "o35_calc")
+        Dim before = Messages.Count
+        Dim f = OnUi(Function()
+                         Click(ex, "menrunproc_Click")
+                         Return AQT.My.MyProject.Forms.dbarunproc
+                     End Function)
+        Pump()
+        Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
+        OnUi(Sub()
+                 g.DataRows(0).Cells(1).Value = "21"
+                 g.DataRows(1).Cells(1).Value = "2"
+             End Sub)
+        OnUi(Sub() Click(f, "comrun_Click"))
+        Pump(1000)
+        Dim values = OnUi(Function()
+                              Dim v = g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                              f.Close()
+                              Return v
+                          End Function)
+        Assert.Empty(Messages.Skip(before))
+        Assert.Equal({"21", "23", "42"}, values)
+    End Sub
+
+End Class
