@@ -277,7 +277,7 @@ err_label:
             Exit Function
         End If
         addparm = db.aqt_type <> "P"
-        Dim is_mysql As Boolean = db.aqt_type = "Y"
+        Dim is_mysql As Boolean = db.is_mysql_type
         '
         Dim procname As String = procnamefull
         If IsOraclePackage Then procname = procname & "." & SectionName
@@ -343,9 +343,8 @@ err_label:
                 End If
                 '
                 Dim vars_str = ""
-                ' For MySQL an OUT parameter (parmptype 4) is passed as the session variable @name
-                ' instead of a "?" marker (MariaDB's driver fills OUT "?" markers, so there they are
-                ' bound as the other parameters are). It gets no --aqt parms line and does not
+                ' For MySQL-type databases an OUT parameter (parmptype 4) is passed as the session
+                ' variable @name instead of a "?" marker. It gets no --aqt parms line and does not
                 ' advance parm_no, so parmno stays consecutive over the "?" markers only. Its
                 ' value is read back by the select built in get_vars_sql. Example: a IN, b OUT
                 ' gives "call p(?,@b)", one comment line with parmno=1, and "select @b as b".
