@@ -135,7 +135,8 @@ Partial Module Module1
             Dim fklist1 As Collection
             Dim fkitem As aqtdbinterface.aqtdb_ForeignKey
             Dim fkcolitem As aqtdbinterface.aqtdb_ForeignKeyCol
-            fklist1 = db.dbobj.GetForeignKeys(creator, Tname, ctype_Renamed, errmsg)
+            ' A MySQL-type driver takes no schema; it looks in the connection's database.
+            fklist1 = db.dbobj.GetForeignKeys(If(db.is_mysql_type, "", creator), Tname, ctype_Renamed, errmsg)
             ' On a driver error f_keys stays empty.
             If errmsg <> "" Then
                 err_msg_simple(errfunc, errmsg, "")
@@ -153,6 +154,8 @@ Partial Module Module1
                     fk.upd_rule = fkitem.upd_rule
                     fk.del_rule = fkitem.del_rule
                     fk.f_kname = fkitem.f_kname
+                    ' A MySQL-type driver gives the database as the catalog; it is the schema here, as in get_FK_system.
+                    If db.is_mysql_type Then fk.pk_schema = fk.pk_dbname : fk.pk_dbname = "" : fk.fk_schema = fk.fk_dbname : fk.fk_dbname = ""
                     fk.pk_fullname = get_tabname(db, fk.pk_schema, fk.pk_tabname, False, "", False, False, "")
                     fk.fk_fullname = get_tabname(db, fk.fk_schema, fk.fk_tabname, False, "", False, False, "")
                     ' For type M, Restrict is shown as No Action.

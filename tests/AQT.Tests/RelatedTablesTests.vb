@@ -1,0 +1,66 @@
+''' <summary>
+''' Query builder > Related Tables (job G2) on MariaDB, for a table named without schema as the
+''' SQL window sends it (issue 33 item 6). MariaDB tables of their own: g33_cust (id) and g33_ord
+''' (id, cust_id referencing g33_cust).
+''' </summary>
+Public Class RelatedTablesTests
+
+    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+
+    ''' <summary>Runs work and gives back the texts of the program's error dialogs (dbaerr) it showed, each closed with OK.</summary>
+    Private Shared Function ErrorsOf(ByVal work As Action) As List(Of String)
+        Dim errors As New List(Of String)
+        Dim answer As Timer = Nothing
+        OnUi(Sub()
+                 answer = New Timer With {.Interval = 250}
+                 AddHandler answer.Tick, Sub()
+                                             For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                                                 errors.Add(f.lbltext.Text)
+                                                 f.comok.PerformClick()
+                                             Next
+                                         End Sub
+                 answer.Start()
+             End Sub)
+        work()
+        OnUi(Sub() answer.Stop())
+        Return errors
+    End Function
+
+    <Fact>
+    Public Sub RelatedTables_on_a_MariaDB_table_named_without_schema_adds_the_table_with_its_foreign_key()
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 For Each s In {"DROP TABLE IF EXISTS g33_ord", "DROP TABLE IF EXISTS g33_cust",
+                                "CREATE TABLE g33_cust (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
+                                "CREATE TABLE g33_ord (id INTEGER NOT NULL PRIMARY KEY, cust_id INTEGER, FOREIGN KEY (cust_id) REFERENCES g33_cust (id))"}
+                     Dim q = ex.db.dbobj.CreateQuery(-1)
+                     Dim rc = q.ExecDirect(s)
+                     Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
+                     q.CloseQuery("test")
+                 Next
+                 If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
+             End Sub)
+        ' SQL window > Query Builder with the table named without schema, then Related Tables
+        Dim gui = OnUi(Function()
+                           ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
+                           Dim sw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                           sw.ec.Text = "select * from g33_cust"
+                           sw.mengui.PerformClick()
+                           Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
+                       End Function)
+        Pump()
+        Dim before = OnUi(Function() Messages.Count)
+        Dim sql = ""
+        Dim errors = ErrorsOf(Sub() sql = OnUi(Function()
+                                                     gui.mentabrel_Click(gui.mentabrel, EventArgs.Empty)
+                                                     Return gui.ec.Text
+                                                 End Function))
+        Pump()
+        Dim shown = OnUi(Function() Messages.Skip(before).ToArray())
+        OnUi(Sub() gui.Close())
+        Assert.Empty(errors)
+        Assert.Empty(shown)
+        Assert.Matches("(?is)from\s+\S*g33_cust\s+inner join\s+\S*g33_ord\s+on\s+\S*g33_cust\.id\s*=\s*\S*g33_ord\.cust_id", sql)
+    End Sub
+
+End Class
