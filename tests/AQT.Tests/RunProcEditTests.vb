@@ -27,19 +27,21 @@ Public Class RunProcEditTests
              End Sub)
     End Sub
 
-    ''' <summary>Shows the procedures of schema in the middle grid, as clicks on the tree do, and makes name current.</summary>
+    ''' <summary>Shows the procedures of schema in the middle grid and makes name current. A schema made after the tree was read needs the tree read again; a single schema is selected by the program itself.</summary>
     Private Shared Sub SelectObject(ex As AQT.dbatab, schema As String, name As String)
-        OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures"))
-        Pump()
-        OnUi(Sub()
-                 If ex.tv.SelectedNode.Text <> schema Then
-                     Dim node = ex.tv.SelectedNode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
-                     If node Is Nothing Then ex.RefreshExplorer() : node = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures").Nodes.Cast(Of TreeNode).First(Function(n) n.Text = schema)
-                     ex.tv.SelectedNode = node
-                 End If
-                 Click(ex, "menrefm_Click")
-             End Sub)
-        Pump()
+        For attempt = 1 To 3
+            OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures"))
+            Pump()
+            Dim found = OnUi(Function()
+                                 Dim node = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures").Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
+                                 If node Is Nothing Then ex.RefreshExplorer() : Return False
+                                 ex.tv.SelectedNode = node
+                                 Click(ex, "menrefm_Click")
+                                 Return True
+                             End Function)
+            Pump()
+            If found Then Exit For
+        Next
         OnUi(Sub()
                  Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
                  g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
