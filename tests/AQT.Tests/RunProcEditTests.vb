@@ -1,6 +1,8 @@
 ''' <summary>
-''' Run Procedure (E20): parameter values typed into the parameter grid with the mouse and keyboard.
-''' Objects: PostgreSQL schema e34_sch with procedure e34_calc; MariaDB procedure e34_calc.
+''' Run Procedure (E20): parameter values typed into the parameter grid with the mouse and keyboard,
+''' and on MariaDB an INOUT parameter's value read back into its cell (an OUT parameter is read back
+''' by the program's select of its session variable, in a result grid).
+''' Objects: PostgreSQL schema e34_sch with procedure e34_calc; MariaDB procedures e34_calc and o35_calc.
 ''' </summary>
 Public Class RunProcEditTests
 
@@ -138,6 +140,34 @@ Public Class RunProcEditTests
                           End Function)
         Assert.Empty(Messages.Skip(before))
         Assert.Equal({If(dsn = "AQTPostgres", "23|42", "42")}, result)
+    End Sub
+
+    <Fact>
+    Public Sub MariaDB_inout_value_comes_back_into_its_cell()
+        Dim ex = Connect("AQTMariaDB")
+        Sql(ex, "DROP PROCEDURE IF EXISTS o35_calc",
+            "CREATE PROCEDURE o35_calc(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) BEGIN SET c = a * b; SET b = a + b; END")
+        SelectObject(ex, SampleDb, "o35_calc")
+        Dim before = Messages.Count
+        Dim f = OnUi(Function()
+                         Click(ex, "menrunproc_Click")
+                         Return AQT.My.MyProject.Forms.dbarunproc
+                     End Function)
+        Pump()
+        Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
+        OnUi(Sub()
+                 g.DataRows(0).Cells(1).Value = "21"
+                 g.DataRows(1).Cells(1).Value = "2"
+             End Sub)
+        OnUi(Sub() Click(f, "comrun_Click"))
+        Pump(1000)
+        Dim values = OnUi(Function()
+                              Dim v = g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray()
+                              f.Close()
+                              Return v
+                          End Function)
+        Assert.Empty(Messages.Skip(before))
+        Assert.Equal({"21", "23"}, values.Take(2))
     End Sub
 
 End Class
