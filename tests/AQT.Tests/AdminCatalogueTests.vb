@@ -5,38 +5,7 @@
 ''' Tables of their own: acat_*.
 ''' </summary>
 Public Class AdminCatalogueTests
-
-    Private Const Priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
-    Private Shared Function Schema(dsn As String) As String
-        Return If(dsn = "AQTPostgres", "public", SampleDb)
-    End Function
-
-    ''' <summary>Runs sql on the explorer's connection; errors are given back.</summary>
-    Private Shared Function Exec(ex As AQT.dbatab, sql As String) As String
-        Return OnUi(Function()
-                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
-                        Dim rc = q.ExecDirect(sql)
-                        Dim e = If(rc = 0 Or rc = 1, "", q.GetError)
-                        q.CloseQuery("test")
-                        If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
-                        Return e
-                    End Function)
-    End Function
-
-    Private Shared Function Values(ex As AQT.dbatab, sql As String) As List(Of String)
-        Return OnUi(Function()
-                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
-                        Dim r As New List(Of String)
-                        Assert.Equal(0, q.ExecDirect(sql))
-                        Dim vals() As String = Nothing
-                        Do While q.FetchOne(vals, 0) = 0
-                            r.Add(String.Join("|", vals.Skip(1)))
-                        Loop
-                        q.CloseQuery("test")
-                        Return r
-                    End Function)
-    End Function
+    Inherits AdminHost
 
     ''' <summary>The explorer on dsn with its schema chosen in the tree and table (if given) as the current row of the tables list.</summary>
     Private Shared Function ExplorerOn(dsn As String, table As String) As AQT.dbatab
@@ -114,12 +83,6 @@ Public Class AdminCatalogueTests
                End Sub
         walk(f)
     End Sub
-
-    Private Shared Function Grid(f As Form, name As String) As Xceed.Grid.GridControl
-        Dim p = f.GetType().GetProperty(name, Priv)
-        If p IsNot Nothing Then Return p.GetValue(f)
-        Return f.GetType().GetField(name, Priv).GetValue(f)
-    End Function
 
     ''' <summary>The form's Run button.</summary>
     Private Shared Sub Run(f As Form)

@@ -7,8 +7,7 @@
 ''' licence checks. Tables of their own: l33_*.
 ''' </summary>
 Public Class AdminLogResultsTests
-
-    Private Const Priv As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
+    Inherits AdminHost
 
     Private Shared ReadOnly errors As New List(Of String)
     Private Shared errorAnswer As Timer
@@ -27,110 +26,6 @@ Public Class AdminLogResultsTests
                                               End Sub
                  errorAnswer.Start()
              End Sub)
-    End Sub
-
-    ''' <summary>Runs sql on the explorer's connection; errors are given back.</summary>
-    Private Shared Function Exec(ex As AQT.dbatab, sql As String) As String
-        Return OnUi(Function()
-                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
-                        Dim rc = q.ExecDirect(sql)
-                        Dim e = If(rc = 0 Or rc = 1, "", q.GetError)
-                        q.CloseQuery("test")
-                        If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
-                        Return e
-                    End Function)
-    End Function
-
-    Private Shared Function Values(ex As AQT.dbatab, sql As String) As List(Of String)
-        Return OnUi(Function()
-                        Dim q As aqtdbinterface.aqtquery = ex.db.dbobj.CreateQuery(-1)
-                        Dim r As New List(Of String)
-                        Assert.Equal(0, q.ExecDirect(sql))
-                        Dim vals() As String = Nothing
-                        Do While q.FetchOne(vals, 0) = 0
-                            r.Add(String.Join("|", vals.Skip(1)))
-                        Loop
-                        q.CloseQuery("test")
-                        Return r
-                    End Function)
-    End Function
-
-    ''' <summary>Signs on to dsn with the Extended edition's check passed, runs the test, and gives the check back.</summary>
-    Private Shared Sub Extended(dsn As String, test As Action(Of AQT.dbatab))
-        Dim ex = Connect(dsn)
-        Dim saved = OnUi(Function() AQT.ModLicense.regtype)
-        OnUi(Sub() AQT.ModLicense.regtype = "X")
-        Try
-            test(ex)
-        Finally
-            OnUi(Sub() AQT.ModLicense.regtype = saved)
-        End Try
-    End Sub
-
-    ''' <summary>The explorer with its schema chosen in the tree and table as the current row of the tables list.</summary>
-    Private Shared Sub Choose(ex As AQT.dbatab, sch As String, table As String)
-        OnUi(Sub()
-                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
-                 If top.Nodes.Count = 0 Then ex.tv.SelectedNode = Nothing : ex.tv.SelectedNode = top
-             End Sub)
-        Pump()
-        OnUi(Sub()
-                 Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
-                 Dim node = top_nodes(top.Nodes).FirstOrDefault(Function(n) n.Text.Trim = sch)
-                 Assert.True(node IsNot Nothing, "no tree node " & sch & ": " & ex.ToolStripStatusLabel1.Text)
-                 ex.tv.SelectedNode = Nothing
-                 ex.tv.SelectedNode = node
-             End Sub)
-        Pump()
-        OnUi(Sub() ex.GetType().GetMethod("menrefm_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
-        Pump()
-        OnUi(Sub()
-                 Dim grid = ex.getxgtab
-                 Dim row = grid.DataRows.Cast(Of Xceed.Grid.DataRow).FirstOrDefault(Function(r) CStr(r.Cells(0).Value).Trim = table)
-                 Assert.True(row IsNot Nothing, "the explorer does not list " & table & ": " & ex.ToolStripStatusLabel1.Text)
-                 grid.CurrentRow = Nothing
-                 grid.CurrentRow = row
-             End Sub)
-        Pump()
-    End Sub
-
-    Private Shared Function top_nodes(ns As TreeNodeCollection) As List(Of TreeNode)
-        Dim all As New List(Of TreeNode)
-        For Each n As TreeNode In ns
-            all.Add(n) : all.AddRange(top_nodes(n.Nodes))
-        Next
-        Return all
-    End Function
-
-    ''' <summary>Clicks the admin toolbar entry titled title (a drop-down item, or a button that runs one action), as a user does.</summary>
-    Private Shared Sub AdminClick(ex As AQT.dbatab, title As String)
-        OnUi(Sub()
-                 Dim ts As ToolStrip = ex.GetType().GetProperty("tsadmin", Priv).GetValue(ex)
-                 For Each it As ToolStripItem In ts.Items
-                     Dim dd = TryCast(it, ToolStripDropDownButton)
-                     If dd IsNot Nothing And it.Available Then
-                         For Each sub1 As ToolStripItem In dd.DropDownItems
-                             If sub1.Text = title Then sub1.PerformClick() : Return
-                         Next
-                     End If
-                     If it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = title Then
-                         ex.GetType().GetMethod("tsadmin_ItemClicked", Priv).Invoke(ex, {ts, New ToolStripItemClickedEventArgs(it)})
-                         Return
-                     End If
-                 Next
-                 Assert.True(False, "no admin entry " & title)
-             End Sub)
-        Pump()
-    End Sub
-
-    Private Shared Function Grid(f As Form, name As String) As Xceed.Grid.GridControl
-        Dim p = f.GetType().GetProperty(name, Priv)
-        If p IsNot Nothing Then Return p.GetValue(f)
-        Return f.GetType().GetField(name, Priv).GetValue(f)
-    End Function
-
-    Private Shared Sub Click(f As Form, handler As String)
-        f.GetType().GetMethod(handler, Priv).Invoke(f, {Nothing, EventArgs.Empty})
     End Sub
 
     ''' <summary>Sets grantee's cell in column title to value, as a user picks it.</summary>
