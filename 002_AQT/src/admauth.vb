@@ -192,7 +192,7 @@ err_process_results:
 admauth_err_msg("procres", Err.Description)
 End Sub
 	
-Private Sub admauth_err_msg(ByRef place As String, ByRef errcode As Integer, Optional ByRef v As String = "")
+Private Sub admauth_err_msg(ByRef place As String, ByRef errcode As String, Optional ByRef v As String = "")
     err_msg_simple("admauth: " & place, errcode, v)
 End Sub
 	

@@ -27,6 +27,8 @@ Partial Friend Class admmult
     Dim adm As admobj
     Dim enable_filter As Boolean
     Dim filter_colno As Integer
+    ' The rows whose statements were last handed to the log window, in its order.
+    Dim log_rows As New List(Of Xceed.Grid.DataRow)
 
     Public Sub gen_sql(ByRef resetflag As Boolean)
         ' generate the sql statement - loop through the grid and for
@@ -337,13 +339,21 @@ ErrHandler:
         err_msg_simple("popgrid", Err.Description, "")
         GoTo CleanUp
     End Sub
-    Public Sub process_results(ByRef result_string As String)
+    Public Sub process_results(ByRef result_string As String, Optional ByVal from_log As Boolean = False)
         ' if we are processing a large number of rows, process_results
         ' returns a string of Ys and Ns that indicates whether an scd object in the 
         ' collection parameter should be unselected or not => i.e. if the corresponding 
         ' char in the string is a Y then the SCD objects should bee unselected
         Dim i, j As Integer
         On Error GoTo ErrHandler
+        ' The log window's string has a character for each of its rows (a space for a row not
+        ' run), and its j-th row is the j-th row handed to it, whether or not still ticked.
+        If from_log Then
+            For j = 1 To Math.Min(Len(result_string), log_rows.Count)
+                If Mid(result_string, j, 1) = "Y" Then CType(log_rows(j - 1), CellRow).Cells(0).Value = False
+            Next j
+            Exit Sub
+        End If
         For i = 1 To xg.DataRows.Count
             ' Rows are counted with the same test gen_sql uses (ticked and visible), so the j-th
             ' character of result_string belongs to the j-th generated statement. Keep both tests
@@ -582,6 +592,7 @@ ErrHandler:
         Else
             ' Display multiple explains
             Dim dlg As New dbalog
+            log_rows = xg.DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(r) CType(r, CellRow).Cells(0).Value And r.Visible).ToList()
             dlg.setvars(db, "S", Nothing, "", "", "", False, Nothing, Nothing, Nothing, Me, Nothing)
             ' adms, db2 command and caption for dialog
             dlg.loadgrid_xg(";", False, False, "", 1, res, True)

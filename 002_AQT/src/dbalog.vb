@@ -39,7 +39,8 @@ Friend Class dbalog
         StartPosition = FormStartPosition.CenterParent
         ShowInTaskbar = False
 
-        Dim pnl As New Panel With {.Dock = DockStyle.Bottom, .Height = 40}
+        ' The panel takes the window's width before Close is anchored to its right edge.
+        Dim pnl As New Panel With {.Dock = DockStyle.Bottom, .Height = 40, .Width = ClientSize.Width}
         comrun.Text = "Run All"
         comrun.SetBounds(8, 8, 90, 25)
         comrunsel.Text = "Run Selected"
@@ -215,10 +216,11 @@ Friend Class dbalog
         Next
         running = False
         set_buttons()
-        If parent_admtab IsNot Nothing Then parent_admtab.process_results()
-        If parent_admsing IsNot Nothing Then parent_admsing.process_results()
-        If parent_admmult IsNot Nothing Then parent_admmult.process_results(yn)
-        If parent_admauth IsNot Nothing Then parent_admauth.process_results()
+        ' Results go back only to a form that is still open.
+        If parent_admtab IsNot Nothing AndAlso Not parent_admtab.IsDisposed Then parent_admtab.process_results()
+        If parent_admsing IsNot Nothing AndAlso Not parent_admsing.IsDisposed Then parent_admsing.process_results()
+        If parent_admmult IsNot Nothing AndAlso Not parent_admmult.IsDisposed Then parent_admmult.process_results(yn, True)
+        If parent_admauth IsNot Nothing AndAlso Not parent_admauth.IsDisposed Then parent_admauth.process_results()
         stat.Text = format_word("statement", ran) & " run, " & failed.ToString & " failed" & IIf(abort_run, " (aborted)", "")
         Return failed
     End Function
