@@ -743,6 +743,7 @@ connected:
             db.db2type = (dbtype = "D" Or dbtype = "3" Or dbtype = "4" Or dbtype = "X")
             db.sqltype = (dbtype = "M" Or dbtype = "E")
             db.aqt_type = dbtype
+            If db.is_mysql_type Then db.dbms_user = ""
             c_object.db_type = dbtype
             step_no += 1
 

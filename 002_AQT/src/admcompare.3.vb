@@ -342,6 +342,7 @@ setvars_err:
     Private Sub SelectAll()
         ' Matches the active grid by control name, so renaming a grid needs this Select Case
         ' changed too.
+        If selected_grid Is Nothing Then Exit Sub
         Dim s As String = selected_grid.Name
         Select Case s
             Case "xgresults"
