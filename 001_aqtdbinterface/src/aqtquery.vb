@@ -414,7 +414,8 @@ Public Class aqtquery
 
     ''' <summary>
     ''' Binds every parameter in Parms as UTF-16 text. Output parameters get a buffer of their
-    ''' size, read back by GetParmValue. dobind False only checks the values are set.
+    ''' size and the length SQL_NTS, read back by GetParmValue. dobind False only checks the
+    ''' values are set.
     ''' </summary>
     Public Function BindParms(ByVal dobind As Boolean) As Short
         Dim i As Short
@@ -438,7 +439,7 @@ Public Class aqtquery
             Else
                 Dim b() As Byte = System.Text.Encoding.Unicode.GetBytes(v & ChrW(0))
                 System.Runtime.InteropServices.Marshal.Copy(b, 0, buf, b.Length)
-                System.Runtime.InteropServices.Marshal.WriteInt64(ind, b.Length - 2)
+                System.Runtime.InteropServices.Marshal.WriteInt64(ind, IIf(p.parmptype = SQL_PARAM_INPUT, b.Length - 2, SQL_NTS))
             End If
             Dim sqltype As Short = p.parmtype
             If sqltype = 0 Then sqltype = SQL_VARCHAR
@@ -457,8 +458,10 @@ Public Class aqtquery
         Dim n As Long = System.Runtime.InteropServices.Marshal.ReadInt64(parmbufs(k + 1))
         If n = SQL_NULL_DATA Then Return Nothing
         ' Driver fault: MariaDB Connector/ODBC (seen in 3.1.15) writes an output parameter bound as
-        ' SQL_C_WCHAR as the server's UTF-8 bytes, n being their byte count.
-        If InStr(1, mvarDb.Properties.Driver_name, "maodbc", CompareMethod.Text) > 0 Then
+        ' SQL_C_WCHAR as the server's UTF-8 bytes, n being their byte count. While n is still SQL_NTS
+        ' the driver wrote nothing (no out values yet, or a statement without this marker), and the
+        ' buffer holds the UTF-16 value that was bound.
+        If n <> SQL_NTS And InStr(1, mvarDb.Properties.Driver_name, "maodbc", CompareMethod.Text) > 0 Then
             Dim b(CInt(n) - 1) As Byte
             System.Runtime.InteropServices.Marshal.Copy(parmbufs(k), b, 0, CInt(n))
             Return System.Text.Encoding.UTF8.GetString(b)

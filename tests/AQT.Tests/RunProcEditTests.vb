@@ -142,6 +142,7 @@ Public Class RunProcEditTests
         Assert.Equal({If(dsn = "AQTPostgres", "23|42", "42")}, result)
     End Sub
 
+    ''' <summary>The values are typed into the cells; the cell's text is compared whole (a NUL in it is not passed over).</summary>
     <Fact>
     Public Sub MariaDB_inout_value_comes_back_into_its_cell()
         Dim ex = Connect("AQTMariaDB")
@@ -155,10 +156,10 @@ Public Class RunProcEditTests
                      End Function)
         Pump()
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
-        OnUi(Sub()
-                 g.DataRows(0).Cells(1).Value = "21"
-                 g.DataRows(1).Cells(1).Value = "2"
-             End Sub)
+        ClickCell(g, 0, 1)
+        TypeKeys(f, "21", Keys.Enter)
+        ClickCell(g, 1, 1)
+        TypeKeys(f, "2")
         OnUi(Sub() Click(f, "comrun_Click"))
         Pump(1000)
         Dim values = OnUi(Function()
@@ -167,7 +168,7 @@ Public Class RunProcEditTests
                               Return v
                           End Function)
         Assert.Empty(Messages.Skip(before))
-        Assert.Equal({"21", "23"}, values.Take(2))
+        Assert.Equal("21|23", String.Join("|", values.Take(2)))
     End Sub
 
 End Class
