@@ -1204,6 +1204,12 @@ Finished_SQL_with_msg:
             End If
         End If
 
+        ' A MySQL-type server sends a procedure's OUT and INOUT values after its rows, so they are read again once all results are done.
+        If db.is_mysql_type And storedproc And Not q Is Nothing Then
+            For parmno = 1 To Math.Min(odbc_numparms, queryparms.Count)
+                If is_out_parm(db, q.Parms(parmno)) Then CType(queryparms(parmno), aqtparminfo).parmvalue = q.GetParmValue(parmno)
+            Next
+        End If
         ' A CALL on a MySQL-type database gives its OUT parameters back in the @variables it
         ' names: their values are read after the call and handed on with their names.
         If db.is_mysql_type And qinfo IsNot Nothing AndAlso qinfo.procquery Then

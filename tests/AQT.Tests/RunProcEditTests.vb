@@ -142,13 +142,15 @@ Public Class RunProcEditTests
         Assert.Equal({If(dsn = "AQTPostgres", "23|42", "42")}, result)
     End Sub
 
-    ''' <summary>The values are typed into the cells; the cell's text is compared whole (a NUL in it is not passed over).</summary>
-    <Fact>
-    Public Sub MariaDB_inout_value_comes_back_into_its_cell()
+    ''' <summary>The values are typed into the cells; the cell's text is compared whole (a NUL in it is not passed over). A procedure that also returns rows gets its out values only after them.</summary>
+    <Theory>
+    <InlineData("o35_calc", "")>
+    <InlineData("o38_rows", " SELECT a AS x;")>
+    Public Sub MariaDB_inout_value_comes_back_into_its_cell(proc As String, rows As String)
         Dim ex = Connect("AQTMariaDB")
-        Sql(ex, "DROP PROCEDURE IF EXISTS o35_calc",
-            "CREATE PROCEDURE o35_calc(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) BEGIN SET c = a * b; SET b = a + b; END")
-        SelectObject(ex, SampleDb, "o35_calc")
+        Sql(ex, "DROP PROCEDURE IF EXISTS " & proc,
+            "CREATE PROCEDURE " & proc & "(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) BEGIN SET c = a * b; SET b = a + b;" & rows & " END")
+        SelectObject(ex, SampleDb, proc)
         Dim before = Messages.Count
         Dim f = OnUi(Function()
                          Click(ex, "menrunproc_Click")
