@@ -21,6 +21,7 @@ Partial Friend Class admtab
             xg.DataRowTemplate = drt
             If xg.Name = "xgcol_0" Then
                 AddHandler drt.EndingEdit, AddressOf xgcol_EndingEdit
+                AddHandler drt.CellValueChanged, AddressOf drt0_CellValueChanged
             End If
         End If
     End Sub

@@ -85,7 +85,7 @@ Public Class AdminActionsTests
     ''' <summary>The admin toolbar's DDL button opens the generator, which writes the DDL of two chosen tables to text and to a file.</summary>
     <Theory>
     <InlineData("AQTMariaDB", "id int not null primary key, label varchar(20) null")>
-    <InlineData("AQTPostgres", "id integer not null primary key, label character varying(20) null")>
+    <InlineData("AQTPostgres", "id INT4 not null primary key, label VARCHAR(20) null")>
     Public Sub DDL_button_generates_the_DDL_of_two_tables_to_text_and_to_a_file(dsn As String, columns As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)

@@ -127,7 +127,7 @@ Public Class AdminColumnTests
     ''' <summary>Generate DDL of a table with a decimal(9,2) column with a default writes that type and default; run under another name it makes the same columns.</summary>
     <Theory>
     <InlineData("AQTMariaDB", "amount decimal(9,2) not null default 0.00")>
-    <InlineData("AQTPostgres", "amount numeric(9,2) not null default 0.00")>
+    <InlineData("AQTPostgres", "amount NUMERIC(9,2) not null default 0.00")>
     Public Sub DDL_keeps_precision_scale_and_default(dsn As String, amount As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)

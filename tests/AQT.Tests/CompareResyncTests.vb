@@ -138,11 +138,11 @@ Public Class CompareResyncTests
                              End Function)
             Dim text = IO.File.ReadAllText(script)
             Assert.Contains("-- Resync r33_b.r33_t1", text)
-            Assert.Contains("--Drop column extra from r33_b.r33_t1", text)
+            Assert.Contains("alter table r33_b.r33_t1 drop column extra;", text)
             Assert.Contains("-- Resync r33_b.r33_t2", text)
             Dim stmts = Statements(script)
-            Assert.True(stmts.Length = 2 AndAlso stmts(0).StartsWith("create table r33_b.r33_t0") AndAlso stmts(1).StartsWith("alter table r33_b.r33_t2 add amount"), text)
-            Assert.StartsWith("3 objects compared. same=0 diff=2 not in other schema=1. SQL statements written to resync file: 2.", first)
+            Assert.True(stmts.Length = 3 AndAlso stmts(0).StartsWith("create table r33_b.r33_t0") AndAlso stmts(1) = "alter table r33_b.r33_t1 drop column extra;" AndAlso stmts(2).StartsWith("alter table r33_b.r33_t2 add amount"), text)
+            Assert.StartsWith("3 objects compared. same=0 diff=2 not in other schema=1. SQL statements written to resync file: 3", first)
 
             ' Run Script: the script window opens on r33_b's connection holding the script's statements
             MdiForm.BeginInvoke(Sub() f.GetType().GetMethod("btnrscript_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty}))
@@ -154,7 +154,7 @@ Public Class CompareResyncTests
                                    log.Close()
                                    Return r
                                End Function)
-            Assert.True(results.Length = 2 And results.All(Function(r) Not r.StartsWith(":") And Not r.StartsWith("Error")), String.Join(vbLf, results))
+            Assert.True(results.Length = 3 And results.All(Function(r) Not r.StartsWith(":") And Not r.StartsWith("Error")), String.Join(vbLf, results))
 
             Dim second = OnUi(Function()
                                   f.GetType().GetMethod("comcomp_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
@@ -200,11 +200,11 @@ Public Class CompareResyncTests
             Dim stmts = Statements(script)
             Assert.Contains("Resync delimiter: ;" & vbCrLf, first)
             Assert.Contains("3 tables compared. same=0 diff=2 not in other schema=1", first)
-            Assert.Contains("SQL statements written to resync file: " & stmts.Length & ".", first)
-            Assert.True(stmts.Length = 2 AndAlso stmts(0).StartsWith("create table r33_b.r33_t0") AndAlso stmts(1).StartsWith("alter table r33_b.r33_t2 add amount"), IO.File.ReadAllText(script))
+            Assert.Matches("SQL statements written to resync file: " & stmts.Length & "\b", first)
+            Assert.True(stmts.Length = 3 AndAlso stmts(0).StartsWith("create table r33_b.r33_t0") AndAlso stmts(1) = "alter table r33_b.r33_t1 drop column extra;" AndAlso stmts(2).StartsWith("alter table r33_b.r33_t2 add amount"), IO.File.ReadAllText(script))
 
             Dim results = RunScript(pg, script)
-            Assert.True(results.Length = 2 And results.All(Function(r) Not r.StartsWith(":") And Not r.StartsWith("Error")), String.Join(vbLf, results))
+            Assert.True(results.Length = 3 And results.All(Function(r) Not r.StartsWith(":") And Not r.StartsWith("Error")), String.Join(vbLf, results))
             Dim second = run()
             Assert.True(Differences(second) < Differences(first), second)
         Finally
