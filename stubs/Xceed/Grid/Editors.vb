@@ -380,6 +380,11 @@ Namespace Xceed.Editors
 
     Public Class WinCheckBox
         Inherits CheckBox
+
+        ''' <summary>A key the grid passes on to the box as its editor starts (Space presses it; it ticks as the key comes up).</summary>
+        Friend Sub PressKey(ByVal e As KeyEventArgs)
+            OnKeyDown(e)
+        End Sub
     End Class
 
     Public Class WinPanel
@@ -448,7 +453,8 @@ Namespace Xceed.Grid.Editors
 
         Friend Sub LoadValue(ByVal ctl As Control, ByVal value As Object)
             If TypeOf ctl Is CheckBox Then
-                DirectCast(ctl, CheckBox).Checked = TypeOf value Is Boolean AndAlso CBool(value)
+                ' A cell of text (an option grid's "True"/"False") is ticked by its text.
+                DirectCast(ctl, CheckBox).Checked = (TypeOf value Is Boolean AndAlso CBool(value)) OrElse String.Equals(TryCast(value, String), "True", StringComparison.OrdinalIgnoreCase)
             ElseIf TypeOf ctl Is Xceed.Editors.WinComboBox Then
                 Dim cb As Xceed.Editors.WinComboBox = DirectCast(ctl, Xceed.Editors.WinComboBox)
                 Dim it As Object = cb.Items.FindByValue(value)
@@ -649,8 +655,9 @@ Namespace Xceed.Grid.Editors
     Public Class CheckBoxEditor
         Inherits ComboBoxEditor
 
+        ''' <summary>Its own box shows its tick in the middle of the cell, as the grid draws a check box cell.</summary>
         Public Sub New()
-            Me.New(New Xceed.Editors.WinCheckBox())
+            Me.New(New Xceed.Editors.WinCheckBox() With {.CheckAlign = ContentAlignment.MiddleCenter, .BackColor = SystemColors.Window})
         End Sub
 
         Public Sub New(ByVal template As Xceed.Editors.WinCheckBox)

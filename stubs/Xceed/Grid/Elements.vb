@@ -159,6 +159,8 @@ Namespace Xceed.Grid
             m_fieldName = If(fieldName, "")
             m_dataType = If(dataType, GetType(Object))
             m_title = m_fieldName
+            ' A column of Boolean values is edited through a check box.
+            If m_dataType Is GetType(Boolean) Then CellEditorManager = New Xceed.Grid.Editors.CheckBoxEditor()
         End Sub
 
         Public Event FixedChanged As EventHandler

@@ -149,6 +149,11 @@ Namespace Xceed.Grid
                 If Owner IsNot Nothing AndAlso Owner.m_editedCell IsNot Nothing Then Return False
                 Return MyBase.ProcessDialogKey(keyData)
             End Function
+            ' A key that the grid's KeyDown took goes no further (the view would take Space on a check box cell as a click).
+            Protected Overrides Function ProcessDataGridViewKey(ByVal e As KeyEventArgs) As Boolean
+                If e.Handled Then Return True
+                Return MyBase.ProcessDataGridViewKey(e)
+            End Function
         End Class
 
 #Region "Properties"
@@ -541,7 +546,8 @@ Namespace Xceed.Grid
             r.m_grid = Me
             r.CopyTemplate(m_template)
             For Each col As Column In m_columns.List
-                r.CellFor(col).SetValueSilently(col.Coerce(ins.CellFor(col).Value))
+                ' Each value typed into the insertion row is a change of the new row's cell (CellValueChanged).
+                r.CellFor(col).Value = ins.CellFor(col).Value
             Next
             RaiseEvent AddingDataRow(Me, New AddingDataRowEventArgs(r))
             m_rows.Add(r)
@@ -1206,18 +1212,20 @@ Namespace Xceed.Grid
             Dim c As Cell = ViewCell(e.RowIndex, e.ColumnIndex)
             If c Is Nothing Then Return
             c.RaiseClick()
-            If TypeOf m_dgv.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn AndAlso c.IsEditable() Then
-                ToggleCheck(c)
+            If c.IsEditable() AndAlso IsCheckCell(c) Then
+                ' A check box cell is edited through its check box editor: the click starts it and ticks its box.
+                BeginCellEdit(c)
+                Dim cb As CheckBox = TryCast(m_editorControl, CheckBox)
+                If m_editedCell Is c AndAlso cb IsNot Nothing Then cb.Checked = Not cb.Checked
             ElseIf SingleClickEdit OrElse (TypeOf r Is CellRow AndAlso Not TypeOf r Is DataRow) Then
                 BeginCellEdit(c)
             End If
         End Sub
 
-        Private Sub ToggleCheck(ByVal c As Cell)
-            Dim dr As DataRow = TryCast(c.m_row, DataRow)
-            If dr IsNot Nothing Then dr.BeginEdit()
-            c.Value = Not (TypeOf c.Value Is Boolean AndAlso CBool(c.Value))
-        End Sub
+        ''' <summary>Whether the cell is edited through a check box editor (its control a WinCheckBox).</summary>
+        Private Function IsCheckCell(ByVal c As Cell) As Boolean
+            Return TypeOf c.CellEditorManager Is Xceed.Grid.Editors.CheckBoxEditor
+        End Function
 
         Private Sub Dgv_CellMouseDoubleClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs)
             If e.RowIndex < 0 Then Return
@@ -1225,7 +1233,7 @@ Namespace Xceed.Grid
             Dim c As Cell = ViewCell(e.RowIndex, e.ColumnIndex)
             If c IsNot Nothing Then c.RaiseDoubleClick(New MouseEventArgs(e.Button, e.Clicks, e.X, e.Y, e.Delta))
             If dr IsNot Nothing Then dr.RaiseDoubleClick()
-            If c IsNot Nothing AndAlso Not SingleClickEdit AndAlso Not TypeOf m_dgv.Columns(e.ColumnIndex) Is DataGridViewCheckBoxColumn Then BeginCellEdit(c)
+            If c IsNot Nothing AndAlso Not SingleClickEdit AndAlso Not IsCheckCell(c) Then BeginCellEdit(c)
         End Sub
 
         Private Function ElementAt(ByVal ri As Integer, ByVal ci As Integer) As VisualGridElement
@@ -1374,9 +1382,13 @@ Namespace Xceed.Grid
             ElseIf e.KeyCode = Keys.Escape AndAlso dr IsNot Nothing AndAlso dr.IsInEdit Then
                 dr.CancelEdit()
                 e.Handled = True
-            ElseIf e.KeyCode = Keys.Space AndAlso TypeOf c.Value Is Boolean AndAlso c.IsEditable() Then
-                ToggleCheck(c)
+            ElseIf e.KeyCode = Keys.Space AndAlso c.IsEditable() AndAlso IsCheckCell(c) Then
+                ' Space starts the check box editor and goes on to its box, which ticks itself as the key comes up.
+                BeginCellEdit(c)
+                Dim cb As Xceed.Editors.WinCheckBox = TryCast(m_editorControl, Xceed.Editors.WinCheckBox)
+                If m_editedCell Is c AndAlso cb IsNot Nothing Then cb.PressKey(New KeyEventArgs(Keys.Space))
                 e.Handled = True
+                e.SuppressKeyPress = True
             End If
         End Sub
 
