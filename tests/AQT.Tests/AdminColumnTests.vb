@@ -1,9 +1,10 @@
 ''' <summary>
-''' The column object of mariadb_adm.cfg and postgresql_adm.cfg (issue 32): its Nulls is the Y/N flag
-''' the table form sets (Y = nulls allowed) and a column keeps its precision, scale and default.
+''' The column object of mariadb_adm.cfg and postgresql_adm.cfg (issues 32, 37): its Nulls is the Y/N flag
+''' the table form sets (Y = nulls allowed), a column keeps its precision, scale and default, a length
+''' only where its type takes one, and the table and column objects have drop and alter SQL.
 ''' Create Table after a refused row with the form's own Nulls values (A1), Alter adding a column
-''' with the row's own Nulls value (A1), Generate DDL of a decimal(9,2) column with a default, run
-''' under another name (A6). With the Extended edition's check passed as tests begin behind licence
+''' with the row's own Nulls value and changing an existing one (A1), Generate DDL with its drop,
+''' run under another name (A6). With the Extended edition's check passed as tests begin behind licence
 ''' checks (regtype "X" after sign-on, given back afterwards). Tables of their own: n32_*.
 ''' </summary>
 Public Class AdminColumnTests
@@ -124,7 +125,58 @@ Public Class AdminColumnTests
                       End Sub)
     End Sub
 
-    ''' <summary>Generate DDL of a table with a decimal(9,2) column with a default writes that type and default; run under another name it makes the same columns.</summary>
+    ''' <summary>Alter Table: an int column added below decimal(9,2) rows (the new row copies one of them, and the type picked clears its length and scale), and an existing column's Nulls and type changed, all run.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB", "int", "char", "label|NO|char|20|", "qty|YES|int||10|0|")>
+    <InlineData("AQTPostgres", "INT4", "CHAR", "label|NO|character|20|", "qty|YES|integer||32|0|")>
+    Public Sub Alter_adds_an_int_below_a_decimal_and_changes_a_columns_nulls_and_type(dsn As String, inttype As String, chartype As String, label As String, qty As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Exec(ex, "drop table if exists " & sch & ".n37_alt")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".n37_alt (id int not null primary key, label varchar(20), amount decimal(9,2), price decimal(9,2))"))
+                          Choose(ex, sch, "n37_alt")
+                          Dim before = Messages.Count
+                          AdminClick(ex, "Alter Table")
+                          Dim shown = OnUi(Function()
+                                               Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
+                                               Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
+                                               Dim cell = Function(r As Xceed.Grid.CellRow, title As String) r.Cells(g.Columns.Cast(Of Xceed.Grid.Column).First(Function(c) c.Title = title).Index)
+                                               Dim type = Sub(c As Xceed.Grid.Cell, text As String)
+                                                              c.EnterEdit()
+                                                              c.CellEditorControl.Text = text
+                                                              c.LeaveEdit(True)
+                                                          End Sub
+                                               Dim row = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "label")
+                                               type(cell(row, "Nulls"), "N")
+                                               type(cell(row, "Type"), chartype)
+                                               row.EndEdit()
+                                               Dim ins As Xceed.Grid.InsertionRow = Member(t, "InsertionRow1")
+                                               Dim lenscale = Function() CStr(cell(ins, "Length").Value) & "," & CStr(cell(ins, "Scale").Value)
+                                               type(cell(ins, "Name"), "qty")
+                                               Dim copied = lenscale()
+                                               type(cell(ins, "Type"), inttype)
+                                               copied &= "|" & lenscale()
+                                               ins.EndEdit()
+                                               Click(t, "comrun_Click")
+                                               Return copied
+                                           End Function)
+                          For i = 1 To 50
+                              If Columns(ex, sch, "n37_alt").Count = 5 AndAlso Columns(ex, sch, "n37_alt")(1).StartsWith(label) Then Exit For
+                              Pump(200)
+                          Next
+                          OnUi(Sub()
+                                   For Each l In Application.OpenForms.OfType(Of AQT.dbalog)().ToList() : l.Close() : Next
+                                   Application.OpenForms.OfType(Of AQT.admtab)().Last().Close()
+                               End Sub)
+                          Assert.Equal("9,2|,", shown)
+                          Assert.Equal("", NewMessages(before))
+                          Dim cols = Columns(ex, sch, "n37_alt")
+                          Assert.StartsWith(label, cols(1))
+                          Assert.StartsWith(qty, cols(4))
+                      End Sub)
+    End Sub
+
+    ''' <summary>Generate DDL, its drop option ticked as it opens, of a table with a decimal(9,2) column with a default, text and date columns writes that type and default and the commented-out drop; run under another name it makes the same columns.</summary>
     <Theory>
     <InlineData("AQTMariaDB", "amount decimal(9,2) not null default 0.00")>
     <InlineData("AQTPostgres", "amount NUMERIC(9,2) not null default 0.00")>
@@ -133,7 +185,7 @@ Public Class AdminColumnTests
                           Dim sch = Schema(dsn)
                           Exec(ex, "drop table if exists " & sch & ".n32_ddl")
                           Exec(ex, "drop table if exists " & sch & ".n32_copy")
-                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_ddl (id int not null primary key, label varchar(20), amount decimal(9,2) not null default 0.00, code varchar(5) default 'x')"))
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_ddl (id int not null primary key, label varchar(20), amount decimal(9,2) not null default 0.00, code varchar(5) default 'x', note text, day date)"))
                           Choose(ex, sch, "n32_ddl")
                           AdminClick(ex, "Generate DDL")
                           Dim f = OnUi(Function()
@@ -144,8 +196,10 @@ Public Class AdminColumnTests
                                            Next
                                            Return d
                                        End Function)
+                          Assert.True(OnUi(Function() f.chkdrop.Checked))
                           Dim text = ShownText(f, "comgen_Click")
                           OnUi(Sub() f.Close())
+                          Assert.Contains("--drop table " & sch & ".n32_ddl", text)
                           Assert.Contains(", " & amount & ", ", text)
                           Dim start = text.IndexOf("create table " & sch & ".n32_ddl (")
                           Assert.True(start >= 0, text)
