@@ -65,23 +65,6 @@ Public Class AdminActionsTests
                                 End Sub)
     End Sub
 
-    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it.</summary>
-    Private Shared Function ShownText(f As Form, handler As String) As String
-        MdiForm.BeginInvoke(Sub() Click(f, handler))
-        For i = 1 To 100
-            Pump(200)
-            Dim shown = OnUi(Function()
-                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
-                                 If m Is Nothing Then Return Nothing
-                                 Dim t = m.txtmsg.Text
-                                 m.Close()
-                                 Return t
-                             End Function)
-            If shown IsNot Nothing Then Return shown
-        Next
-        Return ""
-    End Function
-
     ''' <summary>The admin toolbar's DDL button opens the generator, which writes the DDL of two chosen tables to text and to a file.</summary>
     <Theory>
     <InlineData("AQTMariaDB", "id int not null primary key, label varchar(20) null")>

@@ -15,12 +15,6 @@ Public Class AdminColumnTests
         Return Values(ex, "select column_name, is_nullable, data_type, character_maximum_length, numeric_precision, numeric_scale, column_default from information_schema.columns where table_schema = '" & sch & "' and table_name = '" & table & "' order by ordinal_position")
     End Function
 
-    Private Shared Function Member(o As Object, name As String) As Object
-        Dim p = o.GetType().GetProperty(name, Priv)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType().GetField(name, Priv).GetValue(o)
-    End Function
-
     ''' <summary>Types values into the table form's Schema and Name fields, as a user does.</summary>
     Private Shared Sub Fill(f As Control, values As Dictionary(Of String, String))
         For Each c As Control In f.Controls
@@ -41,23 +35,6 @@ Public Class AdminColumnTests
         Next
         ins.EndEdit()
     End Sub
-
-    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it.</summary>
-    Private Shared Function ShownText(f As Form, handler As String) As String
-        MdiForm.BeginInvoke(Sub() Click(f, handler))
-        For i = 1 To 100
-            Pump(200)
-            Dim shown = OnUi(Function()
-                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
-                                 If m Is Nothing Then Return Nothing
-                                 Dim text = m.txtmsg.Text
-                                 m.Close()
-                                 Return text
-                             End Function)
-            If shown IsNot Nothing Then Return shown
-        Next
-        Return ""
-    End Function
 
     Private Shared Function NewMessages(before As Integer) As String
         SyncLock Messages

@@ -1,9 +1,9 @@
 ''' <summary>
-''' Helpers shared by the tests of the administration component (AdminActionsTests,
-''' AdminCatalogueTests, AdminColumnTests, AdminLogResultsTests): SQL on the explorer's
-''' connection, the Extended edition's check passed as tests begin behind licence checks, the
-''' explorer's table chosen, the admin toolbar clicked, a form's grid and handlers. Those classes
-''' inherit it.
+''' Helpers shared by the tests that drive the program's forms (the administration component's,
+''' Run Procedure's and others'): SQL on the explorer's connection, the Extended edition's check
+''' passed as tests begin behind licence checks, the explorer's table or routine chosen, the admin
+''' toolbar clicked, a form's members, grid, handlers and dialogs, cells clicked and keys typed as
+''' the mouse and keyboard do. Those classes inherit it.
 ''' </summary>
 Public MustInherit Class AdminHost
 
@@ -116,5 +116,123 @@ Public MustInherit Class AdminHost
     Friend Shared Sub Click(f As Form, handler As String)
         f.GetType().GetMethod(handler, Priv).Invoke(f, {Nothing, EventArgs.Empty})
     End Sub
+
+    Friend Shared Function Member(o As Object, name As String) As Object
+        Dim p = o.GetType().GetProperty(name, Priv)
+        If p IsNot Nothing Then Return p.GetValue(o)
+        Return o.GetType().GetField(name, Priv).GetValue(o)
+    End Function
+
+    Friend Shared Function GridRows(g As Xceed.Grid.GridControl) As String()
+        Return g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(If(c.Value, "")).Trim).ToArray)).ToArray()
+    End Function
+
+    Friend Shared Sub Sql(ex As AQT.dbatab, ParamArray stmts As String())
+        OnUi(Sub()
+                 For Each s In stmts
+                     Dim q = ex.db.dbobj.CreateQuery(-1)
+                     Dim rc = q.ExecDirect(s)
+                     Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
+                     q.CloseQuery("test")
+                 Next
+             End Sub)
+    End Sub
+
+    Friend Shared Function WaitForDialog(Of T As Form)() As T
+        For i = 1 To 50
+            Pump(200)
+            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
+            If d IsNot Nothing Then Return d
+        Next
+        Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog: " & String.Join(" / ", Messages))
+    End Function
+
+    ''' <summary>Shows the objects of type (Procedures, Functions, Views) in schema in the middle grid and makes name current. A schema made after the tree was read needs the tree read again; a single schema is selected by the program itself.</summary>
+    Friend Shared Sub SelectObject(ex As AQT.dbatab, type As String, schema As String, name As String)
+        For attempt = 1 To 3
+            OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = type))
+            Pump()
+            Dim found = OnUi(Function()
+                                 Dim node = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = type).Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
+                                 If node Is Nothing Then ex.RefreshExplorer() : Return False
+                                 ex.tv.SelectedNode = node
+                                 Click(ex, "menrefm_Click")
+                                 Return True
+                             End Function)
+            Pump()
+            If found Then Exit For
+        Next
+        OnUi(Sub()
+                 Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
+                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
+             End Sub)
+        Pump()
+    End Sub
+
+    ''' <summary>The view that the grid draws its rows in.</summary>
+    Friend Shared Function View(g As Xceed.Grid.GridControl) As DataGridView
+        Return g.Controls.OfType(Of DataGridView)().First()
+    End Function
+
+    ''' <summary>Clicks the middle of a cell with the left button, as the mouse does.</summary>
+    Friend Shared Sub ClickCell(g As Xceed.Grid.GridControl, row As Integer, col As Integer)
+        OnUi(Sub()
+                 Dim v = View(g)
+                 Dim r = v.GetCellDisplayRectangle(col, row, False)
+                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+                 GetType(Control).GetMethod("OnMouseDown", Priv).Invoke(v, {e})
+                 GetType(Control).GetMethod("OnMouseUp", Priv).Invoke(v, {e})
+                 GetType(Control).GetMethod("OnMouseClick", Priv).Invoke(v, {e})
+             End Sub)
+        Pump()
+    End Sub
+
+    ''' <summary>The control of c that has the keyboard focus.</summary>
+    Friend Shared Function Focused(c As Control) As Control
+        If c.Focused Then Return c
+        For Each child As Control In c.Controls
+            Dim f = Focused(child)
+            If f IsNot Nothing Then Return f
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Types text into the control of form that has the focus, key by key as the keyboard sends it (key down, character, key up), then presses last; a key that a control on the way takes (Enter) goes no further.</summary>
+    Friend Shared Sub TypeKeys(form As Form, text As String, Optional last As Keys = Keys.None)
+        OnUi(Sub()
+                 Dim wndProc = GetType(Control).GetMethod("WndProc", Priv)
+                 Dim send = Sub(msg As Integer, w As Integer)
+                                Dim ctl = Focused(form)
+                                Assert.True(ctl IsNot Nothing, "no control has the focus")
+                                Dim m = Message.Create(ctl.Handle, msg, New IntPtr(w), IntPtr.Zero)
+                                If msg = &H100 AndAlso ctl.PreProcessMessage(m) Then Return
+                                wndProc.Invoke(ctl, {m})
+                            End Sub
+                 For Each ch In text
+                     send(&H100, AscW(Char.ToUpper(ch)))
+                     send(&H102, AscW(ch))
+                     send(&H101, AscW(Char.ToUpper(ch)))
+                 Next
+                 If last <> Keys.None Then send(&H100, last)
+             End Sub)
+        Pump()
+    End Sub
+
+    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it.</summary>
+    Friend Shared Function ShownText(f As Form, handler As String) As String
+        MdiForm.BeginInvoke(Sub() Click(f, handler))
+        For i = 1 To 100
+            Pump(200)
+            Dim shown = OnUi(Function()
+                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
+                                 If m Is Nothing Then Return Nothing
+                                 Dim t = m.txtmsg.Text
+                                 m.Close()
+                                 Return t
+                             End Function)
+            If shown IsNot Nothing Then Return shown
+        Next
+        Return ""
+    End Function
 
 End Class

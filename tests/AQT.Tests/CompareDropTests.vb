@@ -7,12 +7,6 @@
 Public Class CompareDropTests
     Inherits AdminHost
 
-    Private Shared Function Member(o As Object, name As String) As Object
-        Dim p = o.GetType().GetProperty(name, Priv)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType().GetField(name, Priv).GetValue(o)
-    End Function
-
     ''' <summary>Compare Objects of p37_a with p37_b, DROP ticked: the script drops the table and the column p37_a lacks and alters the column that differs; Run Script runs it and a new compare finds every table the same.</summary>
     <Fact>
     Public Sub Compare_with_DROP_writes_drop_and_alter_statements_that_Run_Script_runs()

@@ -6,25 +6,6 @@
 Public Class GridCheckBoxTests
     Inherits AdminHost
 
-    ''' <summary>Clicks the middle of a cell of the grid's view with the left button, as the mouse does.</summary>
-    Private Shared Sub ClickCell(g As Xceed.Grid.GridControl, row As Integer, col As Integer)
-        OnUi(Sub()
-                 Dim v = g.Controls.OfType(Of DataGridView)().First()
-                 Dim r = v.GetCellDisplayRectangle(col, row, False)
-                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-                 For Each m In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
-                     GetType(Control).GetMethod(m, Priv).Invoke(v, {e})
-                 Next
-             End Sub)
-        Pump()
-    End Sub
-
-    ''' <summary>The control of c that has the keyboard focus.</summary>
-    Private Shared Function Focused(c As Control) As Control
-        If c.Focused Then Return c
-        Return c.Controls.Cast(Of Control).Select(Function(x) Focused(x)).FirstOrDefault(Function(x) x IsNot Nothing)
-    End Function
-
     ''' <summary>Sends each key to the control of form that has the focus, as the keyboard does: key down (Space also key up, which goes to the control that has the focus by then).</summary>
     Private Shared Sub Press(form As Form, ParamArray ks() As Keys)
         For Each k In ks

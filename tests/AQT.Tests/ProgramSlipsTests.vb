@@ -5,64 +5,7 @@
 ''' MariaDB sl_items, sl_view; PostgreSQL schema sl_s1 with sl_add (procedure) and sl_mul (function).
 ''' </summary>
 Public Class ProgramSlipsTests
-
-    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
-    Private Shared Function Member(o As Object, name As String) As Object
-        Dim p = o.GetType().GetProperty(name, Flags)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType().GetField(name, Flags).GetValue(o)
-    End Function
-
-    Private Shared Sub Click(o As Object, handler As String)
-        o.GetType().GetMethod(handler, Flags).Invoke(o, {Nothing, EventArgs.Empty})
-    End Sub
-
-    Private Shared Function GridRows(g As Xceed.Grid.GridControl) As String()
-        Return g.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) String.Join("|", r.Cells.Cast(Of Xceed.Grid.Cell).Select(Function(c) CStr(If(c.Value, "")).Trim).ToArray)).ToArray()
-    End Function
-
-    Private Shared Sub Sql(ex As AQT.dbatab, ParamArray stmts As String())
-        OnUi(Sub()
-                 For Each s In stmts
-                     Dim q = ex.db.dbobj.CreateQuery(-1)
-                     Dim rc = q.ExecDirect(s)
-                     Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
-                     q.CloseQuery("test")
-                 Next
-             End Sub)
-    End Sub
-
-    ''' <summary>Shows the objects of type in schema in the middle grid (the tree read again when the schema is new) and makes name current.</summary>
-    Private Shared Sub SelectObject(ex As AQT.dbatab, type As String, schema As String, name As String)
-        For attempt = 1 To 2
-            OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = type))
-            Pump()
-            Dim found = OnUi(Function()
-                                 Dim node = ex.tv.SelectedNode.Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
-                                 If node Is Nothing Then ex.RefreshExplorer() : Return False
-                                 ex.tv.SelectedNode = node
-                                 Click(ex, "menrefm_Click")
-                                 Return True
-                             End Function)
-            Pump()
-            If found Then Exit For
-        Next
-        OnUi(Sub()
-                 Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
-                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
-             End Sub)
-        Pump()
-    End Sub
-
-    Private Shared Function WaitForDialog(Of T As Form)() As T
-        For i = 1 To 50
-            Pump(200)
-            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
-            If d IsNot Nothing Then Return d
-        Next
-        Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog: " & String.Join(" / ", Messages))
-    End Function
+    Inherits AdminHost
 
     ''' <summary>The texts of the program's error boxes (dbaerr) that are open, each closed then as a user clicks OK.</summary>
     Private Shared Function ErrorBoxes() As String()
@@ -108,7 +51,7 @@ Public Class ProgramSlipsTests
                      End Function)
         Pump()
         Dim results As New List(Of String())
-        For Each values In runs
+        For Each values As String() In runs
             OnUi(Sub()
                      Dim g As Xceed.Grid.GridControl = Member(f, "xgParms")
                      For i = 0 To values.Length - 1

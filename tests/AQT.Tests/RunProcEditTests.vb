@@ -5,100 +5,7 @@
 ''' Objects: PostgreSQL schema e34_sch with procedure e34_calc; MariaDB procedures e34_calc and o35_calc.
 ''' </summary>
 Public Class RunProcEditTests
-
-    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
-    Private Shared Function Member(o As Object, name As String) As Object
-        Dim p = o.GetType().GetProperty(name, Flags)
-        If p IsNot Nothing Then Return p.GetValue(o)
-        Return o.GetType().GetField(name, Flags).GetValue(o)
-    End Function
-
-    Private Shared Sub Click(o As Object, handler As String)
-        o.GetType().GetMethod(handler, Flags).Invoke(o, {Nothing, EventArgs.Empty})
-    End Sub
-
-    Private Shared Sub Sql(ex As AQT.dbatab, ParamArray stmts As String())
-        OnUi(Sub()
-                 For Each s In stmts
-                     Dim q = ex.db.dbobj.CreateQuery(-1)
-                     Dim rc = q.ExecDirect(s)
-                     Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
-                     q.CloseQuery("test")
-                 Next
-             End Sub)
-    End Sub
-
-    ''' <summary>Shows the procedures of schema in the middle grid and makes name current. A schema made after the tree was read needs the tree read again; a single schema is selected by the program itself.</summary>
-    Private Shared Sub SelectObject(ex As AQT.dbatab, schema As String, name As String)
-        For attempt = 1 To 3
-            OnUi(Sub() ex.tv.SelectedNode = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures"))
-            Pump()
-            Dim found = OnUi(Function()
-                                 Dim node = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Procedures").Nodes.Cast(Of TreeNode).FirstOrDefault(Function(n) n.Text = schema)
-                                 If node Is Nothing Then ex.RefreshExplorer() : Return False
-                                 ex.tv.SelectedNode = node
-                                 Click(ex, "menrefm_Click")
-                                 Return True
-                             End Function)
-            Pump()
-            If found Then Exit For
-        Next
-        OnUi(Sub()
-                 Dim g As Xceed.Grid.GridControl = Member(ex, "xgtab")
-                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(If(r.Cells(0).Value, "")).Trim = name)
-             End Sub)
-        Pump()
-    End Sub
-
-    ''' <summary>The view that the grid draws its rows in.</summary>
-    Private Shared Function View(g As Xceed.Grid.GridControl) As DataGridView
-        Return g.Controls.OfType(Of DataGridView)().First()
-    End Function
-
-    ''' <summary>Clicks the middle of a cell with the left button, as the mouse does.</summary>
-    Private Shared Sub ClickCell(g As Xceed.Grid.GridControl, row As Integer, col As Integer)
-        OnUi(Sub()
-                 Dim v = View(g)
-                 Dim r = v.GetCellDisplayRectangle(col, row, False)
-                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
-                 GetType(Control).GetMethod("OnMouseDown", Flags).Invoke(v, {e})
-                 GetType(Control).GetMethod("OnMouseUp", Flags).Invoke(v, {e})
-                 GetType(Control).GetMethod("OnMouseClick", Flags).Invoke(v, {e})
-             End Sub)
-        Pump()
-    End Sub
-
-    ''' <summary>The control of c that has the keyboard focus.</summary>
-    Private Shared Function Focused(c As Control) As Control
-        If c.Focused Then Return c
-        For Each child As Control In c.Controls
-            Dim f = Focused(child)
-            If f IsNot Nothing Then Return f
-        Next
-        Return Nothing
-    End Function
-
-    ''' <summary>Types text into the control of form that has the focus, key by key as the keyboard sends it (key down, character, key up), then presses last; a key that a control on the way takes (Enter) goes no further.</summary>
-    Private Shared Sub TypeKeys(form As Form, text As String, Optional last As Keys = Keys.None)
-        OnUi(Sub()
-                 Dim wndProc = GetType(Control).GetMethod("WndProc", Flags)
-                 Dim send = Sub(msg As Integer, w As Integer)
-                                Dim ctl = Focused(form)
-                                Assert.True(ctl IsNot Nothing, "no control has the focus")
-                                Dim m = Message.Create(ctl.Handle, msg, New IntPtr(w), IntPtr.Zero)
-                                If msg = &H100 AndAlso ctl.PreProcessMessage(m) Then Return
-                                wndProc.Invoke(ctl, {m})
-                            End Sub
-                 For Each ch In text
-                     send(&H100, AscW(Char.ToUpper(ch)))
-                     send(&H102, AscW(ch))
-                     send(&H101, AscW(Char.ToUpper(ch)))
-                 Next
-                 If last <> Keys.None Then send(&H100, last)
-             End Sub)
-        Pump()
-    End Sub
+    Inherits AdminHost
 
     <Theory>
     <InlineData("AQTMariaDB")>
@@ -113,7 +20,7 @@ Public Class RunProcEditTests
             Sql(ex, "DROP PROCEDURE IF EXISTS e34_calc",
                 "CREATE PROCEDURE e34_calc(IN a INTEGER, IN b INTEGER, OUT c INTEGER) SET c = a * b")
         End If
-        SelectObject(ex, schema, "e34_calc")
+        SelectObject(ex, "Procedures", schema, "e34_calc")
         Dim before = Messages.Count
         Dim f = OnUi(Function()
                          Click(ex, "menrunproc_Click")
@@ -150,7 +57,7 @@ Public Class RunProcEditTests
         Dim ex = Connect("AQTMariaDB")
         Sql(ex, "DROP PROCEDURE IF EXISTS " & proc,
             "CREATE PROCEDURE " & proc & "(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) BEGIN SET c = a * b; SET b = a + b;" & rows & " END")
-        SelectObject(ex, SampleDb, proc)
+        SelectObject(ex, "Procedures", SampleDb, proc)
         Dim before = Messages.Count
         Dim f = OnUi(Function()
                          Click(ex, "menrunproc_Click")
