@@ -112,6 +112,7 @@ Partial Module ModComp
             Dim diffcol(maxcols) As Boolean
             Dim numcols As Short = 0
             For i = 0 To names1.Count - 1
+                If names1(i).StartsWith("*") Then Continue For ' a leading "*" marks an unticked column, left out of the compare
                 Dim k1 As Integer = find_colno(slotno(0), names1(i))
                 Dim k2 As Integer = 0
                 If i < names2.Count Then k2 = find_colno(slotno(1), names2(i))
