@@ -411,7 +411,8 @@ L0:
         ' stored original SQL as it was.
         sql_orig = qinfo.sql_original
 
-        do_sql_new(db, qinfo.sql, "dbadata>GeMoreRows", opt.maxrows(db), opt.maxcol(db), Nothing, "S", fetch_ok, sqlt, nrows, False, ToolStripStatusLabel1, Nothing, Nothing, True, False, False, False, True, dbadata_dbasql, Me, False, False, 1, False, 1, save_in_history, False, False, False, True, False, True, False, Nothing, False, False, Nothing, Nothing, queryparms, abortbutton, pausebutton, bargs, "", Nothing, True)
+        ' Go in the parameters panel runs the SQL kept in panelparms.Tag with the panel's values put in.
+        do_sql_new(db, If(UseSQLWithParms, parms_replace(CStr(panelparms.Tag), qinfo.qc.queryparms), qinfo.sql), "dbadata>GeMoreRows", opt.maxrows(db), opt.maxcol(db), Nothing, "S", fetch_ok, sqlt, nrows, False, ToolStripStatusLabel1, Nothing, Nothing, True, False, False, False, True, dbadata_dbasql, Me, False, False, 1, False, 1, save_in_history, False, False, False, True, False, True, False, Nothing, False, False, Nothing, Nothing, queryparms, abortbutton, pausebutton, bargs, "", Nothing, True)
 
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 

@@ -1,0 +1,52 @@
+''' <summary>
+''' The data window's parameters panel: a query with a parameter, run from the SQL window, shows its
+''' rows with the panel; a new value typed there and Go run the query again with that value. Table
+''' k43_emp (id, dept) of its own, made again on each run.
+''' </summary>
+Public Class ParmPanelGoTests
+    Inherits AdminHost
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Go_runs_the_query_with_the_value_typed_in_the_panel(dsn As String)
+        Dim ex = Connect(dsn)
+        Sql(ex, "DROP TABLE IF EXISTS k43_emp", "CREATE TABLE k43_emp (id INTEGER, dept INTEGER)", "INSERT INTO k43_emp VALUES (11, 1), (21, 2), (31, 3), (32, 3)")
+        Dim w = OnUi(Function()
+                         Click(ex, "mensql_Click")
+                         Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                     End Function)
+        Pump()
+        ' Parameters switched on, as OK on Parameters > View/Edit Parameters sets them; Run: the
+        ' parameters dialog asks for pdept, OK takes its value 2
+        OnUi(Sub()
+                 AQT.Module1.opt_enable_parms = True
+                 w.ec.Text = "--aqt queryparm,parm=pdept,value=2" & vbCrLf & "SELECT id, dept FROM k43_emp WHERE dept = $pdept ORDER BY id"
+                 MdiForm.BeginInvoke(Sub() w.menrunquery.PerformClick())
+             End Sub)
+        Try
+            Dim ask = WaitForDialog(Of AQT.dbaparms)()
+            OnUi(Sub() ask.comok.PerformClick())
+            Pump(500)
+            Dim data = OnUi(Function() If(w.dbasql_dbadata, AQT.Module1.last_window_created))
+            Assert.Equal({"21|2"}, OnUi(Function() GridRows(data.GetXG())))
+            ' The value typed in the panel, then Go: the rows of that dept
+            For Each dept As String In {"1", "3"}
+                Dim rows = OnUi(Function()
+                                    Dim value = data.panelparms.Controls.OfType(Of TextBox).Single(Function(c) TypeOf c.Tag Is AQT.aqt_query_parm And Not c.Name.StartsWith("D"))
+                                    value.Text = dept
+                                    data.btngo.PerformClick()
+                                    Return GridRows(data.GetXG())
+                                End Function)
+                Assert.Equal(If(dept = "1", {"11|1"}, {"31|3", "32|3"}), rows)
+            Next
+            OnUi(Sub() data.Close())
+        Finally
+            OnUi(Sub()
+                     AQT.Module1.opt_enable_parms = False
+                     w.Close()
+                 End Sub)
+        End Try
+    End Sub
+
+End Class
