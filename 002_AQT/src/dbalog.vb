@@ -126,7 +126,7 @@ Friend Class dbalog
                     If s IsNot Nothing AndAlso s.ToString.Trim <> "" Then stmts.Add(s)
                 Next
             ElseIf fromtext Then
-                For Each l As file_sql_line In splitup_sql_ec(db, parent_sql.ec, delim, False, "")
+                For Each l As file_sql_line In splitup_sql_ec(db, parent_sql.ec, delim, False, "", Nothing, 0, Nothing, Nothing, False, opt.remove_comments(db))
                     stmts.Add(l.sql)
                 Next
             Else
@@ -149,6 +149,7 @@ Friend Class dbalog
                     text = ""
                 End If
                 If delim = "" Then delim = ";"
+                If opt.remove_comments(db) Then text = remove_comments(text, True)
                 For Each s As String In splitup_line_coll(text, delim, True, True)
                     If s.Trim <> "" Then stmts.Add(s.Trim)
                 Next
