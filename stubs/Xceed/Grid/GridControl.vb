@@ -401,6 +401,8 @@ Namespace Xceed.Grid
             If m_editedCell IsNot Nothing Then EndCellEdit(True)
             Dim oldRow As DataRow = TryCast(m_currentRow, DataRow)
             If rowChanged AndAlso oldRow IsNot Nothing AndAlso oldRow.IsInEdit Then oldRow.EndEdit()
+            ' Leaving the insertion row commits the new row, as Enter does.
+            If rowChanged AndAlso TypeOf m_currentRow Is InsertionRow Then DirectCast(m_currentRow, InsertionRow).EndEdit()
             m_currentRow = row
             m_currentColumn = col
             If moveView Then SyncDgvCurrent()
