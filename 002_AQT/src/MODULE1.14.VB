@@ -717,7 +717,8 @@ Start:
                     Else
                         Dim qparm_temp As aqtparminfo = queryparms(parmno)
 
-                        If parmno > maxsql Then
+                        ' A value that isnullstring takes for null, as Run Procedure's "(null)", is bound as SQL NULL.
+                        If parmno > maxsql OrElse isnullstring(sql_parms_value(parmno)) Then
                             qparm_temp.parmvalue = Nothing
                             retcode = q.SetParmValue(parmno, Nothing)
                         Else
