@@ -705,7 +705,18 @@ Namespace Xceed.Grid
             MyBase.New(parentColumn)
         End Sub
 
+        Private m_statFunction As Integer
+        ''' <summary>The statistic; set in a group's summary row, the value is computed at once over the group's rows.</summary>
         Public Property StatFunction As Integer
+            Get
+                Return m_statFunction
+            End Get
+            Set(ByVal value As Integer)
+                m_statFunction = value
+                Dim sr As SummaryRow = TryCast(m_row, SummaryRow)
+                If sr IsNot Nothing AndAlso sr.m_group IsNot Nothing Then Compute(sr.m_group.m_rows)
+            End Set
+        End Property
 
         Public ReadOnly Property FormatSpecifier As String
             Get

@@ -100,6 +100,7 @@ Namespace Xceed.Grid
 
             AddHandler m_dgv.CellValueNeeded, AddressOf Dgv_CellValueNeeded
             AddHandler m_dgv.CellFormatting, AddressOf Dgv_CellFormatting
+            AddHandler m_dgv.CellPainting, AddressOf Dgv_CellPainting
             AddHandler m_dgv.CurrentCellChanged, AddressOf Dgv_CurrentCellChanged
             AddHandler m_dgv.SelectionChanged, AddressOf Dgv_SelectionChanged
             AddHandler m_dgv.ColumnHeaderMouseClick, AddressOf Dgv_ColumnHeaderMouseClick
@@ -1307,6 +1308,18 @@ Namespace Xceed.Grid
         Private Sub Dgv_Scroll(ByVal sender As Object, ByVal e As ScrollEventArgs)
             If m_editedCell IsNot Nothing Then EndCellEdit(True)
             CheckScroll()
+        End Sub
+
+        ''' <summary>A struck-out font's line is drawn through the text here, as this platform's text drawing leaves it out.</summary>
+        Private Sub Dgv_CellPainting(ByVal sender As Object, ByVal e As DataGridViewCellPaintingEventArgs)
+            If e.RowIndex < 0 OrElse e.CellStyle.Font Is Nothing OrElse Not e.CellStyle.Font.Strikeout OrElse Convert.ToString(e.FormattedValue) = "" Then Return
+            e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
+            Dim w As Integer = Math.Min(TextRenderer.MeasureText(Convert.ToString(e.FormattedValue), e.CellStyle.Font).Width, e.CellBounds.Width - 4)
+            Dim x As Integer = If(e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, e.CellBounds.Right - 2 - w, If(e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter, e.CellBounds.Left + (e.CellBounds.Width - w) \ 2, e.CellBounds.Left + 2))
+            Using p As New Pen(e.CellStyle.ForeColor)
+                e.Graphics.DrawLine(p, x, e.CellBounds.Top + e.CellBounds.Height \ 2, x + w, e.CellBounds.Top + e.CellBounds.Height \ 2)
+            End Using
+            e.Handled = True
         End Sub
 
         Private Sub Dgv_RowPostPaint(ByVal sender As Object, ByVal e As DataGridViewRowPostPaintEventArgs)

@@ -239,7 +239,18 @@ Namespace Xceed.Grid
         End Sub
 
         Public Property CanBeSelected As Boolean = True
+        Private m_font As Font
+        ''' <summary>The row's own font, or its grid's while none is set (a template's, its owner's).</summary>
         Public Property Font As Font
+            Get
+                If m_font IsNot Nothing Then Return m_font
+                If OwnerGrid IsNot Nothing Then Return OwnerGrid.Font
+                Return Control.DefaultFont
+            End Get
+            Set(ByVal value As Font)
+                m_font = value
+            End Set
+        End Property
         Public Property OverrideUIStyle As Boolean
         Public Property ShowFixedColumnSplitter As ShowFixedColumnSplitter
         Public Property Trimming As StringTrimming = StringTrimming.Character
@@ -369,7 +380,7 @@ Namespace Xceed.Grid
             KeyDownEvent = t.KeyDownEvent
             MouseEnterEvent = t.MouseEnterEvent
             ValidationErrorEvent = t.ValidationErrorEvent
-            Font = t.Font
+            m_font = t.m_font
             Height = t.Height
             MinHeight = t.MinHeight
             MaxHeight = t.MaxHeight
