@@ -36,12 +36,6 @@ Public Class AdminColumnTests
         ins.EndEdit()
     End Sub
 
-    Private Shared Function NewMessages(before As Integer) As String
-        SyncLock Messages
-            Return String.Join(" / ", Messages.Skip(before))
-        End SyncLock
-    End Function
-
     ''' <summary>Create Table with three columns typed into the insertion row, the first refused for its empty Type, the Nulls left as the form sets them: Run makes the table.</summary>
     <Theory>
     <InlineData("AQTMariaDB")>

@@ -235,4 +235,30 @@ Public MustInherit Class AdminHost
         Return ""
     End Function
 
+    ''' <summary>Runs work and gives back the texts of the program's error dialogs (dbaerr) it showed, each closed with OK.</summary>
+    Friend Shared Function ErrorsOf(work As Action) As List(Of String)
+        Dim errors As New List(Of String)
+        Dim answer As Timer = Nothing
+        OnUi(Sub()
+                 answer = New Timer With {.Interval = 250}
+                 AddHandler answer.Tick, Sub()
+                                             For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                                                 errors.Add(f.lbltext.Text)
+                                                 f.comok.PerformClick()
+                                             Next
+                                         End Sub
+                 answer.Start()
+             End Sub)
+        work()
+        OnUi(Sub() answer.Stop())
+        Return errors
+    End Function
+
+    ''' <summary>The message boxes shown since the count was before, joined.</summary>
+    Friend Shared Function NewMessages(before As Integer) As String
+        SyncLock Messages
+            Return String.Join(" / ", Messages.Skip(before))
+        End SyncLock
+    End Function
+
 End Class

@@ -3,27 +3,9 @@
 ''' WITH column list renamed (G4), on MariaDB tables of their own (prefix bjb_).
 ''' </summary>
 Public Class BatchJobsBuilderTests
+    Inherits AdminHost
 
     Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
-    ''' <summary>Runs work and gives back the texts of the program's error dialogs (dbaerr) it showed, each closed with OK.</summary>
-    Private Shared Function ErrorsOf(ByVal work As Action) As List(Of String)
-        Dim errors As New List(Of String)
-        Dim answer As Timer = Nothing
-        OnUi(Sub()
-                 answer = New Timer With {.Interval = 250}
-                 AddHandler answer.Tick, Sub()
-                                             For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
-                                                 errors.Add(f.lbltext.Text)
-                                                 f.comok.PerformClick()
-                                             Next
-                                         End Sub
-                 answer.Start()
-             End Sub)
-        work()
-        OnUi(Sub() answer.Stop())
-        Return errors
-    End Function
 
     ''' <summary>Opens Tools > Manage Batch Jobs of the explorer and gives the job names it lists.</summary>
     Private Shared Function OpenJobs(ByVal ex As AQT.dbatab) As String()

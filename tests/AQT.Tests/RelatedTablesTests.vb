@@ -4,27 +4,9 @@
 ''' (id, cust_id referencing g33_cust).
 ''' </summary>
 Public Class RelatedTablesTests
+    Inherits AdminHost
 
     Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
-    ''' <summary>Runs work and gives back the texts of the program's error dialogs (dbaerr) it showed, each closed with OK.</summary>
-    Private Shared Function ErrorsOf(ByVal work As Action) As List(Of String)
-        Dim errors As New List(Of String)
-        Dim answer As Timer = Nothing
-        OnUi(Sub()
-                 answer = New Timer With {.Interval = 250}
-                 AddHandler answer.Tick, Sub()
-                                             For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
-                                                 errors.Add(f.lbltext.Text)
-                                                 f.comok.PerformClick()
-                                             Next
-                                         End Sub
-                 answer.Start()
-             End Sub)
-        work()
-        OnUi(Sub() answer.Stop())
-        Return errors
-    End Function
 
     <Fact>
     Public Sub RelatedTables_on_a_MariaDB_table_named_without_schema_adds_the_table_with_its_foreign_key()
