@@ -3,9 +3,10 @@
 ''' the table form sets (Y = nulls allowed), a column keeps its precision, scale and default, a length
 ''' only where its type takes one, and the table and column objects have drop and alter SQL.
 ''' Create Table after a refused row with the form's own Nulls values (A1), Alter adding a column
-''' with the row's own Nulls value and changing an existing one (A1), Generate DDL with its drop,
-''' run under another name (A6). With the Extended edition's check passed as tests begin behind licence
-''' checks (regtype "X" after sign-on, given back afterwards). Tables of their own: n32_*.
+''' with the row's own Nulls value and changing an existing one, Delete Column striking its row out
+''' and dropping it (A1), Generate DDL with its drop, run under another name (A6). With the Extended
+''' edition's check passed as tests begin behind licence checks (regtype "X" after sign-on, given back
+''' afterwards). Tables of their own: n32_*, n37_*, s44_*.
 ''' </summary>
 Public Class AdminColumnTests
     Inherits AdminHost
@@ -144,6 +145,42 @@ Public Class AdminColumnTests
                           Dim cols = Columns(ex, sch, "n37_alt")
                           Assert.StartsWith(label, cols(1))
                           Assert.StartsWith(qty, cols(4))
+                      End Sub)
+    End Sub
+
+    ''' <summary>Alter Table, a column's row current, Delete Column: the row is struck out, the button reads Undelete, and Run drops the column.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Alter_Delete_Column_strikes_the_row_out_and_Run_drops_it(dsn As String)
+        Extended(dsn, Sub(ex)
+                          Dim sch = Schema(dsn)
+                          Exec(ex, "drop table if exists " & sch & ".s44_del")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".s44_del (id int not null primary key, note varchar(20))"))
+                          Choose(ex, sch, "s44_del")
+                          Dim before = Messages.Count
+                          AdminClick(ex, "Alter Table")
+                          Dim shown = ""
+                          Dim errors = ErrorsOf(Sub() shown = OnUi(Function()
+                                                                       Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
+                                                                       Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
+                                                                       g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "note")
+                                                                       Click(t, "comdelcol_Click")
+                                                                       Return CType(Member(t, "comdelcol"), Control).Text & "|" & CType(g.CurrentRow, Xceed.Grid.DataRow).Font?.Strikeout
+                                                                   End Function))
+                          OnUi(Sub() Click(Application.OpenForms.OfType(Of AQT.admtab)().Last(), "comrun_Click"))
+                          For i = 1 To 50
+                              If Values(ex, "select column_name from information_schema.columns where table_schema = '" & sch & "' and table_name = 's44_del'").Count = 1 Then Exit For
+                              Pump(200)
+                          Next
+                          OnUi(Sub()
+                                   For Each l In Application.OpenForms.OfType(Of AQT.dbalog)().ToList() : l.Close() : Next
+                                   Application.OpenForms.OfType(Of AQT.admtab)().Last().Close()
+                               End Sub)
+                          Assert.Empty(errors)
+                          Assert.Equal("", NewMessages(before))
+                          Assert.Equal("Undelete|True", shown)
+                          Assert.Equal({"id"}, Values(ex, "select column_name from information_schema.columns where table_schema = '" & sch & "' and table_name = 's44_del'"))
                       End Sub)
     End Sub
 

@@ -218,10 +218,20 @@ Public MustInherit Class AdminHost
         Pump()
     End Sub
 
-    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it.</summary>
-    Friend Shared Function ShownText(f As Form, handler As String) As String
+    ''' <summary>Run Procedure on the explorer's current routine, as its menu opens it.</summary>
+    Friend Shared Function OpenRunProcedure(ex As AQT.dbatab) As AQT.dbarunproc
+        Dim f = OnUi(Function()
+                         Click(ex, "menrunproc_Click")
+                         Return AQT.My.MyProject.Forms.dbarunproc
+                     End Function)
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>Runs the form's handler as a click does and gives back the text of the modal text window it opens, closed as a user closes it ("" when none shows within tries fifths of a second).</summary>
+    Friend Shared Function ShownText(f As Form, handler As String, Optional tries As Integer = 100) As String
         MdiForm.BeginInvoke(Sub() Click(f, handler))
-        For i = 1 To 100
+        For i = 1 To tries
             Pump(200)
             Dim shown = OnUi(Function()
                                  Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)

@@ -52,23 +52,6 @@ Public Class AdminLogResultsTests
                     End Function)
     End Function
 
-    ''' <summary>Clicks Preview and gives back the text of the window it shows, closed as a user closes it ("" when none shows).</summary>
-    Private Shared Function Preview(f As Form) As String
-        MdiForm.BeginInvoke(Sub() Click(f, "comprev_Click"))
-        For i = 1 To 10
-            Pump(200)
-            Dim shown = OnUi(Function()
-                                 Dim m = Application.OpenForms.OfType(Of AQT.dbamsgbox)().FirstOrDefault(Function(x) x.Visible)
-                                 If m Is Nothing Then Return Nothing
-                                 Dim t = m.txtmsg.Text
-                                 m.Close()
-                                 Return t
-                             End Function)
-            If shown IsNot Nothing Then Return shown
-        Next
-        Return ""
-    End Function
-
     ''' <summary>A revoke from one grantee and a grant of two privileges to another in one Run: afterwards Preview finds nothing changed, and Insert set back generates its revoke.</summary>
     <Fact>
     Public Sub Authorities_two_statement_run_makes_the_new_baseline()
@@ -88,10 +71,10 @@ Public Class AdminLogResultsTests
                                          End Sub)
                                     Dim log = RunToLog(f)
                                     Dim ran = OnUi(Function() AQT.sysadmin.adm_sql_entries.Cast(Of AQT.sysadmin.AQT_adm_sql).Select(Function(e) e.sql & " => " & e.result).ToArray())
-                                    Dim unchanged = Preview(f)
+                                    Dim unchanged = ShownText(f, "comprev_Click", 10)
                                     Dim said = OnUi(Function() CType(f.GetType().GetProperty("ToolStripStatusLabel1", Priv).GetValue(f), ToolStripStatusLabel).Text)
                                     OnUi(Sub() SetCell(f, "PUBLIC", "Insert", "N"))
-                                    Dim setback = Preview(f)
+                                    Dim setback = ShownText(f, "comprev_Click", 10)
                                     OnUi(Sub() f.Close())
                                     Assert.All(log, Sub(l) Assert.Contains(" => SQL executed OK", l))
                                     Assert.Equal({"grant select, insert on public.l33_auth to PUBLIC => OK", "revoke select on public.l33_auth from postgres => OK"}, ran)

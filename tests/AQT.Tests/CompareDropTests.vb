@@ -1,11 +1,35 @@
 ''' <summary>
-''' Compare Objects of two PostgreSQL schemas with DROP ticked (P3, issue 37): postgresql_adm.cfg's
+''' Compare Objects with DROP ticked (P3): on PostgreSQL, of two schemas (issue 37), postgresql_adm.cfg's
 ''' table and column objects give the drop table, drop column and alter column statements, which
-''' Run Script runs. With the Extended edition's check passed as tests begin behind licence checks.
-''' Schemas of their own: p37_*.
+''' Run Script runs; on MariaDB, of two tables (issue 42), Run Script runs the resync file under its
+''' title block of dashes, which MariaDB takes as a comment only when a space follows. With the
+''' Extended edition's check passed as tests begin behind licence checks. Objects of their own: p37_*, q42_*.
 ''' </summary>
 Public Class CompareDropTests
     Inherits AdminHost
+
+    ''' <summary>Compare Objects' options for a resync file with DROP ticked and no reports, then Compare.</summary>
+    Private Shared Function CompareWithDrop(c As AQT.admcompare, script As String) As AQT.admcompare
+        CType(Member(c, "chkrpts"), CheckBox).Checked = False
+        CType(Member(c, "optresync3"), RadioButton).Checked = True
+        CType(Member(c, "chkresyncD"), CheckBox).Checked = True
+        CType(Member(c, "txtresync"), TextBox).Text = script
+        CType(Member(c, "cmbresync"), ComboBox).SelectedIndex = 0
+        Click(c, "comcomp_Click")
+        Return c
+    End Function
+
+    ''' <summary>Run Script, then Run All in the log it opens: the result of each statement.</summary>
+    Private Shared Function RunScript(f As AQT.admcompare) As String()
+        MdiForm.BeginInvoke(Sub() Click(f, "btnrscript_Click"))
+        Dim log = WaitForDialog(Of AQT.dbalog)()
+        Return OnUi(Function()
+                        Click(log, "comrun_Click")
+                        Dim r = CType(Member(log, "dg"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells(2).Value)).ToArray()
+                        log.Close()
+                        Return r
+                    End Function)
+    End Function
 
     ''' <summary>Compare Objects of p37_a with p37_b, DROP ticked: the script drops the table and the column p37_a lacks and alters the column that differs; Run Script runs it and a new compare finds every table the same.</summary>
     <Fact>
@@ -30,30 +54,12 @@ Public Class CompareDropTests
                                                      creator(0) = "p37_a" : creator(1) = "p37_b"
                                                      CType(Member(c, "_txtschema_0"), TextBox).Text = "p37_a"
                                                      CType(Member(c, "_txtschema_1"), TextBox).Text = "p37_b"
-                                                     CType(Member(c, "chkrpts"), CheckBox).Checked = False
-                                                     CType(Member(c, "optresync3"), RadioButton).Checked = True
-                                                     CType(Member(c, "chkresyncD"), CheckBox).Checked = True
-                                                     CType(Member(c, "txtresync"), TextBox).Text = script
-                                                     CType(Member(c, "cmbresync"), ComboBox).SelectedIndex = 0
-                                                     Click(c, "comcomp_Click")
-                                                     Return c
+                                                     Return CompareWithDrop(c, script)
                                                  End Function)
                                     Dim stmts = IO.File.ReadAllLines(script).Where(Function(l) l.TrimEnd.EndsWith(";")).ToArray()
                                     Assert.Equal({"alter table p37_b.p37_t1 drop column extra;", "alter table p37_b.p37_t2 alter column code set not null;",
                                                   "alter table p37_b.p37_t2 alter column code type VARCHAR(10) using code::VARCHAR(10);", "drop table p37_b.p37_t0;"}, stmts.OrderBy(Function(x) x))
-                                    MdiForm.BeginInvoke(Sub() Click(f, "btnrscript_Click"))
-                                    Dim log As AQT.dbalog = Nothing
-                                    For i = 1 To 100
-                                        Pump(200)
-                                        log = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbalog)().FirstOrDefault(Function(x) x.Visible))
-                                        If log IsNot Nothing Then Exit For
-                                    Next
-                                    Dim results = OnUi(Function()
-                                                           Click(log, "comrun_Click")
-                                                           Dim r = CType(Member(log, "dg"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells(2).Value)).ToArray()
-                                                           log.Close()
-                                                           Return r
-                                                       End Function)
+                                    Dim results = RunScript(f)
                                     Assert.True(results.Length = 4 And results.All(Function(r) r <> "" And Not r.StartsWith("Error")), String.Join(vbLf, results))
                                     Dim again = OnUi(Function()
                                                          Click(f, "comcomp_Click")
@@ -64,6 +70,44 @@ Public Class CompareDropTests
                                 End Sub)
         Exec(pg, "drop schema if exists p37_a cascade")
         Exec(pg, "drop schema if exists p37_b cascade")
+        IO.Directory.Delete(dir, True)
+    End Sub
+
+    ''' <summary>Compare Objects of the MariaDB table q42_a with q42_b, DROP ticked: Run Script runs the resync file under its title block of dashes, and a new compare finds the tables the same.</summary>
+    <Fact>
+    Public Sub Compare_resync_with_DROP_runs_through_Run_Script_on_MariaDB()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "q42_" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim script = IO.Path.Combine(dir, "resync.sql")
+        Extended("AQTMariaDB", Sub(ex)
+                                   For Each stmt In {"drop table if exists q42_a", "drop table if exists q42_b", "create table q42_a (id int, name varchar(20))", "create table q42_b (id int, name varchar(20), extra int)"}
+                                       Assert.Equal("", Exec(ex, stmt))
+                                   Next
+                                   Choose(ex, SampleDb, "q42_a")
+                                   AdminClick(ex, "Compare Tables")
+                                   Dim f = OnUi(Function()
+                                                    Dim c = Application.OpenForms.OfType(Of AQT.admcompare)().Last()
+                                                    Dim creator As String() = Member(c, "creator"), tname As String() = Member(c, "Tname")
+                                                    creator(1) = SampleDb : tname(1) = "q42_b"
+                                                    CType(Member(c, "_txtobj_1"), TextBox).Text = SampleDb & ".q42_b"
+                                                    CType(Member(c, "_txtschema_1"), TextBox).Text = SampleDb
+                                                    Return CompareWithDrop(c, script)
+                                                End Function)
+                                   Dim text = IO.File.ReadAllText(script)
+                                   Assert.Contains(New String("-"c, 50), text)
+                                   Dim results = RunScript(f)
+                                   Dim again = OnUi(Function()
+                                                        Click(f, "comcomp_Click")
+                                                        f.Close()
+                                                        Return CType(Member(f, "btnrscript"), Button).Enabled
+                                                    End Function)
+                                   Dim columns = Values(ex, "select column_name from information_schema.columns where table_schema = '" & SampleDb & "' and table_name = 'q42_b' order by ordinal_position")
+                                   Exec(ex, "drop table if exists q42_a")
+                                   Exec(ex, "drop table if exists q42_b")
+                                   Assert.True(results.Length > 0 And results.All(Function(r) r <> "" And Not r.StartsWith("Error")), String.Join(vbLf, results) & vbLf & text)
+                                   Assert.Equal({"id", "name"}, columns)
+                                   Assert.False(again, "a new compare still wrote a resync file")
+                               End Sub)
         IO.Directory.Delete(dir, True)
     End Sub
 

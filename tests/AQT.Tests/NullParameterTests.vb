@@ -17,11 +17,7 @@ Public Class NullParameterTests
                "CREATE PROCEDURE p43_nullin(IN a INTEGER, OUT r VARCHAR(20)) SET r = IF(a IS NULL, 'a is null', CONCAT('a is ', a))"))
         SelectObject(ex, "Procedures", Schema(dsn), "p43_nullin")
         Dim before = Messages.Count
-        Dim f = OnUi(Function()
-                         Click(ex, "menrunproc_Click")
-                         Return AQT.My.MyProject.Forms.dbarunproc
-                     End Function)
-        Pump()
+        Dim f = OpenRunProcedure(ex)
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
         Assert.Equal("(null)", OnUi(Function() CStr(g.DataRows(0).Cells(1).Value)))
         OnUi(Sub() Click(f, "comrun_Click"))

@@ -45,11 +45,7 @@ Public Class ProgramSlipsTests
             "CREATE PROCEDURE sl_s1.sl_add(IN a INTEGER, IN b INTEGER, INOUT total INTEGER DEFAULT NULL) LANGUAGE plpgsql AS $$ BEGIN total := a + b; END $$",
             "CREATE FUNCTION sl_s1.sl_mul(a INTEGER, b INTEGER) RETURNS INTEGER LANGUAGE sql AS 'SELECT a * b'")
         SelectObject(ex, type, "sl_s1", name)
-        Dim f = OnUi(Function()
-                         Click(ex, "menrunproc_Click")
-                         Return AQT.My.MyProject.Forms.dbarunproc
-                     End Function)
-        Pump()
+        Dim f = OpenRunProcedure(ex)
         Dim results As New List(Of String())
         For Each values As String() In runs
             OnUi(Sub()

@@ -22,11 +22,7 @@ Public Class RunProcEditTests
         End If
         SelectObject(ex, "Procedures", schema, "e34_calc")
         Dim before = Messages.Count
-        Dim f = OnUi(Function()
-                         Click(ex, "menrunproc_Click")
-                         Return AQT.My.MyProject.Forms.dbarunproc
-                     End Function)
-        Pump()
+        Dim f = OpenRunProcedure(ex)
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
         ' a: click, type, Enter. b: click, type, then a click on c's cell leaves it; c (OUT) starts no editor.
         ClickCell(g, 0, 1)
@@ -59,11 +55,7 @@ Public Class RunProcEditTests
             "CREATE PROCEDURE " & proc & "(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) BEGIN SET c = a * b; SET b = a + b;" & rows & " END")
         SelectObject(ex, "Procedures", SampleDb, proc)
         Dim before = Messages.Count
-        Dim f = OnUi(Function()
-                         Click(ex, "menrunproc_Click")
-                         Return AQT.My.MyProject.Forms.dbarunproc
-                     End Function)
-        Pump()
+        Dim f = OpenRunProcedure(ex)
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
         ClickCell(g, 0, 1)
         TypeKeys(f, "21", Keys.Enter)

@@ -10,11 +10,7 @@ Public Class RunProcHistoryTests
     ''' <summary>Opens Run Procedure on the routine made current in the explorer (Procedures or Functions of h34_sch) and runs it with values.</summary>
     Private Shared Function OpenAndRun(ex As AQT.dbatab, type As String, name As String, ParamArray values As String()) As AQT.dbarunproc
         SelectObject(ex, type, "h34_sch", name)
-        Dim f = OnUi(Function()
-                         Click(ex, "menrunproc_Click")
-                         Return AQT.My.MyProject.Forms.dbarunproc
-                     End Function)
-        Pump()
+        Dim f = OpenRunProcedure(ex)
         OnUi(Sub()
                  Dim g As Xceed.Grid.GridControl = Member(f, "xgParms")
                  For i = 0 To values.Length - 1
