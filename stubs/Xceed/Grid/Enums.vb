@@ -34,10 +34,10 @@ Namespace Xceed.Grid
     End Enum
 
     Public Enum HorizontalAlignment
-        [Default] = 0
-        Left
+        Left = 0
         Center
         Right
+        [Default]
         Near
         Far
     End Enum
