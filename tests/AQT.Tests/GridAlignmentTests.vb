@@ -23,20 +23,8 @@ Public Class GridAlignmentTests
     <InlineData("AQTPostgres")>
     Public Sub Refresh_keeps_the_columns_alignment(dsn As String)
         Dim ex = Connect(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS k48a_emp", "CREATE TABLE k48a_emp (name VARCHAR(20), dept VARCHAR(20), salary DECIMAL(10,2), hired DATE)")
-        OnUi(Sub()
-                 For Each row In {({"Ann", "sales", "1200.50", "2020-01-15"}), ({"Bob", "stock", "980.00", "2021-06-01"}), ({"Cid", "office", "1500.25", "2019-11-30"})}
-                     Dim q = ex.db.dbobj.CreateQuery(-1)
-                     Dim severe As Boolean
-                     Assert.Equal(0, q.Prepare("INSERT INTO k48a_emp (name, dept, salary, hired) VALUES (?, ?, ?, ?)"))
-                     For Each v In row
-                         q.AddParm("p", 12, 20, 0, True, 1)
-                     Next
-                     q.SetParms(row)
-                     Assert.True(q.Execute(severe) <= 1, q.GetError)
-                     q.CloseQuery("test")
-                 Next
-             End Sub)
+        Sql(ex, "DROP TABLE IF EXISTS k48a_emp", "CREATE TABLE k48a_emp (name VARCHAR(20), dept VARCHAR(20), salary DECIMAL(10,2), hired DATE)",
+            "INSERT INTO k48a_emp VALUES ('Ann', 'sales', 1200.50, '2020-01-15'), ('Bob', 'stock', 980.00, '2021-06-01'), ('Cid', 'office', 1500.25, '2019-11-30')")
         Dim before As String() = Nothing
         Dim after As String() = Nothing
         Dim errs = ErrorsOf(Sub()
