@@ -126,7 +126,7 @@ Public Class aqtquery
         GetThread = thread
     End Function
 
-    ''' <summary>Seconds since the last execute started.</summary>
+    ''' <summary>Seconds since the last execute started (the first execute of a prepared statement from its prepare).</summary>
     Public Function GetQueryTime() As Double
         GetQueryTime = timer.Elapsed.TotalSeconds
     End Function
@@ -253,10 +253,9 @@ Public Class aqtquery
         aborted = False
         numexecs += 1
         numfetches = 0
+        If status <> "Prepared" Then timer.Restart()
         status = what
         thread = System.Threading.Thread.CurrentThread
-        timer.Reset()
-        timer.Start()
     End Sub
 
     ''' <summary>After an execute: row counts go to the connection's update figures.</summary>
@@ -293,6 +292,7 @@ Public Class aqtquery
         mvarSql = sqltext
         ResetDiagInfo()
         status = "Prepared"
+        timer.Restart()
         mvarDb.mod_trace("Prepare", sqltext)
         p = WStr(sqltext)
         Try
