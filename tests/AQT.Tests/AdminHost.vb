@@ -264,26 +264,6 @@ Public MustInherit Class AdminHost
         Return errors
     End Function
 
-    ''' <summary>Runs a handler that shows the program's save or open file dialog and answers it with path, as a user types it and clicks Save/Open.</summary>
-    Friend Shared Sub WithFileDialog(save As Boolean, path As String, work As Action)
-        Dim dlg = OnUi(Function() If(save, CType(AQT.My.MyProject.Forms.dbamdi.dlgSave, FileDialog), AQT.My.MyProject.Forms.dbamdi.dlgOpen))
-        MdiForm.BeginInvoke(work)
-        Dim answered = False
-        For i = 1 To 100
-            Threading.Thread.Sleep(200)
-            answered = OnUi(Function()
-                                Dim f = TryCast(GetType(CommonDialog).GetField("form", Priv).GetValue(dlg), Form)
-                                If f Is Nothing OrElse Not f.Visible Then Return False
-                                CType(GetType(FileDialog).GetField("fileNameComboBox", Priv).GetValue(dlg), ComboBox).Text = path
-                                CType(GetType(FileDialog).GetField("openSaveButton", Priv).GetValue(dlg), Button).PerformClick()
-                                Return True
-                            End Function)
-            If answered Then Exit For
-        Next
-        Assert.True(answered, "no file dialog came up")
-        Pump(500)
-    End Sub
-
     ''' <summary>The message boxes shown since the count was before, joined.</summary>
     Friend Shared Function NewMessages(before As Integer) As String
         SyncLock Messages

@@ -26,26 +26,6 @@ Public Class CompareProcQueryTests
                     End Function)
     End Function
 
-    ''' <summary>Runs a handler that shows the open/save file dialog and answers it with path.</summary>
-    Private Shared Sub WithFileDialog(ByVal save As Boolean, ByVal path As String, ByVal work As Action)
-        Dim dlg = OnUi(Function() If(save, CType(AQT.My.MyProject.Forms.dbamdi.dlgSave, FileDialog), AQT.My.MyProject.Forms.dbamdi.dlgOpen))
-        MdiForm.BeginInvoke(work)
-        Dim answered = False
-        For i = 1 To 100
-            Threading.Thread.Sleep(200)
-            answered = OnUi(Function()
-                                Dim f = TryCast(GetType(CommonDialog).GetField("form", Flags).GetValue(dlg), Form)
-                                If f Is Nothing OrElse Not f.Visible Then Return False
-                                CType(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(dlg), ComboBox).Text = path
-                                CType(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(dlg), Button).PerformClick()
-                                Return True
-                            End Function)
-            If answered Then Exit For
-        Next
-        Assert.True(answered, "no file dialog came up")
-        Pump(1000)
-    End Sub
-
     ''' <summary>Compare > To Saved Results against file: the differences the compare window lists.</summary>
     Private Shared Function CompareTo(ByVal w As AQT.dbadata, ByVal file As String) As String()
         WithFileDialog(False, file, Sub() w.mencompare.PerformClick())

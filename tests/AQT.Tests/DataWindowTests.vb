@@ -75,27 +75,6 @@ Public Class DataWindowTests
                     End Function)
     End Function
 
-    ''' <summary>Runs a handler that shows a file dialog and answers the dialog with the given file, as a user types it and clicks Save/Open.</summary>
-    Private Shared Sub WithFileDialog(ByVal save As Boolean, ByVal path As String, ByVal work As Action)
-        Dim dlg = OnUi(Function() If(save, CType(AQT.My.MyProject.Forms.dbamdi.dlgSave, FileDialog), AQT.My.MyProject.Forms.dbamdi.dlgOpen))
-        MdiForm.BeginInvoke(work)
-        Dim answered = False
-        For i = 1 To 100
-            Threading.Thread.Sleep(200)
-            answered = OnUi(Function()
-                                Dim t = GetType(FileDialog)
-                                Dim f = TryCast(GetType(CommonDialog).GetField("form", Flags).GetValue(dlg), Form)
-                                If f Is Nothing OrElse Not f.Visible Then Return False
-                                CType(t.GetField("fileNameComboBox", Flags).GetValue(dlg), ComboBox).Text = path
-                                CType(t.GetField("openSaveButton", Flags).GetValue(dlg), Button).PerformClick()
-                                Return True
-                            End Function)
-            If answered Then Exit For
-        Next
-        Assert.True(answered, "no file dialog came up")
-        Pump(500)
-    End Sub
-
     ''' <summary>Clicks a button of the window's toolbar: its ItemClicked handler acts on the button's name.</summary>
     Private Shared Sub Toolbar(ByVal w As AQT.dbadata, ByVal button As String)
         OnUi(Sub() GetType(AQT.dbadata).GetMethod("ts_ItemClicked", Flags).Invoke(w, {w.ts, New ToolStripItemClickedEventArgs(w.ts.Items(button))}))

@@ -58,26 +58,6 @@ Public Class PasswordsPathsTests
         Return Nothing
     End Function
 
-    ''' <summary>Runs a handler that shows a file dialog and answers it with path, as a user types it and clicks Save/Open.</summary>
-    Private Shared Sub WithFileDialog(ByVal save As Boolean, ByVal path As String, ByVal work As Action)
-        Dim dlg = OnUi(Function() If(save, CType(Mdi.dlgSave, FileDialog), Mdi.dlgOpen))
-        MdiForm.BeginInvoke(work)
-        Dim answered = False
-        For i = 1 To 100
-            Threading.Thread.Sleep(200)
-            answered = OnUi(Function()
-                                Dim f = TryCast(GetType(CommonDialog).GetField("form", Flags).GetValue(dlg), Form)
-                                If f Is Nothing OrElse Not f.Visible Then Return False
-                                CType(GetType(FileDialog).GetField("fileNameComboBox", Flags).GetValue(dlg), ComboBox).Text = path
-                                CType(GetType(FileDialog).GetField("openSaveButton", Flags).GetValue(dlg), Button).PerformClick()
-                                Return True
-                            End Function)
-            If answered Then Exit For
-        Next
-        Assert.True(answered, "no file dialog came up")
-        Pump(500)
-    End Sub
-
     ''' <summary>Runs SQL statements on the explorer's database and gives the rows of the last one, values joined by "|".</summary>
     Private Shared Function Sql(ByVal ex As AQT.dbatab, ParamArray stmts As String()) As String()
         Return OnUi(Function()

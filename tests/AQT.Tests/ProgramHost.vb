@@ -65,6 +65,26 @@ Friend Module ProgramHost
     End Sub
 
     ''' <summary>Runs work on the program's UI thread and gives back its result.</summary>
+    ''' <summary>Runs a handler that shows the program's save or open file dialog and answers it with path, as a user types it and clicks Save/Open.</summary>
+    Public Sub WithFileDialog(save As Boolean, path As String, work As Action)
+        Dim dlg = OnUi(Function() If(save, CType(AQT.My.MyProject.Forms.dbamdi.dlgSave, FileDialog), AQT.My.MyProject.Forms.dbamdi.dlgOpen))
+        MdiForm.BeginInvoke(work)
+        Dim answered = False
+        For i = 1 To 100
+            Threading.Thread.Sleep(200)
+            answered = OnUi(Function()
+                                Dim f = TryCast(GetType(CommonDialog).GetField("form", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), Form)
+                                If f Is Nothing OrElse Not f.Visible Then Return False
+                                CType(GetType(FileDialog).GetField("fileNameComboBox", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ComboBox).Text = path
+                                CType(GetType(FileDialog).GetField("openSaveButton", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), Button).PerformClick()
+                                Return True
+                            End Function)
+            If answered Then Exit For
+        Next
+        Assert.True(answered, "no file dialog came up")
+        Pump(1000)
+    End Sub
+
     Public Function OnUi(Of T)(work As Func(Of T)) As T
         Return CType(MdiForm.Invoke(work), T)
     End Function
