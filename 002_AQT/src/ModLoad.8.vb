@@ -185,6 +185,7 @@ Partial Module ModLoad
                     Dim ct As String = IIf(System.Text.RegularExpressions.Regex.IsMatch(coltype(i), "CHAR|TEXT|CLOB"), "C", "")
                     v = load_setvalue2(v, lo, colnum(i), lo.truncate_strings, trunc, ct, collen(i))
                     If v IsNot Nothing And Not lo.right_trim_strings = False Then v = RTrim(v)
+                    If isnullstring(v) Then v = Nothing
                     If lo.nullifblank And v = "" Then v = Nothing
                     If v IsNot Nothing And colnum(i) And Trim(v) = "" Then v = Nothing
                     vals(i) = v

@@ -1,0 +1,58 @@
+''' <summary>
+''' Export then Load with the export's default null text (X jobs, issue 47): a table with NULLs in
+''' a text and a decimal column is exported to a delimited file through Tools > Export Data with
+''' the null text left at "(null)", then that file is loaded into an empty copy through the Load
+''' window; the load must take "(null)" for SQL NULL, as the program's isnullstring does.
+''' </summary>
+Public Class LoadNullTextTests
+    Inherits AdminHost
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Load_takes_the_exports_default_null_text_for_null(dsn As String)
+        Dim ex = Connect(dsn)
+        Dim cols = " (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20), salary DECIMAL(8,2))"
+        Sql(ex, "DROP TABLE IF EXISTS k47a_emp", "DROP TABLE IF EXISTS k47a_copy", "CREATE TABLE k47a_emp" & cols, "CREATE TABLE k47a_copy" & cols,
+            "INSERT INTO k47a_emp VALUES (1, 'ann', 1.50), (2, NULL, NULL), (3, 'bob', 20.00)")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k47a_" & dsn & ".csv")
+        IO.File.Delete(file)
+        Choose(ex, Schema(dsn), "k47a_emp")
+        Dim status = ""
+        Dim errors = ErrorsOf(Sub()
+                                  ' Tools > Export Data, delimited, the null text left as the dialog sets it
+                                  MdiForm.BeginInvoke(Sub() Click(ex, "menexport_Click"))
+                                  Dim d = WaitForDialog(Of AQT.dbaoutput)()
+                                  OnUi(Sub()
+                                           d.nodeclick("del")
+                                           d.cmbfile.Text = file.Replace("/", "\")
+                                           d.comrun.PerformClick()
+                                       End Sub)
+                                  Pump()
+                                  OnUi(Sub() d.Dispose())
+                                  ' Tools > Data Loader on the copy: the file, its heading line and quoted strings
+                                  status = OnUi(Function()
+                                                    ex.GetType().GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", Schema(dsn), "k47a_copy"})
+                                                    Dim f = AQT.My.MyProject.Forms.dbaload
+                                                    Application.DoEvents()
+                                                    f.tvsource.SelectedNode = f.tvsource.Nodes.Find("F", True)(0)
+                                                    f._cmbfile_0.Text = file
+                                                    f.chkrowflag.Checked = True
+                                                    f.txtsdelim.Text = """"
+                                                    f._chkmode_0.Checked = True
+                                                    f._comload_0.PerformClick()
+                                                    Dim s = f.ToolStripStatusLabel1.Text
+                                                    f.Close()
+                                                    Return s
+                                                End Function)
+                              End Sub)
+        Assert.Contains("(null)", IO.File.ReadAllText(file))
+        IO.File.Delete(file)
+        Assert.Equal("", String.Join(vbLf, errors))
+        Assert.StartsWith("Loaded OK=3", status)
+        Dim counts = "SELECT COUNT(*), COUNT(name), COUNT(salary), SUM(salary) FROM "
+        Assert.Equal(Values(ex, counts & "k47a_emp"), Values(ex, counts & "k47a_copy"))
+        Assert.Equal({"3|2|2|21.50"}, Values(ex, counts & "k47a_copy").ToArray)
+    End Sub
+
+End Class
