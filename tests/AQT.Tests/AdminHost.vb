@@ -264,6 +264,24 @@ Public MustInherit Class AdminHost
         Return errors
     End Function
 
+    ''' <summary>Tools > Data Loader on table, as the explorer opens it: File as the source, the file, its heading line and quoted strings, then Load; the Load window's status.</summary>
+    Friend Shared Function LoadFile(ex As AQT.dbatab, sch As String, table As String, file As String) As String
+        Return OnUi(Function()
+                        GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", sch, table})
+                        Dim f = AQT.My.MyProject.Forms.dbaload
+                        Application.DoEvents()
+                        f.tvsource.SelectedNode = f.tvsource.Nodes.Find("F", True)(0)
+                        f._cmbfile_0.Text = file
+                        f.chkrowflag.Checked = True
+                        f.txtsdelim.Text = """"
+                        f._chkmode_0.Checked = True
+                        f._comload_0.PerformClick()
+                        Dim s = f.ToolStripStatusLabel1.Text
+                        f.Close()
+                        Return s
+                    End Function)
+    End Function
+
     ''' <summary>The message boxes shown since the count was before, joined.</summary>
     Friend Shared Function NewMessages(before As Integer) As String
         SyncLock Messages

@@ -124,22 +124,7 @@ Public Class DataJobsTests
         MakeTable(db, "tdata_load")
         Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "tdata_load_" & dsn & ".csv")
         IO.File.WriteAllText(file, "id,name" & vbCrLf & "1,one" & vbCrLf & "2,""two, too""" & vbCrLf & "3,three" & vbCrLf)
-        Dim msg = OnUi(Function()
-                           ' Tools > Data Loader on the table, as the explorer opens it
-                           GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(tab, {"T", Schema(dsn), "tdata_load"})
-                           Dim f = AQT.My.MyProject.Forms.dbaload
-                           Application.DoEvents()
-                           ' the user picks File as the source, then the file, says it has a heading line and quoted strings, and loads
-                           f.tvsource.SelectedNode = f.tvsource.Nodes.Find("F", True)(0)
-                           f._cmbfile_0.Text = file
-                           f.chkrowflag.Checked = True
-                           f.txtsdelim.Text = """"
-                           f._chkmode_0.Checked = True
-                           f._comload_0.PerformClick()
-                           Dim s = f.ToolStripStatusLabel1.Text
-                           f.Close()
-                           Return s
-                       End Function)
+        Dim msg = AdminHost.LoadFile(tab, Schema(dsn), "tdata_load", file)
         IO.File.Delete(file)
         Assert.Equal("", String.Join(vbLf, Errors))
         Assert.StartsWith("Loaded OK=3", msg)

@@ -30,21 +30,8 @@ Public Class LoadNullTextTests
                                        End Sub)
                                   Pump()
                                   OnUi(Sub() d.Dispose())
-                                  ' Tools > Data Loader on the copy: the file, its heading line and quoted strings
-                                  status = OnUi(Function()
-                                                    ex.GetType().GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", Schema(dsn), "k47a_copy"})
-                                                    Dim f = AQT.My.MyProject.Forms.dbaload
-                                                    Application.DoEvents()
-                                                    f.tvsource.SelectedNode = f.tvsource.Nodes.Find("F", True)(0)
-                                                    f._cmbfile_0.Text = file
-                                                    f.chkrowflag.Checked = True
-                                                    f.txtsdelim.Text = """"
-                                                    f._chkmode_0.Checked = True
-                                                    f._comload_0.PerformClick()
-                                                    Dim s = f.ToolStripStatusLabel1.Text
-                                                    f.Close()
-                                                    Return s
-                                                End Function)
+                                  ' Tools > Data Loader on the copy
+                                  status = LoadFile(ex, Schema(dsn), "k47a_copy", file)
                               End Sub)
         Assert.Contains("(null)", IO.File.ReadAllText(file))
         IO.File.Delete(file)
