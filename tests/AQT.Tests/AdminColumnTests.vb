@@ -76,11 +76,8 @@ Public Class AdminColumnTests
     Public Sub Alter_adds_a_column_with_the_rows_own_Nulls_value(dsn As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
-                          Exec(ex, "drop table if exists " & sch & ".n32_alt")
-                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_alt (id int not null primary key, amount decimal(9,2) default 0.00)"))
-                          Choose(ex, sch, "n32_alt")
                           Dim before = Messages.Count
-                          AdminClick(ex, "Alter Table")
+                          AlterTable(ex, sch, "n32_alt", "id int not null primary key, amount decimal(9,2) default 0.00")
                           Dim shown = OnUi(Function()
                                                Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
                                                Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
@@ -104,11 +101,8 @@ Public Class AdminColumnTests
     Public Sub Alter_adds_an_int_below_a_decimal_and_changes_a_columns_nulls_and_type(dsn As String, inttype As String, chartype As String, label As String, qty As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
-                          Exec(ex, "drop table if exists " & sch & ".n37_alt")
-                          Assert.Equal("", Exec(ex, "create table " & sch & ".n37_alt (id int not null primary key, label varchar(20), amount decimal(9,2), price decimal(9,2))"))
-                          Choose(ex, sch, "n37_alt")
                           Dim before = Messages.Count
-                          AdminClick(ex, "Alter Table")
+                          AlterTable(ex, sch, "n37_alt", "id int not null primary key, label varchar(20), amount decimal(9,2), price decimal(9,2)")
                           Dim shown = OnUi(Function()
                                                Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
                                                Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
@@ -155,11 +149,8 @@ Public Class AdminColumnTests
     Public Sub Alter_Delete_Column_strikes_the_row_out_and_Run_drops_it(dsn As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
-                          Exec(ex, "drop table if exists " & sch & ".s44_del")
-                          Assert.Equal("", Exec(ex, "create table " & sch & ".s44_del (id int not null primary key, note varchar(20))"))
-                          Choose(ex, sch, "s44_del")
                           Dim before = Messages.Count
-                          AdminClick(ex, "Alter Table")
+                          AlterTable(ex, sch, "s44_del", "id int not null primary key, note varchar(20)")
                           Dim shown = ""
                           Dim errors = ErrorsOf(Sub() shown = OnUi(Function()
                                                                        Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()

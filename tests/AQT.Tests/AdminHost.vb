@@ -86,6 +86,14 @@ Public MustInherit Class AdminHost
         Return all
     End Function
 
+    ''' <summary>Makes table in sch again with the given columns, chooses it in the explorer and opens Alter Table on it.</summary>
+    Friend Shared Sub AlterTable(ex As AQT.dbatab, sch As String, table As String, columns As String)
+        Exec(ex, "drop table if exists " & sch & "." & table)
+        Assert.Equal("", Exec(ex, "create table " & sch & "." & table & " (" & columns & ")"))
+        Choose(ex, sch, table)
+        AdminClick(ex, "Alter Table")
+    End Sub
+
     ''' <summary>Clicks the admin toolbar entry titled title (a drop-down item, or a button that runs one action), as a user does.</summary>
     Friend Shared Sub AdminClick(ex As AQT.dbatab, title As String)
         OnUi(Sub()
