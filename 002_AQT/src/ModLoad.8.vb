@@ -99,6 +99,11 @@ Partial Module ModLoad
                 Next
                 colnum(i) = System.Text.RegularExpressions.Regex.IsMatch(coltype(i), "INT|NUM|DEC|FLOAT|REAL|DOUBLE|MONEY|BIT|SERIAL")
             Next
+            ' The column functions of the Options tab go onto each bare "<n>" spec, matched on the
+            ' target column's type; both arrays are used from index 1.
+            Dim spec1() As String = {""}.Concat(specs).ToArray
+            load_set_default_mappings(db, lo, ncols, spec1, coltype)
+            specs = spec1.Skip(1).ToList
 
             '--- key columns for update mode
             Dim pkcol As New List(Of Integer)
