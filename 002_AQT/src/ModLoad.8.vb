@@ -30,6 +30,7 @@ Partial Module ModLoad
         Dim fscript As System.IO.StreamWriter = Nothing
         Dim preview_text As New System.Text.StringBuilder
         Dim stopped As String = ""
+        Dim dupx_written, errorx_written As Boolean
 
         worked = False
         rc = 16
@@ -138,6 +139,7 @@ Partial Module ModLoad
             lo.actual_errorfile = load_data_replace_tname(db, lo.errorfile, full_tabname)
             lo.actual_dupfile = load_data_replace_tname(db, lo.dupfile, full_tabname)
             lo.reportx = 0
+            If Not preview Then Create_Dir_If_Doesnt_Exist(file_dir(lo.actual_dupfile), False) : Create_Dir_If_Doesnt_Exist(file_dir(lo.actual_errorfile), False)
             If Not preview And lo.actual_reportfile <> "" Then
                 Create_Dir_If_Doesnt_Exist(file_dir(lo.actual_reportfile), False)
                 load_print_reportline(lo, "Load started " & Now.ToString)
@@ -207,7 +209,7 @@ Partial Module ModLoad
                     GoTo nextrow
                 End If
 
-                Dim result As String = "", sqlstate As String = ""
+                Dim result As String = "", sqlstate As String = "", sqltype As String = ""
                 Dim done As Boolean = False
                 If lo.update_mode Then
                     Dim pv(ncols) As String
@@ -228,26 +230,23 @@ Partial Module ModLoad
                             done = True
                         End If
                     Else
-                        numerr += 1
-                        load_write_error(lo, lo.actual_errorfile, line, result)
-                        If Not lo.err_continue Or (lo.err_stopafter > 0 And numerr >= lo.err_stopafter) Then stopped = "Load stopped after an error: " & result : Exit Do
-                        done = True
+                        sqltype = "Update " : done = True
                     End If
                 End If
                 If Not done Then
                     If load_exec_parms(db, qins, insert_sql, vals, ncols, stat, ca, result, sqlstate, 0) Then
                         numok += 1
-                    ElseIf sqlstate.StartsWith("23") Or InStr(result, "uplicate") > 0 Then
-                        numdup += 1
-                        load_write_error(lo, lo.actual_dupfile, line, result)
-                        lo.dup_rows_written += 1
-                        If Not lo.dup_continue Or (lo.dup_stopafter > 0 And numdup >= lo.dup_stopafter) Then stopped = "Load stopped after a duplicate row: " & result : Exit Do
                     Else
-                        numerr += 1
-                        load_write_error(lo, lo.actual_errorfile, line, result)
-                        lo.error_rows_written += 1
-                        If Not lo.err_continue Or (lo.err_stopafter > 0 And numerr >= lo.err_stopafter) Then stopped = "Load stopped after an error: " & result : Exit Do
+                        sqltype = "Insert "
                     End If
+                End If
+                If sqltype <> "" Then
+                    ' the rejected row goes to the dup or error file; "l" is the Error Handling limit
+                    Dim is_dup As Boolean = sqltype = "Insert " And (sqlstate.StartsWith("23") Or InStr(result, "uplicate") > 0)
+                    Dim r As String = load_data_error(line, data, vals, lo.rows_read, is_dup, numdup, numerr, dupx_written, errorx_written, result, "", False, sqltype, nfields, ncols, lv)
+                    If r <> "o" Then lo.dup_rows_written = numdup : lo.error_rows_written = numerr
+                    If r = "o" Then stopped = "Load stopped: the rejected row could not be written to " & IIf(is_dup, lo.actual_dupfile, lo.actual_errorfile) : Exit Do
+                    If r = "l" Then stopped = "Load stopped after " & IIf(is_dup, "a duplicate row: ", "an error: ") & result : Exit Do
                 End If
 nextrow:
                 If maxrows > 0 And lo.rows_read >= maxrows Then Exit Do
@@ -361,16 +360,6 @@ nextrow:
         If sqlstate Is Nothing Then sqlstate = ""
         Return ok
     End Function
-
-    Private Sub load_write_error(ByVal lo As AQTLoadOptions, ByVal fname As String, ByVal line As String, ByVal result As String)
-        Try
-            If lo.reportx <> 0 Then load_print_reportline(lo, "Row " & lo.rows_read & ": " & clean_text(result, 200))
-            If fname = "" Then Exit Sub
-            Create_Dir_If_Doesnt_Exist(file_dir(fname), False)
-            System.IO.File.AppendAllText(fname, line & vbCrLf)
-        Catch
-        End Try
-    End Sub
 
     ''' <summary>
     ''' Gives the rows of a load source one at a time as arrays of field values.
