@@ -8,8 +8,9 @@ Partial Module ModLoad
     ''' one prepared statement; with update_mode rows are first updated on update_pk and inserted
     ''' when not found only if insert_mode is on too. With gen_script the statements go to
     ''' scriptfile instead. In preview only the first rows are shown. worked is True when the load
-    ''' ran; rc is 0 (all loaded), 4 (some rows rejected) or 16 (failed); in preview rc is the
-    ''' message box style. Returns the summary (load_msg) or the error.
+    ''' ran; rc is the style of the message box that shows the result: 0 (all loaded), 48 (some
+    ''' rows rejected), 16 (failed or stopped), Information in preview. Returns the summary
+    ''' (load_msg) or the error.
     ''' </summary>
     Public Function load_data(ByVal stat As ToolStripStatusLabel, ByVal ca As Button, ByVal preview As Boolean,
                               ByRef full_typelist() As String, ByRef null_list() As String,
@@ -270,7 +271,7 @@ nextrow:
             If stopped <> "" Then msg = stopped & ". " & msg
             If do_script Then msg = format_word("statement", numok) & " written to " & scriptfile
             worked = True
-            rc = IIf(stopped <> "", 16, IIf(numdup + numerr > 0, 4, 0))
+            rc = IIf(stopped <> "", 16, IIf(numdup + numerr > 0, 48, 0))
             If lo.reportx <> 0 Then
                 load_print_reportline(lo, "Rows read=" & lo.rows_read)
                 load_print_reportline(lo, msg)
