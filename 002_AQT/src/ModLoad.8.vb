@@ -169,7 +169,8 @@ Partial Module ModLoad
             Dim maxrows As Integer = IIf(preview, 10, lo.numrows)
             Do While reader.read_row(fields, line)
                 lo.rows_read += 1
-                If fields Is Nothing OrElse (fields.Length <= 1 And Trim(line) = "") Then
+                ' blank: every field empty or a null marker (and, with right_trim_strings, only spaces)
+                If lo.ignoreblank AndAlso fields.All(Function(f) isnullstring(f) OrElse IIf(lo.right_trim_strings, RTrim(f), f & "") = "") Then
                     blank_rows += 1
                     Continue Do
                 End If
@@ -452,10 +453,6 @@ nextrow:
                     Do While sdelim <> "" AndAlso (line.Length - line.Replace(sdelim, "").Length) / sdelim.Length Mod 2 = 1 AndAlso Not sr.EndOfStream
                         line = line & vbCrLf & sr.ReadLine()
                     Loop
-                    If line = "" And lo.ignoreblank Then
-                        fields = Nothing
-                        Return True
-                    End If
                     fields = split_fields(line, delim, sdelim)
                     Return True
                 Case "X"

@@ -272,8 +272,8 @@ Public MustInherit Class AdminHost
         Return errors
     End Function
 
-    ''' <summary>Tools > Data Loader on table, as the explorer opens it: File as the source, the file, its heading line and quoted strings, then Load; the Load window's status.</summary>
-    Friend Shared Function LoadFile(ex As AQT.dbatab, sch As String, table As String, file As String) As String
+    ''' <summary>Tools > Data Loader on table, as the explorer opens it: File as the source, the file, its heading line and quoted strings, setup's own settings, then Load; the Load window's status.</summary>
+    Friend Shared Function LoadFile(ex As AQT.dbatab, sch As String, table As String, file As String, Optional setup As Action(Of AQT.dbaload) = Nothing) As String
         Return OnUi(Function()
                         GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", sch, table})
                         Dim f = AQT.My.MyProject.Forms.dbaload
@@ -283,6 +283,7 @@ Public MustInherit Class AdminHost
                         f.chkrowflag.Checked = True
                         f.txtsdelim.Text = """"
                         f._chkmode_0.Checked = True
+                        If setup IsNot Nothing Then setup(f)
                         f._comload_0.PerformClick()
                         Dim s = f.ToolStripStatusLabel1.Text
                         f.Close()
