@@ -177,8 +177,8 @@ Partial Module ModLoad
             Dim maxrows As Integer = IIf(preview, 10, lo.numrows)
             Do While reader.read_row(fields, line)
                 lo.rows_read += 1
-                ' blank: every field empty or a null marker (and, with right_trim_strings, only spaces)
-                If lo.ignoreblank AndAlso fields.All(Function(f) isnullstring(f) OrElse IIf(lo.right_trim_strings, RTrim(f), f & "") = "") Then
+                ' blank, in a file or worksheet: every field empty or a null marker (and, with right_trim_strings, only spaces)
+                If lo.ignoreblank AndAlso (lo.source_type = "F" Or lo.source_type = "X") AndAlso fields.All(Function(f) isnullstring(f) OrElse IIf(lo.right_trim_strings, RTrim(f), f & "") = "") Then
                     blank_rows += 1
                     Continue Do
                 End If
@@ -251,8 +251,8 @@ Partial Module ModLoad
                     ' the rejected row goes to the dup or error file; "l" is the Error Handling limit
                     Dim is_dup As Boolean = sqltype = "Insert " And (sqlstate.StartsWith("23") Or InStr(result, "uplicate") > 0)
                     Dim r As String = load_data_error(line, data, vals, lo.rows_read, is_dup, numdup, numerr, dupx_written, errorx_written, result, "", False, sqltype, nfields, ncols, lv)
-                    If r <> "o" Then lo.dup_rows_written = numdup : lo.error_rows_written = numerr
                     If r = "o" Then stopped = "Load stopped: the rejected row could not be written to " & IIf(is_dup, lo.actual_dupfile, lo.actual_errorfile) : Exit Do
+                    lo.dup_rows_written = numdup : lo.error_rows_written = numerr
                     If r = "l" Then stopped = "Load stopped after " & IIf(is_dup, "a duplicate row: ", "an error: ") & result : Exit Do
                 End If
 nextrow:
