@@ -129,6 +129,7 @@ Partial Class dbaload
         Me.FramePlus5 = New System.Windows.Forms.GroupBox()
         Me._comviewoutfile_1 = New System.Windows.Forms.Button()
         Me.FramePlus6 = New System.Windows.Forms.GroupBox()
+        Me.framedup = New System.Windows.Forms.Panel()
         Me._optdup_1 = New System.Windows.Forms.RadioButton()
         Me._optdupstop_0 = New System.Windows.Forms.RadioButton()
         Me._optdup_0 = New System.Windows.Forms.RadioButton()
@@ -136,6 +137,7 @@ Partial Class dbaload
         Me.txtdup = New System.Windows.Forms.TextBox()
         Me.Label25 = New System.Windows.Forms.Label()
         Me.FramePlus7 = New System.Windows.Forms.GroupBox()
+        Me.frameother = New System.Windows.Forms.Panel()
         Me._optotherstop_0 = New System.Windows.Forms.RadioButton()
         Me._optotherstop_1 = New System.Windows.Forms.RadioButton()
         Me._optother_1 = New System.Windows.Forms.RadioButton()
@@ -253,7 +255,9 @@ Partial Class dbaload
         Me._ss_TabPage3.SuspendLayout()
         Me.FramePlus5.SuspendLayout()
         Me.FramePlus6.SuspendLayout()
+        Me.framedup.SuspendLayout()
         Me.FramePlus7.SuspendLayout()
+        Me.frameother.SuspendLayout()
         Me.tpx.SuspendLayout()
         Me.gbxml.SuspendLayout()
         Me.gbjson.SuspendLayout()
@@ -2005,9 +2009,8 @@ Partial Class dbaload
         'FramePlus6
         '
         Me.FramePlus6.BackColor = System.Drawing.SystemColors.Control
-        Me.FramePlus6.Controls.Add(Me._optdup_1)
+        Me.FramePlus6.Controls.Add(Me.framedup)
         Me.FramePlus6.Controls.Add(Me._optdupstop_0)
-        Me.FramePlus6.Controls.Add(Me._optdup_0)
         Me.FramePlus6.Controls.Add(Me._optdupstop_1)
         Me.FramePlus6.Controls.Add(Me.txtdup)
         Me.FramePlus6.Controls.Add(Me.Label25)
@@ -2019,6 +2022,15 @@ Partial Class dbaload
         Me.FramePlus6.TabIndex = 97
         Me.FramePlus6.TabStop = False
         '
+        'framedup
+        '
+        Me.framedup.Controls.Add(Me._optdup_0)
+        Me.framedup.Controls.Add(Me._optdup_1)
+        Me.framedup.Location = New System.Drawing.Point(330, 14)
+        Me.framedup.Name = "framedup"
+        Me.framedup.Size = New System.Drawing.Size(150, 27)
+        Me.framedup.TabIndex = 99
+        '
         '_optdup_1
         '
         Me._optdup_1.AutoSize = True
@@ -2026,7 +2038,7 @@ Partial Class dbaload
         Me._optdup_1.Cursor = System.Windows.Forms.Cursors.Default
         Me._optdup_1.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me._optdup_1.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._optdup_1.Location = New System.Drawing.Point(408, 19)
+        Me._optdup_1.Location = New System.Drawing.Point(78, 5)
         Me._optdup_1.Name = "_optdup_1"
         Me._optdup_1.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._optdup_1.Size = New System.Drawing.Size(70, 19)
@@ -2059,7 +2071,7 @@ Partial Class dbaload
         Me._optdup_0.Cursor = System.Windows.Forms.Cursors.Default
         Me._optdup_0.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me._optdup_0.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._optdup_0.Location = New System.Drawing.Point(333, 20)
+        Me._optdup_0.Location = New System.Drawing.Point(3, 6)
         Me._optdup_0.Name = "_optdup_0"
         Me._optdup_0.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._optdup_0.Size = New System.Drawing.Size(69, 19)
@@ -2117,8 +2129,7 @@ Partial Class dbaload
         Me.FramePlus7.BackColor = System.Drawing.SystemColors.Control
         Me.FramePlus7.Controls.Add(Me._optotherstop_0)
         Me.FramePlus7.Controls.Add(Me._optotherstop_1)
-        Me.FramePlus7.Controls.Add(Me._optother_1)
-        Me.FramePlus7.Controls.Add(Me._optother_0)
+        Me.FramePlus7.Controls.Add(Me.frameother)
         Me.FramePlus7.Controls.Add(Me.txterr)
         Me.FramePlus7.Controls.Add(Me.Label24)
         Me.FramePlus7.ForeColor = System.Drawing.SystemColors.ControlText
@@ -2128,6 +2139,15 @@ Partial Class dbaload
         Me.FramePlus7.Size = New System.Drawing.Size(482, 45)
         Me.FramePlus7.TabIndex = 111
         Me.FramePlus7.TabStop = False
+        '
+        'frameother
+        '
+        Me.frameother.Controls.Add(Me._optother_0)
+        Me.frameother.Controls.Add(Me._optother_1)
+        Me.frameother.Location = New System.Drawing.Point(330, 14)
+        Me.frameother.Name = "frameother"
+        Me.frameother.Size = New System.Drawing.Size(150, 27)
+        Me.frameother.TabIndex = 113
         '
         '_optotherstop_0
         '
@@ -2168,7 +2188,7 @@ Partial Class dbaload
         Me._optother_1.Cursor = System.Windows.Forms.Cursors.Default
         Me._optother_1.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me._optother_1.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._optother_1.Location = New System.Drawing.Point(408, 16)
+        Me._optother_1.Location = New System.Drawing.Point(78, 2)
         Me._optother_1.Name = "_optother_1"
         Me._optother_1.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._optother_1.Size = New System.Drawing.Size(70, 19)
@@ -2185,7 +2205,7 @@ Partial Class dbaload
         Me._optother_0.Cursor = System.Windows.Forms.Cursors.Default
         Me._optother_0.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me._optother_0.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._optother_0.Location = New System.Drawing.Point(333, 18)
+        Me._optother_0.Location = New System.Drawing.Point(3, 4)
         Me._optother_0.Name = "_optother_0"
         Me._optother_0.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._optother_0.Size = New System.Drawing.Size(69, 19)
@@ -3426,8 +3446,12 @@ Partial Class dbaload
         Me.FramePlus5.PerformLayout()
         Me.FramePlus6.ResumeLayout(False)
         Me.FramePlus6.PerformLayout()
+        Me.framedup.ResumeLayout(False)
+        Me.framedup.PerformLayout()
         Me.FramePlus7.ResumeLayout(False)
         Me.FramePlus7.PerformLayout()
+        Me.frameother.ResumeLayout(False)
+        Me.frameother.PerformLayout()
         Me.tpx.ResumeLayout(False)
         Me.gbxml.ResumeLayout(False)
         Me.gbxml.PerformLayout()

@@ -28,6 +28,7 @@ Partial Class dbaload
     Public WithEvents _optdupstop_0 As System.Windows.Forms.RadioButton
     Public WithEvents Label25 As System.Windows.Forms.Label
     Public WithEvents FramePlus6 As System.Windows.Forms.GroupBox
+    Public WithEvents framedup As System.Windows.Forms.Panel
     Public WithEvents _optother_1 As System.Windows.Forms.RadioButton
     Public WithEvents _optother_0 As System.Windows.Forms.RadioButton
     Public WithEvents txterr As System.Windows.Forms.TextBox
@@ -35,6 +36,7 @@ Partial Class dbaload
     Public WithEvents _optotherstop_1 As System.Windows.Forms.RadioButton
     Public WithEvents Label24 As System.Windows.Forms.Label
     Public WithEvents FramePlus7 As System.Windows.Forms.GroupBox
+    Public WithEvents frameother As System.Windows.Forms.Panel
     Public WithEvents Label8 As System.Windows.Forms.Label
     Public WithEvents Label11 As System.Windows.Forms.Label
     Public WithEvents Label10 As System.Windows.Forms.Label

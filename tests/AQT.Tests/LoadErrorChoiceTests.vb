@@ -1,0 +1,49 @@
+''' <summary>
+''' The Load window's Error Handling tab (issue 54): on the Duplicate Row Errors and Other Errors
+''' lines, Continue / Stop after is one choice and Commit / Rollback another. A fresh window shows
+''' the default choices (Continue on duplicates), Stop after 3 with Rollback can be set on both
+''' lines together, and the choices are kept when the window is opened again.
+''' </summary>
+Public Class LoadErrorChoiceTests
+    Inherits AdminHost
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Error_choices_are_two_choices_and_kept(dsn As String)
+        Dim ex = Connect(dsn)
+        Sql(ex, "DROP TABLE IF EXISTS k54a_t", "CREATE TABLE k54a_t (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k54a_" & dsn & ".csv")
+        IO.File.WriteAllText(file, "id,name" & vbLf & "1,a" & vbLf & "2,b" & vbLf)
+        ' the load options as the program's start-up makes them (no load done yet)
+        OnUi(Sub() AQT.ModLoad.load_options = New AQT.AQTLoadOptions(False))
+        Dim fresh = "", chosen = ""
+        Dim status = LoadFile(ex, Schema(dsn), "k54a_t", file, Sub(f)
+                                                                  fresh = Shown(f)
+                                                                  f._optdupstop_1.Checked = True : f.txtdup.Text = "3" : f._optdup_1.Checked = True
+                                                                  f._optotherstop_1.Checked = True : f.txterr.Text = "3" : f._optother_1.Checked = True
+                                                                  chosen = Shown(f)
+                                                              End Sub)
+        IO.File.Delete(file)
+        Assert.StartsWith("Loaded OK=2", status)
+        Assert.Equal("Continue 20 Commit / Stop after 20 Commit", fresh)
+        Assert.Equal("Stop after 3 Rollback / Stop after 3 Rollback", chosen)
+        Dim again = OnUi(Function()
+                             GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", Schema(dsn), "k54a_t"})
+                             Dim f = AQT.My.MyProject.Forms.dbaload
+                             Application.DoEvents()
+                             Dim s = Shown(f)
+                             f.Close()
+                             Return s
+                         End Function)
+        Assert.Equal("Stop after 3 Rollback / Stop after 3 Rollback", again)
+    End Sub
+
+    ''' <summary>The checked buttons and the count on each line of the Error Handling tab.</summary>
+    Private Shared Function Shown(f As AQT.dbaload) As String
+        Dim checkedText = Function(bs As RadioButton()) String.Join("+", bs.Where(Function(b) b.Checked).Select(Function(b) b.Text))
+        Return checkedText({f._optdupstop_0, f._optdupstop_1}) & " " & f.txtdup.Text & " " & checkedText({f._optdup_0, f._optdup_1}) & " / " &
+               checkedText({f._optotherstop_0, f._optotherstop_1}) & " " & f.txterr.Text & " " & checkedText({f._optother_0, f._optother_1})
+    End Function
+
+End Class
