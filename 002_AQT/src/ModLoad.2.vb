@@ -272,7 +272,7 @@ err_trap:
     ''' Returns "" to carry on, "o" when a dup or error file cannot be written, and "l" when the
     ''' error limit says to leave the load loop.
     ''' </summary>
-    Private Function load_data_error(ByVal inline As String, ByVal sqldata() As String, ByVal insert_vals() As String, ByVal rows_read As Int32, ByVal is_dup As Boolean, ByRef numdup As Integer, ByRef numerr As Integer, ByRef dupx_written As Boolean, ByRef errorx_written As Boolean, ByVal result As String, ByRef errtype As String, ByVal errcommit As Boolean, ByVal sqltype As String, ByVal numquerycols As Integer, ByVal numcols As Integer, ByVal lv As load_runvars) As String
+    Private Function load_data_error(ByVal inline As String, ByVal sqldata() As String, ByVal insert_vals() As String, ByVal rows_read As Int32, ByVal is_dup As Boolean, ByRef numdup As Integer, ByRef numerr As Integer, ByRef dupx_written As Boolean, ByRef errorx_written As Boolean, ByVal result As String, ByRef errtype As String, ByRef errcommit As Boolean, ByVal sqltype As String, ByVal numquerycols As Integer, ByVal numcols As Integer, ByVal lv As load_runvars) As String
         ' errtype is the type of error for the emailed report
         Dim ret As String = ""
         ' Any exception is swallowed, and whatever ret holds so far is returned.

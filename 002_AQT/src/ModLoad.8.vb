@@ -31,7 +31,8 @@ Partial Module ModLoad
         Dim fscript As System.IO.StreamWriter = Nothing
         Dim preview_text As New System.Text.StringBuilder
         Dim stopped As String = ""
-        Dim dupx_written, errorx_written As Boolean
+        Dim dupx_written, errorx_written, in_trans As Boolean
+        Dim errcommit As Boolean = True
 
         worked = False
         rc = 16
@@ -171,6 +172,10 @@ Partial Module ModLoad
             msg = reader.open()
             If msg <> "" Then Return load_end(msg, ca, abortbutton)
             If ODBCCode.odbc_parms_count < ncols + 1 Then ODBCCode.resize_parms(CShort(ncols + 1))
+            ' Commit Frequency: 1 commits each row as it goes; 0 (once finished) and N (every N rows
+            ' loaded) run the rows in a transaction, ended at the finish by the Error Handling choice
+            in_trans = lo.rows_before_commit <> 1 And Not preview And Not do_script And Not db.dbobj.InTransaction()
+            If in_trans Then db_trans(db, True, False)
             Dim vals(ncols) As String
             Dim fields() As String = Nothing
             Dim line As String = ""
@@ -250,10 +255,12 @@ Partial Module ModLoad
                 If sqltype <> "" Then
                     ' the rejected row goes to the dup or error file; "l" is the Error Handling limit
                     Dim is_dup As Boolean = sqltype = "Insert " And (sqlstate.StartsWith("23") Or InStr(result, "uplicate") > 0)
-                    Dim r As String = load_data_error(line, data, vals, lo.rows_read, is_dup, numdup, numerr, dupx_written, errorx_written, result, "", False, sqltype, nfields, ncols, lv)
+                    Dim r As String = load_data_error(line, data, vals, lo.rows_read, is_dup, numdup, numerr, dupx_written, errorx_written, result, "", errcommit, sqltype, nfields, ncols, lv)
                     If r = "o" Then stopped = "Load stopped: the rejected row could not be written to " & IIf(is_dup, lo.actual_dupfile, lo.actual_errorfile) : Exit Do
                     lo.dup_rows_written = numdup : lo.error_rows_written = numerr
                     If r = "l" Then stopped = "Load stopped after " & IIf(is_dup, "a duplicate row: ", "an error: ") & result : Exit Do
+                ElseIf in_trans And lo.rows_before_commit > 1 AndAlso (numok + numupd) Mod lo.rows_before_commit = 0 Then
+                    db_commit(db, False, False)
                 End If
 nextrow:
                 If maxrows > 0 And lo.rows_read >= maxrows Then Exit Do
@@ -288,6 +295,10 @@ nextrow:
         Finally
             If qins IsNot Nothing Then qins.CloseQuery("load_data", True)
             If qupd IsNot Nothing Then qupd.CloseQuery("load_data2", True)
+            If in_trans Then
+                If errcommit Then db_commit(db, False, False) Else db_rollback(db, False, False)
+                db_trans(db, False, False)
+            End If
             file_close(fscript)
             If lo.reportx <> 0 Then
                 Try
