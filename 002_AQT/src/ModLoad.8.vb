@@ -249,7 +249,7 @@ Partial Module ModLoad
                 End If
                 If sqltype <> "" Then
                     ' the rejected row goes to the dup or error file; "l" is the Error Handling limit
-                    Dim is_dup As Boolean = sqltype = "Insert " And (sqlstate.StartsWith("23") Or InStr(result, "uplicate") > 0)
+                    Dim is_dup As Boolean = sqltype = "Insert " And (sqlstate = "23505" Or InStr(result, "uplicate") > 0)
                     Dim r As String = load_data_error(line, data, vals, lo.rows_read, is_dup, numdup, numerr, dupx_written, errorx_written, result, "", False, sqltype, nfields, ncols, lv)
                     If r = "o" Then stopped = "Load stopped: the rejected row could not be written to " & IIf(is_dup, lo.actual_dupfile, lo.actual_errorfile) : Exit Do
                     lo.dup_rows_written = numdup : lo.error_rows_written = numerr
