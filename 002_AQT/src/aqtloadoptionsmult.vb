@@ -73,6 +73,8 @@ Friend Class AQTLoadOptionsMult
                 Case "X"
                     s = s & ",xlfile=" & excel_filename
             End Select
+            ' Written when no only: FromString takes a missing colnames as yes for files and worksheets.
+            If source_type <> "T" And Not first_line_has_colnames Then s = s & ",colnames=no"
             ' The placeholder text "Filter objects" is treated the same as no filter.
             If filter <> "" And filter <> "Filter objects" Then s = s & ",filter=" & filter
             If report_filename <> default_report_filename Then
@@ -125,7 +127,8 @@ Friend Class AQTLoadOptionsMult
 
         sx = OptionString
 
-        coll = splitup_line_coll(sx, ",")
+        ' Commas inside the bracketed include, exclude and loadoptions lists do not split the line.
+        coll = splitup_line_coll(sx, ",", True, True, True)
 
         For Each part In coll
             split_two(part, "=", key, value)

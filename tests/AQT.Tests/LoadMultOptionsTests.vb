@@ -1,0 +1,88 @@
+''' <summary>
+''' LOADMULT's load options (issue 54): a --aqt loadmult line run in an SQL window takes more than
+''' one option in loadoptions=(...), and the line that Load all Tables in Schema's View Load Script
+''' shows runs as written. k54d_l1 holds (1,'orig') and k54d_l2 is empty; the files k54d_l1.csv
+''' (1,a 2,b 3,c) and k54d_l2.csv (1,x 2,y) have no heading line.
+''' </summary>
+Public Class LoadMultOptionsTests
+    Inherits AdminHost
+
+    ''' <summary>The tables made again and the files written to a folder of their own; the folder.</summary>
+    Private Shared Function Setup(ex As AQT.dbatab, dsn As String) As String
+        Dim sch = Schema(dsn)
+        Sql(ex, "DROP TABLE IF EXISTS " & sch & ".k54d_l1", "DROP TABLE IF EXISTS " & sch & ".k54d_l2",
+            "CREATE TABLE " & sch & ".k54d_l1 (id INT PRIMARY KEY, name VARCHAR(20))", "CREATE TABLE " & sch & ".k54d_l2 (id INT PRIMARY KEY, name VARCHAR(20))",
+            "INSERT INTO " & sch & ".k54d_l1 VALUES (1, 'orig')")
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "k54d_" & dsn)
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "k54d_l1.csv"), "1,a" & vbLf & "2,b" & vbLf & "3,c" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "k54d_l2.csv"), "1,x" & vbLf & "2,y" & vbLf)
+        Return dir
+    End Function
+
+    ''' <summary>Runs line in an SQL window opened from the explorer, as Run SQL does, and checks the window's status, both tables and the load report.</summary>
+    Private Shared Sub RunAndCheck(ex As AQT.dbatab, dsn As String, line As String)
+        Dim status = OnUi(Function()
+                              Click(ex, "mensql_Click")
+                              Dim w = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                              w.ec.Text = line
+                              w.menrunquery.PerformClick()
+                              Dim s = w.statsql.Text
+                              w.Close()
+                              Return s
+                          End Function)
+        Pump()
+        Assert.DoesNotContain("Unknown parameter", status)
+        Assert.Equal({"1|orig", "2|b", "3|c"}, Values(ex, "SELECT id, name FROM " & Schema(dsn) & ".k54d_l1 ORDER BY id").ToArray)
+        Assert.Equal({"1|x", "2|y"}, Values(ex, "SELECT id, name FROM " & Schema(dsn) & ".k54d_l2 ORDER BY id").ToArray)
+        Dim report = IO.File.ReadAllText(OnUi(Function() AQT.Module1.opt.defdir.value).Replace("\", "/") & "/load/loadmult.txt")
+        Assert.Matches("k54d_l1 from file .*\r?\nLoaded OK=2\. Dups rejected=1\.", report)
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Loadmult_line_takes_two_load_options(dsn As String)
+        Dim ex = Connect(dsn)
+        Dim dir = Setup(ex, dsn)
+        RunAndCheck(ex, dsn, "--aqt loadmult,dbs=" & dsn & ",schema=" & Schema(dsn) & ",source_type=F,dir=" & dir & "/,filetype=csv,colnames=no,filter=k54d_l,loadoptions=(del=n,dupcont=y)")
+    End Sub
+
+    ''' <summary>Load all Tables in Schema from the explorer: no source schema, files from the folder with no heading line, the two tables ticked, the contents kept; View Load Script's line, run in an SQL window.</summary>
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub View_Load_Script_line_runs_as_written(dsn As String)
+        Dim ex = Connect(dsn)
+        Dim dir = Setup(ex, dsn)
+        Choose(ex, Schema(dsn), "k54d_l1")
+        MdiForm.BeginInvoke(Sub() Click(ex, "menloadM_Click"))
+        Dim f = OnUi(Function() AQT.My.MyProject.Forms.dbaloadM)
+        For i = 1 To 50
+            Pump(200)
+            ' A window whose last source was tables asks for the source schema first: Close.
+            Dim prompt = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbanewtab).FirstOrDefault(Function(x) x.Visible))
+            If prompt IsNot Nothing Then
+                OnUi(Sub() prompt.comcancel.PerformClick())
+            ElseIf OnUi(Function() GridRows(Grid(f, "xg")).Any(Function(r) r.Contains("|k54d_l2|"))) Then
+                Exit For
+            End If
+        Next
+        OnUi(Sub()
+                 f.tv.SelectedNode = f.tv.Nodes.Find("F", True)(0)
+                 f.txtdir.Text = dir & "/"
+                 f.chknames1.Checked = False
+                 f.txtfilter.Text = "k54d_l"
+                 For Each r In Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(x) x.Visible)
+                     r.Cells(0).Value = True
+                 Next
+                 Grid(f, "xgopts").DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(x) CStr(x.Cells(0).Value) = "Delete table contents before loading?").Cells(1).Value = "False"
+             End Sub)
+        Pump()
+        Dim line = ShownText(f, "menviewopt_Click")
+        OnUi(Sub() f.Close())
+        Assert.StartsWith("--aqt loadmult,", line)
+        RunAndCheck(ex, dsn, line)
+    End Sub
+
+End Class
