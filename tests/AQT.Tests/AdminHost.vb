@@ -149,7 +149,7 @@ Public MustInherit Class AdminHost
     Friend Shared Function WaitForDialog(Of T As Form)() As T
         For i = 1 To 50
             Pump(200)
-            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible))
+            Dim d = OnUi(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso NotInLoad()))
             If d IsNot Nothing Then Return d
         Next
         Throw New Xunit.Sdk.XunitException("no " & GetType(T).Name & " dialog: " & String.Join(" / ", Messages))

@@ -138,4 +138,9 @@ Friend Module ProgramHost
         End SyncLock
     End Function
 
+    ''' <summary>On the UI thread: True when no form's Load is running. A form is Visible while its Load runs, and a Load that pumps messages (DoEvents) would let a test's call in half way.</summary>
+    Friend Function NotInLoad() As Boolean
+        Return Not New Diagnostics.StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnLoad" AndAlso GetType(Form).IsAssignableFrom(fr.GetMethod().DeclaringType))
+    End Function
+
 End Module

@@ -23,7 +23,7 @@ Public Class WindowListTests
         Dim f As Form = Nothing
         For i = 1 To 100
             Threading.Thread.Sleep(100)
-            f = OnUi(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = formName AndAlso x.Visible))
+            f = OnUi(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = formName AndAlso x.Visible AndAlso NotInLoad()))
             If f IsNot Nothing Then Exit For
         Next
         Assert.True(f IsNot Nothing, formName & " was not shown")
