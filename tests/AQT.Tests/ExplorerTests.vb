@@ -205,7 +205,10 @@ Public Class ExplorerTests
     Public Sub Database_details_name_the_DBMS_and_the_driver(dsn As String, dbms As String)
         Dim ex = Explorer(dsn)
         OnUi(Sub() ex.BeginInvoke(Sub() Click(ex, "mendbshelp_Click")))
-        Pump(1500)
+        For i = 1 To 50
+            Pump(200)
+            If OnUi(Function() AQT.My.MyProject.Forms.dbadbs.Visible AndAlso NotInLoad()) Then Exit For
+        Next
         Dim shown = OnUi(Function()
                              Dim f = AQT.My.MyProject.Forms.dbadbs
                              Dim all As New List(Of String)
