@@ -205,10 +205,7 @@ Public Class ExplorerTests
     Public Sub Database_details_name_the_DBMS_and_the_driver(dsn As String, dbms As String)
         Dim ex = Explorer(dsn)
         OnUi(Sub() ex.BeginInvoke(Sub() Click(ex, "mendbshelp_Click")))
-        For i = 1 To 50
-            Pump(200)
-            If OnUi(Function() AQT.My.MyProject.Forms.dbadbs.Visible AndAlso NotInLoad()) Then Exit For
-        Next
+        AdminHost.WaitForDialog(Of AQT.dbadbs)()
         Dim shown = OnUi(Function()
                              Dim f = AQT.My.MyProject.Forms.dbadbs
                              Dim all As New List(Of String)
