@@ -507,7 +507,7 @@ Resume L0
         LoadOptionGridOne(xgopts, "Continue after duplicate row errors?", base_loadopt.dup_continue, 7, mode_str)          'dup options
         LoadOptionGridOne(xgopts, "Number of dup errors before stopping", base_loadopt.dup_stopafter, 8)
         LoadOptionGridOne(xgopts, "When stop - Commit or Rollback?", base_loadopt.dup_commit, 9, mode_str)
-        LoadOptionGridOne(xgopts, "Write Error rows to", base_loadopt.dupfile, 10)    'error options
+        LoadOptionGridOne(xgopts, "Write Error rows to", base_loadopt.errorfile, 10)    'error options
         LoadOptionGridOne(xgopts, "Continue after errors?", base_loadopt.err_continue, 11, mode_str)
         LoadOptionGridOne(xgopts, "Number of errors before stopping", base_loadopt.err_stopafter, 12)
         LoadOptionGridOne(xgopts, "When stop - Commit or Rollback?", base_loadopt.err_commit, 13, mode_str)
@@ -584,7 +584,7 @@ Resume L0
                 Case 9
                     base_loadopt.dup_commit = is_yes(options)
                 Case 10
-                    base_loadopt.dupfile = options
+                    base_loadopt.errorfile = options
                 Case 11
                     base_loadopt.err_continue = is_yes(options)
                 Case 12
