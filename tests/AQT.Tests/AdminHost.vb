@@ -291,6 +291,39 @@ Public MustInherit Class AdminHost
                     End Function)
     End Function
 
+    ''' <summary>Load > Load all Tables in Schema from the explorer on table, once its grid lists table (a prompt for a source schema is closed): files from dir with no heading line, the rows matching filter ticked.</summary>
+    Friend Shared Function OpenLoadAll(ex As AQT.dbatab, sch As String, table As String, dir As String, filter As String) As AQT.dbaloadM
+        Choose(ex, sch, table)
+        MdiForm.BeginInvoke(Sub() Click(ex, "menloadM_Click"))
+        Dim f = OnUi(Function() AQT.My.MyProject.Forms.dbaloadM)
+        For i = 1 To 50
+            Pump(200)
+            ' A window whose last source was tables asks for the source schema first: Close.
+            Dim prompt = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbanewtab).FirstOrDefault(Function(x) x.Visible))
+            If prompt IsNot Nothing Then
+                OnUi(Sub() prompt.comcancel.PerformClick())
+            ElseIf OnUi(Function() GridRows(Grid(f, "xg")).Any(Function(r) r.Contains("|" & table & "|"))) Then
+                Exit For
+            End If
+        Next
+        OnUi(Sub()
+                 f.tv.SelectedNode = f.tv.Nodes.Find("F", True)(0)
+                 f.txtdir.Text = dir & "/"
+                 f.chknames1.Checked = False
+                 f.txtfilter.Text = filter
+                 For Each r In Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(x) x.Visible)
+                     r.Cells(0).Value = True
+                 Next
+             End Sub)
+        Pump()
+        Return f
+    End Function
+
+    ''' <summary>The Value cell of the Load all Tables options grid's row captioned caption.</summary>
+    Friend Shared Function OptionCell(f As AQT.dbaloadM, caption As String) As Xceed.Grid.Cell
+        Return Grid(f, "xgopts").DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(x) CStr(x.Cells(0).Value) = caption).Cells(1)
+    End Function
+
     ''' <summary>The message boxes shown since the count was before, joined.</summary>
     Friend Shared Function NewMessages(before As Integer) As String
         SyncLock Messages

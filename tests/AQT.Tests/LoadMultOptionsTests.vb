@@ -55,29 +55,8 @@ Public Class LoadMultOptionsTests
     Public Sub View_Load_Script_line_runs_as_written(dsn As String)
         Dim ex = Connect(dsn)
         Dim dir = Setup(ex, dsn)
-        Choose(ex, Schema(dsn), "k54d_l1")
-        MdiForm.BeginInvoke(Sub() Click(ex, "menloadM_Click"))
-        Dim f = OnUi(Function() AQT.My.MyProject.Forms.dbaloadM)
-        For i = 1 To 50
-            Pump(200)
-            ' A window whose last source was tables asks for the source schema first: Close.
-            Dim prompt = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbanewtab).FirstOrDefault(Function(x) x.Visible))
-            If prompt IsNot Nothing Then
-                OnUi(Sub() prompt.comcancel.PerformClick())
-            ElseIf OnUi(Function() GridRows(Grid(f, "xg")).Any(Function(r) r.Contains("|k54d_l2|"))) Then
-                Exit For
-            End If
-        Next
-        OnUi(Sub()
-                 f.tv.SelectedNode = f.tv.Nodes.Find("F", True)(0)
-                 f.txtdir.Text = dir & "/"
-                 f.chknames1.Checked = False
-                 f.txtfilter.Text = "k54d_l"
-                 For Each r In Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(x) x.Visible)
-                     r.Cells(0).Value = True
-                 Next
-                 Grid(f, "xgopts").DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(x) CStr(x.Cells(0).Value) = "Delete table contents before loading?").Cells(1).Value = "False"
-             End Sub)
+        Dim f = OpenLoadAll(ex, Schema(dsn), "k54d_l1", dir, "k54d_l")
+        OnUi(Sub() OptionCell(f, "Delete table contents before loading?").Value = "False")
         Pump()
         Dim line = ShownText(f, "menviewopt_Click")
         OnUi(Sub() f.Close())
