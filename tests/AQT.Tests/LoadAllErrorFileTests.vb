@@ -23,10 +23,10 @@ Public Class LoadAllErrorFileTests
                  AQT.ModLoad.load_options_mult = Nothing
                  AQT.Module2.Save_Setting("Settings", "loadoptM", "")
              End Sub)
-        Dim paths = Function(f As AQT.dbaloadM) OnUi(Function() CStr(OptionCell(f, "Write Error rows to").Value) & " / " & CStr(OptionCell(f, "Write Duplicate Rows to").Value))
+        Dim paths = Function(f As AQT.dbaloadM) OnUi(Function() {CStr(OptionCell(f, "Write Error rows to").Value), CStr(OptionCell(f, "Write Duplicate Rows to").Value)})
         Dim w = OpenLoadAll(ex, sch, "l57_e1", dir, "l57_e1")
         Dim fresh = paths(w)
-        Dim dups = fresh.Split({" / "}, StringSplitOptions.None)(1).Replace("<tname>", "l57_e1").Replace("\", "/")
+        Dim dups = fresh(1).Replace("<tname>", "l57_e1").Replace("\", "/")
         If IO.File.Exists(dups) Then IO.File.Delete(dups)
         Dim typed = dir & "/my_errors_<tname>.csv"
         OnUi(Sub()
@@ -45,11 +45,12 @@ Public Class LoadAllErrorFileTests
         w = OpenLoadAll(ex, sch, "l57_e1", dir, "l57_e1")
         Dim again = paths(w)
         OnUi(Sub() w.Close())
-        Assert.Matches("load_errors_<tname>\.csv / .*load_dups_<tname>\.csv$", fresh)
+        Assert.Matches("load_errors_<tname>\.csv$", fresh(0))
+        Assert.Matches("load_dups_<tname>\.csv$", fresh(1))
         Assert.Equal({"1|orig", "2|c"}, Values(ex, "SELECT id, name FROM " & sch & ".l57_e1 ORDER BY id").ToArray)
         Assert.Contains("x,b", errorText)
         Assert.Contains("1,a", dupText)
-        Assert.Equal(typed & " / " & fresh.Split({" / "}, StringSplitOptions.None)(1), again)
+        Assert.Equal({typed, fresh(1)}, again)
     End Sub
 
 End Class
