@@ -410,9 +410,10 @@ skip_char:
                 EventLog.CreateEventSource(evt)
             End If
 
-            Dim Elog As New EventLog(logname, srvr, Src)
+            Using Elog As New EventLog(logname, srvr, Src)
 
-            Elog.WriteEntry(Msgtext)
+                Elog.WriteEntry(Msgtext)
+            End Using
         Catch e As Exception
         End Try
     End Sub
@@ -510,12 +511,12 @@ skip_char:
         Dim c As Integer
         Dim outstring As String
         Dim outptr As Long = 1
-        Dim outlen As Short
+        Dim outlen As Integer
         If l = 0 Then
             Return ""
         End If
         If StringFormat = 0 Then 'numeric
-            outlen = l
+            outlen = l * 3
         Else If StringFormat = 1 Then 'hex
             outlen = l * 2
         Else
