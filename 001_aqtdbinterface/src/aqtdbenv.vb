@@ -62,7 +62,7 @@ Public Class aqtdbenv
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
             place = "GetODBCTraceInfo" & "1 rc=" & rc
             GetErrorMsg(place)
-            msg_box(errmsg)
+            do_msg(errmsg)
         End If
         ' nobytes is the length the driver manager reports; the rest of the 100-space buffer is
         ' padding.
@@ -74,7 +74,7 @@ Public Class aqtdbenv
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
             place = "GetODBCTraceInfo" & "2 rc=" & rc
             GetErrorMsg(place)
-            msg_box(errmsg)
+            do_msg(errmsg)
         End If
 
         traceon = (traceint = 1)
@@ -273,6 +273,8 @@ SH_ERROR:
         Catch ex As Exception
             err_msg_simple("GetDataSources", ex.Message)
         Finally
+            Marshal.FreeHGlobal(dsnamebuff)
+            Marshal.FreeHGlobal(dsdescbuff)
         End Try
     End Function
 
@@ -317,8 +319,9 @@ SH_ERROR:
         End If
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
             place = "SetODBCTraceFile"
-            msg_box("Error in SetODBCTraceFile rc=" & rc & GetErrorMsg(place))
+            do_msg("Error in SetODBCTraceFile rc=" & rc & GetErrorMsg(place))
         End If
+        SetODBCTraceFile = rc
     End Function
 
     '***********************fnct class_init ****************************************
