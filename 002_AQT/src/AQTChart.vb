@@ -188,6 +188,7 @@ Friend Class AQTChart
             For Each se As AQTChartSeries In chart_series_sorted()
                 ' Reset on each fetch; 0 means the bubble series has no size column.
                 se.bubble_sizecolno = 0
+                se.bubble_sizecolindex = 0
                 If se.SeriesType = "bubble" And se.bubble_sizecol <> "" Then
                     'need to set bubble size column
                     Dim c2 As Xceed.Grid.Column = get_data_from_grid_findcol(xg, se.bubble_sizecol, msg)
@@ -503,7 +504,8 @@ Friend Class AQTChart
                     If c2 IsNot Nothing Then
                         se.bubble_sizecolno = c2.ColNo
                     Else
-                        Return "Size " & mess
+                        mess = "Size " & mess
+                        Exit Try
                     End If
                 End If
             Next
@@ -715,6 +717,7 @@ Friend Class AQTChart
             End Select
             s.Series = xc_series
             If xc_series IsNot Nothing Then xc_series.Name = s.SeriesTitle
+            If xc_series Is Nothing Then Continue For
 
             SetLegend(xc.Legends(0), s)
 
@@ -1164,13 +1167,6 @@ Friend Class AQTChart
                     End If
                 End If
 
-                ' Rows summed into Other get no axis label of their own; one shared label is added
-                ' after the loop.
-                If Not OtherFields Then
-                    'add labels
-                    xc_chart.Axes(2).labels.add(labelval)
-                End If
-
                 ' A row is skipped only when every active series is null in it. One non-null value
                 ' keeps the row, and the null values are then handled by each series' own
                 ' settings.
@@ -1191,6 +1187,13 @@ Friend Class AQTChart
                     End If
                 End If
 
+                ' Rows summed into Other get no axis label of their own; one shared label is added
+                ' after the loop.
+                If Not OtherFields Then
+                    'add labels
+                    xc_chart.Axes(2).labels.add(labelval)
+                End If
+
                 DataColumn = 0
                 'add data values for each series
                 For Each se In seclist
@@ -1198,7 +1201,7 @@ Friend Class AQTChart
                     DataColumn = DataColumn + 1
                     xc_seriesx = se.Series
                     If xc_seriesx Is Nothing Then
-                        Exit Sub
+                        Continue For
                     End If
 
                     Dim valcol As Int16
@@ -2045,8 +2048,9 @@ exit_canusel:
                 Case Else
                     Return "Unknown file type " & ext
             End Select
-            ' The image uses the control's current size.
+            ' The image uses the requested size, or the control's current size when none is given.
             Dim imagecurr As Size = New Size(xc.Width, xc.Height)
+            If imagesize.Width > 0 And imagesize.Height > 0 Then imagecurr = imagesize
             xcimage.SaveToImageFile(filename, imagecurr, PixelFormat.Format32bppArgb, vFormat, 100, False)
             Return ""
         Catch ex As Exception
