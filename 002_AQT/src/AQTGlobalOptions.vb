@@ -531,7 +531,7 @@ Friend Class AQTGlobalOptions
 
         DisplayAdjustColWidth = AddIntegerOption("AdjustColWidth", 5, 0, 100)
 
-        GroupWindowList = AddBooleanOption("EditCheckNumber", False, False)
+        GroupWindowList = AddBooleanOption("GroupWindowList", False, False)
 
         qualify_unqual_tabname = AddBooleanOption("QualifyUnqualifedTabNames", True, True)
 
