@@ -466,7 +466,10 @@ Friend Class AQTParms
             Case "F"
                 filetype = "All Files (*.*)|*.*"
                 result = get_open_file_name(result, filetype, 1, "Select File", Nothing, "")
-                If result <> "" Then txt.Text = "<aqtfile>" & result
+                If result <> "" Then
+                    txt.Text = "<aqtfile>" & result
+                    cancelled = True
+                End If
             Case "FILEOPEN"                    'open, not save, for getfile
                 result = txt.Text
                 ' The default folder is used only when the field is empty. Otherwise the dialog
