@@ -228,7 +228,7 @@ Friend Class AQT_Session
       Dim filen As String = AQTSessionFileName
       sess.SaveSessionParms(filen, sessionparms)
     Catch ex As Exception
-
+      Throw
     End Try
   End Sub
   Friend Sub OpenSessionFile()
