@@ -139,7 +139,7 @@ Partial Friend Class admsing
                 ' setup_index_grids needs the original grid parms.
                 xgindcol.Visible = True
                 setup_index_grids()
-                If Mid(adm_subobj.showparm, modeindex, 1) = "n" Then Exit Sub
+                If Mid(adm_subobj.showparm, modeindex, 1) = "n" Then GoTo no_display
                 adm_subobj.xg = xgindcol
                 ModGrid.GridSetDropDownColWidthHeight(xgindcol)
             End If
@@ -360,7 +360,7 @@ set_view_error:
 
 
         'maxtxtwidth should have been setup in setxg
-        If param_no = adm.Schema_Parmno Or param_no = adm.Schema_Parmno Then resize_title()
+        If param_no = adm.Schema_Parmno Or param_no = adm.Name_Parmno Then resize_title()
 
         ' Resetting to 0 and then to the text length leaves the caret after the last character.
         cmbStr.SelectionStart = 0 'point cursord
