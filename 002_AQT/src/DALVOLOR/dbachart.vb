@@ -54,7 +54,7 @@ Partial Friend Class dbachart
 					' check uses its absolute value.
 					If Math.Abs(selected_axis.TitleText.Offset.X) < hsbtitlepos.Minimum Or Math.Abs(selected_axis.TitleText.Offset.X) > hsbtitlepos.Maximum Then
 						hsbtitlepos.Value = hsbtitlepos.Minimum
-						selected_axis.TitleText.Offset = New System.Drawing.Point(Math.Abs(hsbtitlepos.Value), selected_axis.TitleText.Offset.Y)
+						selected_axis.TitleText.Offset = New System.Drawing.Point((hsbtitlepos.Value * -1), selected_axis.TitleText.Offset.Y)
 					Else
 						hsbtitlepos.Value = Math.Abs(selected_axis.TitleText.Offset.X)
 					End If
