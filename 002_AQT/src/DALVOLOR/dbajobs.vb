@@ -548,9 +548,11 @@ Partial Friend Class dbajobs
 
         If tabctl.SelectedIndex = e.Index Then
             tmpFont = New Font(tmpFont, FontStyle.Bold)
-            OptBrush = New SolidBrush(Color.Red)
+            OptBrush.Color = Color.Red
         End If
         g.DrawString(tabctl.TabPages(e.Index).Text, tmpFont, OptBrush, tabBounds)
+        OptBrush.Dispose()
+        If tmpFont IsNot tabctl.Font Then tmpFont.Dispose()
     End Sub
 
     Private Sub SetupNewSchedule(bj As Batch_Job)
