@@ -57,10 +57,11 @@ Partial Module sysadmin
                 file = DLGetFileFromRepository(fname, errmsg, False)
                 If errmsg <> "" Then
                     err_msg(errmsg)
+                    Exit Sub
                 End If
-                Exit Sub
+            Else
+                file = fname
             End If
-            file = fname
             x = FreeFile()
             FileOpen(x, file, OpenMode.Input)
             ' An empty file sets the end flag at once, so the loop never runs and only loaded_cfg
@@ -175,7 +176,7 @@ Partial Module sysadmin
             End If
 
         End While
-        If fname <> "?" Then FileClose(x)
+        If fname <> "" Then FileClose(x)
         aqtcfg.loaded_cfg = True
         If dbug Then
             procline = "adm_load_info"
@@ -191,7 +192,7 @@ Partial Module sysadmin
 Err_Renamed:
         Cursor.Current = Cursors.Default
         'print error if not due to no file to be loaded
-        If fname <> "?" Then FileClose(x)
+        If fname <> "" Then FileClose(x)
         ' Error 53 is VB's "file not found", so a missing file fails silently.
         If Err.Number <> 53 Then
             procline = "Error while loading admin info in file " & fname & " line number " & lineno & " Desc= " & Err.Description
