@@ -256,7 +256,7 @@ err_:
     ''' </summary>
     Private Sub menu4_setup(ByRef objtype As String)
         ' ADMIN MENU ITEMS
-        Dim ret As Short
+        Dim ret As Short = 1
 
         Dim exsq As ExSysQuery
         Dim tsi As System.Windows.Forms.ToolStripMenuItem
