@@ -226,6 +226,7 @@ Class DBsession
             file_close(file)
 
         Catch ex As Exception
+            file_close(file)
             MsgBox("Unable to save session " + ex.Message)
         End Try
 
