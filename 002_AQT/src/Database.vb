@@ -281,6 +281,7 @@ Module Database
                     "Do you wish to continue processing your SQL?", MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                         retcode = "resource limit exceeded"
                         result = retcode
+                        If started_trans Then db_rollback(db, False, False)
                         GoTo done
 
                     End If
@@ -324,6 +325,7 @@ err:
 Aborted:
         result = "Execution cancelled"
         sqlstate = "cancel"
+        If started_trans Then db_rollback(db, False, False)
         GoTo finished
     End Function
 
@@ -387,7 +389,7 @@ Aborted:
             row = 0
             For Each parms As aqtdbinterface.aqtdb_ProcedureParm In procparms
                 row = row + 1
-                If row > 500 Then Exit For
+                If row > 500 Then row = 500 : Exit For
                 query_results(row, 1) = parms.ParmName
                 parmtype = parms.ParmType
                 ' For type "E", type 0 becomes 1, and RETURN_VALUE becomes type 5 so that the
@@ -564,8 +566,8 @@ err:
         End If
         GoTo done
 err:
+        iRet = "Processing error during " & StepName & ": " & Err.Description
         err_msg_simple(StepName, Err.Description)
-        iRet = "Processing error during " & StepName & ": " & errmsg
 ' Reached from both the normal path and the error path, so the buttons are always disabled again.
 done:
         If Not ca Is Nothing Then ca.Enabled = False
@@ -1105,7 +1107,7 @@ done:
             Dim coll1 As Microsoft.VisualBasic.Collection
             coll1 = disp_colinfo_collection(db, sql, stat, ca, maxrows, col_length, col_length_type, True, querycols, errmsg, False, abortbutton)
 
-            If Not Cache Is Nothing Then Cache.cache_write(SystemInfoFile, querycols, coll1)
+            If Not Cache Is Nothing AndAlso errmsg = "" AndAlso coll1 IsNot Nothing Then Cache.cache_write(SystemInfoFile, querycols, coll1)
 
             Return coll1
         Catch ex As Exception
