@@ -184,6 +184,7 @@ EndSub:
         Dim sw As StreamWriter = Nothing
         Dim outline As String
         Dim force_once As Boolean
+        Dim write_ok As Boolean
         Dim rowno As Integer
         Dim modname As String = "cache_write"
 
@@ -208,14 +209,15 @@ Retry:
                 sw.WriteLine(rowline)
                 rowno = rowno + 1
             Next
+            write_ok = True
         Catch ex1 As System.IO.DirectoryNotFoundException
             ' The directory is created on the first DirectoryNotFoundException, then the whole
             ' write restarts from the top.
             If Not force_once Then
                 force_once = True
                 MkDir(file_dir(fname))
+                GoTo Retry
             End If
-            GoTo Retry
         Catch ex As Exception
             If dbug Then
                 mod_trace(modname, ex.Message)
@@ -226,8 +228,17 @@ Retry:
             If Not sw Is Nothing Then
                 sw.Close()
             End If
-            ' The file is marked used even when the write stopped partway.
-            UseFile(fname)
+            ' The file is marked used only when the whole write completed; a partly written file is
+            ' dropped from the cache list and deleted.
+            If write_ok Then
+                UseFile(fname)
+            ElseIf Not sw Is Nothing Then
+                Dim oldindex As Integer = GetFileIndex(fname)
+                If oldindex > 0 Then
+                    CacheColl.Remove(oldindex)
+                End If
+                DeleteFile(fname)
+            End If
         Catch ex As Exception
 
         End Try
