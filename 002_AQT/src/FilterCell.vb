@@ -31,11 +31,12 @@ Friend Class FilterCell
     End Sub
 
     ''' <summary>
-    ''' Copies made through CreateInstance come here and do not run InitializeInstance.
+    ''' Copies made through CreateInstance come here and run InitializeInstance for their own managers.
     ''' </summary>
     Public Sub New(ByVal template As FilterCell)
         MyBase.New(template)
 
+        InitializeInstance()
     End Sub
 
     Private Sub InitializeInstance()
