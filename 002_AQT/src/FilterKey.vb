@@ -93,6 +93,14 @@ Friend Class FilterKey
       Return -1
     End If
 
+    If key.FilterKeyType = [AQT].FilterKeyType.AnyValue Then
+      Return -1
+    End If
+
+    If key.FilterKeyType = [AQT].FilterKeyType.NullValue Then
+      Return 1
+    End If
+
     ' A TrueValue key's value must implement IComparable, or sorting throws.
     Dim comparable As IComparable = IIf(TypeOf Me.Value Is IComparable, Me.Value, Nothing)
 
