@@ -152,6 +152,7 @@ Err_rename:     msg_box("Error renaming file " & filename & " to " & newcmdtexts
                 Exit Sub
             End If
         End If
+        If dboc Is Nothing Then Exit Sub
         If dboc.InTransaction() Then
             'if no rows have been updated, commit and start a new transaction
             If db.dbobj.NumRowsUpdated = 0 Then
@@ -645,6 +646,8 @@ FoundListEntry: gentext = ""
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
 ErrHandler:     loading_grid = False
+        xg.Visible = True
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         err_msg_simple("queries_show_queries_in_dir", Err.Description)
     End Sub
     Private Sub tvquery_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles tvquery.AfterSelect
