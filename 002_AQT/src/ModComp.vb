@@ -186,7 +186,7 @@ Module ModComp
             ' column get a leading 0 before the text compare, so ".5" equals "0.5".
             If Left(val1, 1) = "." Then val1 = "0" + val1
         End If
-        If Left(type1, 3) = "dec" Then 'Decimal loaded file
+        If Left(type2, 3) = "dec" Then 'Decimal loaded file
             If Left(val2, 1) = "." Then val2 = "0" + val2
         End If
         compare_one = CShort(StrComp(val1, val2, compare_type))
@@ -496,7 +496,7 @@ fetcheof2:
                             compcols, num_results_cols1, num_results_cols2, diffcol, delim, thisrow)
 
                     'Generate again if need to do both delete and insert
-                    If done_update_as_delete_insert Then
+                    If done_update_as_delete_insert And outresult = "" Then
                         outresult = compare_gen_sql_changes(fw, False, False, True, dvo, sqldata1, sqldata2, num_pkcols, pkcols, db, slotno, numcols, _
                                 compcols, num_results_cols1, num_results_cols2, diffcol, delim, thisrow)
                     End If
@@ -578,6 +578,8 @@ outx:
         numdiff = numdiff2
 
 outclose:
+        If sqlog1 IsNot Nothing Then sqlog1.CloseQuery("CompData3", True) : sqlog1 = Nothing
+        If sqlog2 IsNot Nothing Then sqlog2.CloseQuery("CompData4", True) : sqlog2 = Nothing
         If datacomp_options.gen_sql_flag Then
             For i = 0 To 3
                 file_close(fw(i))
@@ -647,24 +649,24 @@ err2:
                 ' A read that returns 0 bytes marks the end of the file and ends the loop after
                 ' this round.
                 If numread0 > 0 Then
-                    value0 = Left(System.Text.Encoding.Unicode.GetString(databuf0), numread0)
+                    value0 = Left(System.Text.Encoding.GetEncoding("iso-8859-1").GetString(databuf0), numread0)
                 Else
                     abortcompare = True : value0 = ""
                 End If
                 If numread1 > 0 Then
-                    value1 = Left(System.Text.Encoding.Unicode.GetString(databuf1), numread1)
+                    value1 = Left(System.Text.Encoding.GetEncoding("iso-8859-1").GetString(databuf1), numread1)
                 Else
                     abortcompare = True : value1 = ""
                 End If
                 'Compare files
                 If StrComp(value0, value1, CompareMethod.Binary) <> 0 Then
                     'Find out the point at which the files are different
-                    For j = 1 To numread0
+                    For j = 0 To numread0 - 1
                         If databuf0(j) <> databuf1(j) Then
                             Exit For
                         End If
                     Next
-                    compare_files = "Files are different at byte " & bytes_read & j
+                    compare_files = "Files are different at byte " & (bytes_read + j)
                     abortcompare = True
                 End If
                 bytes_read += numread0
@@ -1503,7 +1505,7 @@ err:
                 'Construct insert column list
                 For i = 1 To numcols
                     colno = compcols(tab_ct, i)
-                    If colno > 0 Then
+                    If colno > 0 And compcols(0, i) > 0 And compcols(1, i) > 0 Then
                         colattr = CType(tabinfo(slotno(tab_ct)).cols(colno), column_type)
                         out_qualname = format_col_name(db(tab_ct), colattr.Name, False, False)
                         out_collist = concat(out_collist, out_qualname, ", ")
@@ -2032,6 +2034,7 @@ outx:
         Dim num_statements_run As Short
 
         Dim fm As String = "compare_data_mult"
+        Dim dcopsave As datacomp_options_type = datacomp_options
         Try
             If dbug Then mod_trace(fm, compmult.ToString())
             outstr2 = ""
@@ -2050,7 +2053,7 @@ outx:
             If outresult <> "" Then procok = False : outstr = outresult : GoTo outx
 
             'Initialize the report
-            Dim dcopsave As datacomp_options_type = datacomp_options
+            dcopsave = datacomp_options
             ' datacomp_options is saved just above and put back at the end of the normal path.
             ' Each table gets a clone of dcop2.
             Dim dcop2 As New datacomp_options_type(True)
@@ -2297,8 +2300,10 @@ outx:
             outstr = ""
         Catch ex As Exception
             outstr = "Processing error at compare_data_mult " & ex.Message
+            procok = False
             GoTo outx
         Finally
+            datacomp_options = dcopsave
             If ca IsNot Nothing Then ca.Enabled = False
             If abortbutton IsNot Nothing Then abortbutton.Enabled = False
         End Try
