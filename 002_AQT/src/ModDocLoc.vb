@@ -186,13 +186,17 @@ Module ModDocLoc
                 ShellDialogs.UsePreviousFolder = True
 
                 DLselectedFolder = ShellDialogs.ShowFolderBrowser
-                If ShellDialogs.cancel Then Return ""
+                If ShellDialogs.cancel Then
+                    DLDestroyObject(ShellDialogs)
+                    Return ""
+                End If
 
                 'add local folder designator (DL)
                 DLselectedFolder = Replace(DLselectedFolder, "Document Locator\", "(DL)")
 
                 ' The "(DL)" prefix gives the form that IsDLFile and DLInterpretFilename expect.
                 ' DLFileExists turns it back into "Document Locator\".
+                DLDestroyObject(ShellDialogs)
                 Return DLselectedFolder
 
             Else
@@ -334,13 +338,15 @@ Module ModDocLoc
 
         Catch ex As Exception
 
+            err_msg("DLShowSaveDialog " & ex.Message)
+
         Finally
 
             DLDestroyObject(ShellDialogs)
 
         End Try
 
-        ' The empty Catch swallows any exception, and selectedFile is then still "".
+        ' The Catch reports any exception through err_msg, and selectedFile is then still "".
         Return selectedFile
     End Function
 
@@ -833,7 +839,7 @@ Module ModDocLoc
             VwFile = DLGetViewObject()
             If VwFile Is Nothing Then
                 DLErrorMsg = "Unable to activate Document Locator"
-                Exit Sub
+                Exit Try
             End If
 
             'From a pathname get the secondary name of the repository and the lib/path/file
