@@ -972,7 +972,7 @@ err_handler2:
             wraplimit = 60
         End If
 
-        sqlt = Replace(GetSQLText_Net(ec, get_sql_text_partial), vbTab, "")
+        sqlt = Replace(GetSQLText_Net(ec, get_sql_text_partial), vbTab, " ")
         GetTextBeforeAfter_Net(ec, beforetext, aftertext)
         slinesCount = count_char_int(sqlt, vbLf) + 1
         ' splitup_line_simple takes the line count as a Short. This limit keeps the CShort
@@ -1350,7 +1350,7 @@ err_handler:
             Dim fname As String = opt.defdir.value & "\temp.sql"
 
             ' The editor content is written to temp.sql in the default folder. Errors are ignored.
-            Dim fs As New FileStream(fname, FileMode.OpenOrCreate)
+            Dim fs As New FileStream(fname, FileMode.Create)
             ec.SaveToStream(fs)
             fs.Close()
         Catch ex As Exception
