@@ -84,7 +84,7 @@ Partial Module ModExport
         ' Appending to an empty file counts as a new file, so the header and byte order mark are
         ' still written. Without append, any old file is deleted first.
         If append_file Then
-            header_written = (FileLen(fname) = 0)
+            header_written = (Not File.Exists(fname)) OrElse (FileLen(fname) = 0)
         Else
             DeleteFile(fname)
             header_written = True
@@ -418,7 +418,7 @@ err_handler:
 
                     If IsHttp(cell) = True Then
                         hlink = xsI.HyperLinks.Add(xsI.Range(xlrow + r, xlstartcol + c))
-                        hlink.Type = Syncfusion.XlsIO.ExcelHyperLinkType.File
+                        hlink.Type = Syncfusion.XlsIO.ExcelHyperLinkType.Url
                         hlink.Address = cell
                     ElseIf isaqtfile(cell) Then
                         fname = Mid(cell, 10)

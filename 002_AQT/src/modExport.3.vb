@@ -1128,7 +1128,7 @@ Partial Module ModExport
                      If IsHttp(cellval) Then
                         If xl_native_export Then
                            hype = dlgWorkSheet.HyperLinks.Add(dlgWorkSheet.Range(xlrow, firstcol + fieldsdone - 1))
-                           hype.Type = ExcelHyperLinkType.File
+                           hype.Type = ExcelHyperLinkType.Url
                            hype.Address = cellval
                         Else
                            xlws.Hyperlinks.Add(xlws.Cells(xlrow, firstcol + fieldsdone - 1), cellval)

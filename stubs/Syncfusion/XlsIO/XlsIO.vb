@@ -11,6 +11,7 @@ Namespace Syncfusion.XlsIO
     End Enum
 
     Public Enum ExcelHyperLinkType
+        Url = 1
         File = 2
     End Enum
 
