@@ -28,12 +28,12 @@ Partial Module ModExport
             export_file.WriteLine(outstr)
             Select Case xml_export_type
                 Case 2
-                    outstr = "<table name=""" & query_caption & """>"
+                    outstr = "<table name=""" & System.Security.SecurityElement.Escape(query_caption) & """>"
                     export_file.WriteLine(outstr)
                     ' The colnames collection is 1-based. If numcols is larger than its count,
                     ' Item throws and the error is logged, leaving the header unfinished.
                     For i = 1 To numcols
-                        outstr = "<column>" & colnames.Item(i) & "</column>"
+                        outstr = "<column>" & System.Security.SecurityElement.Escape(CStr(colnames.Item(i))) & "</column>"
                         export_file.WriteLine(outstr)
                     Next i
             End Select
