@@ -98,6 +98,7 @@ Partial Module ModExport
 
         Catch ex As Exception
             err_msg_debug(sname, ex.Message, TOP.ToString)
+            xw = Nothing
         End Try
         Try
             Dim newwb As Boolean = False
@@ -207,8 +208,8 @@ Partial Module ModExport
                     Else
                         'set the row & column pointers
                         If fileappend Then
-                            ' Append continues after the rows the sheet already has.
-                            xlrowno = xsI.rows.length
+                            ' Append continues after the last used row of the sheet.
+                            If xsI.Rows.Length > 0 Then xlrowno = excel_get_lastrow(xsI)
                         Else
                             If export_options.overwrite Then
                                 xsI.Clear()
@@ -302,8 +303,8 @@ Partial Module ModExport
                 xlopensheet = True
                 TOP = 96
 
-                If export_options.newfile And Not xs Is Nothing Then
-                    xs.Move(, xs)
+                If export_options.newfile And Not xs Is Nothing And Not xsm Is Nothing Then
+                    xs.Move(, xsm)
                 End If
             End If
 
