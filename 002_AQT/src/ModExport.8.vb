@@ -96,8 +96,8 @@ Partial Module ModExport
                             End If
                         End If
                     End If
-                    If tokval = "" Then tokval = "blank"
                     If tokval Is Nothing Then tokval = "null"
+                    If tokval = "" Then tokval = "blank"
                     tokval = tokval.Trim
                     s_spos = spos.ToString
                 ElseIf token = "n" Then
@@ -256,7 +256,7 @@ Partial Module ModExport
                 GoTo Export_multiple_Tables_end
             End If
             If dbug Then mod_trace(ML, "Number of tables to export=" & tablelist.Count, "", "", "", "", "", "", "")
-            Dim starttime As TimeSpan = Now.TimeOfDay
+            Dim starttime As Date = Now
             If Not (comabort Is Nothing) Then comabort.Enabled = True
             If Not (abortbutton Is Nothing) Then abortbutton.Enabled = True
             Cursor.Current = Cursors.WaitCursor
@@ -342,8 +342,7 @@ Partial Module ModExport
                 ' procok is only set true here, when no table had errors or was aborted.
                 procok = True
             End If
-            Dim endtime As TimeSpan = Now.TimeOfDay
-            endtime = endtime.Subtract(starttime)
+            Dim endtime As TimeSpan = Now.Subtract(starttime)
             tottime = endtime.TotalSeconds
             s = s & " (" & format_elapsed(tottime) & " sec)"
             If dbug Then mod_trace(ML, s, "", "", "", "", "", "", "")
@@ -423,8 +422,8 @@ Export_multiple_Tables_end:
         ts As ToolStripStatusLabel, ca As Button, export_options As export_options_type, qr As AQTQueryReq, qinfo As query_info,
         ByRef num_rows_written As Integer, ByRef procok As Boolean, keep_abort_button_active As Boolean, max_export_rows As Integer) As String
         Dim numcols As Integer
+        Dim xg_new As GridControl = Nothing
         Try
-            Dim xg_new As New GridControl
             ' Set title row
             Dim xg_created = LCase(Now.ToString("HH:mm tt"))
             If db Is Nothing Then procok = False : Return "No database connection"
@@ -433,6 +432,7 @@ Export_multiple_Tables_end:
             ' as it is, and procok must already be true from the caller or nothing is written.
             If inxg Is Nothing Then
                 ' Running grid in background
+                xg_new = New GridControl
                 grid_setup_xg(xg_new, True, True, "simple")
                 ' Fill in (based on grid export_options)
                 ExportToGrid = get_data_xg(db, q, xg_new, max_export_rows, numcols, ts, ca, False, procok, False, 1, False, Nothing, Nothing, Nothing, qr, qinfo)
@@ -462,6 +462,8 @@ Export_multiple_Tables_end:
         Catch ex As Exception
             procok = False
             ExportToGrid = ex.Message
+        Finally
+            If inxg Is Nothing AndAlso xg_new IsNot Nothing Then xg_new.Dispose()
         End Try
     End Function
 
