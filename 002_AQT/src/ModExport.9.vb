@@ -70,7 +70,7 @@ Partial Module ModExport
                cmb.Items.Add(dir)
             Next
          End If
-         cmbdir.Text = file_ext(cmbfile_text)
+         cmbdir.Text = file_dir(cmbfile_text)
       Catch ex As Exception
       End Try
    End Sub
