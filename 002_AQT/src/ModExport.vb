@@ -109,8 +109,11 @@ Partial Module ModExport
                                     ' filearooo is reused. From here it means the sheet exists
                                     ' rather than the file.
                                     filearooo = xl_sheet_exists(wb, export_options.sheetname)
+                                    wb.Close()
+                                    xlapp3.Dispose()
                                 Else
                                     ' cannot open workbook
+                                    xlapp3.Dispose()
 
                                     If onlinemode Then MsgBox(errmsg2)
                                     errmsg = errmsg2
@@ -130,7 +133,17 @@ Partial Module ModExport
 
                                     If errmsg2 = "" Then
                                         filearooo = xl_sheet_exists(wb2, export_options.sheetname)
+                                        ' A workbook the running Excel already had open stays open.
+                                        If Not exp Then wb2.Close(False)
                                     End If
+                                Else
+                                    errmsg2 = errmsg3
+                                End If
+
+                                If errmsg2 <> "" Then
+                                    If onlinemode Then MsgBox(errmsg2)
+                                    errmsg = errmsg2
+                                    Exit Try
                                 End If
                             End If
 

@@ -178,7 +178,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>Closes without saving (the code saves before it closes).</summary>
-        Public Sub Close()
+        Public Sub Close(Optional SaveChanges As Object = Nothing)
             If Package IsNot Nothing Then Package.Dispose()
             Package = Nothing
             m_app.Workbooks.Remove(Me)
