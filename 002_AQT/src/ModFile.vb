@@ -47,7 +47,9 @@ Module ModFile
         If fileexists(opt.EditorProgram.value, True) Then
             Dim psi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo
             psi.FileName = opt.EditorProgram.value
-            psi.Arguments = fname
+            Dim qname As String = fname
+            If qname.Contains(" ") Then qname = enquoteD(qname)
+            psi.Arguments = qname
             Dim editor_args = opt.EditorProgramArgs.value
             If editor_args <> "" Then
                 ' <1> in the argument setting marks where the file name goes. Without it, the name
@@ -55,7 +57,7 @@ Module ModFile
                 If InStr(editor_args, "<1>") > 0 Then
                     psi.Arguments = Replace(editor_args, "<1>", fname)
                 Else
-                    psi.Arguments = editor_args & " " & fname
+                    psi.Arguments = editor_args & " " & qname
                 End If
             End If
 
@@ -127,7 +129,7 @@ L2:         ' Break Loop
             Dim errmsg = ""
             newdata = read_file(fname, maxsamplesize, is_unicode, do_convert, not_all_file_read, szok, DoDoevents, errmsg)
 
-            ec.Text = newdata
+            If szok Then ec.Text = newdata
         End If
         ' The temporary file is removed even after an edit. DeleteFile ignores failures.
         DeleteFile(fname)
@@ -161,6 +163,7 @@ L3:
             End If
 
         Else
+            If filename.Contains(" ") Then filename = enquoteD(filename)
             Return ExternalEditor & filename
         End If
     End Function
@@ -208,12 +211,13 @@ L1:
             Try
                 DoEvents()
                 Directory.Delete(dirname, delete_even_if_files)
+                DeleteDirectory = ""
             Catch ee As Exception
                 emsg = ee.Message
                 err_msg_debug(fname, emsg, dirname)
+                ' The first error's message is returned when the retry after DoEvents also fails.
+                DeleteDirectory = ex.Message
             End Try
-            ' The first error's message is returned even when the retry after DoEvents succeeds.
-            DeleteDirectory = ex.Message
         End Try
     End Function
     Public Sub CopyFile(ByVal sourcefile As String, ByVal targetfile As String, ByVal FailIfExists As Boolean)
@@ -364,7 +368,11 @@ L0:
         Dim enc As Encoding = get_file_encoding(fname, False)
         file_open = ""
         Try
-            fr = New StreamReader(fname, enc)
+            If enc Is Nothing Then
+                fr = New StreamReader(fname)
+            Else
+                fr = New StreamReader(fname, enc)
+            End If
         Catch ex As Exception
             file_open = ex.Message
         End Try
@@ -454,6 +462,7 @@ L0:
         Dim f2 As String = todir & "\" & fname
         ' A missing or empty source counts as moved, and nothing is copied.
         If FileSize(f1) = 0 Then Return True
+        If fileexists(f2, False) Then Return False
         CopyFile(f1, f2, True)
         ' The copy is judged by the target having a non-zero size. The source is deleted only
         ' then.
@@ -598,7 +607,7 @@ L0:
         If fs Is Nothing Then Return ""
         Dim fsz = FileSize(filename)
         ' An empty file counts as a successful read and returns "".
-        If fsz = 0 Then readok = True : Return ""
+        If fsz = 0 Then fs.Close() : readok = True : Return ""
         ' The chunk size is capped at 100000 bytes and then at maxbytes. With maxbytes set, the
         ' loop ends once totalbytes reaches it, and not_all_file_read is set.
         If fsz > 100000 Then fsz = 100000
@@ -670,14 +679,16 @@ L0:
         If fs Is Nothing Then Return read_file_binary
         Dim fsz = FileSize(f)
         ' An empty file returns Nothing with readok True.
-        If fsz = 0 Then readok = True : Return Nothing
+        If fsz = 0 Then fs.Close() : readok = True : Return Nothing
+        Dim total As Integer = fsz
+        If maxbytes > 0 And total > maxbytes Then total = maxbytes
         If fsz > 100000 Then fsz = 100000
         If maxbytes > 0 And fsz > maxbytes Then fsz = maxbytes
-        ReDim b(fsz)
+        ReDim b(total - 1)
         Dim endoffile As Boolean = False
         While Not (endoffile Or abort)
             Dim sz As Integer
-            sz = fs.Read(b, 0, fsz)
+            sz = fs.Read(b, totalbytes, Math.Min(fsz, total - totalbytes))
             If sz > 0 Then
                 totalbytes = totalbytes + sz
             Else
@@ -693,7 +704,7 @@ L0:
         End While
         readok = True
         fs.Close()
-        If fsz > 0 Then ReDim Preserve b(fsz)
+        If fsz > 0 Then ReDim Preserve b(totalbytes - 1)
         Return b
 L0:
         If Not fs Is Nothing Then fs.Close()
@@ -787,12 +798,13 @@ L0:
         ss = Nothing
         errmsg = ""
         Dim c As New Collection
+        Dim engine As ExcelEngine = Nothing
         Try
             If Not fileexists(f, True) Then
                 errmsg = "File " & f & " not found"
                 Exit Try
             End If
-            Dim engine As New ExcelEngine
+            engine = New ExcelEngine
             excelApp = engine.Excel
             excel_open_workbook(f, excelApp, ss, errmsg, Nothing, Nothing, False)
             If errmsg <> "" Then Exit Try
@@ -816,6 +828,7 @@ L0:
         Finally
             ' The workbook is closed even when reading fails.
             If Not ss Is Nothing Then ss.Close()
+            If Not engine Is Nothing Then engine.Dispose()
         End Try
         Return c
     End Function
@@ -842,8 +855,8 @@ L0:
                 fs.Close()
                 Exit Function
             End If
-            ' These are the byte order marks for UTF-8, UTF-16 LE, UTF-16 BE and UTF-32 BE. Any
-            ' one of them yields Encoding.Unicode, and a file with no mark gets enc_8bit_Ascii.
+            ' These are the byte order marks for UTF-8, UTF-16 LE, UTF-16 BE and UTF-32 BE. Each
+            ' yields its matching encoding, and a file with no mark gets enc_8bit_Ascii.
             If (bytes(0) = &HEF AndAlso bytes(1) = &HBB AndAlso bytes(2) = &HBF) OrElse
                (bytes(0) = &HFF AndAlso bytes(1) = &HFE) OrElse
                (bytes(0) = &HFE AndAlso bytes(1) = &HFF) OrElse
@@ -851,7 +864,15 @@ L0:
                 is_unicode = True
             End If
             If is_unicode Then
-                get_file_encoding = System.Text.Encoding.Unicode
+                If bytes(0) = &HEF Then
+                    get_file_encoding = System.Text.Encoding.UTF8
+                ElseIf bytes(0) = &HFE Then
+                    get_file_encoding = System.Text.Encoding.BigEndianUnicode
+                ElseIf bytes(0) = &H0 Then
+                    get_file_encoding = New System.Text.UTF32Encoding(True, True)
+                Else
+                    get_file_encoding = System.Text.Encoding.Unicode
+                End If
             Else
                 get_file_encoding = enc_8bit_Ascii
             End If
@@ -966,6 +987,7 @@ L1:
                 fw.WriteLine(s)
             Next
         Catch ex As Exception
+            file_close(fw)
             Return "Error writing to " & filename & " " & ex.Message
         End Try
         Try
@@ -1190,6 +1212,7 @@ L1:
             Loop
             GridSetOptions(xg, Not dontsize, Not preview_display)
         Catch ex As Exception
+            err_msg_simple("readfile_into_grid", ex.Message, fname)
         Finally
             If Not sr Is Nothing Then sr.Close()
         End Try
