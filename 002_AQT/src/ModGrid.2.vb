@@ -488,7 +488,7 @@ Partial Module ModGrid
                 Return ""
             End If
 
-            Dim idx As Integer = InStr(txt, v, CompareMethod.Text)
+            Dim idx As Integer = InStr(txt, v, CompareMethod.Text) - 1
             Dim intmp As String = txt.Substring(idx + v.Length, txt.Length - idx - v.Length)
             Dim idx1 As Integer = intmp.IndexOf(Chr(34))
             Dim idx2 As Integer = intmp.IndexOf(Chr(34), idx1 + 1)
@@ -556,15 +556,21 @@ Partial Module ModGrid
                 End Select
                 tr = trcHeading
             Else
+                Dim oldRow As Xceed.Grid.Row = Nothing
                 For Each hr As Xceed.Grid.Row In xg.FixedHeaderRows
                     If TypeOf hr Is Xceed.Grid.TextRow Then
                         If Not tr Is Nothing Then
-                            hr = tr
+                            oldRow = hr
                             TextRowApplied = True
                         End If
                     End If
 
                 Next
+
+                If Not oldRow Is Nothing Then
+                    xg.FixedHeaderRows.Remove(oldRow)
+                    xg.FixedHeaderRows.Insert(0, tr)
+                End If
 
                 ' When reapplying and the grid has no TextRow, tr is inserted at the top.
                 If Not TextRowApplied Then
