@@ -224,9 +224,10 @@ Partial Friend Module ModGrid
                                 ' for the remaining columns.
                                 sl = Mid(coltypelist, colcnt, 1)
                                 coltypecoll(colcnt) = sl
-                                If cellvalue Is Nothing Or cellvalue = "" Then GoTo next_line
+                                If cellvalue Is Nothing Then cellvalue = ""
                                 ' Ensure the column name is not a duplicate.
                                 Dim newcolname As String = cellvalue
+                                If newcolname = "" Then newcolname = "Column" & colcnt.ToString
                                 Dim dup As Column
                                 dup = xg.Columns(newcolname)
                                 If Not dup Is Nothing Then
