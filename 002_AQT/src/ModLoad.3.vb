@@ -348,7 +348,8 @@ screwup:
   Exit Function
 
 err_long_types:
-  ' On a runtime error the message is reported and "" is returned with procok left True.
+  ' On a runtime error the message is reported and "" is returned with procok set to False.
+  procok = False
   err_msg_simple("gen_create", Err.Description, "")
   Exit Function
   Resume Next
@@ -516,6 +517,7 @@ screwup:
   procok = False
   Exit Function
 err_long_types:
+  procok = False
   err_msg_simple("gen_create", Err.Description, "")
   Exit Function
   Resume Next
