@@ -40,6 +40,10 @@ Partial Module ModLoad
                         ignoreifs = load_options.GetIgnoreIfs
                     End If
                     Call get_file_datatypes(load_options.filename, load_options.delim, load_options.sdelim, coltypes, colnull, colnames, numcols_source, load_spec, ignoreifs, xa, xw, xws, stat, ca, xwI, load_options.xl_use_native, jsonelements, jsoncolinfo)
+                    If numcols_source < 1 Then
+                        get_load_column_types = False
+                        Exit Function
+                    End If
             End Select
             get_load_column_types = True
         Catch ex As Exception
@@ -143,10 +147,12 @@ Partial Module ModLoad
             ' A non-empty v means the repository fetch failed. In that case nothing is scanned and
             ' the output arrays are left untouched.
             If v <> "" Then
+                numcols = 0
                 Exit Sub
             End If
         End If
         If Not fileexists(fname, True) Then
+            numcols = 0
             Exit Sub
         End If
         If load_options.source_type = "F" Then
@@ -287,6 +293,7 @@ Partial Module ModLoad
                         fileval(colno) = Load_Get_Cell_Value(load_options.xl_use_native, load_options.xl_use_raw_value, xs, sheet1, lno + xl_startrow - 1, colno + xl_startcol - 1, isdate, dateval)
                     Else
                         fileval(colno) = ""
+                        isdate = False
                     End If
                     If isdate Then
                         ' Dates are rewritten in ISO form so get_val_datatype sees one format. A
@@ -391,12 +398,20 @@ Partial Module ModLoad
                     Else
                         Select Case celltype
                             Case "N"
+                                If maxlen(colno) = "D" Or maxlen(colno) = "S" Then
+                                    maxlen(colno) = "C"
+                                End If
                             Case "C"
                                 maxlen(colno) = "C"
                             Case "D"
+                                If maxlen(colno) = "N" Then
+                                    maxlen(colno) = "C"
+                                End If
                             Case "S"
                                 If maxlen(colno) = "D" Then
                                     maxlen(colno) = celltype
+                                ElseIf maxlen(colno) = "N" Then
+                                    maxlen(colno) = "C"
                                 End If
                         End Select
                     End If
@@ -444,6 +459,7 @@ err_handler:
         Call err_msg_simple("get_file_datatypes", Err.Description, "")
         GoTo exit_point
 open_error:
+        numcols = 0
         Call err_msg(v)
         GoTo exit_point
     End Sub
@@ -496,6 +512,9 @@ open_error:
                     Exit For
                 End If
             Next xs
+            If Not xs Is Nothing AndAlso StrComp(xs.Name, export_options.sheetname, CompareMethod.Text) <> 0 Then
+                xs = Nothing
+            End If
         Else
             xs = xw.ActiveSheet
         End If
