@@ -305,6 +305,7 @@ Partial Module ModLoad
                          ByVal stat As System.Windows.Forms.ToolStripStatusLabel, _
                          ByVal target_coll As Collection,
                          ByVal loadstat As System.Windows.Forms.ToolStripStatusLabel, ByRef abortbutton As System.Windows.Forms.ToolStripButton) As String
+        Dim savedlo As AQTLoadOptions = load_options
         Try
             Dim mem As String = ""
             Dim loadres, imres As String
@@ -333,7 +334,6 @@ Partial Module ModLoad
                 Return imres
             End If
 
-            Dim savedlo As AQTLoadOptions = load_options
             Dim templo As New AQTLoadOptions(True)
             ' The batch-level options string is parsed once and then cloned for each table.
             templo.FromString(loadmult.loadopts, False)
@@ -463,8 +463,9 @@ Partial Module ModLoad
             Return "Processing error at load_data_mult " & ex.Message
         Finally
             ' Runs on every exit path, including early returns and errors, so the abort button is
-            ' never left enabled.
+            ' never left enabled and the saved load options are always put back.
             If Not abortbutton Is Nothing Then abortbutton.Enabled = False
+            load_options = savedlo
         End Try
 
     End Function
@@ -542,7 +543,7 @@ Partial Module ModLoad
                 End If
             Next
         Catch ex As Exception
-
+            err_msg_simple("ModLoad > load_data_mult_get_table_list: ", ex.Message)
         End Try
         Return thecoll
     End Function
