@@ -34,7 +34,7 @@ Partial Module ModLoad
             i = 0
             Do Until instream.EndOfStream
                 x = instream.ReadLine
-                If load_delim_decode(load_options.delim) = " " Then
+                If load_delim_decode(delim) = " " Then
                     'Space delimiter: remove leading and trailing spaces before splitting into columns
                     x = Trim(x)
                 End If
