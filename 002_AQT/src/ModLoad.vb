@@ -77,7 +77,7 @@ Partial Module ModLoad
                     'temporary to fix old AQT problem of squeezing too tight... bumping by 50% always now to avoid conversion errors during loading
                     dl = test_dl * 1.5
                 End If
-                vardatatype = fullcoltype & "(" & test_dl & ")"
+                vardatatype = fullcoltype & "(" & dl & ")"
             Case "D"
                 Select Case db.aqt_type
                     Case "D", "3", "4", "P"
@@ -315,6 +315,7 @@ no_query:
 
         Catch ex As Exception
             err_msg_simple(mname, ex.Message, "")
+            load_data_run_insert = ex.Message
         Finally
             ' The query is closed on every path, including the jumps to no_query and exceptions.
             If Not q Is Nothing Then q.CloseQuery(mname, True)
