@@ -73,7 +73,7 @@ Class ModSchedule
     Friend Function AddUpdateScheduledTask(task As Task, t As Sched_Task_Info, ByRef procok As Boolean) As String
         procok = False
         Try
-            Dim ts As TaskService = New TaskService
+            Using ts As TaskService = New TaskService
             Dim td As TaskDefinition
             Dim gw As ExecAction
             Dim tr As Trigger = Nothing
@@ -175,6 +175,7 @@ Class ModSchedule
             ' message text instead.
             procok = True
             Return "Task " & t.taskname & " " & action & " OK"
+            End Using
         Catch ex As Exception
             Return "Error: " & ex.Message
         End Try
@@ -376,7 +377,7 @@ Class ModSchedule
     Friend Function TaskResult(task As Task) As String
         ' This hex text is returned unless a code from taskcodes.txt matches. An exception, such
         ' as a key that is not valid hex, ends the search and keeps it.
-        TaskResult = "0x" & Hex(task.LastTaskResult.ToString)
+        TaskResult = "0x" & Hex(task.LastTaskResult)
         Try
             If TaskCodes Is Nothing Then
                 TaskCodes = LoadTaskCodes()
@@ -414,13 +415,14 @@ Class ModSchedule
     Public Function DeleteScheduledTask(taskname As String, ByRef procok As Boolean) As String
         procok = False
         Try
-            Dim ts As New TaskService
+            Using ts As New TaskService
             Dim tf As TaskFolder = ts.GetFolder(opt.ScheduleFolder.value)
             ' With True, deleting a task that does not exist raises an exception, so the error
             ' text is returned and procok stays False.
             tf.DeleteTask(taskname, True)
             procok = True
             Return "Task " & taskname & " deleted"
+            End Using
         Catch ex As Exception
             Return "Error deleting task " & taskname & ": " & ex.Message
         End Try

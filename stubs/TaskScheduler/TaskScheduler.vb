@@ -381,6 +381,12 @@ Namespace Microsoft.Win32.TaskScheduler
     End Class
 
     Public Class TaskService
+        Implements IDisposable
+
+        ''' <summary>Holds nothing to release: the tasks are files.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+
         Public Function GetFolder(path As String) As TaskFolder
             Return New TaskFolder(path)
         End Function
