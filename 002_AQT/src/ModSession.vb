@@ -46,8 +46,8 @@ Friend Class ModSession
             session.sessdesc.parmvalue = sessdesc
             session.ClearSession()
 
-            ' Windows are saved before the session parameters are written. Exceptions are caught,
-            ' so with dbug off a failed save gives no sign.
+            ' Windows are saved before the session parameters are written. Exceptions are caught;
+            ' with dbug off a failed save is shown in a message box.
             session.SaveSession(statmsg, sessended)
             session.SaveSessionParameters()
 
@@ -71,6 +71,8 @@ Friend Class ModSession
                 t5 = ""
                 t6 = ""
                 mod_trace(fname, sessname, msg, t1, t2, t3, t4, t5, t6)
+            Else
+                MsgBox("Cannot save session: " & ex.Message)
             End If
         End Try
     End Sub
@@ -146,7 +148,7 @@ Friend Class ModSession
                 ' exactly "y".
                 If sysess And pdir <> "" Then
                     Dim tsess As AQT_Session = sess.OpenSavedSession(sessfname)
-                    If tsess.sessended.parmvalue <> "y" Then
+                    If tsess IsNot Nothing AndAlso tsess.sessended.parmvalue <> "y" Then
                         NumActiveSessions += 1
                     End If
                 End If
@@ -270,7 +272,7 @@ Friend Class ModSession
             ' Returns "" on cancel or when the user declines to close the open windows.
             If dbasessions.ResponseOK And dbasessions.selected_session <> "" Then
                 If dbamdi.MdiChildren.Length > 0 Then
-                    If MsgBox("This will close all your existing windows. Do you want to continue?", MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then
+                    If MsgBox("This will close all your existing windows. Do you want to continue?", MsgBoxStyle.YesNo + MsgBoxStyle.Question) <> MsgBoxResult.Yes Then
                         sessname = ""
                         Exit Try
                     End If
@@ -351,6 +353,8 @@ Friend Class ModSession
                 fname = "SaveSessionParms"
                 msg = ex.Message
                 mod_trace(fname, msg, "", "", "", "", "", "", "")
+            Else
+                MsgBox("Cannot save session parms: " & ex.Message)
             End If
         End Try
         ' Kept in its own Try so the file is closed even after a write error.
