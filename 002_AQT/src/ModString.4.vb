@@ -467,7 +467,8 @@ No_Data_Type_Specified:
                             ' value is tidied first. 2.456 with 2 gives "2.46". 2.5 with 2 formats
                             ' as "2.50" and TrimEnd leaves "2.5". With no leading digit
                             ' placeholder, 0.5 gives ".50".
-                            outval = CDec(Val(num1)).ToString("." & New String("0", decimals))
+                            If decimals = 0 Then Return CDec(Val(num1)).ToString("0", System.Globalization.CultureInfo.InvariantCulture)
+                            outval = CDec(Val(num1)).ToString("." & New String("0", decimals), System.Globalization.CultureInfo.InvariantCulture)
                             outval = outval.TrimEnd("0"c)
                             Return remove_last_char(outval, ".")
                         End If
