@@ -172,7 +172,7 @@ Partial Module ModString
         For i = 1 To Len(s)
             c = Mid(s, i, 1)
 
-            If c = dbms_char_left Then
+            If c = dbms_char_left AndAlso Not t Then
                 t = True
             ElseIf c = dbms_char_right Then
                 If t Then t = False
