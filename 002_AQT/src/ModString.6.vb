@@ -566,7 +566,7 @@ L0:
             node.EnsureVisible()
         Catch ex As XmlException
             Dim m = ex.Message
-            If ex.Message.Contains("End Of file") Then
+            If ex.Message.ToLower.Contains("end of file") Then
 
                 m = m & vbCrLf & vbCrLf & "This Error indicates that your XML value may be truncated. Increase Options > Display Limits To display the entire XML value"
 
