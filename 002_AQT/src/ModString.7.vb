@@ -493,7 +493,7 @@ Partial Module ModString
                 Exit Function
             End If
 
-            lx = l / 1024
+            lx = Int(l / 1024)
             If l = Int(lx * 1024) Then
                 format_column_length = lx & "K"
                 Exit Function
@@ -562,15 +562,16 @@ Partial Module ModString
 
         'determine length of longest item value  
         Dim maxlen As Short = 5
-        Dim gra As Graphics = My.Forms.dbamdi.CreateGraphics
-        Dim sizef As SizeF
-        ' Every item must be a ListItemObj, or the cast throws, with nothing here to catch it.
-        ' Widths are pixels measured with the main form's Graphics, with a minimum of 5 before the
-        ' 20 is added.
-        For Each listItem As ListItemObj In cmb.Items
-            sizef = gra.MeasureString(listItem.Value, cmb.Font)
-            If sizef.Width > maxlen Then maxlen = sizef.Width
-        Next
+        Using gra As Graphics = My.Forms.dbamdi.CreateGraphics
+            Dim sizef As SizeF
+            ' Every item must be a ListItemObj, or the cast throws, with nothing here to catch it.
+            ' Widths are pixels measured with the main form's Graphics, with a minimum of 5 before the
+            ' 20 is added.
+            For Each listItem As ListItemObj In cmb.Items
+                sizef = gra.MeasureString(listItem.Value, cmb.Font)
+                If sizef.Width > maxlen Then maxlen = sizef.Width
+            Next
+        End Using
 
         cmb.Width = maxlen + 20
 
@@ -584,13 +585,14 @@ Partial Module ModString
 
         'determine length of longest item value  
         Dim maxlen As Short = 5
-        Dim gra As Graphics = My.Forms.dbamdi.CreateGraphics
-        Dim sizef As SizeF
-        ' Every item must be a String for this version.
-        For Each listItem As String In cmb.Items
-            sizef = gra.MeasureString(listItem, cmb.Font)
-            If sizef.Width > maxlen Then maxlen = sizef.Width
-        Next
+        Using gra As Graphics = My.Forms.dbamdi.CreateGraphics
+            Dim sizef As SizeF
+            ' Every item must be a String for this version.
+            For Each listItem As String In cmb.Items
+                sizef = gra.MeasureString(listItem, cmb.Font)
+                If sizef.Width > maxlen Then maxlen = sizef.Width
+            Next
+        End Using
 
         cmb.Width = maxlen + 20
 
