@@ -423,7 +423,7 @@ Partial Module ModString
     End Function
     Public Function VB6TwipsToPixels(ByVal inval As Integer) As Integer
         ' this is only semi-correct but adjust for the common case to get close to the correct size
-        Return inval * 15
+        Return inval \ 15
     End Function
     Public Function splitup_parm_pairs(ByVal s As String, Optional ByVal item_delim As String = ";", Optional ByVal item_pair_delim As String = "=") As Collection
         Dim outrtn As New Collection
@@ -478,7 +478,7 @@ Partial Module ModString
 
                 ' A character preceded by a backslash is skipped, and the scan restarts just after
                 ' it.
-                If l > 1 And IgnoreIfEscaped Then
+                If l > 1 And l < Len(s) And IgnoreIfEscaped Then
                     If Mid(s, l - 1, 1) = "\" Then
                         spos = l + 1
                         GoTo nextbegin
