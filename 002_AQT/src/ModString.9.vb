@@ -152,7 +152,7 @@ Partial Module ModString
     Friend Function StringLength(ByVal ctrl As Control) As Integer
 
         Try
-            StringLength = TextRenderer.MeasureText(CType(ctrl.Width, String), ctrl.Font).Width
+            StringLength = TextRenderer.MeasureText(ctrl.Text, ctrl.Font).Width
 
         Catch ex As Exception
             Return 0
