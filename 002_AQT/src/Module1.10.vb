@@ -18,10 +18,10 @@ Partial Module Module1
 
     Sub config_check()
         Dim dbtype, dbsize As String
-        ' Holds 11 elements, but index 0 is never filled because the counter is raised before each
+        ' Holds 51 elements, one per slot, but index 0 is never filled because the counter is raised before each
         ' store. A value of 0 therefore means no free slot was recorded.
-        Dim empty_slot(10) As Short
-        Dim empty_slot_no, empty_slot_in_use As Short
+        Dim empty_slot(50) As Short
+        Dim empty_slot_no, empty_slot_in_use, adaptive_slot As Short
         Dim g_found, f_found, e_found, i_found, ld_found, db2400_found, gupta_found, lz_found, adaptive_found, nz_found, sy_found As Boolean
         Dim sybase_found As Boolean
         Dim idms_found, hpe_mx_found, rbrk_found, opn_found, mp_found, exa_found, tera_found, iq_found As Boolean
@@ -80,12 +80,12 @@ Partial Module Module1
                 Case "s"
                     If Left(dbsize, 4) = "Adap" Then
                         adaptive_found = True
-                        empty_slot_in_use = i
+                        adaptive_slot = i
                     End If
                 ' A slot counts as free by its type alone, whatever its dbs value holds.
                 Case ""
-                    ' SQL_ODBC_VER caps the count of recorded free slots at 10, the upper bound of
-                    ' empty_slot. Raising it past the array bound would index out of range.
+                    ' SQL_ODBC_VER caps the count of recorded free slots at 10. Entries past it
+                    ' stay 0, so later missing products write nothing.
                     If empty_slot_no < SQL_ODBC_VER Then
                         empty_slot_no += 1
                         empty_slot(empty_slot_no) = i
@@ -215,7 +215,7 @@ Partial Module Module1
             End If
         End If
         If adaptive_found Then
-            Save_Setting(INIFILES, "dbs" & empty_slot_in_use, "Adaptive Server", False, False, False)
+            Save_Setting(INIFILES, "dbs" & adaptive_slot, "Adaptive Server", False, False, False)
         End If
         'filling the empty slots with unused dbs.
         If Not nz_found Then
@@ -251,10 +251,14 @@ Partial Module Module1
 
 
         If Not db2400_found Then
-            ' Shifts every entry up one slot, from the top down so each slot is copied before it
-            ' is overwritten, which frees slot 0 for DB2/4. Slot 50 is overwritten by slot 49, and
-            ' a slot whose dbs value is empty is not copied.
-            For i = 50 To 1 Step -1
+            ' Shifts the entries below the next free slot up one slot, from the top down so each
+            ' slot is copied before it is overwritten, which frees slot 0 for DB2/4. With no free
+            ' slot left, every entry shifts and slot 50 is overwritten by slot 49. A slot whose
+            ' dbs value is empty is not copied.
+            empty_slot_no += 1
+            empty_slot_in_use = empty_slot(empty_slot_no)
+            If empty_slot_in_use = 0 Then empty_slot_in_use = 50
+            For i = empty_slot_in_use To 1 Step -1
                 dbsize = Get_Setting(INIFILES, "dbs" & i - 1, "", False, False)
                 If dbsize <> "" Then
                     dbtype = Get_Setting(INIFILES, "ini" & i - 1, "", False, False)
