@@ -226,7 +226,7 @@ Partial Module Module1
 						package = tname_id
 						' With no package id, "0" is used, and the caption is rebuilt to include
 						' tabkey and package.
-						If package Is Nothing Then package = "0"
+						If package = "" Then package = "0"
 						gsi_caption = get_window_caption(db, CShort(Val(stmtno)), newcreator, procname, tabkey, package)
 				End Select
 
@@ -254,10 +254,10 @@ Partial Module Module1
 							query = saved_results_sql(tname_id, False, "", "", 0, 0, "", "", "", "", "", "")
 							ec.Text = query
 							ec.MoveToBeginning()
-							gsi_result = "SQL Text"
+							If errmsg = "" Then errmsg = "SQL Text"
 						Case "2"
 							disp_savedquery_info_xg(xg, tname_id)
-							gsi_result = "Details"
+							If errmsg = "" Then errmsg = "Details"
 						Case "3"
 							' this code derived from from query_to_grid
 
