@@ -152,6 +152,8 @@ L0:
         End If
         Exit Sub
 L0:
+        errmsg = Err.Description
+        If showmsg Then MsgBox("Warning: unable to create demo database: " & Err.Description)
     End Sub
     Public Sub remove_sample_database()
         Dim odbcdriver As String
@@ -549,6 +551,7 @@ ERRORS:
 
         err_msg_simple(procname, Err.Description, "")
         errmsg = Err.Description
+        procok = False
         GoTo FINISH
     End Function
 
