@@ -352,7 +352,7 @@ e:
             Next i
         End If
         If IsFunction Then
-            proc_sql = proc_sql & ") from dual"
+            proc_sql = proc_sql & " from dual"
         End If
         ' Parameterless procedures get "()" only when the option for db asks for it.
         If procparmnum_disp = 0 And Not IsFunction Then
