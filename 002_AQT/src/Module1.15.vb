@@ -40,7 +40,7 @@ Partial Module Module1
         Dim imgl As ImageList = dbamdi.imglAQT
         Dim imgindex As Int32 = imgl.Images.IndexOfKey(image) '2748
         If men Is Nothing Then Exit Sub 'extra safety
-        If imgindex > 0 Then 'image found
+        If imgindex >= 0 Then 'image found
             men.Image = imgl.Images(imgindex)
         End If
         ' The image-and-text style is set even when no image was assigned.
@@ -389,7 +389,7 @@ endproc:
     Public Sub err_global(ByVal m As String) '<cTrace>9869 <cLen>10062
         '4682-17/3/17 New sub to record global for recording
         If Len(global_errors) > 10000 Then '4790
-            global_errors = Left(global_errors, 10000)
+            global_errors = Right(global_errors, 10000)
         End If
         If Len(global_errors) > 0 Then
             global_errors = global_errors & vbCrLf
@@ -510,8 +510,7 @@ endproc:
                     End If
                 End If
             End If
-            s1 = Trim(Mid(s, k, m - k))
-            splitup_andor.Add(s1)
+            splitup_andor.Add(Trim(Mid(s, k, m - k)))
             k = m + 1
         Next n
 
