@@ -233,6 +233,7 @@ need_quotes:
                 strr = unionclause
             Loop
         Catch ex As Exception
+            err_msg("Error splitting SQL into union parts: " & ex.Message)
         End Try
     End Sub
 End Module
