@@ -131,7 +131,7 @@ Partial Module Module1
 
         ' The text before the first statement becomes the wrapper, with $sql in place of the
         ' query, e.g. "CREATE VIEW v AS SELECT ..." gives "CREATE VIEW v AS $sql".
-        If pos_first_stmt > 0 And sqlu.StartsWith("CREATE ", StringComparison.CurrentCultureIgnoreCase) Or sqlu.StartsWith("REPLACE ", StringComparison.CurrentCultureIgnoreCase) Then 'View Create
+        If pos_first_stmt > 0 And (sqlu.StartsWith("CREATE ", StringComparison.CurrentCultureIgnoreCase) Or sqlu.StartsWith("REPLACE ", StringComparison.CurrentCultureIgnoreCase)) Then 'View Create
             q.wrapper = Left(sqlu, pos_first_stmt - 1) & "$sql"
             sqlu = Mid(sqlu, pos_first_stmt)
             NT = UCase(Left(Trim(Mid(sqlu, 1)), 5))
@@ -217,6 +217,7 @@ Partial Module Module1
         If Not db Is Nothing Then
             If q.pos_sel = 0 And db.aqt_type = "R" Then
                 q.pos_sel = FindKeyword(sqlu, "SEL", 1, True, ml)
+                If q.pos_sel > 0 Then vb6 = 5
             End If
         End If
 
@@ -244,7 +245,7 @@ Partial Module Module1
                 If Mid(sqlu, p1, 1) = "(" Then
                     p1 = findstring(sqlu, p1, outlen, ")", True, "", False, "", ml, False, False, False, True)
                     If p1 > 1 Then
-                        q.wrapper = Left(sqlu, q.pos_sel - 1) & "$sql" & Mid(sql, p1)
+                        q.wrapper = Left(sqlu, q.pos_sel - 1) & "$sql" & Mid(sqlu, p1)
                         sqlu = Mid(sqlu, 1, p1 - 1)
                     End If
                 End If
@@ -273,7 +274,7 @@ Partial Module Module1
                             End If
                         End If
                         If foundquote Then
-                            q.EndBit = Mid(sql, p1)
+                            q.EndBit = Mid(sqlu, p1)
                             sqlu = Mid(sqlu, 1, p1 - 1)
                             Exit For
                         End If
@@ -416,7 +417,7 @@ Partial Module Module1
         If q.collist.StartsWith("ALL ", StringComparison.CurrentCultureIgnoreCase) Then
             q.collist = Trim(Mid(q.collist, 4))
             q.has_all_clause = True
-            q.pos_collist = p1 + 4
+            q.pos_collist = q.pos_collist + 4
         End If
 
         If Not db Is Nothing Then
