@@ -291,7 +291,7 @@ Partial Module Module1
                     End If
                     ' For "O", these values become HEXTORAW('...'). An empty value yields an empty
                     ' string rather than Null.
-                    If valtype = -3 And db.aqt_type = "O" Then
+                    If valtype = -3 AndAlso db IsNot Nothing AndAlso db.aqt_type = "O" Then
                         If Len(val_Renamed) = 0 Then
                             res = ""
                         Else
@@ -607,7 +607,7 @@ en:
             If Left(val_Renamed, 1) = "'" And Right(val_Renamed, 1) = "'" Then
             Else
                 res = quote_string(db, val_Renamed, False)
-                If db.aqt_type = "A" And InStr(1, val_Renamed, valtype, CompareMethod.Text) > 0 Then
+                If db.aqt_type = "A" And InStr(1, valtype, AQT_DATE, CompareMethod.Text) > 0 Then
                     res = "#" & val_Renamed & "#"
                 End If
 
