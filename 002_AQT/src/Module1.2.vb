@@ -58,7 +58,7 @@ Partial Module Module1
         Dim tables As String
         Dim timex As String
         Dim colname As String
-        ' Any failure is swallowed, which can leave the grid partly filled.
+        ' Any failure is reported, and the grid may be left partly filled.
         Try
 
             chart = New AQTChart(xc)
@@ -96,6 +96,7 @@ Partial Module Module1
             Next
             resize_grid_xg(xg, 1.4)
         Catch e As Exception
+            err_msg_simple("disp_savedchart_info", e.Message)
         End Try
     End Sub
 
