@@ -199,9 +199,6 @@ L1:
             indname(j, i) = LIndex.IndColName
             ' Each row overwrites pkname(j), so it ends up holding the value from the last row.
             pkname(j) = LIndex.PKName
-            ' Each stored column name gets "-" and indkeyname(j) appended. For example, "ID"
-            ' becomes "ID-" followed by that key name.
-            indname(j, i) += "-" + indkeyname(j)
         Next
 
         indnum(j) = i
