@@ -536,6 +536,7 @@ Optional appendmode As Boolean = False) As Short
             End If
 
             For i = 1 To num_cols
+                If i > exs.cols.Count Then Exit For
                 excol = exs.cols(i)
                 If excol.visible Then
                     If i <= xg.Columns.Count Then
@@ -574,6 +575,7 @@ Optional appendmode As Boolean = False) As Short
                 ' Functions are applied to every column first, because get_objtype_fromgrid reads
                 ' the whole converted row when column 1 is set.
                 For i = 1 To num_cols
+                    If i > exs.cols.Count Then Exit For
                     excol = exs.cols(i)
                     If excol.func <> "" And ObjInfo(i) IsNot Nothing Then
                         ObjInfo(i) = do_func(db, ObjInfo(i), excol.func)
