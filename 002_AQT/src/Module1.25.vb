@@ -118,6 +118,7 @@ Partial Module Module1
                 ModGrid.grid_coltype_info(xg, coltypes)
             End If
             For i = 1 To ncols
+                If i > sysquery.cols.Count Then Exit For
                 viscol = CType(sysquery.cols(i), ExSysQueryCol)
                 If viscol.visible And i <= xg.Columns.Count Then
                     xg.Columns(i - 1).Visible = True
@@ -151,6 +152,7 @@ Partial Module Module1
             For i = 1 To rowcols
                 ' Double quotes are stripped before any column function runs.
                 vals(i) = ModString.removechar(CStr(rowcoll(i)), """", False)
+                If i > sysquery.cols.Count Then Continue For
                 qcol = CType(sysquery.cols(i), ExSysQueryCol)
                 If qcol.func <> "" And Not vals(i) Is Nothing Then
                     vals(i) = Module2.do_func(db, vals(i), qcol.func)
