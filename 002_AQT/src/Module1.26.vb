@@ -51,7 +51,7 @@ Partial Module Module1
 
         get_data_xg = ""
         If xg Is Nothing Then Exit Function
-        If dbug Then tgetdata = Now.TimeOfDay()
+        tgetdata = Now.TimeOfDay()
         ' A form is needed to update its message label, status label and rows_read count.
         update_grid_col_width = Not f Is Nothing
         ' *** first fetch the column names
@@ -139,7 +139,7 @@ Partial Module Module1
         rowcounter = 0
 
         If numcols = 0 Then
-            Exit Function
+            GoTo get_data_end2
         End If
 
         ' Upper bound numcols gives slots 1..numcols; slot 0 is never filled.
