@@ -88,9 +88,13 @@ Partial Module Module1
 
                     err_msg(errmsg)
 
+                    Exit Sub ' we return here.
+
                 End If
 
-                Exit Sub ' we return here.
+                filenum = FreeFile()
+
+                FileOpen(filenum, tmpfile, OpenMode.Input)
 
             Else
 
@@ -528,6 +532,7 @@ Partial Module Module1
                         menu_num = words(2)
                         If Not IsNumeric(menu_num) Then
                             temp = "Parameter 2 is not numeric: " & menu_num
+                            item_type = ""
                             GoTo line_error
                         End If
                         ' Entry lines that follow, while item_type is "m2", are attached to
