@@ -213,7 +213,7 @@ Partial Module Module1
                             Dim newac As New AQTCfgFunc
                             newac.coltype = parms(2)
 
-                            If loopcol + 1 > pcount Then
+                            If loopcol + 1 > pcount OrElse loopcol > words.Count Then
                                 Continue For
                             End If
 
@@ -239,7 +239,7 @@ Partial Module Module1
                             exact_match = False
                         End If
 
-                        For loopcol = 3 To pcount
+                        For loopcol = 3 To words.Count
                             Dim newconst As New AQTCfgConst
                             newconst.coltype = parms(2)
                             newconst.text = parms(loopcol)
@@ -390,8 +390,8 @@ Partial Module Module1
                         ' line must appear earlier in the file.
                         tempschemalist_query = Val(parms(2))
                         sq = Nothing
-                        For Each sq In dbg.sysqueries
-                            If sq.querynum = tempschemalist_query Then Exit For
+                        For Each sqx As ExSysQuery In dbg.sysqueries
+                            If sqx.querynum = tempschemalist_query Then sq = sqx : Exit For
                         Next
                         If sq IsNot Nothing Then
                             sq.schemalist_query = parms(3)
