@@ -487,6 +487,7 @@ bye:
         Exit Sub
 fileerr:
         FileClose(x)
+        Call err_msg_simple("show_file", Err.Description, "")
     End Sub
     Sub show_help(ByRef contextid As Integer, Optional f As Windows.Forms.Form = Nothing)
         ' Any exception from showing help is swallowed, so a failed call shows nothing.
