@@ -421,7 +421,7 @@ L0:
 
         dlen = Len(delim)
 
-        For c = 1 To SQL_ACCESSIBLE_PROCEDURES
+        For c = 1 To 1000
             words(c) = ""
         Next
 
