@@ -304,7 +304,7 @@ L0:
 
         On Error GoTo L0
         Dim outstring As String = ""
-        spos = 1
+        If spos < 1 Then spos = 1
         If spos > Len(inline) Then
             nomore = True
             Return outstring
