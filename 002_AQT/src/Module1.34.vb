@@ -401,9 +401,14 @@ on_error_go_here_binary:  '*display as binary
                         Return format_value
                     End If
                 End If
-            ' Numeric ODBC types are normalised through Double, so "1.50" becomes "1.5".
+            ' Numeric ODBC types are normalised through Decimal, so "1.50" becomes "1.5".
+            ' Text that Decimal cannot hold is shown as it is.
             Case 2 To 8, -5, -6
-                Return CDbl(inval).ToString
+                Dim numval As Decimal
+                If Decimal.TryParse(inval, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, numval) Then
+                    Return numval.ToString("0.############################")
+                End If
+                Return inval
             ' The ODBC binary types are passed through unchanged.
             Case -4 To -2
                 Return inval '*could be binary or something weird
