@@ -438,6 +438,7 @@ err_exit:
         Next
     End Sub
     Public Sub LoadOptionProfiles()
+        Dim key As Microsoft.Win32.RegistryKey = Nothing
         Try
             ' The collection is replaced before any registry read, so after an exception it holds
             ' only the profiles loaded so far.
@@ -447,7 +448,7 @@ err_exit:
             Dim regname As String = "Profiles"
             Dim keyname As String = LocalMachineRegName & "\" & regname
             ''first get any set up in HKEY_LOCAL_MACHINE
-            Dim key As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(keyname)
+            key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(keyname)
             If key Is Nothing Then
                 keyname = CurrentUserRegName & "\" & regname
                 key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(keyname)
@@ -477,6 +478,7 @@ err_exit:
             End If
             key.Close()
         Catch ex As Exception
+            If key IsNot Nothing Then key.Close()
             err_msg_simple("Code > LoadOptionProfiles: ", ex.Message, "")
         End Try
     End Sub
