@@ -739,9 +739,9 @@ column_function_end:
         If fontscript <> "" And fontscript <> "0" Then
             ' CByte throws for a script that is not numeric or lies outside 0 to 255.
             i = CByte(fontscript)
-            ' With a script, the size is in pixels (GraphicsUnit.Pixel). Without one, the default
-            ' unit of points applies, so the same fontsize gives different sizes on the two paths.
-            GetFont = New Font(fontname, fs1, fs2, GraphicsUnit.Pixel, i)
+            ' With a script, the size is in points (GraphicsUnit.Point), the same unit as the
+            ' default used without one, so the same fontsize gives the same size on both paths.
+            GetFont = New Font(fontname, fs1, fs2, GraphicsUnit.Point, i)
         Else
             GetFont = New Font(fontname, fs1, fs2)
 
