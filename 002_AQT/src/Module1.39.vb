@@ -286,7 +286,7 @@ bad_show_tree:
 
         On Error GoTo exit_qt1
         'UPGRADE_WARNING: Called 'timer' has a new behavior. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="9B7D5ADD-D8FE-4819-A36C-6DDEF2F70B29"'
-        Dim st_time As Double
+        Dim st_time As Double = Microsoft.VisualBasic.DateAndTime.Timer
         Dim di As New System.IO.DirectoryInfo(fdir)
         Dim dir As IO.DirectoryInfo
         Dim col As New Collection
@@ -490,14 +490,14 @@ exit_qt1:
             If opt.UseSystemColors.value Then
                 nd.BackColor = SystemColors.Highlight
                 nd.ForeColor = SystemColors.HighlightText
-                If prevnode IsNot Nothing Then
+                If prevnode IsNot Nothing AndAlso prevnode IsNot nd Then
                     prevnode.BackColor = SystemColors.Window
                     prevnode.ForeColor = SystemColors.WindowText
                 End If
             Else
                 nd.BackColor = SystemColors.Highlight
                 nd.ForeColor = Color.White
-                If prevnode IsNot Nothing Then
+                If prevnode IsNot Nothing AndAlso prevnode IsNot nd Then
                     prevnode.BackColor = Color.White
                     prevnode.ForeColor = Color.Black
                 End If
@@ -530,10 +530,11 @@ exit_qt1:
     End Function
 
     Private Function Font_Is_Installed(ByVal FontName As String) As Boolean
-        Dim fac As New System.Drawing.Text.InstalledFontCollection
-        For Each ff As System.Drawing.FontFamily In fac.Families
-            If ff.Name.ToLower = FontName.ToLower Then Return True
-        Next
+        Using fac As New System.Drawing.Text.InstalledFontCollection
+            For Each ff As System.Drawing.FontFamily In fac.Families
+                If ff.Name.ToLower = FontName.ToLower Then Return True
+            Next
+        End Using
         Return False
     End Function
 
