@@ -315,6 +315,7 @@ Partial Module Module1
                 ' Keywords are matched before the current character is appended, so the break and
                 ' indent go in front of WHEN, ELSE and END. CASE itself gets no break; it only
                 ' sets the indent for its own branches.
+                If caseno = 1 OrElse Not (Char.IsLetterOrDigit(Mid(mac, caseno - 1, 1), 0) OrElse Mid(mac, caseno - 1, 1) = "_") Then
                 If StrComp(Mid(mac, caseno, 5), "case ", vbTextCompare) = 0 Then
                     cl = cl + 1
                     If cl > 1 And cl <= 5 Then
@@ -326,7 +327,7 @@ Partial Module Module1
                         ' length.
                         ss(cl) = Len(line) - upos - 1
                     End If
-                    newcase = vbCrLf & Space(ss(cl))
+                    newcase = vbCrLf & Space(ss(Math.Min(cl, UBound(ss))))
 
                 ElseIf StrComp(Mid(mac, caseno, 5), "when ", vbTextCompare) = 0 Then
                     line = line & newcase & "     "
@@ -345,6 +346,7 @@ Partial Module Module1
                     Else
                         newcase = vbCrLf & Space(indent)
                     End If
+                End If
                 End If
             End If
 
