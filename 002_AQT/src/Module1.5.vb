@@ -124,7 +124,7 @@ Partial Module Module1
 
             If qinfo.having <> "" Then
                 tlist = splitup_andor(qinfo.having)
-                format_sql_select_one = format_sql_select_one & vbCrLf & "HAVING   " & tlist.Item(1)
+                format_sql_select_one = format_sql_select_one & vbCrLf & ind & "HAVING   " & tlist.Item(1)
                 For i = 2 To tlist.Count
                     split_two(tlist.Item(i), " ", key, e, True)
                     format_sql_select_one = format_sql_select_one + vbCrLf & ind & UCase(key) + Space(9 - Len(key)) & e
