@@ -126,7 +126,7 @@ eh:
         With db
             disp_colinfo_array_new(db, sql_txt, Nothing, Nothing, True, "", "", "", Nothing, Nothing, -1, "", False, False, Nothing, False)
         End With
-        If query_results_rows > 0 And query_results(1, 1) <> query_results(2, 1) Then
+        If query_results_rows > 0 AndAlso query_results(1, 1) <> query_results(1, 2) Then
             dbms_schema = query_results(1, 1)
         End If
 get_schema_exit:
@@ -330,7 +330,8 @@ eh:
         'split_two will strip leading spaces after the word (V7.1.)
         'V9.1.4 trim extra spaces between words
         'This was tripping up if a parm ? was between ( and )
-        split_two(p, " ", firstword, s, True)
+        Dim restofline As String = ""
+        split_two(p, " ", firstword, restofline, True)
         splitup_line_simple(p, " ", 4, words, True, True, True, False, "", False, False, False)
         firstword = words(1)
 
