@@ -131,7 +131,7 @@ three:
         s = "db2cmd -w -i"
         ' In batch mode, -c makes db2cmd end once the script has run.
         If batmode Then s = s & " -c"
-        s = s & " db2 -tvf " & tmpfile & " -z " & tmpfile_out
+        s = s & " db2 -tvf """ & tmpfile & """ -z """ & tmpfile_out & """"
 
         k = 3
         x = Shell(s, AppWinStyle.NormalFocus)
@@ -165,13 +165,16 @@ three:
         errmsg = read_file(tmpfile_out, 0, False, True, False, True, True, "")
 
 out:
-        ' The script is overwritten with an empty line before it is deleted, so the credentials
+        ' Unless an async shell may still be reading it, the script is overwritten with an empty
+        ' line before it is deleted, so the credentials
         ' are cleared even if the delete fails. The error path also comes here.
-        k = 5
-        FileOpen(fn, tmpfile, OpenMode.Output)
-        PrintLine(fn, "")
-        FileClose(fn)
-        DeleteFile(tmpfile)
+        If syncmode OrElse k < 3 Then
+            k = 5
+            FileOpen(fn, tmpfile, OpenMode.Output)
+            PrintLine(fn, "")
+            FileClose(fn)
+            DeleteFile(tmpfile)
+        End If
 
         Exit Sub
 
@@ -351,7 +354,7 @@ err1:
 
 nodriver:
         MsgBox("Cannot find an ODBC driver for file type """ & ext & """", MsgBoxStyle.Critical)
-        Return ok
+        Return False
 
     End Function
 
