@@ -127,16 +127,6 @@ Partial Module Module1
                 If Oracle_User_type <> "" Then oracle_as = " as " & Oracle_User_type
             End If
 
-            If sb IsNot Nothing Then
-                If dbs = "" Then
-                    dbs_label = "database"
-                Else
-                    dbs_label = dbs
-                End If
-                sb.Text = "Signing onto " & dbs_label & " " & with_msg & " - please wait"
-                If sb2 IsNot Nothing Then sb2.Text = sb.Text
-                DoEvents()
-            End If
             step_no += 1
 
             ' Builds a DSN string from the separate fields, e.g.
@@ -163,6 +153,16 @@ Partial Module Module1
                     ' Renames every ";PWD=" key in the string to ";PASSWORD=" for MySQL entries.
                     If entrytype = AQT_MYSQL Then conn = Replace(conn, ";PWD=", ";PASSWORD=")
                 End If
+            End If
+            If sb IsNot Nothing Then
+                If dbs = "" Then
+                    dbs_label = "database"
+                Else
+                    dbs_label = dbs
+                End If
+                sb.Text = "Signing onto " & dbs_label & " " & with_msg & " - please wait"
+                If sb2 IsNot Nothing Then sb2.Text = sb.Text
+                DoEvents()
             End If
             step_no += 1
 
@@ -415,6 +415,7 @@ connected:
             ' match.
             For pos = 0 To 50
                 setting_value = Get_Setting(INIFILES, "dbs" & pos, "", False, False)
+                wildcard = False
                 If setting_value.StartsWith("*") Then
                     wildcard = True
                     setting_value = Mid(setting_value, 2)
@@ -777,7 +778,7 @@ connected:
                 If errmsg <> "" Then db.useodbc = True
             End If
 
-            temp = CStr(IIf(opt.inidir.value = "", My.Application.Info.DirectoryPath, opt.defdir.value))
+            temp = CStr(IIf(opt.defdir.value = "", My.Application.Info.DirectoryPath, opt.defdir.value))
             If Right(temp, 1) <> "\" Then temp &= "\"
             ' The file name uses the lower-cased DSN, e.g. "Sales" gives "sales.udr".
             db.udr_filename = temp & LCase(db.dsn_name) & ".udr"
