@@ -396,6 +396,7 @@ Partial Module Module1
             p.FileName = fileName
             p.WindowStyle = winStyle
             x = Process.Start(p)
+            If x IsNot Nothing Then x.Dispose()
         Catch ex As Exception
             err_msg_simple("code > StartProcessAndWait: ", ex.Message, "")
         End Try
