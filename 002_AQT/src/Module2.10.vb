@@ -151,7 +151,7 @@ ErrEncrypt:
             decoded = Decrypt(decoded, user_sid, dPassword)
 
         Else  ' old code
-            decoded = Base64Decode(s)
+            decoded = Base64Decode(decoded)
             decoded = encryptRSA(decoded, user_sid, dPassword, False)
         End If
         If dPassword <> "" Then
@@ -243,7 +243,8 @@ ErrDecrypt:
         If j > 0 Then se = Left(se, j - 1)
         Return se
 ErrAlpha:
-        do_dec = Err.Description
+        err_msg_debug("do_dec", Err.Description, "")
+        do_dec = ""
         If TR_state Then CultureReset()
 
     End Function
@@ -376,7 +377,7 @@ ErrAlpha:
         Return prefix & esecr
 
 ErrEncrypt:
-        do_enc = Err.Description
+        do_enc = ""
         If dbug Then mod_trace("do_enc ", Err.Description, ptype.ToString, "", "", "", "", "", "")
     End Function
     ''' <summary>
@@ -438,8 +439,10 @@ ErrEncrypt:
             For Each db As DB_list_type In recentdbs
                 If Left(db.pwd, 1) = "#" Then
                     dp = do_dec(db.pwd)
-                    db.pwd = do_enc(dp, 2)
-                    Save_Setting(recent_signon_entry(), db.registry_key, db.ToString, False, False, False)
+                    If dp <> "" Then
+                        db.pwd = do_enc(dp, 2)
+                        Save_Setting(recent_signon_entry(), db.registry_key, db.ToString, False, False, False)
+                    End If
                 End If
             Next
         Catch ex As Exception
@@ -523,7 +526,7 @@ CleanUp:
 
 ErrEncrypt:
         emsg = "ErrEncrypt " & Err.Description
-        Resume
+        Resume CleanUp
     End Function
     Private Function Encrypt(ByVal clearText As String, ByVal UserKey As String, ByRef emsg As String) As String
         ' cleartext = the string to be encrypted
