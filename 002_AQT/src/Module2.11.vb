@@ -28,6 +28,7 @@ Partial Module Module2
                 Select Case pair.s1.ToLower
                     Case "parm"
                         If qp Is Nothing Then qp = New Collection
+                        Dim prevcount As Integer = qp.Count
                         ' Lookup is case-insensitive, so repeating a parm name updates the
                         ' existing entry instead of adding a second one.
                         qpobj = GetQueryParm(pair.s2, qp, True)
@@ -35,7 +36,7 @@ Partial Module Module2
                         qpobj.IsSetParm = Not IsQueryParm
                         ' GetQueryParm has already added a new entry by this point, so Count
                         ' includes it.
-                        qpobj.parmno = qp.Count + 1
+                        If qp.Count > prevcount Then qpobj.parmno = qp.Count
                         ' The starting value comes from the global parameter with the same name; a
                         ' later lastval or value entry in the same line replaces it.
                         qpobj.Value = GetGlobalParmValue(qpobj.Name)
@@ -43,7 +44,10 @@ Partial Module Module2
                     Case "setparm"
                         'A parm can be one or the other, but not
                         'both a setparm and a queryparm
-                        qpobj.IsQueryParm = Not is_yes(pair.s2)
+                        If qpobj IsNot Nothing Then
+                            qpobj.IsQueryParm = Not is_yes(pair.s2)
+                            qpobj.IsSetParm = is_yes(pair.s2)
+                        End If
                     Case "desc"
                         If qpobj IsNot Nothing Then qpobj.Desc = dequote(pair.s2)
                     Case "value"
@@ -141,7 +145,7 @@ bad:
                 Select Case parmnum(p)
 
                     Case 1
-                        If IsNumeric(cf.colno) Then cf.colno = CInt(parmvalue(p))
+                        If IsNumeric(parmvalue(p)) Then cf.colno = CInt(parmvalue(p))
                     Case 2
                         cf.colname = parmvalue(p)
                     Case 3
@@ -507,7 +511,7 @@ bad:
                     batchonly = is_yes(parmvalue(p))
             End Select
         Next
-        If parmvalue(1) = "" Then Return "DBS name is missing"
+        If dsn_name = "" Then Return "DBS name is missing"
 
         ' A batch-only disconnect in the interactive tool does nothing and reports no error.
         If batchonly And Not batchmode Then
