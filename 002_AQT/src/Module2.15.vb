@@ -512,8 +512,8 @@ L1:
             str_2byte = Mid(inline, spos, delimlen).ToLower
             If str_2byte = delim Then
                 ' For "/" and "go" a match counts only when the character before it is a line feed
-                ' (or it is at position 1) and the character right after the match position is LF,
-                ' CR or space (or the match is the last character).
+                ' (or it is at position 1) and the character right after the whole match is LF,
+                ' CR or space (or the match ends the text).
                 If usedelim Then
                     startofline = False
                     endofline = False
@@ -524,10 +524,10 @@ L1:
                             startofline = True
                         End If
                     End If
-                    If Not (spos < Len(inline)) Then
+                    If Not (spos + delimlen - 1 < Len(inline)) Then
                         endofline = True
                     Else
-                        dchar = Mid(inline, spos + 1, 1)
+                        dchar = Mid(inline, spos + delimlen, 1)
                         If dchar = vbLf Or dchar = vbCr Or dchar = " " Then
                             endofline = True
                         End If
@@ -563,7 +563,7 @@ L1:
             ElseIf str_2byte = "-" Then
                 If Mid(inline, spos + 1, 1) = "-" Then
                     spos = InStr(spos + 1, inline, vbLf)
-                    Return spos
+                    If spos = 0 Then Return ScanForDelim
                 End If
             End If
             spos = spos + 1
