@@ -12,7 +12,7 @@ Partial Module Module2
         Dim eof As Boolean
         Dim num As Long
 
-        Dim textin As StreamReader
+        Dim textin As StreamReader = Nothing
         Dim c As Xceed.Grid.Column
         Dim cr As Integer, cc As Integer
         Dim maxcol As Short = 0
@@ -162,10 +162,10 @@ Partial Module Module2
 
             If use_excel_native Then
                 endrow = excel_get_lastrow(sfxlws)
-                endcol = excel_get_lastrow(sfxlws)
+                endcol = excel_get_lastcol(sfxlws)
             Else
                 endrow = excel_get_lastrow(xlws)
-                endcol = excel_get_lastrow(xlws)
+                endcol = xlws.Cells.SpecialCells(Microsoft.Office.Interop.Excel.XlCellType.xlCellTypeLastCell).Column
             End If
 
             ' startcol is fixed at 1, so this triggers only when endcol is 0 or less.
@@ -245,6 +245,18 @@ Partial Module Module2
 exitpoint:
         ' Reset so the next load is not stopped at once.
         abort = False
+        If textin IsNot Nothing Then
+            textin.Close()
+            textin = Nothing
+        End If
+        If sfxw IsNot Nothing Then
+            sfxw.Close()
+            sfxw = Nothing
+        End If
+        If xlen IsNot Nothing Then
+            xlen.Dispose()
+            xlen = Nothing
+        End If
         If append_mode Then
             CultureReset()
         End If
@@ -653,7 +665,7 @@ dun:
             Exit Try
 
         Catch ex As Exception
-
+            msg = ex.Message
         End Try
 
 dun:
