@@ -140,9 +140,9 @@ Partial Module Module2
                 If s.StartsWith("(") Then s = Mid(s, 2)
 
                 If stype.ToLower = "$list" Then
-                    j = findstring(s, i, 0, ")", True, "", False, "", False, False, False, False, True)
+                    j = findstring(s, 1, 0, ")", True, "", False, "", False, False, False, False, True)
                 Else
-                    j = InStr(i, s, ")")
+                    j = InStr(1, s, ")")
                 End If
 
                 If j > 0 Then
@@ -235,8 +235,8 @@ Partial Module Module2
                                     Case "d" : dt = DateSerial(dt.Year, dt.Month, dt.Day)
                                     ' DayOfWeek counts Sunday as 0, so weeks run Sunday to
                                     ' Saturday here and in endof(w). Both take the weekday from
-                                    ' Now, not from dt.
-                                    Case "w" : Dim dow As Integer = Now.DayOfWeek : dt = DateSerial(dt.Year, dt.Month, dt.Day) : dt = dt.AddDays(dow * -1)
+                                    ' dt.
+                                    Case "w" : Dim dow As Integer = dt.DayOfWeek : dt = DateSerial(dt.Year, dt.Month, dt.Day) : dt = dt.AddDays(dow * -1)
                                     Case "m" : dt = DateSerial(dt.Year, dt.Month, 1)
                                     Case "y" : dt = DateSerial(dt.Year, 1, 1)
                                 End Select
@@ -244,7 +244,7 @@ Partial Module Module2
                                 Select Case subval
                                     Case "h" : dt = dt.AddSeconds(59 - dt.Second) : dt = dt.AddMinutes(59 - dt.Minute)
                                     Case "d" : dt = DateEndOfDay(dt)
-                                    Case "w" : Dim fdow As Integer = 6 - Now.DayOfWeek : dt = DateSerial(dt.Year, dt.Month, dt.Day) : dt = dt.AddDays(fdow) : dt = DateEndOfDay(dt)
+                                    Case "w" : Dim fdow As Integer = 6 - dt.DayOfWeek : dt = DateSerial(dt.Year, dt.Month, dt.Day) : dt = dt.AddDays(fdow) : dt = DateEndOfDay(dt)
                                     Case "m" : dt = DateSerial(dt.Year, dt.Month, 1) : dt = dt.AddMonths(1) : dt = dt.AddDays(-1) : dt = DateEndOfDay(dt)
                                     Case "y" : dt = DateSerial(dt.Year, 1, 1) : dt = dt.AddYears(1) : dt = dt.AddDays(-1) : dt = DateEndOfDay(dt)
                                 End Select
