@@ -289,7 +289,7 @@ do_result:
                             End If
                             sqfldval = "'" & sqfldval & "'"
                         End If
-                        If s <> "" Then
+                        If startrow_no > 1 Then
                             s = s & fdel
                         End If
                         s = s & sqfldval
