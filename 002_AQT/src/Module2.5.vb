@@ -258,9 +258,9 @@ l0:
             If newbuckno = 0 Then GoTo l1
 
             changed1 = False
-            ' A new output row starts when any group column differs from the previous row walked.
-            ' Hidden and skipped rows count as the previous row too, since lastrow is set for
-            ' every row.
+            ' A new output row starts when any group column differs from the previous row used.
+            ' Hidden and skipped rows do not count as the previous row, since lastrow is set only
+            ' for rows that were used.
             If lastrow IsNot Nothing Then
                 For grpcol = 1 To pivot_options.group_cols_num
                     If row.Cells(ocol(grpcol)).Value <> lastrow.Cells(ocol(grpcol)).Value Then
@@ -300,8 +300,8 @@ l0:
             ' Position 1 lands right after the group columns. Example: with 2 group columns,
             ' position 1 is at index 2.
             newcolno = newbuckno + pivot_options.group_cols_num - 1
-            ' analysis_col_num stays 0 when no analysis column is named, so each row counts as 1.
-            If analysis_col_num = 0 And Not tabulation Then
+            ' When no analysis column is named, each row counts as 1.
+            If pivot_options.analysis_col = "" And Not tabulation Then
                 colvalue = 1
             Else
                 colvalue = row.Cells(analysis_col_num).Value
@@ -333,6 +333,7 @@ l0:
                 redraw = True
                 System.Windows.Forms.Application.DoEvents()  'to let the user see the total counter changing..... 
             End If
+            lastrow = row
 l1:
             ' Counts every row walked, hidden or skipped included, so a preview stops after 1001
             ' source rows whatever was used.
@@ -341,10 +342,8 @@ l1:
                 Exit For
             End If
 
-            lastrow = row
-
         Next
-        If Not tabulation Then
+        If Not tabulation AndAlso newrow IsNot Nothing Then
             ' totxt holds the type the header loop gave the value columns, "i" or "n" here.
             If totxt = "i" Then
                 newrow.Cells(maxnewcolno - 1).Value = CInt(total_val)
