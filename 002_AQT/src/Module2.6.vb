@@ -193,10 +193,10 @@ Partial Module Module2
                     Case Else
                         col = New Column(cname, GetType(String))
                 End Select
-                ' ColTypes is written for every added column, so the caller must pass an array
-                ' with first bound at least querycols.Count and second bound at least 3. Otherwise
+                ' When an array is passed, ColTypes is written for every added column, so it needs
+                ' first bound at least querycols.Count and second bound at least 3. Otherwise
                 ' the loop stops at the first column and the error goes to err_msg_simple.
-                ColTypes(i, 3) = col.DataType.ToString
+                If ColTypes IsNot Nothing Then ColTypes(i, 3) = col.DataType.ToString
                 col.Tag = c
                 col.NullText = opt.null_display.item(db)
                 col.WordWrap = True
