@@ -347,7 +347,9 @@ default_mand_parms:
                     End If
 
                 Case Func.SETPARM
-                    prt = interpret_aqtcomm_setparm(inline, qr.qc.queryparms)
+                    If Not qr Is Nothing Then
+                        prt = interpret_aqtcomm_setparm(inline, qr.qc.queryparms)
+                    End If
 
                 Case Func.LOAD
                     prt = interpret_aqtcomm_load(inline, stat, ca, abortbutton, res, l)
@@ -776,8 +778,8 @@ bad_end:
                     Else
                         opt.date_format.value = s_value
                         ' In .NET format strings MM is the month and mm is minutes.
-                        opt.date_format.value = Replace(opt.date_format.value, "mm", "MM")
                         opt.date_format.value = Replace(opt.date_format.value, "mmm", "MMM")
+                        opt.date_format.value = Replace(opt.date_format.value, "mm", "MM")
                     End If
                     ' This runs even when the format was rejected, so each open database takes its
                     ' own current value from opt.
