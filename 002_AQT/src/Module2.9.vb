@@ -137,6 +137,7 @@ localerr:
 		Exit Function
 localerr:
 		interpret_aqtcomm_loadmult = "Processing error: " & Err.Description
+		If Not ca Is Nothing Then ca.Enabled = False
 	End Function
 	Public Function interpret_aqtcomm_datacomp(ByRef load_string As String, ByRef stat As ToolStripStatusLabel, ByRef ca As Button, ByRef res As String, ByRef procok As Boolean, ByVal abortbutton As ToolStripButton) As String
 
@@ -424,6 +425,8 @@ localerr:
 		Exit Function
 
 localerr:
+		If Not abortbutton Is Nothing Then abortbutton.Enabled = False
+		If Not ca Is Nothing Then ca.Enabled = False
 		Return "Processing error: " & Err.Description
 	End Function
 
