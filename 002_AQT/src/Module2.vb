@@ -142,8 +142,8 @@ Partial Module Module2
         s = s & ",pivot=" & pivot_options.pivot_col
         s = s & ",anal=" & pivot_options.analysis_col
         s = s & ",sort=" & set_yn(pivot_options.sort_cols, 0)
-        ' Flags are written only when set. On load, an absent key falls back to the default from
-        ' do_pivot_set_defaults.
+        ' Flags are written only when set, except incend, whose default is on. On load, an absent
+        ' key falls back to the default from do_pivot_set_defaults.
         If pivot_options.no_anal_col Then s = s & ",noanal=y"
         s = s & ",pivot_coltype=" & pivot_options.pivot_col_type
         If pivot_options.tabulation Then s = s & ",tabulation=y"
@@ -153,7 +153,7 @@ Partial Module Module2
         If pivot_options.use_buckets Then
             s = s & ",slots=(" & delimited_list(pivot_options.bucket_vals, ",", pivot_options.num_buckets, 1) & ")"
             If pivot_options.buckets_inc_null Then s = s & ",incnull=y"
-            If pivot_options.buckets_inc_last Then s = s & ",incend=y"
+            If pivot_options.buckets_inc_last Then s = s & ",incend=y" Else s = s & ",incend=n"
         End If
 
         do_pivot_save_options = s
@@ -310,7 +310,7 @@ vbhandler:
 
                     Case "S", "T"
                         If IsDate(pivot_options.bucket_vals(one_pivot_slot - 1)) Then
-                            pivot_slots(one_pivot_slot) = pivot_options.bucket_vals(1) & " to " & pivot_options.bucket_vals(one_pivot_slot)
+                            pivot_slots(one_pivot_slot) = pivot_options.bucket_vals(one_pivot_slot - 1) & " to " & pivot_options.bucket_vals(one_pivot_slot)
                         End If
                 End Select
             Next
