@@ -107,7 +107,7 @@ Module ODBCCode
             delim = " "
             tstype = ""
         Else
-            my_time_format = db.tformat
+            If nativedt_format Then my_time_format = db.tformat Else my_time_format = opt.time_format(db)
             my_date_format = db.dformat
             delim = db.tsdelim
             tstype = db.aqt_type
