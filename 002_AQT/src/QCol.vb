@@ -124,7 +124,6 @@ Friend Class QCol
             aname = vtabcol.Colname
         End If
 
-        aname = vtabcol.formatted_name()
         If Len(vfunc) > 0 Then aname = replace_colon(vfunc, aname)
         format_aliasname = aname
     End Function
