@@ -468,7 +468,18 @@ err_handler:
             ' Runs a refresh in place: only columns still in the database get intab set back to
             ' True, so the loop below deletes exactly the columns that were dropped, along with
             ' their joins and filters.
+            Dim had_cols As Boolean = vgot_cols
+            vgot_cols = False
             Call GetColsForTable(False, True, False)
+
+            ' If the lookup did not complete, the columns are kept as they were.
+            If Not vgot_cols Then
+                vgot_cols = had_cols
+                For Each tabcol1 In vcols
+                    tabcol1.intab = True
+                Next tabcol1
+                Exit Sub
+            End If
 
             Dim i As Short
 
