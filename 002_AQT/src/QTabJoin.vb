@@ -113,7 +113,7 @@ Friend Class QTabJoin
     End Property
     Public ReadOnly Property fullname() As String
         Get
-            Return get_tabname(v_db, v_schema, v_tabname, False, "", False, False, "")
+            Return get_tabname(v_db, v_schema, v_tname, False, "", False, False, "")
         End Get
     End Property
 
