@@ -216,10 +216,10 @@ Friend Class QWhere
             If StrComp(vop, "EXISTS", CompareMethod.Text) = 0 Then
                 colname = ""
             End If
-            ' Negation tests the operator as entered, not the rewritten one. "=" becomes "<>",
+            ' Negation tests the rewritten operator. "=" becomes "<>",
             ' "IS" becomes "IS NOT", and any other operator gets a "not " prefix, e.g. "not LIKE".
             If vopnot Then
-                Select Case UCase(vop)
+                Select Case UCase(op)
                     Case "="
                         op = "<>"
                     Case "IS"
@@ -293,7 +293,7 @@ ErrHandler:
     Public Function value2U(ByVal db As AQTDatabase, Optional ByRef have_removed_char As Boolean = False) As String
         Return unformat_value(db, vvalue2, have_removed_char)
     End Function
-    Private Function unformat_value(ByVal db As AQTDatabase, ByVal v As String, ByVal have_removed_char As Boolean) As String
+    Private Function unformat_value(ByVal db As AQTDatabase, ByVal v As String, ByRef have_removed_char As Boolean) As String
         Try
             Dim t As String = ""
             If Not Me.tabcol Is Nothing Then
