@@ -77,8 +77,9 @@ Class SingleOccuranceFilterInfoList
     Public Overrides Sub Remove(ByVal key As Object)
 
         ' The image state is read before removal, because the entry is gone afterwards.
+        Dim removedInfo As FilterInfo = CType(Me(key), FilterInfo)
         Dim wasImageCondition As Boolean = _
-            ((CType(Me(key), FilterInfo)).Image IsNot Nothing AndAlso _
+            (removedInfo IsNot Nothing AndAlso removedInfo.Image IsNot Nothing AndAlso _
             Me.m_containsImage = True)
 
         MyBase.Remove(key)
