@@ -261,7 +261,7 @@ Inherits WinPanel
       'If you want to change the border color used for the control, do it here (change the color assigned
       'to borderPen below).
 
-      Dim path As New GraphicsPath()
+      Using path As New GraphicsPath()
       ' The arcs go clockwise from the top-left corner: 180 to 270, 270 to 360, 0 to 90, 90 to 180
       ' degrees. CloseFigure joins the last arc back to the first, and the straight edges are the
       ' implicit lines between arcs.
@@ -284,6 +284,7 @@ Inherits WinPanel
          Finally
             e.Graphics.SmoothingMode = originalSmoothingMode
          End Try
+      End Using
       End Using
 
       MyBase.OnPaint(e)
