@@ -288,6 +288,7 @@ Inherits Control
 
       Finally
          e.Graphics.EndContainer(graphicsContainer)
+         path.Dispose()
       End Try
 
       MyBase.OnPaint(e)
