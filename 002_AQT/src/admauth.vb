@@ -371,7 +371,7 @@ End Sub
       ' Authority columns cannot be sorted; all other parameter columns can.
       If TypeOf gc.Tag Is admparm Then
         If CType(gc.Tag, admparm).Special_Type = "a" Then
-                    first_authcol = i
+                    If first_authcol = 0 Then first_authcol = i
           gc.CanBeSorted = False
         Else
           gc.CanBeSorted = True
@@ -736,7 +736,7 @@ err_comshow:
     If xg.CurrentColumn Is Nothing Then Exit Sub
     If xg.CurrentRow Is Nothing Then Exit Sub
 
-    If adm.ParmOK(xg.CurrentColumn.Index) AndAlso adm.Parameters(xg.CurrentColumn.Index).Special_Type <> "a" Then
+    If adm.ParmOK(xg.CurrentColumn.Index + 1) AndAlso adm.Parameters(xg.CurrentColumn.Index + 1).Special_Type <> "a" Then
       If CType(sender, Xceed.Grid.DataRow).Cells(0).Value <> "" Then
         CType(sender, Xceed.Grid.DataRow).Tag = "alt"
       End If
