@@ -41,6 +41,7 @@ Partial Friend Class admcompare
                 With adm(1)
 
                     If Not .get_parms(dbg(1), db(1), action_number(1), True, False, True, True, 0, True, "") Then
+                        old_dbg = Nothing
                         MsgBox("AQT admin component cannot find the definition of object " & objname & """ in " & db(1).name)
                         Exit Sub
                     End If
@@ -626,7 +627,7 @@ NextRelobj:
             xgdetail.DataRows.Clear()
 
             ' Close is disabled and Abort enabled until the compare finishes. Both are restored
-            ' further down, or left as set if an exception occurs.
+            ' further down, or in the Catch if an exception occurs.
             Cursor.Current = Cursors.WaitCursor
             abort = False
             comabort.Enabled = True
@@ -670,6 +671,8 @@ NextRelobj:
 
 
             End If
+            ' Restored through the menu's own handler, so the rows are filtered to match the check mark.
+            If old_report_only_diffs Then chkdiff_Click(mendiff, EventArgs.Empty)
 
             i_compare = 2
             ' This switches to the last tab page.
@@ -698,6 +701,11 @@ NextRelobj:
             If xgresults.DataRows.Count > 0 And xgresults.Columns.Count > 2 Then xgresults.CurrentCell = xgresults.DataRows(0).Cells(2)
 
         Catch ex As Exception
+            comabort.Enabled = False
+            btnpause.Enabled = False
+            doing_compare = False
+            comclose.Enabled = True
+            Cursor.Current = Cursors.Default
             err_msg_simple("admcompare > comcomp_Click: ", ex.Message, "")
         End Try
 
