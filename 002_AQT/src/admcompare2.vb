@@ -81,12 +81,13 @@ Partial Class admcompare
             ' the one last used.
             If (Not dbg(1) Is Nothing) And (Not Object.Equals(dbg(1), old_dbg)) Then       'AUTO
                 If Not old_dbg Is Nothing Then adm(1) = Nothing
-                ' old_dbg is updated before get_parms, so a failed lookup is not retried on a
-                ' later call with the same dbg(1).
+                ' old_dbg is updated before get_parms and cleared again if the lookup fails, so a
+                ' failed lookup is retried on a later call with the same dbg(1).
                 old_dbg = dbg(1)
                 adm(1) = New admobj
                 If Not adm(1).get_parms(dbg(1), db(1), action_number(1), True, False, True, True, 0, True, "") Then
                     MsgBox("AQT admin component cannot find the definition of object " & objname & """ in " & db(1).name)
+                    old_dbg = Nothing
                     Exit Sub
                 End If
             End If
