@@ -149,7 +149,7 @@ err_init:
         dlgSave.Filter = "All Files (*.*)|*.*|Config Files (*.cfg)|*.cfg"
         dlgSave.FileName = filename
         dlgSave.FilterIndex = 2
-        dlgSave.ShowDialog()
+        If dlgSave.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         filename = dlgSave.FileName
 
         ' Answering Cancel stops before anything is written.
@@ -165,6 +165,7 @@ err_init:
         Exit Sub
 
 err_init:
+        err_msg_simple("mensaveas", Err.Description, "")
     End Sub
 
     Private Sub load_parms(ByRef admact As admactionobj)
@@ -354,7 +355,7 @@ err_init:
                 ' Only these grids take deletions. For any other grid the button does nothing.
                 Case "xgquery", "xgddl", "xgmon", "xgparm", "xgcols"
                     dr.Remove()
-                    somethingchanged = False
+                    something_changed()
 
 
             End Select
@@ -397,6 +398,10 @@ err_init:
 
         Select Case currentgrid.Name
             Case "xgact"
+                If somethingchanged Then
+                    Dim changed As Short = actionid
+                    save_changes(changed)
+                End If
                 admact = New admactionobj
                 ' The entry is added to the collection before its row exists. Column 5 shows its
                 ' number and column 7 starts as False for user_entry.
