@@ -151,7 +151,7 @@ Friend Class admddl
         For Each ob In adm.RelObjects
             ' Recursion follows only relations going the same way, parent or child, as the
             ' relation that led here. Nodes added this way start unchecked.
-            If ob.is_parent = admrel.is_parent Then
+            If ob.is_parent = admrel.is_parent AndAlso Not ob.relobj Is Nothing Then
                 ctn = New TreeNode
                 ctn.Text = ob.relobj.objname
                 ctn.Tag = ob
@@ -673,6 +673,8 @@ abort:
             ' defaults are never persisted.
             If ddlfname <> opt.querydir.value & "\output.txt" Then
                 Save_Setting("Options", "DDLFile", ddlfname, False, False, False)
+            Else
+                Delete_Setting("Zalvitra", "Options", "DDLFile", False)
             End If
         End If
 
@@ -680,12 +682,16 @@ abort:
             ddldir = txtdir.Text
             If ddldir <> opt.defdir.value & "\DDL\" Then
                 Save_Setting("Options", "DDLDir", ddldir, False, False, False)
+            Else
+                Delete_Setting("Zalvitra", "Options", "DDLDir", False)
             End If
         End If
         If txtfileskel.Text <> "" Then
             ddlmask = txtfileskel.Text
             If ddlmask <> "<obj>.ddl" Then
                 Save_Setting("Options", "DDLMask", ddlmask, False, False, False)
+            Else
+                Delete_Setting("Zalvitra", "Options", "DDLMask", False)
             End If
         End If
 
@@ -901,9 +907,9 @@ err_:
                 If adm.num_genned > 0 Then
                     ' The count suffix is appended here. SaveDDLCheckedState and
                     ' SetDDLCheckedState strip it again when matching names.
-                    trn.Text = adm.relobj.title & " (" & adm.num_genned & ")"
+                    trn.Text = adm.relobj.objname & " (" & adm.num_genned & ")"
                 Else
-                    trn.Text = adm.relobj.title
+                    trn.Text = adm.relobj.objname
                 End If
             End If
         Next trn
