@@ -121,6 +121,7 @@ Partial Friend Class admmon
             Exit Sub
 
         Catch ex As Exception
+            err_msg_simple("admmon > combutt_Click: ", ex.Message, "")
         End Try
     End Sub
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
