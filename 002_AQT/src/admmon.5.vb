@@ -582,7 +582,7 @@ bye:
             ' Copies from the grid last recorded as focused, using the selection recorded with it.
             do_copy_new_xg(gridwithfocus, ToolStripStatusLabel1, dbamdi, False, gridsel_withfocus, False, False, False, False, "", Nothing)
         Catch ex As Exception
-
+            err_msg_simple("admmon > conc1_Click: ", ex.Message, "")
         End Try
 
 
