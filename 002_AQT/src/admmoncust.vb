@@ -293,9 +293,10 @@ eh:
 
         ' A result equal to the system entry drops the customisation. It is written out only when
         ' an existing user entry was being edited.
-        If sysadmin.adm_compare_action_obj(nao, ao.system_entry, False) Then
+        If sysadmin.adm_compare_action_obj(nao, nao.system_entry, False) Then
             dbg.actions.RemoveAction(nao)
             If aono = nao.actionno Then
+                adm.ActionNo = nao.system_entry.actionno
                 parms_have_changed = True
             End If
         Else
