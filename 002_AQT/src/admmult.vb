@@ -148,6 +148,7 @@ Partial Friend Class admmult
         GoTo CleanUp
 ErrHandler:
         err_msg_simple("gen_sql", Err.Description, "")
+        outsql = ""
 CleanUp:
         ToolStripStatusLabel1.Text = ""
         comabort.Enabled = False
@@ -215,6 +216,7 @@ CleanUp:
         Exit Sub
 ErrHandler:
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        comref.Enabled = True
         err_msg_simple("pop_grid", Err.Description, "")
     End Sub
     ' Handles CellEditorManager_ActivatingControl event for grid
@@ -451,7 +453,9 @@ ErrHandler:
         ' if the pass_showing_fav is not empty, then we are doing a copyfav
         ' do not display the queries
 
-        fav_displayed = CBool(pass_showing_fav) And adm.Fav_CopyList
+        Dim fav_flag As Boolean = (pass_showing_fav <> "")
+        If fav_flag AndAlso (IsNumeric(pass_showing_fav) OrElse Boolean.TryParse(pass_showing_fav, New Boolean)) Then fav_flag = CBool(pass_showing_fav)
+        fav_displayed = fav_flag And adm.Fav_CopyList
         ' Refresh is offered only when the grid is filled from a query, never for favourites.
         populate_from_query = (adm.queries.Count > 0) And Not fav_displayed
         comref.Visible = populate_from_query
@@ -562,13 +566,15 @@ ErrHandler:
                     errmsg = adm_explain_db2_package(db, CStr(elem.Item(1)), CStr(elem.Item(2)), CStr(elem.Item(3)))
                     If errmsg = "" Then
                         errmsg = "Explain Completed OK"
-                        ' Only names with at least two dotted parts add a character to
-                        ' result_string. The status bar ends up showing the message of the last
+                        ' Every name adds one character to result_string, and names with fewer
+                        ' than two dotted parts add "N". The status bar ends up showing the message of the last
                         ' package explained.
                         result_string = result_string & "Y"
                     Else
                         result_string = result_string & "N"
                     End If
+                Else
+                    result_string = result_string & "N"
                 End If
             Next
             ToolStripStatusLabel1.Text = errmsg
