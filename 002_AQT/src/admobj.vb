@@ -1085,7 +1085,7 @@
                 rel1 = New admrelobj
 
                 pval = removebrak(pval)
-                splitup_line_simple(pval, ",", 10, words, True, True, False, True, "", True, False, False)
+                words_count = splitup_line_simple(pval, ",", 10, words, True, True, False, True, "", True, False, False)
                 If words_count > 0 Then
                     rel1.obj_name = LCase(words(1))
                 End If
