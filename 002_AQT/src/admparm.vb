@@ -275,7 +275,7 @@ Friend Class admparm
             If index >= 1 And index <= 20 Then
                 mvardataval_array_dbsval(index) = Value
             Else
-                mvardataval_array_dbsval(index) = ""
+                Exit Property
             End If
         End Set
     End Property
@@ -296,7 +296,7 @@ Friend Class admparm
             If index >= 1 And index <= 20 Then
                 mvardataval_array_dispval(index) = Value
             Else
-                mvardataval_array_dispval(index) = ""
+                Exit Property
             End If
         End Set
     End Property
@@ -317,7 +317,7 @@ Friend Class admparm
             If index >= 1 And index <= 20 Then
                 mvardataval_array_passval(index) = Value
             Else
-                mvardataval_array_passval(index) = ""
+                Exit Property
             End If
         End Set
     End Property
@@ -639,9 +639,8 @@ Friend Class admparm
         mvaris_displayed = False
         mvarcrit = ""
         mvarwarn = ""
-        ' Only entries 1 to 10 are cleared here. Entries 11 to 20 stay Nothing until assigned, so
-        ' their getters can return Nothing rather than "".
-        For i As Short = 1 To 10
+        ' Entries 1 to 20 are cleared here, so their getters return "" until assigned.
+        For i As Short = 1 To 20
             mvardataval_array_dispval(i) = ""
             mvardataval_array_passval(i) = ""
             mvardataval_array_dbsval(i) = ""
