@@ -128,6 +128,7 @@ Partial Friend Class admsing
         Exit Sub
 err_popul:
         xg_loading = False
+        comref.Enabled = True
         admsing_err_msg("pop_win_data", Err.Description, "")
     End Sub
 
@@ -173,8 +174,9 @@ err_popul:
                         wrowno = currentsql.source_num2
                         Dim wcellno As Short = currentsql.source_num3
                         workgrid = getxg(wcolno)
-                        ' Row numbers outside 1 to the row count are ignored.
-                        If wrowno > 0 And wrowno <= workgrid.DataRows.Count Then
+                        ' source_num2 is the 0-based row index and source_num3 the 1-based column
+                        ' number (0 for the whole row), as sysadmin.10 records them.
+                        If wrowno >= 0 And wrowno < workgrid.DataRows.Count Then
                             Dim wrow As Xceed.Grid.DataRow = _
                                 CType(workgrid.DataRows(wrowno), Xceed.Grid.DataRow)
                             ' A new row that was applied becomes an existing read-only row, a
@@ -189,10 +191,10 @@ err_popul:
                                 End If
                             ElseIf wrow.Tag = "deleted" Then
                                 wrow.Visible = False
-                            Else
-                                CType(wrow.Cells(wcellno), _
+                            ElseIf wcellno > 0 Then
+                                CType(wrow.Cells(wcellno - 1), _
                                       Xceed.Grid.GridElement).BackColor = Color.White
-                                CType(wrow.Cells(wcellno), _
+                                CType(wrow.Cells(wcellno - 1), _
                                     Xceed.Grid.GridElement).Tag = "existing"
                             End If
                         End If
@@ -335,7 +337,7 @@ err_set_comm:
                         Case Else
                             Dim workinglabel As Button = admp.combutton
                             If workinglabel IsNot Nothing Then
-                                com.Enabled = False
+                                workinglabel.Enabled = workflag
                             End If
                             workcontrol.BackColor = adm_control_colour(workflag)
                     End Select
