@@ -434,6 +434,7 @@ Handle_Error:
         ' Column names are inserted only while a constraint or trigger definition is being edited.
         If constraint_display Or trigger_display Then
             s = ec.CurrentLineText
+            start_p = ec.CurrentColumn - 1
             qu = ""
             If start_p > 0 Then
                 c = Mid(s, start_p, 1)
