@@ -405,7 +405,7 @@ ErrHand:
 		If strLeft(adm_sql_entries(1).sql, 4) = "db2 " Then
 			'adminstration sql, constructed natively but excuted as text
 			'try to run this sql with the specialized db2 command
-			adm_sql_from_array(db, True)
+			sqlstring = adm_sql_from_array(db, True)
 			run_db2_command(db, sqlstring, statm, True, "", False) 'for now
 		Else
 			'ok, edited gridm now to run the query
