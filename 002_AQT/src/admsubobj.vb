@@ -164,7 +164,7 @@ Friend Class admsubobj
 		mvarshowparm = ""
 		
 		mvarmand = False
-		mvarcompare_this = False
+		mvarcompare_this = ""
 		mvarshowif = ""
 		mvarobj_action_number = 0
 		' Slot 0 is never filled here; the getters never read it.
