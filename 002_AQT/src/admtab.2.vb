@@ -337,7 +337,6 @@ err_delcol:
 		Else
 			'if it is just an optional field then stop
 			If Len(subobj.DelSQL) > 0 Then
-				datarow1.Tag = "deleted"
 				font1 = New Font(datarow1.Font, FontStyle.Strikeout)
 				datarow1.BackColor = System.Drawing.Color.Yellow
 				datarow1.Font = font1
@@ -345,6 +344,7 @@ err_delcol:
 					datarow1.Tag = "alt"
 					cell1.BackColor = System.Drawing.Color.Yellow
 				Next
+				datarow1.Tag = "deleted"
 			End If
 		End If
 
