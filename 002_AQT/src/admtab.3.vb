@@ -491,7 +491,7 @@ set_grid_defaults_err:
 
             ' Display column i is written to cell i - 1, and column names are matched to
             ' parameters without regard to case.
-            For i = 1 To xg.Columns.Count - 1
+            For i = 1 To xg.Columns.Count
                 colname = arel.disp_col(i)
                 If colname <> "" Then
                     For Each admp In relobj.Parameters
