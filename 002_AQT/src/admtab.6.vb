@@ -97,7 +97,7 @@ Partial Friend Class admtab
             If init_schema <> "" Then
                 tabname = init_schema
             Else
-                If adm.ParmOK(adm.Schema_Parmno) Then
+                If tabname = "" AndAlso adm.ParmOK(adm.Schema_Parmno) Then
                     tabname = CType(adm.Parameters(adm.Schema_Parmno), admparm).Value
                 End If
             End If
@@ -108,7 +108,9 @@ Partial Friend Class admtab
                 change_value(adm.Schema_Parm, tabname)
             End If
             If adm.ParmOK(adm.Name_Parmno) Then
-                objname = CType(adm.Parameters(adm.Name_Parmno), admparm).Value
+                If objname = "" Then
+                    objname = CType(adm.Parameters(adm.Name_Parmno), admparm).Value
+                End If
                 set_grid_value(adm.Parameters(adm.Name_Parmno), objname, modeindex, adm)
                 change_value(adm.Name_Parm, objname)
             End If
