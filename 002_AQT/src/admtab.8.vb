@@ -334,6 +334,7 @@ Partial Friend Class admtab
                 ' BeginEdit on Delete Row
                 Me.IsCancellingRowInsert = True
                 values.Clear()
+                Me.insertionEdit = False
                 Return
             End If
 
