@@ -1651,7 +1651,7 @@ exit_canusel:
                 .Appearance.FillMode = AppearanceFillMode.DataPoints
 
                 'Set the DataLabels properties
-                .DataLabels.VertAlign = chartseries.pie_DataLabelsAlignment
+                .LabelMode = chartseries.pie_DataLabelsAlignment
                 .DataLabels.Format = chartseries.pie_DatalabelsFormat
                 .DataLabels.Mode = chartseries.pie_DataLabelsMode
                 .DataLabels.DrawEvery = chartseries.pie_DataLabelsDrawEvery

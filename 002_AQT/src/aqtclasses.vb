@@ -20,9 +20,9 @@ Friend Class AQTChartEx
     
 
     Friend Function ToScript() As String
-        ' The values are not passed through enquote here, unlike AQTChartSeries.ToScriptStatement.
+        ' The values are passed through enquote here, as in AQTChartSeries.ToScriptStatement.
         ' Any key FromScript does not recognise is ignored.
-        Return "col=" & ExcludeCol & ",op=" & ExcludeOp & ",val=" & ExcludeVal
+        Return "col=" & enquote(ExcludeCol, ",") & ",op=" & enquote(ExcludeOp, ",") & ",val=" & enquote(ExcludeVal, ",")
     End Function
     
    
@@ -35,9 +35,10 @@ Friend Class AQTChartEx
         v = ""
         w = ""
         Dim sp_coll As Microsoft.VisualBasic.Collection
-        sp_coll = splitup_line_coll(inline, ",")
+        sp_coll = splitup_line_coll(inline, ",", True, True)
         For Each la As String In sp_coll
             split_two(la, "=", v, w, True)
+            w = dequote(w)
             Select Case v
                 Case "col"
                     ExcludeCol = w
@@ -308,7 +309,7 @@ Friend Class AQTChartSeries
 
         ElseIf TypeOf Series Is PieSeries Then
             With CType(Series, PieSeries)
-                pie_DataLabelsAlignment = .DataLabels.VertAlign
+                pie_DataLabelsAlignment = .LabelMode
                 pie_DatalabelsFormat = .DataLabels.Format
                 pie_DataLabelsMode = .DataLabels.Mode
                 pie_DataLabelsDrawEvery = .DataLabels.DrawEvery
