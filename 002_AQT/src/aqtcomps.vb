@@ -335,7 +335,7 @@ Public Class AQTMultObjects
                 Next
             End If
             If Not (exclude_tables Is Nothing) Then
-                ShowTable = True
+                If include_tables Is Nothing Then ShowTable = True
                 For Each obj1 As String In exclude_tables
                     obj1 = removechar(obj1, """", False)
                     If (StrComp(obj1, tabname, CompareMethod.Text) = 0) Then
