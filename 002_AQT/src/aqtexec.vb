@@ -44,6 +44,7 @@ Friend Class aqtQBall
             ' If anything above throws, the statement is not added.
             AddQB(newqb, union_op, lbrak, rbrak)
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -177,7 +178,7 @@ Friend Class aqtQBall
             Next
             Return True
         Catch ex As Exception
-            Return True
+            Return False
         End Try
     End Function
     Public Sub MoveUp(queryno As Short)
@@ -371,7 +372,7 @@ Public Class aqttimer
     Private NumEvents As Short
     Public Sub New(Optional NumberOfEvents As Short = 1)
         Dim i As Short
-        start_time = Now.TimeOfDay
+        start_time = New TimeSpan(DateTime.UtcNow.Ticks)
         If NumberOfEvents < 1 Then NumberOfEvents = 1
         ' The arrays are used 1-based, with element 0 unused. A count below 1 is raised to 1.
         ReDim event_time(NumberOfEvents)
@@ -382,7 +383,7 @@ Public Class aqttimer
         NumEvents = NumberOfEvents
     End Sub
     Public Sub ResetTimer()
-        start_time = Now.TimeOfDay
+        start_time = New TimeSpan(DateTime.UtcNow.Ticks)
     End Sub
     Public Function GetElapsed() As String
         Return "elapsed=" & GetElapsedSecsF()
@@ -390,7 +391,7 @@ Public Class aqttimer
     Public Function GetElapsedSecs() As Double
         Dim end_time As TimeSpan
 
-        end_time = Now.TimeOfDay
+        end_time = New TimeSpan(DateTime.UtcNow.Ticks)
         end_time = end_time.Subtract(start_time)
         Return end_time.TotalSeconds()
     End Function
@@ -402,12 +403,12 @@ Public Class aqttimer
         ' Event numbers above the count are ignored here, in AfterEvent and in EventTime, where
         ' they give 0.
         If EventNumber > NumEvents Then Exit Sub
-        event_start(EventNumber) = Now.TimeOfDay
+        event_start(EventNumber) = New TimeSpan(DateTime.UtcNow.Ticks)
     End Sub
     Public Sub AfterEvent(Optional EventNumber As Short = 1)
         If EventNumber > NumEvents Then Exit Sub
         Dim end_time As TimeSpan
-        end_time = Now.TimeOfDay
+        end_time = New TimeSpan(DateTime.UtcNow.Ticks)
         end_time = end_time.Subtract(event_start(EventNumber))
         ' Adds to the running total, so repeated Before/After pairs for one event accumulate.
         event_time(EventNumber) = event_time(EventNumber) + end_time.TotalSeconds
