@@ -52,11 +52,12 @@ Friend Class aqtline
     Public Sub MoveLine(ByVal NewStartPoint As Point, ByVal NewEndPoint As Point, ByVal StraightLine As Boolean)
         ' The old path is painted white before the points change, because the erase has to retrace
         ' exactly the old segments.
+        Dim c As Color = line_colour
         drawline(spoint, epoint, Color.White)
         spoint = NewStartPoint
         epoint = NewEndPoint
         If StraightLine Then line_style = 0 Else line_style = 1
-        drawline(spoint, epoint, Color.Black)
+        drawline(spoint, epoint, c)
     End Sub
 
     Public Property Colour() As Color
@@ -88,6 +89,9 @@ Friend Class aqtline
         line_colour = col
         ' A two-point polygon renders as the single segment between them.
         mygraphics.DrawPolygon(mypen, linePoints)
+        mygraphics.Dispose()
+        mypen.Dispose()
+        mypen2.Dispose()
     End Sub
 
     Public Function DistanceFromLine(ByVal FromPoint As Point) As Integer
@@ -171,7 +175,7 @@ Friend Class aqtline
                 Dim angle3 As Single = angle2 - angle1
 
                 'Calculate the leg of the angle
-                Dim x As Single = (p1.X - a) / System.Math.Cos(angle1)
+                Dim x As Single = If(p1.X = a, (p1.Y - b) / System.Math.Sin(angle1), (p1.X - a) / System.Math.Cos(angle1))
 
                 dist = CInt((System.Math.Sin(angle3)) * x)
                 dL = System.Math.Cos(angle3) * x
