@@ -141,7 +141,7 @@ Friend Class AQTLoadOptions
     Friend Function GetIgnoreIfs() As Collection
         Dim r As New Collection
         Try
-            Dim a As Object = splitup_line_coll(load_options.IgnoreIf, ",", True, False, False, "", False, False, False, False, False, False, False, False)
+            Dim a As Object = splitup_line_coll(IgnoreIf, ",", True, False, False, "", False, False, False, False, False, False, False, False)
             For Each s As String In a
                 r.Add(split_three(s, ".", False, True))
             Next
@@ -159,6 +159,7 @@ Friend Class AQTLoadOptions
         source_type = "F" 'file
         column_spec_types = "" : column_null = ""
         load_spec = ""
+        load_spec_names = "" : load_spec_types = ""
         filename = ""
 
         fileheader = False
@@ -220,6 +221,7 @@ Friend Class AQTLoadOptions
         todate = True
 
         insert_mode = False 'do an insert based load
+        gen_script = False
         update_mode = False 'do an update based load
         delete_contents = False 'delete db table contents (before load)
         Mode = 0 'load will use default values in AQTDatabase.set_load_mode
@@ -254,6 +256,7 @@ Friend Class AQTLoadOptions
         ' -1 means no scan row count was given. ToString never writes -1.
         create_scan_rows = -1
         fixed_format = False
+        fixed_format_control_file = ""
         fixed_format_style = "O"
         fixed_format_positions = Nothing
 
@@ -395,8 +398,8 @@ Friend Class AQTLoadOptions
 
         ' bulkinsert needs insert mode and a limit above 1. The limit is always written together
         ' with the flag.
-        If load_options.use_bulk_insert And insert_mode And load_options.bulk_statement_limit > 1 Then
-            txt = txt & ",bulkinsert=y,bulklimit=" & load_options.bulk_statement_limit
+        If use_bulk_insert And insert_mode And bulk_statement_limit > 1 Then
+            txt = txt & ",bulkinsert=y,bulklimit=" & bulk_statement_limit
         End If
         If truncate_strings = True Then
             txt = txt & ",trunc=y"
