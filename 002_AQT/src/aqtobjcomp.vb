@@ -208,6 +208,7 @@ err_handler:
             End If
             ' dbname2 and filter are written only when saving by schema.
             If usename Then
+                If database(0) <> "" Then s &= ",dbname1=" & database(0)
                 If database(1) <> "" Then s &= ",dbname2=" & database(1)
                 If filt <> "" Then s &= ",filter=" & filt
             End If
