@@ -189,6 +189,7 @@ Friend Class AQTOptionProfile
                 AddOption(aKeyArray(iLoop), DSNName)
             Next
         End If
+        curKey.Close()
 
     End Sub
 
@@ -211,7 +212,7 @@ Friend Class AQTOptionProfile
     Public Sub DeleteProfile()
         'Now Update the registry
         Try
-            Dim curRegKey As String = RegKeyHighLevelName + "\" + ProfileName
+            Dim curRegKey As String = RegKeyHighLevelName
             ' Only current-user profiles are deleted. Local-machine profiles are left as they are,
             ' and errors are ignored.
             If LocalMachine = False Then
