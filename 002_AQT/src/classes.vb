@@ -109,6 +109,9 @@ init:
 
         ' This is True only when the grid has a single displayable column.
         single_cell_selected = (endcol = startcol)
+        If single_cell_selected Then
+            cell_selected = CType(row, Xceed.Grid.CellRow).Cells(xg.Columns.GetColumnAtDisplayableIndex(0).Index)
+        End If
         SetSelectionColour()
     End Sub
 
@@ -120,6 +123,12 @@ init:
             Exit Sub
         End If
         If TypeOf (xg.CurrentRow) Is Xceed.Grid.InsertionRow Then
+            Exit Sub
+        End If
+        If TypeOf (xg.CurrentRow) Is Xceed.Grid.GroupManagerRow Then
+            Exit Sub
+        End If
+        If xg.CurrentColumn Is Nothing Then
             Exit Sub
         End If
         If has_selection Then
@@ -258,7 +267,7 @@ init:
         If r Is Nothing Then Exit Sub
 
         ' set start selected cell
-        startrow = r.Index
+        startrow = xg.GetSortedDataRows(True).IndexOf(r)
         startcol = xg.CurrentColumn.DisplayableIndex
 
         ' set end selected cell
@@ -266,6 +275,7 @@ init:
         endcol = startcol
 
         single_cell_selected = True
+        cell_selected = xg.CurrentCell
 
         SetSelectionColour()
     End Sub
@@ -491,8 +501,8 @@ init:
                                 Else
                                     If IsNumeric(v) Then
                                         ' Only values accepted by IsNumeric are added, and they
-                                        ' are converted with Val.
-                                        tot = tot + Val(v)
+                                        ' are converted with CDbl.
+                                        tot = tot + CDbl(v)
                                         hasvals = True
                                     End If
                                 End If
