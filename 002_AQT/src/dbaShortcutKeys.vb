@@ -140,6 +140,7 @@ Friend Class dbaShortcutKeys
                 ' are added.
                 If tsmItemRef.DropDownItems.Count > 0 Then
                     For i = 0 To tsmItemRef.DropDownItems.Count - 1
+                        If Not TypeOf tsmItemRef.DropDownItems(i) Is ToolStripMenuItem Then Continue For
                         tsmSubItem = tsmItemRef.DropDownItems(i)
                         nameCol = tsmSubItem.Name
                         dpCol = tsmItemPath
