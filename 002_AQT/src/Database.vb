@@ -1139,7 +1139,7 @@ done:
     ''' Switches database by rewriting the DATABASE key of the connect string and reconnecting. The
     ''' key match ignores case, and the key is added when absent.
     ''' </summary>
-    Public Sub PostgresSQLSwitchDB(ByVal db As AQTDatabase, ByVal newdbname As String, ByVal errmsg As String)
+    Public Sub PostgresSQLSwitchDB(ByVal db As AQTDatabase, ByVal newdbname As String, ByRef errmsg As String)
         Try
             If db Is Nothing Then Exit Sub
             If db.dbobj Is Nothing Then Exit Sub

@@ -328,6 +328,7 @@ err_handler:
         If switchdb = db.logon_database Then
             set_dbname(db)
         Else
+            Dim prevdb As String = db.logon_database
             db.logon_database = switchdb
             If dbug Then Call mod_trace("Switching to a new dbs", switchdb, "", "", "", "", "", "", "")
 
@@ -335,6 +336,7 @@ err_handler:
             ' failure only the status bar shows the message.
             msg = change_database(switchdb)
             If Len(msg) > 0 Then
+                db.logon_database = prevdb
                 ToolStripStatusLabel1.Text = msg
             Else
                 ObjTree = Nothing
@@ -396,11 +398,11 @@ err_handler:
             If db.aqt_type = "I" Then
                 sqlc = "database " & format_col_name(db, switchdb, False, False)
                 errmsgx = SQLExecD(db, sqlc, False, "", True, True, Nothing, 0, Nothing)
-                db.switchdbs = switchdb
                 If Len(errmsgx) > 0 Then
                     change_database = errmsgx
                     Exit Function
                 End If
+                db.switchdbs = switchdb
             ElseIf db.aqt_type = "H" Then
                 sqlc = "set catalog " & format_col_name(db, switchdb, False, False)
                 errmsgx = SQLExecD(db, sqlc, False, "", True, True, Nothing, 0, Nothing)
