@@ -28,7 +28,10 @@ Public Class dbaabout2
         ' The logo is optional. If the file is absent, pb1 stays empty.
         fname = file_dir(fname) & "aqt1.png"
         If fileexists(fname, True) = True Then
-            pb1.Image = Image.FromFile(fname)
+            If pb1.Image IsNot Nothing Then pb1.Image.Dispose()
+            Dim logo As Image = Image.FromFile(fname)
+            pb1.Image = New Bitmap(logo)
+            logo.Dispose()
         End If
 
         ' Milliseconds per timer tick. OK is enabled after 10 ticks, so the evaluation wait is
