@@ -206,7 +206,7 @@ Friend Class dbaaddparm
 
     Private Sub rbtype_CheckedChanged(sender As Object, e As EventArgs) Handles rbtype2.CheckedChanged, rbtype1.CheckedChanged
         Try
-            gblist.Visible = False
+            gblist.Visible = rbtype1.Checked And (cmbfunc.SelectedIndex = 8)
 
             gbQuery.Visible = rbtype2.Checked
 
@@ -373,7 +373,7 @@ Friend Class dbaaddparm
                 Case 7
                     s = "$option(exportdir)"
                 Case 8
-                    SetListValueT()
+                    If rbtype1.Checked Then s = SetListValue()
             End Select
             gbdate.Visible = (cmbfunc.SelectedIndex = 2)
             pnlenv.Visible = (cmbfunc.SelectedIndex = 5)
