@@ -43,6 +43,7 @@ Friend Class dbabase64
         On Error GoTo ErrorHandler
         Dim str_out As String = ""
         Dim str_in, str As String
+        Dim file_open As Boolean = False
         str_in = ""
 
         ' Both names are needed even though only one is read, because the other one is the output
@@ -100,6 +101,7 @@ Friend Class dbabase64
         x = FreeFile()
         ' OpenMode.Output creates the file or replaces its whole contents.
         FileOpen(x, txtfile(1 - i).Text, OpenMode.Output)
+        file_open = True
         ' PrintLine adds a line terminator after the converted text, so the output file ends with
         ' one more line break than the conversion produced.
         PrintLine(x, str_in)
@@ -109,6 +111,8 @@ Friend Class dbabase64
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Exit Sub
 ErrorHandler:
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+        If file_open Then FileClose(x)
         err_msg_simple("comfileenc_Click", Err.Description, "")
     End Sub
 
@@ -134,9 +138,9 @@ ErrorHandler:
                 filename = file_name(txtfile(index).Text)
                 Select Case index
                     Case 0
-                        txtfile(1).Text = filename & ".txt"
+                        txtfile(1).Text = filename & ".enc"
                     Case 1
-                        txtfile(0).Text = filename & ".enc"
+                        txtfile(0).Text = filename & ".txt"
                 End Select
             End If
         End If
