@@ -251,9 +251,10 @@ Friend Class dbabatchadd
                     End If
                     splitsql_queryinfo(db1, st, queryinfo)
                     If queryinfo.type = "SEL" Then
-                        ' This is overwritten on every SELECT, so it ends up holding the last
-                        ' SELECT in the script, not the first.
-                        first_select_stmt = st
+                        ' Only the first SELECT in the script is kept.
+                        If first_select_stmt = "" Then
+                            first_select_stmt = st
+                        End If
                         has_select = True
                         ' Order matters: an export command only covers SELECTs that come after it.
                         ' A SELECT placed before any export command still sets needsexport.
@@ -361,6 +362,7 @@ Friend Class dbabatchadd
                 MsgBox("Job " & jobname & " saved" & res, MsgBoxStyle.Information)
             Else
                 MsgBox(res, MsgBoxStyle.Exclamation)
+                Exit Function
             End If
             saved = True
             show_control_panel = chkshow.Checked
@@ -395,9 +397,8 @@ Friend Class dbabatchadd
                             dt = Now()
                         End If
                     Case 2
-                        ' For Daily the day list is not reloaded by cbmfreq_SelectedIndexChanged,
-                        ' so the start date is today plus whatever index the combo still holds.
-                        dt = Now().AddDays(cmbday.SelectedIndex)
+                        ' For Daily the day list is not used, so the start date is today.
+                        dt = Now()
                     Case 3 'weekly cmbday.selectedindex = 0 = Sunday
                         ' For example, with Sunday at index 0, Wednesday at index 3 gives 2^3 = 8.
                         .daysofweek = 2 ^ cmbday.SelectedIndex 'daysofweek is a bit mask   
@@ -515,9 +516,11 @@ Friend Class dbabatchadd
                     End If
                     cmbftype_SelectedIndexChanged(Nothing, Nothing)
                 Else
-                    ' With no export needed, the export step (panel 3) is skipped. btnprev_Click
-                    ' skips it again when going back.
-                    ep = 4
+                    ' With no export needed, the export step (panel 3) is skipped unless scheduling
+                    ' is disabled, when it is the last step. btnprev_Click skips it when going back.
+                    If Not opt.DisableCreateSchedule.value Then
+                        ep = 4
+                    End If
                 End If
 
                 btnnext.Focus()
@@ -569,19 +572,26 @@ Friend Class dbabatchadd
                         End Select
                 End Select
                 .sheetname = txtsheet.Text
-                ' txtmaxrows must hold an integer. Otherwise CInt throws, the catch ends the
-                ' update here, and the string delimiter and file mode keep their previous values.
-                .maxrows = CInt(txtmaxrows.Text)
+                ' txtmaxrows must hold an integer. Otherwise maxrows keeps its previous value.
+                Try
+                    .maxrows = CInt(txtmaxrows.Text)
+                Catch exrows As Exception
+                End Try
                 .stringdelimval = txtsdelim.Text
 
-                ' Only the flag for the chosen mode is set. The other two flags are not cleared
-                ' here.
+                ' The flag for the chosen mode is set and the other two flags are cleared.
                 Select Case cmbfilemode.SelectedIndex
                     Case 0
                         .newfile = True
+                        .overwrite = False
+                        .append = False
                     Case 1
+                        .newfile = False
                         .overwrite = True
+                        .append = False
                     Case 2
+                        .newfile = False
+                        .overwrite = False
                         .append = True
                 End Select
             End With
@@ -743,7 +753,7 @@ Friend Class dbabatchadd
             df = cmbfile.Text
             df = Replace(df, "<", "(")
             df = Replace(df, ">", ")")
-            fn = get_save_file_name(cmbfile.Text, spt, _
+            fn = get_save_file_name(df, spt, _
                                         1, "", "", True)
             If fn = "" Then Exit Sub
             ' Parentheses in the returned name become angle brackets so that placeholders come
