@@ -432,6 +432,7 @@ Partial Class dbachart
     Private Sub cmbLineStyle_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles cmbLineStyle.SelectedIndexChanged
         Try
             If selected_series Is Nothing Then Exit Sub
+            If loading_series Then Exit Sub
             Dim line As LineSeries = CType(selected_series.Series, LineSeries)
             ' Each style brings its own depth (0 for 2D, 50 for 3D, 10 for ribbon and step).
             ' SetLineControls then re-syncs the enabled state of the depth and fill controls.
