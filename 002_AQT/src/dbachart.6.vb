@@ -224,6 +224,7 @@ Partial Class dbachart
                 do_chart(False, False, True, False, False, False)
             End If
         Catch ex As Exception
+            err_msg_simple("dbachart > setcols: ", ex.Message, "")
         End Try
         settingListBoxes = False
     End Sub
