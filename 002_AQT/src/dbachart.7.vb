@@ -398,11 +398,13 @@ Partial Class dbachart
 				SetListBoxes()
 				HaveLoadedCols = True
 			End If
+		Catch ex As Exception
+			err_msg_simple("dbachart > ChartLocked: ", ex.Message, "")
+		Finally
 			' Menu and toolbar are synced last, so both show the state whichever one triggered it.
-			' If loading fails, this step is skipped.
+			' This step runs even if loading fails.
 			menlocked.Checked = lock
 			butt_setchecked(ts, "ChartLock", lock)
-		Catch
 		End Try
 	End Sub
 
