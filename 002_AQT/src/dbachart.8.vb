@@ -50,11 +50,15 @@ Partial Friend Class dbachart
     Private Sub btnLabelFreq_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLabelFreq.Click
         Try
             If rblab2.Checked Then
+                If Not IsNumeric(txtTickEvery.Text) Then
+                    MessageBox.Show("Enter a number")
+                    Exit Sub
+                End If
                 UpdateNumberOfTicks(CDbl(txtTickEvery.Text))
             Else
                 ' A tick count is used for scaled axes or when Xaxis is not set. A dimension X
-                ' axis instead puts labels every N data points. Non-numeric text throws in CDbl or
-                ' CInt, and the chart is then not redrawn.
+                ' axis instead puts labels every N data points. Non-numeric interval text is
+                ' reported to the user and nothing is applied.
                 If chart.ScalingSelected Or Not Xaxis Then
                     UpdateMaxTickCount(CInt(txtTickCount.Value))
                 Else
@@ -368,11 +372,11 @@ Partial Friend Class dbachart
             If TabLoading Then Exit Sub
             If txtDataNum.Text = "" Then Exit Sub
 
-            ' IsNumeric accepts text such as "2.5" or values above Integer.MaxValue. Integer.Parse
-            ' throws on these, and the Catch drops them silently. This handler stores the count
-            ' but does not redraw.
-            If IsNumeric(txtDataNum.Text) Then
-                chart.ChartNumVals = Integer.Parse(txtDataNum.Text)
+            ' Only whole numbers within the Integer range are accepted; other text is reported to
+            ' the user. This handler stores the count but does not redraw.
+            Dim n As Integer
+            If Integer.TryParse(txtDataNum.Text, n) Then
+                chart.ChartNumVals = n
             Else
                 MessageBox.Show("Enter a number")
             End If
@@ -639,6 +643,7 @@ Partial Friend Class dbachart
                 Exit Sub
             End If
             If TypeOf xgex.CurrentCell.CellEditorManager.TemplateControl Is WinComboBox Then
+                RemoveHandler xgex.CurrentCell.CellEditorManager.ActivatingControl, AddressOf CellEditorManager_ActivatingControl
                 AddHandler xgex.CurrentCell.CellEditorManager.ActivatingControl, AddressOf CellEditorManager_ActivatingControl
             End If
         Catch ex As Exception
