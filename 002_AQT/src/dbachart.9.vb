@@ -286,7 +286,7 @@ Partial Friend Class dbachart
             Try
                 ' The file is loaded into a separate control, so the chart on screen is never
                 ' changed here.
-                Dim chart0 As Xceed.Chart.ChartControl = New Xceed.Chart.ChartControl
+                Using chart0 As Xceed.Chart.ChartControl = New Xceed.Chart.ChartControl
                 chart0.State.LoadFromFile(FileName)
                 Dim i As Short = chart0.Labels.Count
                 ' The info note is read from the last label. A file with no labels is left alone.
@@ -309,8 +309,9 @@ Partial Friend Class dbachart
                     End If
 
                 End If
+                End Using
             Catch ex As Exception
-
+                err_msg_simple("dbachart > meneditinfo_Click: ", ex.Message, "")
             End Try
         Catch ex As Exception
 
