@@ -569,7 +569,8 @@ Partial Class admmon
         'menvarh
         '
         Me.menvarh.Name = "menvarh"
-        Me.menvarh.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.V), System.Windows.Forms.Keys)
+        Me.menvarh.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
+            Or System.Windows.Forms.Keys.V), System.Windows.Forms.Keys)
         Me.menvarh.Size = New System.Drawing.Size(235, 22)
         Me.menvarh.Text = "&Variable Row Height"
         '

@@ -2949,7 +2949,8 @@ Partial Class dbachart
         Me.menToolbar.Text = "Chart toolbar"
         'mendata
         Me.mendata.Name = "mendata"
-        Me.mendata.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.V), System.Windows.Forms.Keys)
+        Me.mendata.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
+            Or System.Windows.Forms.Keys.V), System.Windows.Forms.Keys)
         Me.mendata.Size = New System.Drawing.Size(207, 22)
         Me.mendata.Text = "Show Data Values"
         'mendz
