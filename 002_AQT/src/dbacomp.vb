@@ -36,6 +36,8 @@ Friend Class dbacomp
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
             loading_grid = False
         Catch ex As Exception
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+            loading_grid = False
             Call err_msg_simple("dbacomp > Do_Compare: ", ex.Message, "")
         End Try
 	End Sub
@@ -113,6 +115,7 @@ Friend Class dbacomp
 		getting_cols = False
 		Exit Sub
 err_renamed: 
+        getting_cols = False
         Call err_msg_simple("get_cols", Err.Description, "")
 	End Sub
 	Private Sub reset_sort(ByRef slotno As Short, ByRef order() As Short)
@@ -293,6 +296,7 @@ err_renamed:
         Try
             If getting_cols Then Exit Sub
             Dim compare_row As Xceed.Grid.DataRow
+            Dim start_row As Integer = rowno
             Do
                 ' Rows with an empty cell 0 or cell 2 are skipped. At the last row the sub exits
                 ' without loading.
@@ -300,6 +304,7 @@ err_renamed:
                     rowno = rowno + 1
                     compare_row = comp.xg.DataRows(rowno)
                 Else
+                    rowno = start_row
                     Exit Sub
                 End If
             Loop While compare_row.Cells(0).Value = "" Or compare_row.Cells(2).Value = ""
@@ -326,11 +331,13 @@ err_renamed:
         Try
             If getting_cols Then Exit Sub
             Dim compare_row As Xceed.Grid.DataRow
+            Dim start_row As Integer = rowno
             Do
                 If rowno > 0 Then
                     rowno = rowno - 1
                     compare_row = comp.xg.DataRows(rowno)
                 Else
+                    rowno = start_row
                     Exit Sub
                 End If
             Loop While compare_row.Cells(0).Value = "" Or compare_row.Cells(2).Value = ""
