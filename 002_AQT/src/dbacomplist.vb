@@ -33,8 +33,8 @@ Friend Class dbacomplist
         schema1 = schema1 & complist.db1.name
         If Not complist.db2 Is Nothing Then
             If Len(complist.db2.dbms_owner) > 0 Then schema2 = complist.schema2 & " in "
+            schema2 = schema2 & complist.db2.name
         End If
-        schema2 = schema2 & complist.db2.name
         Me.Text = "Compare Schemas: " & schema1 & " to " & schema2
         xgcomp.Columns(0).Title = schema1
         xgcomp.Columns(2).Title = schema2
@@ -220,7 +220,7 @@ ctrap:
             dbacomp.ShowDialog()
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
         Exit Sub
     End Sub
