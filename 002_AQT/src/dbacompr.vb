@@ -137,7 +137,7 @@ L0:
             lstcols.TopIndex = 0
         Catch ex As System.Exception
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-            MsgBox("Error while reading file " & f & vbNewLine & ex.Message)
+            MsgBox("Error while reading file " & Me.f & vbNewLine & ex.Message)
         End Try
     End Sub
 	Public Sub setup_window()
@@ -304,7 +304,7 @@ NextCol:
         Dim n, r As Integer
         Dim mess As String = ""
         Dim ind As Short
-        numcols = xg.Columns.Count
+        numcols = If(xg2 Is Nothing, xg.Columns.Count, Math.Min(xg.Columns.Count, xg2.Columns.Count))
         Try
             success = False
             n = 0
@@ -452,5 +452,12 @@ NextCol:
 
     Private Sub lstcols_SelectedValueChanged(sender As Object, e As EventArgs) Handles lstcols.SelectedValueChanged
         Call do_caption()
+    End Sub
+
+    Private Sub lstcols_ItemCheck(sender As Object, e As System.Windows.Forms.ItemCheckEventArgs) Handles lstcols.ItemCheck
+        ' The new check state is applied after this event, so the rebuild is queued.
+        If Me.IsHandleCreated Then
+            Me.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf do_caption))
+        End If
     End Sub
 End Class
