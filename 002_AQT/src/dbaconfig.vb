@@ -280,7 +280,8 @@ L1:
         rtn = " "
         PrintLine(x, rtn)
         For Each lis As AQTCfgObjList In dbgroup.ObjList
-            rtn = "menu2;" & menuset & ";" & lis.header & ";"
+            ' The set number read from the file is kept, because menu1 rows find their set by it.
+            rtn = "menu2;" & lis.menunum & ";" & lis.header & ";"
             PrintLine(x, rtn)
             For Each objlst As AQTCfgObjListEntry In lis.ObjListEntry
                 query = objlst.query
@@ -296,6 +297,7 @@ L1:
             PrintLine(x, rtn)
         Next lis
         For Each objdtl As AQTCfjObjDetail In dbgroup.ObjDetails
+            menuset = menuset + 1
             rtn = "menu3;" & menuset & ";" & objdtl.header & ";"
             ' Only non-empty obj_type entries 1 to 5 are written, each followed by ";".
             For i = 1 To 5
@@ -345,7 +347,7 @@ L1:
         ' funcs being ordered by coltype, e.g. A,A,B gives two lines, but A,B,A gives three.
         For Each fn As AQTCfgFunc In dbgroup.funcs
             If fn.coltype <> lastcol Then
-                If menuset > 1 Then
+                If lastcol <> "" Then
                     PrintLine(x, rtn)
                 End If
                 lastcol = fn.coltype
@@ -364,7 +366,7 @@ L1:
         ' line, and "*" after the coltype marks exactmatch.
         For Each cst As AQTCfgConst In dbgroup.consts
             If cst.coltype <> lastcol Then
-                If menuset > 1 Then
+                If lastcol <> "" Then
                     PrintLine(x, rtn)
                 End If
                 lastcol = cst.coltype
@@ -471,7 +473,7 @@ L2:
             Exit Sub
         End If
 
-        txtqueryno.Text = CType(xgMenu1.DataRows(xgMenu1.DataRows.IndexOf(xgMenu1.CurrentRow)), CellRow).Cells(2).Value.ToString
+        txtqueryno.Text = CType(xgMenu1.DataRows(xgMenu1.DataRows.IndexOf(xgMenu1.CurrentRow)), CellRow).Cells(1).Value.ToString
         ' Loading menus here must not count as a config change, so the flag is saved now and
         ' restored at the end.
         existed = changeconfig
