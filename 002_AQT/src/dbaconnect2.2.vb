@@ -298,7 +298,7 @@ err:
         save_datasources()
         ' Data sources are reloaded and saved before the filter is applied. During Load this runs
         ' before txtfilter and txtfilterD are filled.
-        do_filter(Me.txtfilter.Text, Me.txtfilterD.Text)
+        do_filter((Me.txtfilter.Text), (Me.txtfilterD.Text))
     End Sub
     Public Sub load_recent(Optional ByVal fullmode As Boolean = False)
         On Error GoTo err

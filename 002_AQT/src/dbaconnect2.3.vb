@@ -350,7 +350,7 @@ vberror:
     Private Sub txtfilter_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtfilter.TextChanged, txtfilterD.TextChanged
         SetFilterColour(txtfilter, "Filter")
         SetFilterColour(txtfilterD, "Filter")
-        do_filter(txtfilter.Text, txtfilterD.Text)
+        do_filter((txtfilter.Text), (txtfilterD.Text))
     End Sub
 
     Public Sub save_datasources()
@@ -556,6 +556,7 @@ vberror:
     End Sub
 
     Private Sub lstdsn_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lstdsn.SelectedIndexChanged
+        If lstdsn.SelectedIndex < 0 Then Exit Sub
         txtdbs.Text = lstdsn.SelectedItem & ".dsn"
         txtuser.Text = ""
         txtpwd.Text = ""
