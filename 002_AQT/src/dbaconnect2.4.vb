@@ -339,7 +339,7 @@ error_:
             For Each fname2 In list1
                 If fname <> fname2 Then
                     x = x + 1
-                    If x < 20 Then Save_Setting("Save", "Access" & CStr(x), fname2, False, False, False)
+                    If x <= 20 Then Save_Setting("Save", "Access" & CStr(x), fname2, False, False, False)
                 End If
             Next
             ' Clears every slot after the last one written, so entries from a longer earlier list
@@ -377,7 +377,7 @@ error_:
                     count_neg = count_neg + 1
                 End If
             Next
-            GetRecentAccessDB()
+            GetRecentAccess()
             MsgBox("Purged " & CStr(count_neg) & " entries")
         Catch ex As Exception
         End Try
