@@ -91,7 +91,7 @@ Partial Friend Class dbaconnect2
 
                 If Not checkfield(txtdbs, "Database") Then Exit Function
                 If Not checkfield(txtsqlmach, "Machine Name") Then Exit Function
-                connstring = "Driver={" & cmbsqlserver.Text & "}" & ";SERVER=" & txtsqlmach.Text & IIf(txtsqldbs.Text <> "", ";DATABASE=" & txtsqldbs.Text, "") & IIf(chksqltrust.Checked, ";TRUSTED_CONNECTION=YES;", "")
+                connstring = "Driver={" & cmbsqlserver.Text & "}" & ";SERVER=" & txtsqlmach.Text & IIf(txtsqldbs.Text <> "", ";DATABASE=" & txtsqldbs.Text, "") & IIf(chksqltrust.Checked, ";TRUSTED_CONNECTION=YES;", ";")
                 ' A trusted connection authenticates through Windows, so no UID/PWD is appended.
                 adduserpwd = Not (chksqltrust.Checked)
 
