@@ -256,6 +256,7 @@ err_mencompare_click:
                             indnum(3) = 1
                             indname(3, 1) = xgData.Columns(curcell_col).Title
                             indunique(3) = True
+                            key_is_unique = indunique(3)
                             GoTo check_pk_loop
                         End If
 
@@ -680,6 +681,7 @@ ex_sql_gen_simple:
         End If
 
         dbaou.ShowDialog()
+        dbaou.Dispose()
 
         If Not flag1 Then
             'exit if cancel pressed
