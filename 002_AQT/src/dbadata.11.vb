@@ -23,6 +23,7 @@ Partial Friend Class dbadata
         Dim done_msg As Boolean
         Dim colcnt, ind_num_old As Short
         Dim update_mode, save_mblank, doscroll As Boolean
+        Dim mblank_off As Boolean = False
         Dim row_cnt, quick_count As Integer
         On Error GoTo err_handler
         response = ""
@@ -40,8 +41,10 @@ Partial Friend Class dbadata
 
         ' The font is captured before the fetch and reapplied to the grid afterwards.
         Dim cfont As System.Drawing.Font = xgData.Font
-        If Not check_dbs_active() Then Exit Sub
-        If aqtq Is Nothing Then Exit Sub
+        If Not check_dbs_active() OrElse aqtq Is Nothing Then
+            DoingGetMoreRows = False
+            Exit Sub
+        End If
         ' Update mode, the numbering column and row-number visibility are saved so they can be
         ' restored after the fetch.
         update_mode = Me.upd_mode
@@ -63,12 +66,14 @@ Partial Friend Class dbadata
             ' straight after it.
             save_mblank = opt.mult_blank.value
             opt.mult_blank.value = False
+            mblank_off = True
             ' The row count before the fetch marks the first new row, which is scrolled to below.
             row_cnt = xgData.DataRows.Count
             ' Rows are fetched from the recordset offset after those already shown; e.g. startrow
             ' 1 with 50 grid rows starts at offset 51.
             do_sql_new(db, qinfo.sql, PROC_NAME, opt.maxrows(db), opt.maxcol(db), xgData, "A", done_msg, response, quick_count, False, ToolStripStatusLabel1, Nothing, aqtq, True, False, False, False, True, Nothing, Me, False, False, 1, False, startrow + xgData.DataRows.Count, False, False, False, False, True, False, False, False, Nothing, False, False, Nothing, Nothing, Nothing, abortbutton, pausebutton, q, "", Nothing, True)
             opt.mult_blank.value = save_mblank
+            mblank_off = False
         Else
             ' No grid is passed here, so row_cnt stays 0 and the first row becomes current.
             do_sql_new(db, qinfo.sql, PROC_NAME, opt.maxrows(db), opt.maxcol(db), Nothing, "S", done_msg, response, quick_count, False, ToolStripStatusLabel1, Nothing, aqtq, True, False, False, False, True, Nothing, Me, False, False, 1, False, startrow + xgData.DataRows.Count, False, False, False, False, True, False, False, False, Nothing, False, False, Nothing, Nothing, Nothing, abortbutton, pausebutton, q, "", Nothing, True)
@@ -129,6 +134,7 @@ done:
 err_handler:
         ' After reporting, control goes to done so the button and flag are reset.
         err_msg_simple("getmore", Err.Description, "")
+        If mblank_off Then opt.mult_blank.value = save_mblank
         GoTo done
     End Sub
 
@@ -314,6 +320,8 @@ err_handler:
             gridselRel.StartSel()
             set_rel_buttons()
         Catch ex As Exception
+            show_related = False
+            err_msg_simple("Setup_Related_Items", ex, "")
         End Try
     End Sub
 
