@@ -313,7 +313,7 @@ Partial Friend Class dbadata
         Dim layoutfile As String
         Dim gridinfo As aqtsqlgridinfo
 
-        ' Any error while opening a saved result ends the handler without a message.
+        ' Any error while opening a saved result ends the handler with a message.
         On Error GoTo cerror
 
         prompt = opt.querydir.value & "\aqt.grd"
@@ -336,6 +336,7 @@ Partial Friend Class dbadata
         set_font_xg(xgData, tempfont)
         Exit Sub
 cerror:
+        err_msg_simple("menretrieve", Err.Description, "")
     End Sub
 
     Private Sub menrh_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles menrh.Click
@@ -392,6 +393,7 @@ cerror:
         End If
         Exit Sub
 cerror:
+        err_msg_simple("mensave", Err.Description, "")
     End Sub
 
     Private Sub menselall_Click(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles menselall.Click
@@ -670,10 +672,10 @@ cerror:
             ' viewer's file type; otherwise the cell text is written to aqt.<type> in the temp
             ' folder.
             If aqtfile <> "" Then
-                ' pos is the first dot in the file name.
-                pos = InStr(aqtfile, ".")
+                ' pos is the last dot in the file name.
+                pos = InStrRev(aqtfile, ".")
 
-                If pos > 0 Then
+                If pos > InStrRev(aqtfile, "\") Then
                     tmpfile = strLeft(aqtfile, pos) & sendto(ind).fType
                 Else
                     tmpfile = aqtfile & "." & sendto(ind).fType
