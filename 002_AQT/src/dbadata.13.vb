@@ -376,6 +376,7 @@ L0:
 
             reportForm = New GenerateReportForm(xgData, reportStylesDirectoryPath)
             reportForm.ShowDialog()
+            reportForm.Dispose()
 
         Catch Ex As Exception
             MsgBox("Cannot run report" & vbCrLf & Ex.Message)
@@ -456,14 +457,17 @@ L0:
         End If
 
         m_filterRow.Font = New System.Drawing.Font(m_filterRow.Font, FontStyle.Regular) 'make font not bold
+        RemoveHandler CType(xg.DataRowTemplate, Xceed.Grid.CellRow).EditEnded, AddressOf DataRowTemplate_EditEnded
         AddHandler CType(xg.DataRowTemplate, Xceed.Grid.CellRow).EditEnded, AddressOf DataRowTemplate_EditEnded
         For Each cell As Xceed.Grid.Cell In CType(xg.DataRowTemplate, Xceed.Grid.CellRow).Cells
+            RemoveHandler cell.ValueChanged, AddressOf cell_ValueChanged
             AddHandler cell.ValueChanged, AddressOf cell_ValueChanged
         Next
 
         xg.EndInit()
         m_filterRow.FillFilters()
         ' Regrouping rebuilds the rows, so the filters are applied again.
+        RemoveHandler xg.GroupingUpdated, AddressOf GroupingUpdated
         AddHandler xg.GroupingUpdated, AddressOf GroupingUpdated
         m_fillingGrid = False
     End Sub
