@@ -162,9 +162,6 @@ ex:
     End Sub
     Private Sub InsertionRow1_EditCanceled(ByVal sender As Object, ByVal e As System.EventArgs) Handles InsertionRow1.EditCanceled
         Try
-            ' values only holds what was typed in this edit, so an edit with nothing typed needs
-            ' no saving.
-            If values.Count = 0 Then Exit Sub
             Dim row As InsertionRow = TryCast(sender, InsertionRow)
             Dim val As Object = Nothing
             ' After a successful insert the cancel only resets state, so the inserted values are
@@ -174,6 +171,9 @@ ex:
                 values.Clear()
                 Exit Sub
             End If
+            ' values only holds what was typed in this edit, so an edit with nothing typed needs
+            ' no saving.
+            If values.Count = 0 Then Exit Sub
             If Not row Is Nothing Then
                 ' Typed values are kept as IdleValue so the next EditBegun can restore them.
                 For Each key As String In values.Keys
