@@ -459,13 +459,14 @@ err_handler:
             ' Suggests output.xls in the query folder for this database.
             fname = opt.querydir(db) & "\output.xls"
             fname = get_save_file_name(fname, "*.xls|XLS Files", 1, "Export to Excel", opt.querydir(db), True)
+            If fname = "" Then Exit Sub
             exporter = New Xceed.Grid.Exporting.ExcelExporter
             ' Only values and column headers are exported, without grid colours or fonts.
             exporter.IncludeGridStyles = False
             exporter.IncludeColumnHeaders = True
             exporter.Export(xgData, fname)
         Catch ex As Exception
-
+            err_msg_simple("dbadata > menexgrid_Click: ", ex.Message, "")
         End Try
     End Sub
 End Class
