@@ -408,10 +408,12 @@ err_Renamed:
             Next drow
             ' This is reached only after the row loop ends without a jump, which means every row
             ' matched.
-            nhid += 1
             ' HideColumn writes its own status text, which the summary further down replaces.
             HideColumn(xgData.Columns(r - 1))
-            msg = ModString.concat(msg, xgData.Columns(r - 1).Title, ", ")
+            If Not xgData.Columns(r - 1).Visible Then
+                nhid += 1
+                msg = ModString.concat(msg, xgData.Columns(r - 1).Title, ", ")
+            End If
 
 gonext:
         Next r
