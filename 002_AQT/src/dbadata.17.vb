@@ -399,7 +399,7 @@ Partial Friend Class dbadata
 			' here.
 			If searchcol = "" Then Exit Sub
 
-			FindCol(searchcol, 0)
+			If Not FindCol(searchcol, 0) Then Exit Sub
 			If searchcol = "" Then Exit Sub
 			For Each c As Xceed.Grid.Column In grid_get_sorted_column_list(xgData)
 				If InStr(c.FieldName, searchcol, CompareMethod.Text) > 0 Then
