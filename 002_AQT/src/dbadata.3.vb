@@ -121,10 +121,9 @@ err_handler:
                     sval = row.Cells(colno).Value.ToString()
                     If Not isnullstring(sval) Then
                         If IsNumeric(sval) Then
-                            ' Val reads only "." as a decimal point, so "2,5" becomes "2.5" and
-                            ' adds 2.5.
-                            sval = Replace(sval, ",", ".")
-                            tot = tot + Val(sval)
+                            ' CDbl reads the value with the same separators IsNumeric accepted,
+                            ' so "2,5" adds 2.5 where "," is the decimal point.
+                            tot = tot + CDbl(sval)
                             got_val = True
                         Else
                             Return ret
@@ -192,7 +191,7 @@ err_handler:
                     get_layout_filename = fname
                     GoTo L0
                 Else
-                    lname = queryname
+                    lname = fname
                 End If
             End If
 
@@ -468,6 +467,8 @@ L0:
         If index = 1 Then
             gridsel.StartSel()
             xgData.Visible = True
+            fetching_data = False
+            dbadata_refresh = False
             Exit Sub
         End If
 
@@ -565,6 +566,9 @@ L0:
         Exit Sub
 err_handler:
         xgData.Visible = True
+        fetching_data = False
+        dbadata_refresh = False
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Call err_msg_simple(fname, Err().Description, "")
     End Sub
 
