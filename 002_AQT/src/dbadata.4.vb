@@ -33,7 +33,7 @@ Partial Friend Class dbadata
                 strVal = CStr(CType(r, CellRow).Cells(colno).Value)
                 If IsNumeric(strVal) Then
                     'Column is numeric; get the value
-                    dblData = dblData + Val(strVal)
+                    dblData = dblData + CDbl(strVal)
                 End If
             End If
         Next r
@@ -123,6 +123,9 @@ Partial Friend Class dbadata
         End If
         mycolnum = 0
         If ncols = 0 Then
+            xgData.Visible = True
+            fetching_data = False
+            System.Windows.Forms.Cursor.Current = Cursors.Default
             Exit Function
         End If
         ' Column values are 1-based, so index 0 of rowcarray is never used.
@@ -302,6 +305,7 @@ Partial Friend Class dbadata
 Display_it:
 
         'display result
+        xgData.Visible = True
         If sb2 IsNot Nothing Then sb2.Text = get_data
         If dbug Then t2time = DateAndTime.Now.TimeOfDay 'start
 
@@ -370,6 +374,10 @@ Aborted:
         Dim cell As Cell
         Dim incell As InsertionCell
         For Each c In xgData.Columns
+            RemoveHandler c.SortDirectionChanged, New EventHandler(AddressOf ResetSelection)
+            RemoveHandler c.VisibleChanged, New EventHandler(AddressOf ResetSelection)
+            RemoveHandler c.VisibleIndexChanged, New EventHandler(AddressOf ColVisibleIndexChanged)
+            RemoveHandler c.FixedChanged, New EventHandler(AddressOf FixedChanged)
             AddHandler c.SortDirectionChanged, New EventHandler(AddressOf ResetSelection)
             AddHandler c.VisibleChanged, New EventHandler(AddressOf ResetSelection)
             AddHandler c.VisibleIndexChanged, New EventHandler(AddressOf ColVisibleIndexChanged)
@@ -377,12 +385,16 @@ Aborted:
         Next
 
         For Each cell In CType(Me.ColumnManagerRow1, CellRow).Cells
+            RemoveHandler cell.MouseEnter, New EventHandler(AddressOf ColumnManagerRow1_MouseEnter)
+            RemoveHandler cell.MouseLeave, New EventHandler(AddressOf ColumnManagerRow1_MouseLeave)
+            RemoveHandler cell.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf ColumnManagerRow1_MouseDown)
             AddHandler cell.MouseEnter, New EventHandler(AddressOf ColumnManagerRow1_MouseEnter)
             AddHandler cell.MouseLeave, New EventHandler(AddressOf ColumnManagerRow1_MouseLeave)
             AddHandler cell.MouseDown, New System.Windows.Forms.MouseEventHandler(AddressOf ColumnManagerRow1_MouseDown)
         Next
 
         For Each incell In CType(Me.InsertionRow1, CellRow).Cells
+            RemoveHandler incell.LeavingEdit, New LeavingEditEventHandler(AddressOf insertionCell_LeavingEdit)
             AddHandler incell.LeavingEdit, New LeavingEditEventHandler(AddressOf insertionCell_LeavingEdit)
         Next
 
