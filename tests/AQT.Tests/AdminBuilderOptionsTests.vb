@@ -267,4 +267,60 @@ Public Class AdminBuilderOptionsTests
         Assert.StartsWith("AQT v11", parts(3))
     End Sub
 
+    ' ---- a negated "= null" condition of the query builder ----
+
+    <Fact>
+    Public Sub QueryBuilder_negated_equals_null_condition_becomes_is_not_null_and_finds_the_rows()
+        Dim gui = BuildQuery("adm_items")
+        Dim result = OnUi(Function()
+                              Dim qb As AQT.aqtQB = gui.GetType().GetField("QB", Flags).GetValue(gui)
+                              Dim tc = qb.QTabs.Cast(Of AQT.QTab).First().Cols.Cast(Of AQT.QTabCol).First(Function(c) c.colname = "name")
+                              ' Where: name = null, with Not ticked
+                              qb.AddWhere(New AQT.QWhere With {.tabcol = tc, .op = "=", .value1 = "null", .opnot = True})
+                              gui.gensql(gui.db)
+                              Dim text = gui.ec.Text
+                              gui.menrun_Click(gui.menrun, EventArgs.Empty)
+                              Dim xg As Xceed.Grid.GridControl = gui.GetType().GetField("current_xg", Flags).GetValue(gui)
+                              Dim rows = xg.DataRows.Count
+                              gui.Close()
+                              Return text & "|" & rows
+                          End Function)
+        Assert.Matches("(?is)where\s+name\s+is not null\s*\|2$", result)
+    End Sub
+
+    ' ---- Group Window List kept under a key of its own ----
+
+    <Fact>
+    Public Sub Options_ok_saves_group_window_list_under_its_own_name_and_leaves_edit_check_number()
+        Dim yes = OnUi(Function() New Timer With {.Interval = 40})
+        OnUi(Sub()
+                 AddHandler yes.Tick, AddressOf AnswerCreateFolder
+                 yes.Start()
+             End Sub)
+        Dim dlg = OpenOptions()
+        Dim section = OnUi(Function() AQT.Module1.opt.registry_section)
+        Dim original = OnUi(Function() dlg.chkwingroup.Checked)
+        Dim editCheck = OnUi(Function() dlg.chkedcheck.Checked)
+        Try
+            OnUi(Sub()
+                     dlg.chkwingroup.Checked = Not original
+                     dlg.comsave.PerformClick()
+                 End Sub)
+            Pump()
+            Assert.Equal(Not original, OnUi(Function() AQT.Module1.opt.GroupWindowList.value))
+            Assert.Equal(editCheck, OnUi(Function() AQT.Module1.opt.edit_check_number.value))
+            Assert.Equal(If(Not original, "y", "n"), OnUi(Function() AQT.Module2.Get_Setting(section, "GroupWindowList", Nothing)))
+            Assert.Equal(If(editCheck, "y", "n"), OnUi(Function() AQT.Module2.Get_Setting(section, "EditCheckNumber", If(editCheck, "y", "n"))))
+        Finally
+            dlg = OpenOptions()
+            OnUi(Sub()
+                     dlg.chkwingroup.Checked = original
+                     dlg.comsave.PerformClick()
+                     If dlg.Visible Then dlg.comcancel.PerformClick()
+                     yes.Dispose()
+                 End Sub)
+            Pump()
+        End Try
+    End Sub
+
 End Class
