@@ -165,4 +165,28 @@ Public Class DataJobsTests
         Assert.Equal({"id", "name"}, shown.ToArray)
     End Sub
 
+    ' ---- compare of delimited and binary files (ModComp) ----
+
+    <Fact>
+    Public Sub File_compare_finds_the_first_differing_byte_and_decimal_columns_match()
+        StartProgram()
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "g2_filecomp")
+        IO.Directory.CreateDirectory(dir)
+        Dim f1 = IO.Path.Combine(dir, "a.out"), f2 = IO.Path.Combine(dir, "b.out")
+        Dim size As Integer
+        ' plain text that differs at the sixth byte (offset 5)
+        IO.File.WriteAllText(f1, "abcdeX")
+        IO.File.WriteAllText(f2, "abcdeY")
+        Dim text = OnUi(Function() AQT.ModComp.compare_files(f1, f2, size))
+        ' binary output whose bytes are no valid UTF-16, differing in the first byte
+        IO.File.WriteAllBytes(f1, {&H0, &HD8, &H0, &HD8})
+        IO.File.WriteAllBytes(f2, {&H1, &HD8, &H0, &HD8})
+        Dim binary = OnUi(Function() AQT.ModComp.compare_files(f1, f2, size))
+        IO.Directory.Delete(dir, True)
+        Assert.Equal("Files are different at byte 5", text)
+        Assert.Equal("Files are different at byte 0", binary)
+        ' a delimited-file column read as decimal in the second file only: ".5" is 0.5
+        Assert.Equal(0S, OnUi(Function() AQT.ModComp.compare_one("0.5", "char", ".5", "decimal", 0S)))
+    End Sub
+
 End Class
