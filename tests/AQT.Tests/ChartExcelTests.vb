@@ -140,4 +140,39 @@ Public Class ChartExcelTests
         End Try
     End Sub
 
+    ' ---- rows left out of a chart (AQTChart.load_series) ----
+
+    <Fact>
+    Public Sub ChartSql_leaves_out_the_axis_label_of_a_row_whose_values_are_all_null()
+        Dim made = MakeTable("label VARCHAR(10), amount INTEGER", {({"a", "10"}), ({"b", "20"}), ({"c", "35"})})
+        Try
+            OnUi(Sub() made.Item1.db.dbobj.CreateQuery(-1).ExecDirect("UPDATE " & made.Item2 & " SET amount = NULL WHERE label = 'b'"))
+            Dim sql = "SELECT label, amount FROM " & made.Item2 & " ORDER BY label"
+            Dim chart = OnUi(Function()
+                                 Dim d As New AQT.dbachart
+                                 d.db = made.Item1.db
+                                 d.xg = Nothing
+                                 d.setvars(made.Item2, "", sql, True, made.Item1.db, "", "", "", "", False)
+                                 d.Show()
+                                 Return d
+                             End Function)
+            Pump()
+            Dim drawn = OnUi(Function()
+                                 ' nulls are left out (the default); the user charts the amount by label
+                                 chart.lstdata.SetItemChecked(chart.lstdata.Items.IndexOf("amount"), True)
+                                 chart.lstlabels.SelectedItem = "label"
+                                 chart.comchart.PerformClick()
+                                 Dim s = chart.xc.Charts(0).Series(0)
+                                 Dim r = New With {.Values = s.Values.Cast(Of Object).Select(Function(v) CDbl(v)).ToArray(),
+                                                   .Axis = CType(chart.xc.Charts(0).Axes(2), Xceed.Chart.Core.Axis).Labels.ToArray()}
+                                 chart.Close()
+                                 Return r
+                             End Function)
+            Assert.Equal({10.0, 35.0}, drawn.Values)
+            Assert.Equal({"a", "c"}, drawn.Axis)
+        Finally
+            Drop(made)
+        End Try
+    End Sub
+
 End Class
