@@ -32,4 +32,11 @@ Public Class LoadColumnFunctionTests
         End Try
     End Sub
 
+    ' Issue 60 (ModString.4.vb): the column function round with 0 decimals gives the rounded whole number.
+    <Fact>
+    Public Sub Column_function_round_with_no_decimals_gives_the_whole_number()
+        Dim rounded = OnUi(Function() {"2.6", "2.4", "10.2", "-7.5"}.Select(Function(v) AQT.ModString.dofunc(v, "round(0)", "")).ToArray())
+        Assert.Equal({"3", "2", "10", "-8"}, rounded)
+    End Sub
+
 End Class

@@ -88,4 +88,16 @@ Public Class SqlWindowTests
         Assert.Equal({"name", "two"}, ShownRows(w).ToArray())
     End Sub
 
+    ' Issue 60 (Module1.6.vb): Format SQL on a statement it does not format gives the statement back whole.
+    <Fact>
+    Public Sub FormatSql_keeps_a_statement_it_does_not_format_whole()
+        Dim sql = "update sqlwin_rows set name = 'x' where id = 1"
+        Dim msg = ""
+        Dim text = sql
+        Dim formatted = OnUi(Function() AQT.Module1.format_sql(Nothing, text, msg))
+        Assert.Equal(sql, formatted)
+        Assert.Equal(sql, text)
+        Assert.StartsWith("SQL not formatted", msg)
+    End Sub
+
 End Class
