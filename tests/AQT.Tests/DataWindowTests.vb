@@ -251,4 +251,19 @@ Public Class DataWindowTests
         Assert.Equal({"1|one|1.50", "2|deux|2.00", "3|three|3.00"}, DbRows("jdata_rowform"))
     End Sub
 
+    ' --- the data font that the options give the grid ---
+
+    ''' <summary>A font size with a character set (script) set comes out the same size as without one.</summary>
+    <Fact>
+    Public Sub GetFont_with_a_script_gives_the_same_size_as_without()
+        Dim sizes = OnUi(Function()
+                             Dim name = SystemFonts.DefaultFont.Name
+                             Using plain = AQT.Module1.GetFont(name, "10", "", False), withScript = AQT.Module1.GetFont(name, "10", "1", False)
+                                 Return {plain.SizeInPoints, withScript.SizeInPoints}
+                             End Using
+                         End Function)
+        Assert.Equal(10.0, sizes(0), 2)
+        Assert.Equal(sizes(0), sizes(1), 2)
+    End Sub
+
 End Class

@@ -100,4 +100,14 @@ Public Class SqlWindowTests
         Assert.StartsWith("SQL not formatted", msg)
     End Sub
 
+    ''' <summary>Each condition of a WHERE with three parts joined by AND gets a line of its own.</summary>
+    <Fact>
+    Public Sub FormatSql_puts_each_and_condition_of_a_where_on_a_line_of_its_own()
+        Dim explorer = Connect("AQTMariaDB")
+        Dim formatted = OnUi(Function() AQT.Module1.format_sql(explorer.db, "SELECT id FROM t WHERE id = 1 AND name = 'b' AND id < 3", "", False, False))
+        Dim lines = formatted.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Trim()).ToArray()
+        Assert.Contains(lines, Function(l) Text.RegularExpressions.Regex.IsMatch(l, "^AND\s+name = 'b'$"))
+        Assert.Contains(lines, Function(l) Text.RegularExpressions.Regex.IsMatch(l, "^AND\s+id < 3$"))
+    End Sub
+
 End Class
