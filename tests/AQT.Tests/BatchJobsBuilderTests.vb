@@ -123,4 +123,18 @@ Public Class BatchJobsBuilderTests
         Assert.True(ran = "ran", ran & vbLf & sql)
     End Sub
 
+    ' ---- the script split that the batch job builder parses ----
+
+    ''' <summary>A script split into its statements: a line comment inside a statement stays in it, and "go" on a line of its own ends a statement.</summary>
+    <Fact>
+    Public Sub Script_split_keeps_a_line_comment_in_its_statement_and_ends_statements_at_go()
+        Dim r = OnUi(Function()
+                         Dim semi = AQT.Module2.SplitSQLIntoStmts("SELECT id -- the key" & vbCrLf & "FROM g6_t;" & vbCrLf & "SELECT 2;", Nothing, ";")
+                         Dim go = AQT.Module2.SplitSQLIntoStmts("SELECT 1" & vbCrLf & "go" & vbCrLf & "SELECT 2" & vbCrLf & "go", Nothing, "go")
+                         Return New With {.Semi = semi.Cast(Of String).ToArray(), .Go = go.Cast(Of String).ToArray()}
+                     End Function)
+        Assert.Equal({"SELECT id -- the key" & vbCrLf & "FROM g6_t", "SELECT 2"}, r.Semi)
+        Assert.Equal({"SELECT 1", "SELECT 2"}, r.Go)
+    End Sub
+
 End Class

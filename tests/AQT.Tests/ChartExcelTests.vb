@@ -175,4 +175,22 @@ Public Class ChartExcelTests
         End Try
     End Sub
 
+    ' ---- a chart's exclusion rule in the chart's script ----
+
+    ''' <summary>An exclusion value holding a comma, written with the chart's script and read back, is whole again.</summary>
+    <Fact>
+    Public Sub Chart_exclusion_value_with_a_comma_is_read_back_whole()
+        Dim back = OnUi(Function()
+                            Dim xc As New Xceed.Chart.ChartControl
+                            Dim ch As New AQT.AQTChart(xc)
+                            ch.ExcludeVals.Add(New AQT.AQTChartEx With {.ExcludeCol = "label", .ExcludeOp = "=", .ExcludeVal = "b,c"})
+                            Dim script = ch.ToScript(xc, False, False, "")
+                            Dim again As New AQT.AQTChart(xc)
+                            again.FromScript(script, False)
+                            Dim x = CType(again.ExcludeVals(1), AQT.AQTChartEx)
+                            Return x.ExcludeCol & "|" & x.ExcludeOp & "|" & x.ExcludeVal
+                        End Function)
+        Assert.Equal("label|=|b,c", back)
+    End Sub
+
 End Class

@@ -341,4 +341,59 @@ Public Class GridStandInTests
         IO.Directory.Delete(dir, True)
     End Sub
 
+    ' ---- a pivot that sums the grid's first column ----
+
+    ''' <summary>A pivot whose analysis column is the grid's first column sums it: g6_pivot (id, name, amount) grouped by amount, pivoted on name, summing id.</summary>
+    <Fact>
+    Public Sub Pivot_sums_the_first_column_when_it_is_the_analysis_column()
+        Exec("DROP TABLE IF EXISTS g6_pivot")
+        Exec("CREATE TABLE g6_pivot (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
+        Insert("g6_pivot", {"1", "one", "1.50"}, {"2", "two", "2.00"}, {"3", "one", "3.00"})
+        Dim ex = Explorer()
+        Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(ex, "xgtab"))
+        OnUi(Sub() ex.txtfilter.Text = "g6_pivot")
+        Pump()
+        Try
+            ClickRow(g, 0)
+            OnUi(Sub()
+                     AQT.Module1.last_window_created = Nothing
+                     Click(ex, "mendisp_Click")
+                 End Sub)
+            Pump(1000)
+        Finally
+            OnUi(Sub() ex.txtfilter.Text = "")
+        End Try
+        Dim w As AQT.dbadata = OnUi(Function() AQT.Module1.last_window_created)
+        Dim asked = 0
+        MdiForm.BeginInvoke(New Action(Sub() w.menpiv.PerformClick()))
+        ' the user groups by amount, pivots on name and sums id, the first column; error dialogs are answered with OK
+        For i = 1 To 40
+            Pump(200)
+            OnUi(Sub()
+                     For Each f In Application.OpenForms.OfType(Of AQT.dbaerr)().Where(Function(x) x.Visible).ToList()
+                         f.comok.PerformClick()
+                     Next
+                     Dim d = Application.OpenForms.OfType(Of AQT.dbapiv)().FirstOrDefault(Function(x) x.Visible)
+                     If d Is Nothing OrElse asked > 0 Then Return
+                     asked = i
+                     ' the dialog keeps the group column an earlier pivot chose, so it is cleared first
+                     d.lstgroup.ClearSelected()
+                     d.lstgroup.SetSelected(d.lstgroup.Items.IndexOf("amount"), True)
+                     d.lstpiv.SelectedItem = "name"
+                     d.lstanal.SelectedItem = "id"
+                     d.comok.PerformClick()
+                 End Sub)
+            If asked > 0 AndAlso i > asked + 8 Then Exit For
+        Next
+        Dim pivot = OnUi(Function() CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbadata))
+        Dim totals = OnUi(Function() pivot.GetXG().DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(CDbl(r.Cells("Total").Value))).ToArray)
+        OnUi(Sub()
+                 pivot.Close()
+                 w.Close()
+             End Sub)
+        Exec("DROP TABLE IF EXISTS g6_pivot")
+        Assert.True(asked > 0, "no pivot dialog came up")
+        Assert.Equal({"1", "2", "3"}, totals)
+    End Sub
+
 End Class
