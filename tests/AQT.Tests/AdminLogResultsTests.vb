@@ -111,4 +111,32 @@ Public Class AdminLogResultsTests
                                 End Sub)
     End Sub
 
+    ' --- Authorities highlighting ---
+
+    ''' <summary>Authorities: a privilege changed in the first privilege column turns yellow when the user moves on to another cell, as one in a later column does.</summary>
+    <Fact>
+    Public Sub Authorities_change_in_the_first_privilege_column_is_highlighted()
+        Extended("AQTPostgres", Sub(ex)
+                                    AnswerErrors()
+                                    Exec(ex, "drop table if exists public.g7_auth")
+                                    Assert.Equal("", Exec(ex, "create table public.g7_auth (id int)"))
+                                    Assert.Equal("", Exec(ex, "grant select, update on public.g7_auth to postgres"))
+                                    Choose(ex, "public", "g7_auth")
+                                    AdminClick(ex, "Table Privileges")
+                                    Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admauth)().Last())
+                                    Dim colours = OnUi(Function()
+                                                           SetCell(f, "postgres", "Select", "N")
+                                                           SetCell(f, "postgres", "Update", "N")
+                                                           Dim g = Grid(f, "xg")
+                                                           g.CurrentColumn = g.Columns(0)
+                                                           Dim row = g.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "postgres")
+                                                           Return {"Select", "Update"}.Select(Function(t) t & "=" & row.Cells(g.Columns.Cast(Of Xceed.Grid.Column).First(Function(c) c.Title = t).Index).BackColor.Name).ToArray()
+                                                       End Function)
+                                    OnUi(Sub() f.Close())
+                                    Exec(ex, "drop table if exists public.g7_auth")
+                                    Assert.Equal({"Select=Yellow", "Update=Yellow"}, colours)
+                                    Assert.Empty(errors)
+                                End Sub)
+    End Sub
+
 End Class
