@@ -242,4 +242,31 @@ Public Class SqlWindowJobsTests
         Assert.Contains(files, Function(f) IO.File.ReadAllText(f).Contains(sql))
     End Sub
 
+    ' ---- the batch job's export file mode ----
+
+    ''' <summary>A file mode changed on the export step (Replace, then back to Create New) is saved as the one chosen last.</summary>
+    <Fact>
+    Public Sub CreateBatchJob_saves_the_file_mode_chosen_last()
+        Dim w = SqlWindow()
+        OnUi(Sub() w.ec.Text = "SELECT id FROM " & table & " WHERE id = 2")
+        Dim add = Dialog(Of AQT.dbabatchadd)(w, "menbatch_Click")
+        OnUi(Sub()
+                 CType(Member(add, "txtname"), TextBox).Text = "g8_filemode_job"
+                 Dim nxt = CType(Member(add, "btnnext"), Button)
+                 Dim mode = CType(Member(add, "cmbfilemode"), ComboBox)
+                 nxt.PerformClick()               ' name, to the SQL step
+                 nxt.PerformClick()               ' SQL, to the export step
+                 mode.SelectedIndex = 1           ' Replace
+                 nxt.PerformClick()               ' to the schedule step
+                 CType(Member(add, "btnprev"), Button).PerformClick()
+                 mode.SelectedIndex = 0           ' Create New after all
+                 nxt.PerformClick()
+                 CType(Member(add, "btnsave"), Button).PerformClick()
+             End Sub)
+        Pump(1000)
+        Dim files = IO.Directory.GetFiles(Environment.GetEnvironmentVariable("HOME"), "g8_filemode_job*", IO.SearchOption.AllDirectories)
+        Assert.Contains(files, Function(f) IO.File.ReadAllText(f).Contains("filemode=new"))
+        Assert.DoesNotContain(files, Function(f) IO.File.ReadAllText(f).Contains("filemode=replace"))
+    End Sub
+
 End Class
