@@ -402,4 +402,42 @@ Public Class ExportCompareTests
         End Try
     End Sub
 
+    ' --- export script statements on plain input ---
+
+    ''' <summary>Runs an export script statement ($dir stands for a new directory) and its query through the program's script runner, error dialogs answered with OK; the directory.</summary>
+    Private Shared Function RunExportScript(ByVal explorer As AQT.dbatab, ByVal export As String, ByVal sql As String) As String
+        Dim dir = NewDir("xg3_").Replace("\", "/")
+        Dim result = "", ok As Boolean
+        Dim errors = AdminHost.ErrorsOf(Sub() OnUi(Sub()
+                                                       Dim stmts As New Collection From {export.Replace("$dir", dir), sql}
+                                                       AQT.Module1.do_sql_mult(explorer.db, stmts, result, ok, "", True, False, False, "", True, 1, False, "", New AQT.AQTQueryReq, Nothing, Nothing, "S")
+                                                   End Sub))
+        Assert.True(ok And errors.Count = 0, result & " / " & String.Join(" / ", errors))
+        Return dir
+    End Function
+
+    <Fact>
+    Public Sub ExportScript_in_fast_mode_appending_to_a_new_file_creates_it()
+        Dim explorer = Connect("AQTPostgres")
+        Dim dir = RunExportScript(explorer, "--aqt export,file=$dir/new.csv,type=csv,filemode=append,fastmode=yes,prompt=no", "SELECT 'ann,1' AS line")
+        Try
+            Assert.True(IO.File.Exists(dir & "/new.csv"), "no file written: " & String.Join(" / ", Messages))
+            Assert.Contains("ann", IO.File.ReadAllText(dir & "/new.csv"))
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportScript_to_XmlDataset_escapes_an_ampersand_in_a_column_name()
+        Dim explorer = Connect("AQTPostgres")
+        Dim dir = RunExportScript(explorer, "--aqt export,file=$dir/ds.xml,type=xml,xmlformat=XmlDataset,prompt=no", "SELECT 1 AS ""a&b""")
+        Try
+            Dim doc = System.Xml.Linq.XDocument.Parse(IO.File.ReadAllText(dir & "/ds.xml"))
+            Assert.Contains("a&b", doc.Descendants("column").Select(Function(e) e.Value))
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
 End Class
