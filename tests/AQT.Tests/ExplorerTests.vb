@@ -204,7 +204,11 @@ Public Class ExplorerTests
     <InlineData("AQTPostgres", "PostgreSQL")>
     Public Sub Database_details_name_the_DBMS_and_the_driver(dsn As String, dbms As String)
         Dim ex = Explorer(dsn)
-        OnUi(Sub() ex.BeginInvoke(Sub() Click(ex, "mendbshelp_Click")))
+        Dim returned = False
+        OnUi(Sub() ex.BeginInvoke(Sub()
+                                      Click(ex, "mendbshelp_Click")
+                                      returned = True
+                                  End Sub))
         AdminHost.WaitForDialog(Of AQT.dbadbs)()
         Dim shown = OnUi(Function()
                              Dim f = AQT.My.MyProject.Forms.dbadbs
@@ -217,6 +221,13 @@ Public Class ExplorerTests
                              f.Close()
                              Return String.Join(" / ", all.ToArray)
                          End Function)
+        ' The dialog's modal loop ends only at its next window message, and the next case shows the same
+        ' form again: a repaint of the explorer gives the loop that message.
+        For i = 1 To 25
+            If returned Then Exit For
+            OnUi(Sub() ex.Invalidate())
+            Pump(200)
+        Next
         Assert.Contains("lbltype=" & dbms & " ", shown)
         Assert.Contains("lbldsn=" & dsn & " ", shown)
         Assert.Contains("lbluser=aqt ", shown)
