@@ -110,15 +110,8 @@ Partial Module ModExport
                                     ' rather than the file.
                                     filearooo = xl_sheet_exists(wb, export_options.sheetname)
                                     wb.Close()
-                                    xlapp3.Dispose()
-                                Else
-                                    ' cannot open workbook
-                                    xlapp3.Dispose()
-
-                                    If onlinemode Then MsgBox(errmsg2)
-                                    errmsg = errmsg2
-                                    Exit Try
                                 End If
+                                xlapp3.Dispose()
                             Else
                                 Dim wb2 As Microsoft.Office.Interop.Excel.Workbook = Nothing
 
@@ -139,12 +132,13 @@ Partial Module ModExport
                                 Else
                                     errmsg2 = errmsg3
                                 End If
+                            End If
 
-                                If errmsg2 <> "" Then
-                                    If onlinemode Then MsgBox(errmsg2)
-                                    errmsg = errmsg2
-                                    Exit Try
-                                End If
+                            ' cannot open workbook
+                            If errmsg2 <> "" Then
+                                If onlinemode Then MsgBox(errmsg2)
+                                errmsg = errmsg2
+                                Exit Try
                             End If
 
                             If filearooo Then
