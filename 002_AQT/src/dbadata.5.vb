@@ -135,7 +135,7 @@ Partial Friend Class dbadata
                         Return 2
                     End If
                     If MsgBox("Error updating row" & vbCrLf & err_msg & vbCrLf & "Hit OK to correct the data, or Cancel to cancel the update", _
-                            vbOKCancel + vbCritical + vbQuestion) = vbCancel Then
+                            vbOKCancel + vbCritical) = vbCancel Then
                         Return 1
                     End If
                     Return 2
@@ -308,7 +308,7 @@ err_handler:
         Else
             top_primary = 25
         End If
-        If panelparms.Visible Then
+        If panelparms.Visible And panelparms.Dock <> DockStyle.Bottom Then
             paramx = panelparms.Height
         Else
             paramx = 0
@@ -326,7 +326,7 @@ err_handler:
 
         ' Example: caption shown (45), parameter panel visible with height 60 but not docked at
         ' the bottom, find panel height 30 gives ts.Top + 45 + 5 + 60 + 0 + 30 = ts.Top + 140. A
-        ' bottom-docked panel adds its height both through paramx and through top_secondary.
+        ' bottom-docked panel adds its height only through top_secondary.
         sc.Top = ts.Top + top_primary + 5 + paramx + top_secondary
         sc.Height = Me.Height - sc.Top - statmsg.Height - statinfo.Height - 45
         sc.Left = 8
