@@ -366,6 +366,7 @@ open_dbarow_err:
         menunhideall.Enabled = hasundohide
 
         Dim refsqlok As Boolean
+        hasundohide = False
         If Not qinfo Is Nothing Then
             ' Stays False when qinfo is Nothing, which disables query, SQL and search.
             refsqlok = Not qinfo.procquery And Not pivot_display And Not mult_result_sets And Not is_external_file
@@ -684,7 +685,7 @@ setcolsQ_err:
         If Not tbd Then
             mentranst.Visible = upd_mode
         Else
-            mentrans.Visible = True
+            mentranst.Visible = True
         End If
         stattran.Visible = tbd
         If tbd Then stattran.Text = TransactionModeMessage(db)
