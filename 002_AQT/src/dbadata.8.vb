@@ -305,7 +305,7 @@ ErrorHandler:
                 basefname = DLGetFileFromRepository(fname, msg, False)
                 If msg <> "" Then
                     MsgBox("Unable to retrieve file " & fname & " from repository")
-                    Return Success
+                    Return False
                 End If
             End If
 
@@ -580,8 +580,10 @@ ErrorHandler:
         Catch ex As Exception
             msg = "Error while writing to file " & loc_fname & Chr(13) & Chr(10) & Err.Description
         Finally
-            MsgBox(msg)
-            ToolStripStatusLabel1.Text = msg
+            If msg <> "" Then
+                MsgBox(msg)
+                ToolStripStatusLabel1.Text = msg
+            End If
             If abortbutton IsNot Nothing Then abortbutton.Enabled = False
             Cursor.Current = Cursors.Default
             ' The writer may already be closed and set to Nothing, so a second close is guarded
