@@ -503,7 +503,7 @@ errhand:
             DoEvents()
           End If
 
-          If abort Then Exit For
+          If abort Then count -= 1 : Exit For
           sql = gen_changes_xg(row, "insert", errmsg)
           rc = apply_changes(sql, "insert", opt.edit_prompt_insert.value, False, errmsg, False, False)
           ' A failed insert leaves at once: has_pending_changes stays True, later rows keep their
@@ -525,8 +525,8 @@ errhand:
         End If
       Next row
 
-      ' Aborted only counts if rows are left over. With 20 pending rows and abort set at the 20th,
-      ' count is 20 and the status reads Completed.
+      ' Aborted only counts if rows are left over. count holds only the rows actually inserted,
+      ' so an abort at the last pending row still reads Aborted.
       Dim aborted As Boolean = abort And count < maxrows
 
       If aborted Then status = "Aborted" Else status = "Completed"
