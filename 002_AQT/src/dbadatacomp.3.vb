@@ -426,9 +426,8 @@ L0:     err_msg_simple("load_sgcols", Err.Description, "")
         datacomp_options.report_show = chkrshow.CheckState = CheckState.Checked
 
         datacomp_options.twopass = chktwopass.Checked
-        ' CInt raises an error on non-numeric text, which jumps to L0, so none of the settings
-        ' after this line are stored on that run.
-        datacomp_options.twopass_delay = CInt(txttwopassd.Text)
+        ' Val gives 0 for empty or non-numeric text, so the settings after this line are still stored.
+        datacomp_options.twopass_delay = CInt(Val(txttwopassd.Text))
         datacomp_options.twopass_use_parameterized_query = chk2parm.Checked
 
         datacomp_options.gen_diff = chkgendiff.Checked
