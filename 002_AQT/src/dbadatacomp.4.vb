@@ -522,8 +522,8 @@ err_:
 				dbanewtab.dbg = db(index).db_group
 			End If
 			dbanewtab.title = "Select table"
-			If txttable(0).Text <> "" Then
-				dbanewtab.title = dbanewtab.title & " to compare to " & txttable(0).Text & " in " & cmbdbs(0).Text
+			If txttable(1 - index).Text <> "" Then
+				dbanewtab.title = dbanewtab.title & " to compare to " & txttable(1 - index).Text & " in " & cmbdbs(1 - index).Text
 			End If
 			Dim tabtmp As String
 			' The other side's table name is handed to the list.
