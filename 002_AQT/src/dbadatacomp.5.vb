@@ -531,10 +531,10 @@ L0:
         fname = get_aqtfile(xgtext)
         If fname <> "" Then
             Dim jx As Int16
-            ' The name is cut at the first dot in the whole path and the target's extension
+            ' The name is cut at the last dot in the file name and the target's extension
             ' appended. For example, out.csv with type xls becomes out.xls.
-            jx = InStr(fname, ".")
-            If jx > 0 Then
+            jx = InStrRev(fname, ".")
+            If jx > 0 And jx > InStrRev(fname, "\") Then
                 fullfname = Strings.Left(fname, jx) & sendto(ix).fType
             Else
                 fullfname = fname & "." & sendto(ix).fType
@@ -559,7 +559,7 @@ L0:
         If sendto(ix).prog = "" Then
             i = ShellExecute(Me.Handle.ToInt32, "open", fullfname, 1, vbNullString, SW_SHOWNORMAL)
         Else
-            i = Shell(sendto(ix).prog & " " & fullfname, 1)
+            i = Shell(sendto(ix).prog & " """ & fullfname & """", 1)
         End If
         Exit Sub
 

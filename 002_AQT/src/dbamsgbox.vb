@@ -688,10 +688,10 @@ on_err:
 
         If sendto(i).fType = "" Then sendto(i).fType = "txt"
         If fname <> "" Then
-            ' InStr finds the first dot in the whole path. With fType "txt", "data.xml" becomes
+            ' InStrRev finds the last dot in the file name. With fType "txt", "data.xml" becomes
             ' "data.txt".
-            di = InStr(fname, ".")
-            If di > 0 Then
+            di = InStrRev(fname, ".")
+            If di > 0 And di > InStrRev(fname, "\") Then
                 newf = Strings.Left(fname, di) & sendto(i).fType
             Else
                 newf = fname & "." & sendto(i).fType
