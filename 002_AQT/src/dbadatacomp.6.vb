@@ -1,6 +1,8 @@
 Partial Friend Class dbadatacomp
     Inherits System.Windows.Forms.Form
 
+    Private syncing_xgcols As Boolean = False
+
     Private Sub txtquery_Leave(ByVal index As Integer)
         Try
             ' This only acts when the text differs from the stored query, so leaving the box
@@ -130,6 +132,7 @@ err_:
         End Try
     End Sub
     Private Sub xgcols0_CurrentRowChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles xgcols0.CurrentRowChanged
+        If syncing_xgcols Then Exit Sub
         Try
             If Me.xgcols(1).DataRows.Count >= 1 And Me.xgcols(0).DataRows.Count >= 1 Then
                 ' Keeps the two column grids lined up by row index. If the other grid is shorter,
@@ -137,27 +140,34 @@ err_:
                 ' other grid has 3 rows, so row 2 is selected there.
                 Dim ind As Integer = CType(Me.xgcols(0).DataRows(Me.xgcols(0).DataRows.IndexOf(CType(Me.xgcols(0).CurrentRow, Xceed.Grid.DataRow))), Xceed.Grid.DataRow).Index
                 If ind > Me.xgcols(1).DataRows.Count - 1 Then ind = Me.xgcols(1).DataRows.Count - 1
+                syncing_xgcols = True
                 Me.xgcols(1).SelectedRows.Clear()
                 CType(Me.xgcols(1).DataRows(ind), Xceed.Grid.CellRow).IsSelected = True
                 Me.xgcols(1).CurrentRow = CType(Me.xgcols(1).DataRows(ind), Xceed.Grid.CellRow)
             End If
         Catch ex As Exception
             Call err_msg_simple("dbadatacomp > xgcols0_CurrentRowChanged: ", ex.Message, "")
+        Finally
+            syncing_xgcols = False
         End Try
     End Sub
     Private Sub xgcols1_CurrentRowChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles xgcols1.CurrentRowChanged
+        If syncing_xgcols Then Exit Sub
         Try
             If Me.xgcols(0).DataRows.Count >= 1 And Me.xgcols(1).DataRows.Count >= 1 Then
                 ' This mirrors xgcols0_CurrentRowChanged in the other direction, with the same
                 ' clamping to the last row of the shorter grid.
                 Dim ind As Integer = CType(Me.xgcols(1).DataRows(Me.xgcols(1).DataRows.IndexOf(CType(Me.xgcols(1).CurrentRow, Xceed.Grid.DataRow))), Xceed.Grid.DataRow).Index
                 If ind > Me.xgcols(0).DataRows.Count - 1 Then ind = Me.xgcols(0).DataRows.Count - 1
+                syncing_xgcols = True
                 Me.xgcols(0).SelectedRows.Clear()
                 CType(Me.xgcols(0).DataRows(ind), Xceed.Grid.CellRow).IsSelected = True
                 Me.xgcols(0).CurrentRow = CType(Me.xgcols(0).DataRows(ind), Xceed.Grid.CellRow)
             End If
         Catch ex As Exception
             Call err_msg_simple("dbadatacomp > xgcols1_CurrentRowChanged: ", ex.Message, "")
+        Finally
+            syncing_xgcols = False
         End Try
     End Sub
 
