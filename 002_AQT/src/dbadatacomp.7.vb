@@ -246,7 +246,9 @@ Partial Friend Class dbadatacomp
     End Function
 
     Private Sub _s_1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles _s_1.Click, _s_10.Click, _s_2.Click, _s_3.Click, _s_4.Click, _s_5.Click, _s_6.Click, _s_7.Click, _s_8.Click, _s_9.Click
-        s_Click(1)
+        For i As Short = 1 To 10
+            If sender Is s(i) Then s_Click(i)
+        Next i
     End Sub
 
     Private Function optcompto(ByVal index As Short) As RadioButton
