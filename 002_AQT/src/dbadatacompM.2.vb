@@ -66,6 +66,7 @@ Partial Class dbadatacompM
                 SetResyncDesc()
             End If
         Catch ex As Exception
+            err_msg_simple("datacompM>prompt_for_database1", ex.Message, "")
         End Try
     End Sub
     ''' <summary>
@@ -109,6 +110,7 @@ Partial Class dbadatacompM
                 SetResyncDesc()
             End If
         Catch ex As Exception
+            err_msg_simple("datacompM>prompt_for_database2", ex.Message, "")
         End Try
     End Sub
     ''' <summary>
@@ -163,7 +165,7 @@ Partial Class dbadatacompM
         r = Nothing
         If schema1_coll Is Nothing Then
             MsgBox("Unable to find any tables")
-            Exit Sub
+            GoTo L0
         End If
         xg.Visible = False
         ' loading_grid is True only while the rows below are being added.
