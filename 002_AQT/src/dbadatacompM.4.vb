@@ -58,8 +58,9 @@ On Error GoTo savekosmod_error
         save_to_file(fname, rt)
 
         Exit Sub
-' Errors while saving are not reported.
+' Errors while saving are reported.
 savekosmod_error:
+        MsgBox("Compare spec could not be saved: " & Err.Description)
     End Sub
 
     Private Sub menviewI_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles menviewI.Click
@@ -182,7 +183,7 @@ savekosmod_error:
             opstr = base_compopt.To_String(False)
             Save_Setting("Settings", "datacompoptM", opstr, False, False, False)
         Catch ex As Exception
-
+            err_msg_simple("dbadatacompM > SaveOptionsFromGrid", ex.Message)
         End Try
     End Sub
 
@@ -376,10 +377,10 @@ savekosmod_error:
         f = txtscript.Text
         ' "<" and ">" are not allowed in Windows file names, so the placeholder is swapped for
         ' plain text while the dialog is open. It is swapped back afterwards.
-        f = Replace(f, "<tname>", "tname")
+        f = Replace(f, "<tname>", "[tname]")
         dir = get_save_file_name(f, "All Files (*.*)|*.*|SQL Files (*.sql)|*.sql", 2, "Select Script File", "", True)
         If dir = "" Then Exit Sub
-        dir = Replace(dir, "tname", "<tname>")
+        dir = Replace(dir, "[tname]", "<tname>")
         SaveOptionsFromGrid()
         txtscript.Text = dir
         Change_Scipt_FileName(dir)
@@ -506,11 +507,13 @@ savekosmod_error:
             If fname = "" Then Exit Sub
 
             sd = opt.semidelim(db)
-            With New dbalog
-                .setvars(db, "S", Nothing, "", "", "")
-                .loadgrid_xg(sd, , , fname)
-                .ShowDialog(dbamdi)
-            End With
+            Using frm As New dbalog
+                With frm
+                    .setvars(db, "S", Nothing, "", "", "")
+                    .loadgrid_xg(sd, , , fname)
+                    .ShowDialog(dbamdi)
+                End With
+            End Using
         Catch ex As Exception
             err_msg_simple("dbadatacompM > RunScript", ex.Message)
         End Try
@@ -584,8 +587,8 @@ savekosmod_error:
                 opts = base_compopt
             Else
                 dr = (CType(xg.CurrentRow, DataRow))
-                ' With no current row, every item stays disabled.
-                If dr Is Nothing Then GoTo assign
+                ' With no current row, or a row with no stored options, every item stays disabled.
+                If dr Is Nothing OrElse dr.Tag Is Nothing Then GoTo assign
                 opts = CType(dr.Tag, datacomp_options_type)
             End If
 
