@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Data.OleDb
 Imports System.Data.Odbc
+Imports System.Text.RegularExpressions
 Imports Xceed.Grid
 
 Partial Friend Class dbadatacompM
@@ -23,6 +24,7 @@ Partial Friend Class dbadatacompM
             LoadTablesGrid()
             CheckSourceTablesExist(False)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
@@ -68,9 +70,9 @@ Partial Friend Class dbadatacompM
         ut = get_save_file_name(ut, "All Files (*.*)|*.*|txt Files (*.txt)|*.txt", 2, "Select Log File", "", True)
         ' An empty result leaves the log path as it was.
         If ut <> "" Then
-            ' Every occurrence of tname in the chosen path becomes <tname>, not just the one
-            ' changed above.
-            ut = Replace(ut, "tname", "<tname>")
+            ' Every occurrence of tname in the chosen path that is not part of a longer word
+            ' becomes <tname>, not just the one changed above.
+            ut = Regex.Replace(ut, "(?<![A-Za-z])tname(?![A-Za-z])", "<tname>")
             txtlog.Text = ut
         End If
     End Sub
@@ -87,7 +89,8 @@ Partial Friend Class dbadatacompM
             set_options()
             Dim myopt As String = datacomp_options_mult.ToString
             ShowBatchAdd(datacomp_options_mult.dbs1, datacomp_options_mult.dbs2, myopt, "")
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
