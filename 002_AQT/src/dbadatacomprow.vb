@@ -104,22 +104,22 @@ Friend Class dbadatacomprow
             For noof = 1 To count12 - 1 Step 1
                 Dim Row12 As Xceed.Grid.DataRow = xg.DataRows.AddNew
 
-                If noof < Row1.Cells.Count Then
+                If Row1 IsNot Nothing AndAlso noof < Row1.Cells.Count Then
                     Row12.Cells(0).Value = xg1.Columns(noof).Title
                 Else
                     Row12.Cells(0).Value = xg2.Columns(noof).Title
                 End If
-                If noof < Row1.Cells.Count Then
+                If Row1 IsNot Nothing AndAlso noof < Row1.Cells.Count Then
                     Row12.Cells(1).Value = Row1.Cells(noof).Value
                 End If
-                If noof <= Row2.Cells.Count Then
+                If Row2 IsNot Nothing AndAlso noof <= Row2.Cells.Count Then
                     ' Values from Row2 are read from cell noof - 1, which is why this test uses <=
                     ' where the Row1 tests use <.
                     Row12.Cells(2).Value = Row2.Cells(noof - 1).Value
                 End If
 
                 ' Only Row1's cell carries the "diff" tag, so it drives the yellow on both sides.
-                If noof < Row1.Cells.Count AndAlso Row1.Cells(noof).Tag = "diff" Then
+                If Row1 IsNot Nothing AndAlso noof < Row1.Cells.Count AndAlso Row1.Cells(noof).Tag = "diff" Then
                     Row12.Cells(1).BackColor = System.Drawing.Color.Yellow
                     Row12.Cells(2).BackColor = System.Drawing.Color.Yellow
                 Else
@@ -128,10 +128,10 @@ Friend Class dbadatacomprow
                 End If
                 ' Applied after the yellow or reset, so a cell with no counterpart in the other
                 ' row is always grey.
-                If noof >= Row1.Cells.Count Then
+                If Row1 Is Nothing OrElse noof >= Row1.Cells.Count Then
                     Row12.Cells(1).BackColor = System.Drawing.Color.FromArgb(234, 234, 234)
                 End If
-                If noof > Row2.Cells.Count Then
+                If Row2 Is Nothing OrElse noof > Row2.Cells.Count Then
                     Row12.Cells(2).BackColor = System.Drawing.Color.FromArgb(234, 234, 234)
                 End If
 
@@ -142,14 +142,14 @@ Friend Class dbadatacomprow
 
             ' Row1.Tag holds the resync SQL; with no tag both SQL buttons are disabled. The
             ' button's Tag is what the show and run handlers read.
-            Dim found As Boolean = (Row1.Tag IsNot Nothing)
+            Dim found As Boolean = (Row1 IsNot Nothing AndAlso Row1.Tag IsNot Nothing)
             btnresync.Enabled = found
-            btnresync.Tag = Row1.Tag
+            btnresync.Tag = If(found, Row1.Tag, Nothing)
             btnsho.Enabled = found
 
             Dim msg_text As String = "Row " & CStr(rowno + 1) & " of " & CStr(xg1.DataRows.Count) & ". "
             ' Cell 0's tag gives the row status: ok, notok, tab1 or tab2.
-            Select Case CStr(Row1.Cells(0).Tag)
+            Select Case If(Row1 Is Nothing, "", CStr(Row1.Cells(0).Tag))
                 Case "ok"
                     msg_text = msg_text & "Rows are the same"
                 Case "notok"
