@@ -58,6 +58,8 @@ Partial Friend Class dbadataformat
                 ' Frozen columns that stay visible get a light blue background.
                 If col.Fixed And col.Visible Then
                     col.BackColor = Color.LightBlue
+                ElseIf col.BackColor = Color.LightBlue Then
+                    col.ResetBackColor()
                 End If
                 ' A width that is not numeric leaves the column width unchanged.
                 If IsNumeric(d.Cells("Width").Value) Then
@@ -120,6 +122,7 @@ Partial Friend Class dbadataformat
                 f.hidden_cols.Clear() ' reset list of hidden columns 
                 For Each d In xg.DataRows
                     If d.Cells("Hidden").Value = True Then
+                        pcol = CType(d.Tag, Column).Index
                         f.hidden_cols.Add(pcol)
                     End If
                 Next d
@@ -537,6 +540,7 @@ GetColorsErr:
                 End Select
                 txtcaption.Text = textrow.Text
                 Dim fontc As Font = textrow.Font
+                txtcaption.Font = fontc
                 txtfontc.Text = fontc.FontFamily.Name
                 txtfont.Text = fontc.Size.ToString
                 chkb.Checked = fontc.Bold
@@ -571,6 +575,7 @@ GetColorsErr:
         If file_name = "" Then Exit Sub
         layout_file = file_name
         f.apply_layout(layout_file, False, False, False, False)
+        load_grid_xg()
         Exit Sub
 ErrHandler:
         err_msg_simple("menopen", Err.Description, "")
