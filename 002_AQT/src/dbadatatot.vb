@@ -15,6 +15,8 @@ Friend Class dbadatatot
 	Dim gridLoading As Boolean
 	Friend group_xg As Xceed.Grid.GridControl
 	Dim groupCalsCol As Collection
+	Dim origGroupcals As Collection
+	Dim origGroupcalsText As String
 	
 	''' <summary>
 	''' Scans every "groupcalc(" and requires the text up to the next ")" to be a number from 1 to
@@ -174,7 +176,7 @@ err_load_grid:
 		For r = 0 To xg.DataRows.Count - 1
 			
 			' This matches on the trimmed title, so every row whose title matches gets ticked.
-			If xg.DataRows(r).Cells(0).Value.ToString.Trim = col Then
+			If xg.DataRows(r).Cells(0).Value.ToString.Trim = col.Trim Then
 				'set stat
 				Select Case stat
 					Case Xceed.Grid.StatFunction.Sum
@@ -255,6 +257,7 @@ err_load_grid:
 						
 						s = copy_text & " of " & f.GetXG.Columns(Integer.Parse(col_num)).Title & " is GroupCalc(" & numcalcs & ") "
 						
+						If numcalcs > UBound(calc_cols_text) Then ReDim Preserve calc_cols_text(numcalcs)
 						calc_cols_text(numcalcs) = copy_text & " of " & f.GetXG.Columns(Integer.Parse(col_num)).Title & ":"
 						
 						If s2 = "" Then
@@ -298,6 +301,8 @@ err_load_grid:
 	End Sub
 	
 	Private Sub comcan_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comcan.Click
+		f.groupcals = origGroupcals
+		f.groupcalsText = origGroupcalsText
 		Me.Close()
 	End Sub
 	
@@ -374,7 +379,7 @@ err_load_grid:
 			' "Total $1" becomes "'Total ' & GroupCalc(1) & ''", and the trailing "& ''" is then
 			' cut off. Text without "$" is returned unquoted.
 			change_text = "'" & s & "'"
-			For cnt As Short = 1 To 10
+			For cnt As Short = 10 To 1 Step -1
 				change_text = Replace(change_text, "$" & cnt, "' & GroupCalc(" & cnt & ") & '")
 			Next 
 			
@@ -405,6 +410,8 @@ err_load_grid:
 	
 	Private Sub dbadatatot_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 		Module1.initialise_form(Me, False)
+		origGroupcals = f.groupcals
+		origGroupcalsText = f.groupcalsText
 		txtfooter.Text = ""
 		
 		gridLoading = True 'bugfix
