@@ -190,6 +190,7 @@ Partial Friend Class dbaddl
 
         Exit Sub
 err_control:
+        If ddlouttype = "F" Then FileClose(x)
         err_msg_simple("ddl_gen_click", Err.Description, "")
     End Sub
 
@@ -281,7 +282,7 @@ err_control:
                     CType(trow, Xceed.Grid.CellRow).Cells(1).Value = CStr(CType(rowt, Xceed.Grid.CellRow).Cells(0).Value).Trim
                     If display_has_fullname Then CType(trow, Xceed.Grid.CellRow).Cells(1).Value = get_tabname(db, CStr(CType(rowt, Xceed.Grid.CellRow).Cells(0).Value).Trim, CStr(CType(rowt, Xceed.Grid.CellRow).Cells(1).Value).Trim, True, "", False, True, "")
                     If dcomm Then
-                        If Not CType(rowt, Xceed.Grid.CellRow).Cells(tcol).Value Is Nothing Then CType(trow, Xceed.Grid.CellRow).Cells(3).Value = CStr(CType(rowt, Xceed.Grid.CellRow).Cells(tcol).Value).Trim
+                        If Not CType(rowt, Xceed.Grid.CellRow).Cells(ccnt - 1).Value Is Nothing Then CType(trow, Xceed.Grid.CellRow).Cells(3).Value = CStr(CType(rowt, Xceed.Grid.CellRow).Cells(ccnt - 1).Value).Trim
                     End If
                     CType(trow, Xceed.Grid.CellRow).Cells(2).Value = tdisp
                     ' The object that is current in the source grid is preselected.
@@ -312,12 +313,12 @@ err_control:
             _opttab_0.Checked = True
             frame1.Enabled = True
         End If
+        chkdef.CheckState = CheckState.Checked
         If db.useodbc Then
             chkdef.CheckState = CheckState.Unchecked
             chkdef.Enabled = False
         End If
         chktcomm.CheckState = CheckState.Checked
-        chkdef.CheckState = CheckState.Checked
         chkccomm.CheckState = CheckState.Checked
         _opttabview_1.Checked = True
         _optto_0.Checked = True
