@@ -78,6 +78,9 @@ Public Class dbaerr
                 init_dbug()
                 ' dbug mode is now on
                 dbenv.SetDebug(dbug, dbugfile)
+                btndbug.Visible = dbug
+                chkdbug.Visible = Not dbug
+                dbaerr_Resize(Nothing, Nothing)
             End If
 
         Catch ex As Exception
