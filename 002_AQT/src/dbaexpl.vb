@@ -45,7 +45,7 @@ Friend Class dbaexpl
         End If
         sql = replace_sql_parms(db, sql, id)
         disp_colinfo_array_new(db, sql, ToolStripStatusLabel1, comabort, applyreplace:=True)
-        If query_results_rows > 0 Then
+        If query_results_rows > 0 AndAlso Trim(query_results(1, 1) & "") <> "" Then
             ' Val takes the leading number of the first cell. For example, 1234.5 is shown as
             ' 1,234.50.
             txtcost.Text = VB6Format(Val(query_results(1, 1)), "###,###,###.00")
@@ -632,6 +632,7 @@ comadv_err:
         menvd.Checked = ops
         optexpldet = menvd.Checked()
         SplitContainer2.Panel2Collapsed = Not menvd.Checked
+        xgdet.Visible = menvd.Checked
     End Sub
     Private Sub optsql_CheckedChanged(ByVal [checked] As Boolean, ByVal index As Integer)
         ' CheckedChanged fires for the radio losing the check too. Only the newly checked one
