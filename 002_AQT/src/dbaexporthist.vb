@@ -59,9 +59,9 @@ Public Class dbaexporthist
         Try
             Dim jobnames As Collection = Nothing
             ModHistory.history_read_export(history_file, xgHist, jobnames, "", "", do_resize)
-            ' The job list is built only when the combo is empty. A refresh keeps the current job
-            ' list and the selected job.
-            If cmbjob.Items.Count = 0 Then
+            ' The job list is built when filters are reset or the combo is empty. A refresh keeps
+            ' the current job list and the selected job.
+            If reset_filters OrElse cmbjob.Items.Count = 0 Then
                 ResetFilters(jobnames)
             End If
             statmsg.Text = format_word(OBJNAME, xgHist.DataRows.Count) & " displayed"
