@@ -378,7 +378,7 @@ Partial Class dbafavadd
 		'
 		Me.optschema.AutoSize = True
 		Me.optschema.BackColor = System.Drawing.SystemColors.Control
-		Me.optschema.Checked = True
+		Me.optschema.Checked = False
 		Me.optschema.Cursor = System.Windows.Forms.Cursors.Default
 		Me.optschema.ForeColor = System.Drawing.SystemColors.ControlText
 		Me.optschema.Location = New System.Drawing.Point(420, 8)
