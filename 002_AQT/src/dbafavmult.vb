@@ -151,7 +151,7 @@ Friend Class dbafavmult
             ' The placeholder text is set with filtering suppressed, so it is never used as a
             ' filter.
             DoNotFilter = True
-            txtfilter.Text = "Filter objects"
+            If txtfilter.Text = "" Then txtfilter.Text = "Filter objects"
             DoNotFilter = False
             changed_folders = False
 
