@@ -778,7 +778,7 @@ errhand:
         ' saved paths of its contents follow the new name.
         newnodekey = nd.Parent.Name & "\" & newname
 
-        If node_exists(newnodekey, True) Then
+        If node_exists_net(newnodekey, True) Then
             Exit Sub ' Do nothing If folder already exists
         End If
         nd.Text = newname
@@ -904,7 +904,7 @@ errhand:
                                 Exit Sub
                             End If
                         End If
-                        If Not DestNode.Equals(FromNode) Then
+                        If Not is_same_or_descendant(DestNode, FromNode) Then
                             ' Clone brings the dragged node's whole subtree to the target. With a
                             ' Move effect the original is removed afterwards, so the node is never
                             ' in both places.
@@ -922,6 +922,14 @@ errhand:
             err_msg_simple("dbafavorg > tv_DragDrop1: ", excep.Message, "")
         End Try
     End Sub
+
+    Private Function is_same_or_descendant(ByVal nd As TreeNode, ByVal ancestor As TreeNode) As Boolean
+        Do While nd IsNot Nothing
+            If nd.Equals(ancestor) Then Return True
+            nd = nd.Parent
+        Loop
+        Return False
+    End Function
 
     Private Sub tv_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles tv.DragEnter
         ' Accepts whatever the source allows. tv_ItemDrag offers only Move.
