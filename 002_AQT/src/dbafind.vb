@@ -436,6 +436,7 @@ Partial Friend Class dbafind
                 val = Replace(searchstring, "'", "''")
                 For Each col As column_type In tabinfo(tabid).cols
                     s = ""
+                    val = Replace(searchstring, "'", "''")
                     f = col.type.ToLower
                     dfc = Nothing
                     ' Column types come from datafindopt.ColTypes, which holds the items checked
@@ -470,8 +471,8 @@ Partial Friend Class dbafind
                         If Not dfc.NumericType Or IsNumeric(val) Then
                             col_name = format_col_name(db, col.Name, False, False)
                             ' Case folding applies only when datafind_lower is set: the column is
-                            ' wrapped in that template and the value is lowercased. val stays
-                            ' lowercased for the remaining columns of this search string.
+                            ' wrapped in that template and the value is lowercased. val is
+                            ' lowercased for this column only.
                             If fopt.CaseInsensitive And Not IsNumeric(val) Then
                                 If dfc.CanDoCaseIndependentSearch Then
                                     If db.db_group.datafind_lower <> "" Then
@@ -510,8 +511,13 @@ skipcol:
                     cols_searched.Add(cols_searched_elem)
 
                 Next col
-                If full_where <> "" Then full_where = full_where & IIf(fopt.ORSearch, " or ", " and ")
-                full_where = full_where & "(" & col_condition & ")"
+                If col_condition <> "" Then
+                    If full_where <> "" Then full_where = full_where & IIf(fopt.ORSearch, " or ", " and ")
+                    full_where = full_where & "(" & col_condition & ")"
+                ElseIf Not fopt.ORSearch Then
+                    ' With AND a string that no column can hold matches no row of this table.
+                    Return Nothing
+                End If
 
             Next searchstring
             If full_where <> "" Then Return (tabinfo(tabid).sql & " where " & full_where)
