@@ -271,6 +271,7 @@ err_renum:
 		mensaveas_Click(mensaveas, New System.EventArgs())
 		Exit Sub
 err_save: 
+		err_msg_simple("gui_save", Err.Description, "")
 	End Sub
 
 	Public Sub menclose_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menclose.Click
@@ -379,7 +380,7 @@ err_new:
 		filter = "SQL Files (*.sql)|*.sql|Text Files (*.txt)|*.txt|All Files (*.*)|*.*"
 		If opt.DLEnableInterface.value Then
 			' Document Locator interface
-			dbasave_fname = DLShowSaveDialog(filter, 1, False, errmsg)
+			dbasave_fname = DLShowOpenDialog(filter, 1, False, errmsg)
 			If errmsg <> "" Then MsgBox(errmsg)
 			If dbasave_fname = "" Then Exit Sub
 		ElseIf opt.dialog(db) Then 
@@ -408,12 +409,12 @@ err_new:
 			querytime = FileDateTimeS(queryname)
 			' A file that is read-only on disk keeps the query read-only, which routes Save to
 			' Save As.
-			If FileReadOnly(queryname) Then query_read_only = True
+			query_read_only = FileReadOnly(queryname)
 			set_caption()
 		End If
 		Exit Sub
 err_open: 
-
+		err_msg_simple("gui_open", Err.Description, "")
 	End Sub
 
 	Public Sub menremem_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menremem.Click
@@ -467,7 +468,7 @@ err_open:
 		query_read_only = False
 		Exit Sub
 err_saveas: 
-
+		err_msg_simple("gui_saveas", Err.Description, "")
 	End Sub
 
 	Public Sub mensql_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mensql.Click
@@ -508,7 +509,7 @@ err_sql:
 	Public Sub mensqlp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mensqlp.Click
 		Dim clipcont As String
 		On Error GoTo err_replace
-		If dbasql_form Is Nothing Then dbasql_form = dbamdi.getsqlform(False, True)
+		If dbasql_form Is Nothing OrElse dbasql_form.IsDisposed Then dbasql_form = dbamdi.getsqlform(False, True)
 		' The clipboard is used to paste the SQL at the editor's cursor, and the user's earlier
 		' clipboard text is put back afterwards.
 		clipcont = My.Computer.Clipboard.GetText()

@@ -349,7 +349,7 @@ Partial Friend Class dbagui
             ' The file is chosen through the document-location dialog, the standard open dialog or
             ' the program's own dialog, depending on the options.
             If opt.DLEnableInterface.value = True Then
-                dbasave_fname = ModDocLoc.DLShowSaveDialog(s, 1, False, errmsg)
+                dbasave_fname = ModDocLoc.DLShowOpenDialog(s, 1, False, errmsg)
                 If errmsg <> "" Then
                     MsgBox(errmsg)
                 End If
