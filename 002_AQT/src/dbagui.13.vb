@@ -122,6 +122,7 @@ Partial Class dbagui
         Dim qi As query_info
         Dim gi As aqtsqlgridinfo = DirectCast(current_xg.Tag, aqtsqlgridinfo)
         qi = gi.grid_queryinfo
+        qdb = Databases.GetDBWithName(gi.grid_dbname)
         If Len(gi.grid_queryname) > 0 Then
             caption = get_short_queryname(gi.grid_queryname)
         Else
