@@ -309,7 +309,15 @@ Partial Friend Class dbagui
             build_uniongrid()
             build_unioncolsgrid()
         Catch ex As Exception
-
+            err_msg_simple("Union_New", ex.Message, "")
+            Try
+                ClearTabsFromDisplay()
+                If QBAll_current > QBall.NumQBs Then QBAll_current = QBall.NumQBs
+                setgui(GetQB(QBAll_current))
+            Catch
+            End Try
+            build_uniongrid()
+            build_unioncolsgrid()
         End Try
     End Sub
     Private Sub btnUnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUnDel.Click
