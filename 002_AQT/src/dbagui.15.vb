@@ -112,18 +112,25 @@ Partial Friend Class dbagui
             ' Nodes whose Tag is not a vwnode leave w as Nothing and select nothing.
             If TypeOf n.Tag Is ModVisWhere.vwnode Then w = CType(n.Tag, ModVisWhere.vwnode).w
             If w IsNot Nothing Then
+                Dim match As Xceed.Grid.DataRow = Nothing
                 For Each row As Xceed.Grid.DataRow In xgwhere.DataRows
                     If TypeOf row.Tag Is QWhere Then
-                        ' Rows are matched by their generated clause text, not by object identity,
-                        ' so every row whose clause equals the node's becomes current in turn. The
-                        ' last match wins, and with modify set the modify handler runs once per
-                        ' match.
-                        If CType(row.Tag, QWhere).GenWhereClause() = w.GenWhereClause() Then
-                            xgwhere.CurrentRow = row
-                            If modify Then comwmod_Click(Nothing, Nothing)
+                        ' A row holding the node's own QWhere is preferred. Otherwise the first row
+                        ' whose generated clause text equals the node's is used, and the modify
+                        ' handler runs at most once.
+                        If row.Tag Is w Then
+                            match = row
+                            Exit For
+                        End If
+                        If match Is Nothing AndAlso CType(row.Tag, QWhere).GenWhereClause() = w.GenWhereClause() Then
+                            match = row
                         End If
                     End If
                 Next
+                If match IsNot Nothing Then
+                    xgwhere.CurrentRow = match
+                    If modify Then comwmod_Click(Nothing, Nothing)
+                End If
             End If
         Catch ex As Exception
         End Try
