@@ -249,7 +249,7 @@ L0:
         'redraw the visual where if necessary
         xgwhere_set_updown()
         ' redraw text and gui where
-        txtwhere.Text = QB.GenWhereText(db, chkwnum.Checked)
+        txtwhere.Text = QB.GenWhereText(db, (chkwnum.CheckState = CheckState.Checked), , , opthaving(1).Checked)
         gensql(db)
         vwDraw()
 
@@ -266,14 +266,14 @@ L0:
         Dim q As QCol
         Dim dr As Xceed.Grid.DataRow = r
         q = dr.Tag
-        desc = dr.Cells(4).Value
+        desc = dr.Cells(6).Value
         Select Case colno
             Case 0 'seq
                 Return "You can change the column order by clicking on the Move Up and Move Down buttons"
             Case 1 'Column
                 Return set_col_msg(q.TabCol)
             Case 2 'Column type
-            ' Cases 2, 3, and 7 with no expression return "" so no hint is shown.
+            ' Cases 2, 3, and 7 with no sort order return "" so no hint is shown.
             Case 3 'Datatype ....must not be empty...invisible!!!
             Case 4 'Expression/Function
                 Return "Type a function, or select one from the drop-down list"
@@ -437,7 +437,7 @@ L0:
         Panel1.Top = xgtabs.Top + xgtabs.Height + 5
         xgjoins.Height = n
         Label2.Top = Panel1.Top + Panel1.Height + 5
-        xgjoins.Top = Label2.Top
+        xgjoins.Top = Label2.Top + Label2.Height
         frmjoin.Top = xgjoins.Top + xgjoins.Height + 2
 
     End Sub
