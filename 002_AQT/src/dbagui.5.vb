@@ -610,10 +610,9 @@ err_handler:
             t1 = jj.Table1
             t2 = jj.Table2
 
-            ' A join missing either table ends the whole repaint, so later joins are not drawn
-            ' either.
+            ' A join missing either table is skipped, and later joins are still drawn.
             If t1 Is Nothing Or t2 Is Nothing Then
-                Exit Sub
+                Continue For
             End If
 
 
