@@ -109,6 +109,7 @@ Partial Friend Class dbagui
 		resize_gui()
 		Exit Sub
 err_: 
+		gui_setting_up = oldgss
 		err_msg_simple("gui_newtab", Err.Description)
 	End Sub
 
@@ -188,6 +189,7 @@ sce:
 		lstcols_loading = False
 		Exit Sub
 sts: 
+		lstcols_loading = False
 		err_msg_simple("sts", Err.Description)
 	End Sub
 
