@@ -496,7 +496,7 @@ err_handler:
             xgwhere_footer.ForeColor = Color.DarkBlue
             xgwhere_footer.CanBeCurrent = False
         Else
-            xgwhere_footer = CType(xgcols.FixedFooterRows(0), Xceed.Grid.TextRow)
+            xgwhere_footer = CType(xgwhere.FixedFooterRows(0), Xceed.Grid.TextRow)
         End If
         xgwhere_footer.Visible = True
         ' union grid
