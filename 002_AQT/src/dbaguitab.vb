@@ -98,6 +98,12 @@ Friend Class dbaguitab
 
         thefont = New Font("Arial", 8)
 
+        For Each c As Control In Me.txtboxes
+            c.Dispose()
+        Next
+        For Each c As Control In Me.chkboxes
+            c.Dispose()
+        Next
         Me.Panel2.Controls.Clear()
         Me.txtboxes.Clear()
         Me.chkboxes.Clear()
@@ -549,7 +555,9 @@ err_:
             txt.BackColor = System.Drawing.Color.White
         End If
 
-        set_message("Joining " & fgui.sql_startjoin.Colname, True)
+        If fgui.sql_startjoin IsNot Nothing Then
+            set_message("Joining " & fgui.sql_startjoin.Colname, True)
+        End If
 
     End Sub
 
