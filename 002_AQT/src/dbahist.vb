@@ -532,7 +532,7 @@ bad_menrfrom:
         Exit Sub
 
 menopen_Click_err:
-        Exit Sub
+        Call err_msg_simple("menopen", Err.Description, "")
     End Sub
 
 	Private Sub history_read_xg(ByRef fname As String, ByRef xg As GridControl, ByRef stat As ToolStripStatusLabel)
@@ -584,7 +584,7 @@ menopen_Click_err:
                     'first version had 9 cols - second part of date time, status, user
                     If f(1) = "save" Then
                         'id is empty often with dups
-                        If InStr(f(2), " ") = 0 Then
+                        If f(2) <> "" And InStr(f(2), " ") = 0 Then
                             ' A save line can only mark rows read before it. Every earlier row
                             ' whose key in column 11 equals f(2) gets the grid image, and the
                             ' saved path goes in Cells(4).Tag.
@@ -1092,9 +1092,9 @@ savehist_err:
                 ' with an empty pattern.
                 If f_entered <> "" And displayed Then
                     ' A row matches if either the SQL text in column 2 or the result in column 5
-                    ' matches.
+                    ' matches. A negated term must be absent from both.
                     displayed = do_filter_xg_one(row.Cells(2).Value, f, beg, neg, freg, preg, incchecked)
-                    If displayed = False Then displayed = do_filter_xg_one(row.Cells(5).Value, f, beg, neg, freg, preg, incchecked)
+                    If displayed = neg Then displayed = do_filter_xg_one(row.Cells(5).Value, f, beg, neg, freg, preg, incchecked)
                 End If 'filter
 
                 'cos deleting run from column, must now filter out using menu options 16/09/2015 5.5.1.9
