@@ -39,7 +39,7 @@ Partial Friend Class dbainsertc
         End With
         dbanewtab_type = ""
 
-        dbanewtab.Show(dbamdi)
+        dbanewtab.ShowDialog(dbamdi)
         ' An empty table name means no table was chosen, so the grid is left unchanged.
         If Len(dbanewtab_tabname) = 0 Then Exit Sub
         Dim tabno As Short = get_colinfo(dbanewtab_db, dbanewtab_tabname, "", "", "", "", "", ToolStripStatusLabel1, comabort, False, False, False, "", Nothing, False, "T", True, "", False)
@@ -53,9 +53,9 @@ Partial Friend Class dbainsertc
         End If
 
         Dim difference As String
-        If tabinfo(tabno).cols.Count > xgcols.Columns.Count Then
+        If tabinfo(tabno).cols.Count > xgcols.DataRows.Count Then
             difference = "more"
-        ElseIf tabinfo(tabno).cols.Count < xgcols.Columns.Count Then
+        ElseIf tabinfo(tabno).cols.Count < xgcols.DataRows.Count Then
             difference = "less"
         Else
             difference = ""
@@ -63,12 +63,12 @@ Partial Friend Class dbainsertc
         If difference <> "" Then
             MsgBox("Warning: table has " + difference + " columns than being inserted.")
         End If
-        For counter = 1 To xgcols.Columns.Count
+        For counter = 1 To xgcols.DataRows.Count
             If counter <= tabinfo(tabno).cols.Count Then
                 colinf = tabinfo(tabno).cols.Item(counter)
-                CType(xgcols.DataRows(counter - 1), Xceed.Grid.CellRow).Cells(0).Value = colinf.name
+                CType(xgcols.DataRows(counter - 1), Xceed.Grid.CellRow).Cells(1).Value = colinf.name
             Else
-                CType(xgcols.DataRows(counter - 1), Xceed.Grid.CellRow).Cells(0).Value = ""
+                CType(xgcols.DataRows(counter - 1), Xceed.Grid.CellRow).Cells(1).Value = ""
             End If
         Next
 
