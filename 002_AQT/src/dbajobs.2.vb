@@ -76,6 +76,7 @@ Partial Friend Class dbajobs
             gridsel.SetGrid(xgJobs)
 
         Catch ex As Exception
+            err_msg_simple("dbajobs > dbajobs_Load: ", ex.Message, "")
 
         End Try
 
