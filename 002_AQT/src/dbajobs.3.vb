@@ -29,7 +29,7 @@ Partial Friend Class dbajobs
 
     End Sub
 
-    Private Sub ShowHistory(xg As Xceed.Grid.GridControl, gridsel As GridSelection, lbl As Label, bj As Batch_Job, showfullnames As Boolean)
+    Private Sub ShowHistory(xg As Xceed.Grid.GridControl, ByRef gridsel As GridSelection, lbl As Label, bj As Batch_Job, showfullnames As Boolean)
         Dim s, sqlfname, defaultf, colwidths, coltypes, rowheight As String
         Dim showcolpicker As Boolean
         Dim allowedit, [readonly] As Boolean
@@ -100,10 +100,10 @@ Partial Friend Class dbajobs
 
         Try
 
-            ' An explicit task takes priority. When sch is Nothing, bj must be set, otherwise this
-            ' throws and the Catch leaves the panel unchanged.
+            ' An explicit task takes priority. When sch is Nothing, the task comes from bj if bj
+            ' is set.
             If sch Is Nothing Then
-                sc = bj.sched_task
+                If Not bj Is Nothing Then sc = bj.sched_task
             Else
                 sc = sch
             End If
@@ -313,7 +313,7 @@ Partial Friend Class dbajobs
         Try
 
             If bj Is Nothing Then Exit Sub
-            displayfile(bj.sql_filename)
+            displayfile(bj.log_filename)
         Catch ex As Exception
 
         End Try
@@ -547,6 +547,8 @@ Partial Friend Class dbajobs
             sc1.Panel2Collapsed = xgJobs.CurrentRow Is Nothing
 
         Catch ex As Exception
+            gridloading = False
+            err_msg_simple("dbajobs > ShowJobs: ", ex.Message, "")
         End Try
 
     End Sub
@@ -746,6 +748,7 @@ Partial Friend Class dbajobs
 
 
         Catch ex As Exception
+            err_msg_simple("dbajobs > btnfix: ", ex.Message, "")
         End Try
     End Sub
 
