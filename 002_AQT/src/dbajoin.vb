@@ -34,7 +34,7 @@ Friend Class dbajoin
                 End If
             End If
 
-            lsttabto.Items.Add(New ListItemObj(tc.Colname, tc))
+            If showit Then lsttabto.Items.Add(New ListItemObj(tc.Colname, tc))
         Next tc
         Exit Sub
 err_trap:
@@ -58,7 +58,7 @@ err_trap:
                 End If
             End If
 
-            lsttabfrom.Items.Add(New ListItemObj(tc.Colname, tc))
+            If showit Then lsttabfrom.Items.Add(New ListItemObj(tc.Colname, tc))
         Next tc
         Exit Sub
 err_trap:
@@ -81,8 +81,9 @@ err_trap:
         Exit Sub
 go_on:
         comok.Enabled = True
-        ' Remember Join stays off when there is no fgui.
-        comudj.Enabled = Not fgui Is Nothing
+        ' Remember Join stays off when there is no fgui, or for a modified join whose source is
+        ' not "def".
+        comudj.Enabled = Not fgui Is Nothing And (joinmode <> "m" OrElse passjoin.joinsource = "def")
         Exit Sub
 err_trap:
         err_msg_simple("check_joinok", Err.Description, "")
