@@ -466,7 +466,7 @@ L0:
         dr.Cells(4).Value = original_n
         xgSource.CurrentRow = dr
 
-        j = xgSource.DataRows.Count - dr_current_index - 2
+        j = xgSource.DataRows.Count - dr_current_index - 1
         For i = 1 To j
             xg_moveupdown(xgSource, True)
         Next
@@ -595,7 +595,8 @@ L0:
                                 Exit For
                             End If
                         Next x
-                        If x Is Nothing Then
+                        If x Is Nothing OrElse StrComp(x.Name, cmbsheet.Text, CompareMethod.Text) <> 0 Then
+                            CultureReset()
                             Exit Sub
                         End If
                         ' Set lastcell to the last used cell.
