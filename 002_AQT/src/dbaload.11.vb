@@ -471,7 +471,7 @@ Partial Friend Class dbaload
             GridSetColWidth(xgTab, 200, False, -1, False, Nothing)
 
         Catch ex As Exception
-
+            err_msg_simple("dbaload > btnscan_Click: ", ex.Message, "")
         End Try
         ' This sits after the Try block so the wait cursor is cleared even when the scan throws.
         System.Windows.Forms.Cursor.Current = Cursors.Default
