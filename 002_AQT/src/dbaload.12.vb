@@ -35,7 +35,7 @@ Partial Friend Class dbaload
             ShowBatchAdd(db, olddb, s, "")
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -155,7 +155,7 @@ Partial Friend Class dbaload
             End If
 
         Catch ex As Exception
-
+            ToolStripStatusLabel1.Text = ex.Message
         End Try
     End Sub
 
@@ -193,7 +193,7 @@ Partial Friend Class dbaload
             something_changed = True
             ToolStripStatusLabel1.Text = "JSON file has " & format_word("element", jsonelements.Count, False)
         Catch ex As Exception
-
+            ToolStripStatusLabel1.Text = ex.Message
         End Try
     End Sub
 
@@ -265,7 +265,7 @@ Partial Friend Class dbaload
                 ToolStripStatusLabel1.Text = ("Cannot find data in your XML file")
             End If
         Catch ex As Exception
-
+            ToolStripStatusLabel1.Text = ex.Message
         End Try
     End Sub
 
@@ -289,7 +289,7 @@ Partial Friend Class dbaload
             something_changed = True
             ToolStripStatusLabel1.Text = "XML file has " & format_word("element", xmlelements.Count, False)
         Catch ex As Exception
-
+            ToolStripStatusLabel1.Text = ex.Message
         End Try
     End Sub
 
