@@ -308,6 +308,7 @@ Partial Friend Class dbaload
                 load_options.drop_table = False ' don't automatically set these options if loading template
                 load_options.create_table = False
             End If
+            chkcreate.Checked = load_options.create_table
             chkdrop.Checked = load_options.drop_table
             chkdropwarn.Checked = load_options.drop_warning
 
