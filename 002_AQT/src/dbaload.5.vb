@@ -19,6 +19,7 @@ Partial Friend Class dbaload
     Dim source_data_size As Short
     Dim setting_up As Boolean
     Dim something_changed As Boolean
+    Dim excel_load_failed As Boolean
     Dim xw As Microsoft.Office.Interop.Excel.Workbook
     Dim xa As Microsoft.Office.Interop.Excel.Application
     Dim xs As Microsoft.Office.Interop.Excel.Worksheet
@@ -68,6 +69,7 @@ Partial Friend Class dbaload
                 If cmbsheet.Text <> "" Then
                     load_xgsource_from_excel(_cmbfile_1.Text, (cmbsheet.Text), CBool(Me.chkrowflag_xl.CheckState = System.Windows.Forms.CheckState.Checked), _
                        redo_source_grid)
+                    If excel_load_failed Then GoTo done
                 End If
 
             Case "Q"       'query
@@ -105,11 +107,17 @@ done:
         Dim clipbd_rows As Collection = Nothing
         Dim clipbd_vals As Collection = Nothing
 
+        excel_load_failed = False
         Try
 
             Call ModLoad.Load_Colnames_FromExcel(fname, sheetname, colheadings, False, chkxlnative.Checked, chkxlraw.Checked, chkro.Checked, CInt(Val(txtsrow.Text)), _
                clipbd_rows, clipbd_vals, xa, xw, xs, ToolStripStatusLabel1, comabort, excelFile)
 
+
+            If clipbd_rows Is Nothing OrElse clipbd_rows.Count = 0 Then
+                excel_load_failed = True
+                Exit Sub
+            End If
 
             num_source_cols = clipbd_rows.Count
             source_data_size = num_source_cols
@@ -145,6 +153,8 @@ done:
             load_xgsource_headings()
 
         Catch ex As Exception
+            excel_load_failed = True
+            err_msg_simple("load_xgsource_from_excel", ex.Message, "")
         End Try
 
     End Sub
@@ -220,8 +230,10 @@ done:
             End If
         Else
             'get the worksheet    
-            For Each xs In xw.Sheets
-                If StrComp(xs.Name, sheetname, CompareMethod.Text) = 0 Then
+            xs = Nothing
+            For Each ws As Microsoft.Office.Interop.Excel.Worksheet In xw.Sheets
+                If StrComp(ws.Name, sheetname, CompareMethod.Text) = 0 Then
+                    xs = ws
                     Exit For
                 End If
             Next
