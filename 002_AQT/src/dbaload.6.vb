@@ -145,7 +145,7 @@ Partial Friend Class dbaload
                 If errmsg <> "" Then
                     If dbug Then mod_trace(errmsg, "", "", "", "", "", "", "", "")
                     set_options = False
-                    ToolStripStatusLabel1.Text = parsed_line
+                    ToolStripStatusLabel1.Text = errmsg
                     Exit Function
                 End If
             End If
@@ -182,7 +182,7 @@ Partial Friend Class dbaload
                     If null_list(j) <> "" Then has_null = True
 
                     If check_loadspec Then
-                        If ic > xgSource.DataRows.Count Then
+                        If ic >= xgSource.DataRows.Count Then
                             MsgBox("Column " & nn & " does not have a Load Spec (see the Mapping tab)")
                             Return False
                         End If
@@ -272,6 +272,7 @@ Partial Friend Class dbaload
         Return set_options
 Err_handler:
         err_msg_simple("set_options", Err.Description, "")
+        set_options = False
     End Function
 
     ''' <summary>
@@ -351,12 +352,12 @@ Err_handler:
         ' Drop and delete warnings are skipped when mode index 2 is selected.
         If cmbmode.SelectedIndex <> 2 Then
             If chkcreate.CheckState = CheckState.Checked And chkdrop.CheckState = CheckState.Checked Then
-                lblwarning.Text = "table will be dropped/recreated prior to load"
+                lblwarning.Text = concat(lblwarning.Text, "table will be dropped/recreated prior to load", ", ")
                 warning = True
             End If
 
             If chkdel.CheckState = CheckState.Checked And chkcreate.CheckState = CheckState.Unchecked Then
-                lblwarning.Text = "table contents will be deleted prior to load"
+                lblwarning.Text = concat(lblwarning.Text, "table contents will be deleted prior to load", ", ")
                 warning = True
             End If
         End If
