@@ -41,10 +41,13 @@ Partial Friend Class dbaload
                 .Font = New System.Drawing.Font(.Font, System.Drawing.FontStyle.Regular)
             End With
 
+            RemoveHandler drtS.CellValueChanged, AddressOf drtS_CellValueChanged
             AddHandler drtS.CellValueChanged, AddressOf drtS_CellValueChanged
 
             ' Column 2 is the Load Spec column. Its editor events drive the live sample
             ' preview.
+            RemoveHandler xgSource.Columns(2).CellEditorManager.ActivatingControl, AddressOf CellEditorManager_ActivatingControl
+            RemoveHandler xgSource.Columns(2).CellEditorManager.DeactivatingControl, AddressOf CellEditorManager_DeactivatingControl
             AddHandler xgSource.Columns(2).CellEditorManager.ActivatingControl, AddressOf CellEditorManager_ActivatingControl
             AddHandler xgSource.Columns(2).CellEditorManager.DeactivatingControl, AddressOf CellEditorManager_DeactivatingControl
 
