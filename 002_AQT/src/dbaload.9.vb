@@ -249,6 +249,9 @@ errexit:
         MsgBox(errmsg)
         GoTo check_reset
 err:
+        If infile IsNot Nothing Then
+            infile.Close()
+        End If
         xg.Visible = True
         err_msg_simple("comview",
     Err.Description, "")
@@ -268,7 +271,7 @@ err:
                 MsgBox("File does not exist")
             End If
         Catch ex As Exception
-
+            err_msg_simple("dbaload > EditFile: ", ex.Message, "")
         End Try
     End Sub
     Private Sub comviewoutfile_Click(ByVal index As Integer)
