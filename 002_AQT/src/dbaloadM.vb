@@ -437,7 +437,7 @@ Resume L0
                     'dbname = the target database and schema (load into)
                     'tname - the name of the target table
                     'src = the name of the source table
-                    If load_options.create_table Then
+                    If load_options_mult.create_table_mode Then
                         loadtable = r.Cells(2).Value        'need to decide whether to change column names!
                     Else
                         loadtable = r.Cells(1).Value
@@ -449,6 +449,7 @@ Resume L0
                 End If
             Next
         Catch ex As Exception
+            Throw
         End Try
         Return coll
     End Function
@@ -741,7 +742,8 @@ Resume L0
             ' Tables may have been created, so the target list is refreshed at the start of the
             ' next load.
             If load_options_mult.create_table_mode Then target_coll_needs_refreshing = True
-        Catch
+        Catch ex As Exception
+            err_msg_simple("dbaloadM > btnload: ", ex.Message)
         End Try
         ' This runs even if the load raised an exception, so the form can always be closed and
         ' used again afterwards.
@@ -1034,8 +1036,8 @@ L0:
             loading_grid = False
             If Not (load_options_mult.include_tables Is Nothing) Or Not (load_options_mult.exclude_tables Is Nothing) Then
                 For Each r1 As Xceed.Grid.DataRow In xg.DataRows
-                    ' A restored include or exclude list re-ticks rows by the name in column 1.
-                    r1.Cells(0).Value = load_options_mult.ShowTable(r1.Cells(1).Value)
+                    ' A restored include or exclude list re-ticks rows by the name in column 2 in create-table mode, otherwise column 1.
+                    r1.Cells(0).Value = load_options_mult.ShowTable(r1.Cells(If(load_options_mult.create_table_mode, 2, 1)).Value)
                 Next
             End If
         Catch ex As Exception
@@ -1067,6 +1069,7 @@ L0:
                 MsgBox("No tables selected")
             End If
         Catch ex As Exception
+            err_msg_simple("dbaloadM > menscript: ", ex.Message)
         End Try
     End Sub
     Sub set_cols_vis(ByVal vis As Boolean)
