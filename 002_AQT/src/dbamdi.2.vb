@@ -22,7 +22,7 @@ Partial Friend Class dbamdi
         ' This toolbar button is not reassociated with db as db switches, but stays put
 
         Try
-            Dim insertpos As Short = 0
+            Dim insertpos As Short = -1
             Dim newname As String
             If opt.GroupWindowList.value Then
                 ' Six-digit zero padding makes string order match sequence order, so seq 7 with
@@ -54,8 +54,8 @@ Partial Friend Class dbamdi
             keypress_Renamed = True
 
             Dim newbutt As ToolStripButton = New ToolStripButton
-            ' A zero position makes the new button go to the end of the strip.
-            If insertpos = 0 Then
+            ' A position of -1 makes the new button go to the end of the strip.
+            If insertpos = -1 Then
                 ts.Items.Add(newbutt)
                 insertpos = ts.Items.Count
             Else
@@ -112,7 +112,7 @@ Partial Friend Class dbamdi
     End Function
 
     Friend Sub MoveButton(ByVal butt As ToolStripButton)
-        Dim insertpos As Integer
+        Dim insertpos As Integer = -1
         Try
             ' The button is removed first, so the scan never compares it with its own name.
             ts.Items.Remove(butt)
@@ -128,7 +128,7 @@ Partial Friend Class dbamdi
                     End If
                 End If
             Next
-            If insertpos = 0 Then
+            If insertpos = -1 Then
                 ts.Items.Add(butt)
                 insertpos = ts.Items.Count
             Else
