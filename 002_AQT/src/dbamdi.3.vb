@@ -220,6 +220,7 @@ L1:
                 End If
             Next
         End If
+        getsqlform = Nothing
         If cancreatenew = False Then Exit Function
         getsqlform = New dbasql
         'now get the max seq number
@@ -249,7 +250,7 @@ L1:
                 End If
             Next
         End If
-        If cancreatenew Then getguiform = New dbagui
+        If cancreatenew Then getguiform = New dbagui Else getguiform = Nothing
     End Function
     Public Sub CloseSQLLinkToGuiWindow(ByVal fsql As dbasql)
         Dim fg As dbagui
