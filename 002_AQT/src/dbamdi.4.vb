@@ -32,7 +32,7 @@ Partial Friend Class dbamdi
             ' scanning Controls for its type.
             For Each ctrl As Control In Me.Controls
                 If TypeOf ctrl Is MdiClient Then
-                    ctrl.BackColor = Color.LightGray
+                    ctrl.BackColor = SystemColors.AppWorkspace
                     Exit For
                 End If
             Next
@@ -607,7 +607,8 @@ savesession:
                 sess.DeleteSession(AQTSession.sessid, False)
             End If
         Catch ex As Exception
-
+            stat.Visible = False
+            err_msg_simple("dbamdi_FormClosing", ex.Message, "")
         End Try
     End Sub
 
