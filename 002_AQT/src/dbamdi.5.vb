@@ -6,7 +6,7 @@ Partial Friend Class dbamdi
     ''' <summary>
     ''' The steps run in order: save window positions, close the other forms, close the environment
     ''' handle, write parameters, then upload the history files. Any exception ends the handler
-    ''' silently, so every step after a failing one is skipped.
+    ''' and is reported, so every step after a failing one is skipped.
     ''' </summary>
     Private Sub dbamdi_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
@@ -51,6 +51,7 @@ Partial Friend Class dbamdi
 
             Application.DoEvents()
         Catch e As Exception
+            err_msg_simple("dbamdi > FormClosed: ", e.Message, "")
         End Try
     End Sub
     Public Sub menab_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menab.Click
@@ -591,6 +592,7 @@ errhand:
                 sess.OpenSavedSession(f, sb, statsess2, False)
             End If
         Catch e As Exception
+            err_msg_simple("dbamdi > OpenSession: ", e.Message, "")
 
         Finally
             Panel1.Visible = False
