@@ -56,9 +56,9 @@ Friend Class dbamsgbox
         On Error GoTo on_err
         xgHex.DataRows.Clear()
         l = Len(s)
-        ' "/" divides as floating point and the Integer assignment rounds. For example, 45
-        ' characters gives 45/20 = 2.25, so maxrows is 3.
-        maxrows = (l / 20) + 1
+        ' "\" divides as integer, giving the last row index. For example, 45 characters gives
+        ' 64\20 = 3 rows, so maxrows is 2.
+        maxrows = ((l + 19) \ 20) - 1
 
         For i = 0 To maxrows
             dr = xgHex.DataRows.AddNew
@@ -117,7 +117,7 @@ on_err:
         On Error GoTo on_err
         xgHex.DataRows.Clear()
         l = s.Length
-        maxrows = (l / 20) + 1
+        maxrows = ((l + 19) \ 20) - 1
 
         For i = 0 To maxrows
             dr = xgHex.DataRows.AddNew
@@ -288,7 +288,7 @@ on_err:
         menxmlf.Visible = needshow
         butt_setvis(ts, "xmlformat", needshow)
         butt_setvis(ts, "xmlgrid", needshow)
-        If tv.Visible Then
+        If tv.Visible And Not menjson.Checked Then
             If needshow Then ViewData(3) Else ViewData(0)
         End If
 
@@ -403,6 +403,7 @@ on_err:
                 ToolStripStatusLabel1.Text = "File " & f & " does not exist"
             End If
         Catch ex As Exception
+            text = "Unable to access file" & vbCrLf & ex.Message
         End Try
         Return text
     End Function
@@ -659,7 +660,7 @@ on_err:
         On Error GoTo on_err
 
         dlgFont.Font = txtmsg.Font
-        dlgFont.ShowDialog()
+        If dlgFont.ShowDialog() <> System.Windows.Forms.DialogResult.OK Then Exit Sub
         txtmsg.Font = dlgFont.Font
         msgbox_fontname = dlgFont.Font.Name
         msgbox_fontsize = dlgFont.Font.Size
@@ -696,8 +697,10 @@ on_err:
             Else
                 newf = fname & "." & sendto(i).fType
             End If
-            DeleteFile(newf)
-            CopyFile(fname, newf, False)
+            If Not String.Equals(newf, fname, StringComparison.OrdinalIgnoreCase) Then
+                DeleteFile(newf)
+                CopyFile(fname, newf, False)
+            End If
         Else
             ' With no source file, the text is saved to wintempdir as aqt.<type>.
             newf = wintempdir & "aqt." & sendto(i).fType
@@ -1124,7 +1127,7 @@ on_err:
         ViewData(6)
     End Sub
 
-    Private Function GetText(Optional maxchars As Long = 0) As String
+    Private Function GetText(maxchars As Long) As String
         havereplacedx00 = False
         If isaqtfile(displaytext) Then
             Dim t As String
@@ -1206,7 +1209,8 @@ on_err:
                 tn.EnsureVisible()
             End If
         Catch ex As Exception
-
+            MsgBox("Unable to display JSON data " & ex.Message)
+            ViewData(1)
             Exit Sub
         End Try
     End Sub
