@@ -777,6 +777,14 @@ err_handler:
                     ObjListEntry = CType(cd.Data, AQTCfgObjListEntry)
                     menu2_Click(True)
                 End If
+            ElseIf TypeOf cmbtab.SelectedItem Is String AndAlso ObjList IsNot Nothing Then
+                For Each ole As AQTCfgObjListEntry In ObjList.ObjListEntry
+                    If Replace(ole.title, "&", "") = CStr(cmbtab.SelectedItem) Then
+                        ObjListEntry = ole
+                        menu2_Click(True)
+                        Exit For
+                    End If
+                Next
             End If
         End If
 
@@ -1441,8 +1449,8 @@ err_handler:
                 End If
             End If
             Dim samedb As Boolean
-            ' samedb is True whenever cmbtab is hidden.
-            If cmbtab.Visible Then
+            ' samedb is True whenever cmbdbs is hidden.
+            If cmbdbs.Visible Then
                 samedb = db.logon_database = cmbdbs.Text
             Else
                 samedb = True
