@@ -166,7 +166,6 @@ Public Class dbaopencsv
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
 
-            returnOK = True
             If rb2.Checked Then
                 ' The caller gets the temp file written by the last preview, not a fresh copy of
                 ' the clipboard, so text copied after that preview is not included.
@@ -183,6 +182,7 @@ Public Class dbaopencsv
             maxrows = txtmaxlines.Text
             use_correct_datatypes_in_grid = chktypes.Checked
             mult_delim = chkmult.Checked
+            returnOK = True
             Me.Close()
 
         Catch ex As Exception
