@@ -125,19 +125,28 @@ Partial Friend Class dbaoptions
             Dim x As DateTime
             Dim f As String
             Dim y As Integer
+            Dim failed As Integer
             For Each f In ModFile.GetFilesInDir(opt.disk_cache_dir.value, "*.*")
                 x = FileDateTime(f)
                 ' DateDiff counts midnights crossed since the last write, not 24-hour spans. With
                 ' the default of 30, a file is purged once 31 midnights have passed.
                 y = DateDiff(DateInterval.Day, x, Now)
                 If y > days Then
-                    ' A delete that throws ends the loop and the Catch swallows it, so the
-                    ' remaining files stay and no count is shown.
-                    ModFile.DeleteFile(f)
-                    i += 1
+                    ' A delete that throws is counted as failed and the remaining files are
+                    ' still tried.
+                    Try
+                        ModFile.DeleteFile(f)
+                        i += 1
+                    Catch
+                        failed += 1
+                    End Try
                 End If
             Next
-            MsgBox(format_word("cache file", i, False) & " purged")
+            If failed > 0 Then
+                MsgBox(format_word("cache file", i, False) & " purged, " & format_word("cache file", failed, False) & " could not be deleted")
+            Else
+                MsgBox(format_word("cache file", i, False) & " purged")
+            End If
 
         Catch ex As Exception
 
