@@ -192,6 +192,7 @@ Partial Friend Class dbaoptions
                     Delete_Setting("Zalvitra", "Inifiles", "type" & (i - 1), False)
                     Delete_Setting("Zalvitra", "Inifiles", "ini" & (i - 1), False)
                     Delete_Setting("Zalvitra", "Inifiles", "adm" & (i - 1), False)
+                    On Error GoTo err_dbaoptions
                 End If
             Next
         End If
