@@ -84,13 +84,14 @@ Partial Friend Class dbaoptions
                     Save_Setting("Inifiles", "ini" & CStr(d - 1), dtr.Cells(2).Value)
                     Save_Setting("Inifiles", "adm" & CStr(d - 1), dtr.Cells(3).Value)
                 Else
-                    ' Deleting a key that is not stored may raise an error. From here to the end
-                    ' of this call, errors no longer jump to L1.
+                    ' Deleting a key that is not stored may raise an error, so errors are
+                    ' ignored for these deletes only.
                     On Error Resume Next
                     Delete_Setting("Zalvitra", "Inifiles", "dbs" & CStr(d - 1))
                     Delete_Setting("Zalvitra", "Inifiles", "type" & CStr(d - 1))
                     Delete_Setting("Zalvitra", "Inifiles", "ini" & CStr(d - 1))
                     Delete_Setting("Zalvitra", "Inifiles", "adm" & CStr(d - 1))
+                    On Error GoTo L1
                 End If
             Next dtr
         End If
@@ -171,7 +172,7 @@ Partial Friend Class dbaoptions
         End If
         Exit Function
 L1:
-        ' Errors raised before the deletes above end up here. The function then returns its
+        ' Errors raised outside the deletes above end up here. The function then returns its
         ' default value.
         err_msg_simple("comsave", Err.Description, "")
     End Function
