@@ -353,7 +353,7 @@ Partial Friend Class dbaoptions
 	
 	Private Sub set_checkbox_value(ByVal chk As System.Windows.Forms.CheckBox, ByVal opt As AQTOptionBoolean)
 		
-		chk.Text = opt.value
+		chk.Checked = opt.value
 		chk.Enabled = Not opt.locked
 		
 	End Sub
