@@ -148,6 +148,10 @@ Partial Friend Class dbaoptions
                     Case 7
                         mychk = chkdisablesched
                 End Select
+                If index = 1 AndAlso get_driverlist() = "" Then
+                    MsgBox("Select some Drivers from the list first")
+                    Exit Sub
+                End If
                 Dim res As Short = 0
                 myopt = CType(mychk.Tag, AQTOptionBoolean)
                 If myopt IsNot Nothing Then
