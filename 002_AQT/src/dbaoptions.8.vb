@@ -425,14 +425,20 @@ comtractrap:
                     ext = filetype
                 End If
                 'make aqt shell open
-                Dim b1 As Boolean = My.Computer.Registry.ClassesRoot.OpenSubKey(ext & "\shell\open") IsNot Nothing
+                Dim kopen As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.OpenSubKey(ext & "\shell\open")
+                Dim b1 As Boolean = kopen IsNot Nothing
+                If kopen IsNot Nothing Then kopen.Close()
                 ' The verb key must be named "AQT". has_file_assoc and has_default_assoc look for
                 ' that name.
-                My.Computer.Registry.ClassesRoot.CreateSubKey(ext & "\shell\AQT").SetValue("", "Open with AQT")
+                Using kverb As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(ext & "\shell\AQT")
+                    kverb.SetValue("", "Open with AQT")
+                End Using
                 ' The command is the quoted executable path, the flag, then the quoted file. For
                 ' "sql" with flag "-e" this stores "<exe path>" -e "%1" (with a trailing space).
                 ' For Access and dBase the empty flag leaves two spaces before "%1".
-                My.Computer.Registry.ClassesRoot.CreateSubKey(ext & "\shell\AQT\command").SetValue("", """" & Application.ExecutablePath & """ " & flag & " ""%1"" ", RegistryValueKind.String)
+                Using kcmd As Microsoft.Win32.RegistryKey = My.Computer.Registry.ClassesRoot.CreateSubKey(ext & "\shell\AQT\command")
+                    kcmd.SetValue("", """" & Application.ExecutablePath & """ " & flag & " ""%1"" ", RegistryValueKind.String)
+                End Using
             End If
         Catch ex As Exception
             err_msg_simple("dbaoptions > set_file_association: ", ex.Message, "")
@@ -463,7 +469,9 @@ comtractrap:
             ' and has no verbs left after removing AQT. Other programs' verbs keep both keys. The
             ' class is deleted before the extension key that names it.
             If k1 IsNot Nothing Then
-                If k1.SubKeyCount = 0 Then
+                Dim emptyshell As Boolean = (k1.SubKeyCount = 0)
+                k1.Close()
+                If emptyshell Then
                     My.Computer.Registry.ClassesRoot.DeleteSubKeyTree(ext)
 
                     My.Computer.Registry.ClassesRoot.DeleteSubKeyTree("." & filetype)
@@ -497,10 +505,10 @@ comtractrap:
     End Sub
 
     Private Function has_file_assoc(ByVal filetype As String) As Boolean
+        Dim k As Microsoft.Win32.RegistryKey = Nothing
         Try
 
             Dim ext As String
-            Dim k As Microsoft.Win32.RegistryKey
 
             ext = get_reg_value("." & filetype)
             If ext = "" Then Return False
@@ -516,6 +524,8 @@ comtractrap:
             Return False
         Catch ex As Exception
             Return False
+        Finally
+            If k IsNot Nothing Then k.Close()
         End Try
 
     End Function
@@ -580,7 +590,7 @@ comtractrap:
                             openshells = openshells & keyname & " - "
                         End If
                         If My.Computer.Registry.ClassesRoot.OpenSubKey(filetype & "\shell\" & keyname & "\command") IsNot Nothing Then
-                            openshells = openshells & My.Computer.Registry.ClassesRoot.OpenSubKey(filetype & "\shell\" & keyname & "\command").GetValue("").ToString & ControlChars.CrLf
+                            openshells = openshells & My.Computer.Registry.ClassesRoot.OpenSubKey(filetype & "\shell\" & keyname & "\command").GetValue("", "").ToString & ControlChars.CrLf
                         End If
                     End If
                 Next
