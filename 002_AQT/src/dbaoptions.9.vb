@@ -89,6 +89,7 @@ Partial Friend Class dbaoptions
                 Return ""
             Else
                 get_reg_value = regkey.GetValue("", "")
+                regkey.Close()
             End If
 
 
@@ -651,7 +652,7 @@ L0:
 
                 If ob Is Nothing = False Then
 
-                    ob.value = cmb.SelectedText
+                    ob.value = cmb.SelectedIndex
 
                     g = ob.SaveLockedValue("Options")
 
