@@ -42,6 +42,7 @@ Public Class dbaoramsg
             MsgBox(s)
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
