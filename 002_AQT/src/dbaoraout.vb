@@ -147,7 +147,7 @@ ErrHandler:
                 GridSetHotStyle(xg)
 				' The grid starts with variable row heights, and menvarh toggles this.
 				grid_varh = True
-				grid_set_rowheights_xg(xg, grid_varh, opt.minheight(db), opt.minheight(db))
+				grid_set_rowheights_xg(xg, grid_varh, opt.minheight(db), opt.maxheight(db))
 			End With
             gridsel = New GridSelection(False)
             gridsel.SetGrid(xg)
@@ -433,6 +433,7 @@ ErrHandler:
     End Sub
 
     Private Sub mencell_Click(sender As Object, e As EventArgs) Handles mencell.Click
+        If xg.CurrentCell Is Nothing OrElse xg.CurrentCell.Value Is Nothing Then Exit Sub
         Call msg_box(xg.CurrentCell.Value.ToString, Me, "", True, True, False, True, xg)
     End Sub
     Private Sub ColVisibleIndexChanged(sender As Object, e As EventArgs)
