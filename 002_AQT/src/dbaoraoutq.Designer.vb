@@ -181,7 +181,7 @@ Partial Class dbaoraoutq
         '
         'dbaoraoutq
         '
-        Me.AcceptButton = Me.menhelp
+        Me.AcceptButton = Me.comok
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
