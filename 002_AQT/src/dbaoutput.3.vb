@@ -189,7 +189,7 @@ L:
         Dim Index As Short = CShort(Val(eventSender.tag))
         On Error GoTo L
         dlgColor.FullOpen = True
-        dlgColor.ShowDialog()
+        If dlgColor.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
         txthcolor(Index).Text = format_html_color(System.Drawing.ColorTranslator.ToOle(dlgColor.Color))
         If Index = 0 Then
             output_html_style_options(html_style_item).forecolor = System.Drawing.ColorTranslator.ToOle(dlgColor.Color)
@@ -228,7 +228,7 @@ L:
     End Sub
 	
 	Private Sub comrun_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comrun.Click
-		On Error Resume Next
+		On Error GoTo L
 		Dim s As String
 
         s = check_info()
@@ -276,6 +276,9 @@ L:
         Else
             Me.Close()
         End If
+        Exit Sub
+L:
+        err_msg_simple("comrun_Click", Err.Description, "")
     End Sub
 	
 	Private Sub comsyntf_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comsyntf.Click
