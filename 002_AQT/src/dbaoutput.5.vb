@@ -44,9 +44,12 @@ Partial Class dbaoutput
             If export_options.delim = "X" Then
                 If cmbfile.Text <> "" Then
                     ext = file_ext(cmbfile.Text).ToLower
-                    ' ext still holds the extension from before this append, so the checks below
-                    ' test that value.
-                    If Not IsExcelFile(ext) Then cmbfile.Text = cmbfile.Text.Trim + ".xls"
+                    ' ext is set to match the appended extension, so the checks below test the
+                    ' current name.
+                    If Not IsExcelFile(ext) Then
+                        cmbfile.Text = cmbfile.Text.Trim + ".xls"
+                        ext = "xls"
+                    End If
                     If export_options.xl_native_filetype = "2003" And ext = "xlsx" Then
                         cmbfile.Text = cmbfile.Text.Remove(cmbfile.Text.Trim.Length - 1, 1)
                     ElseIf export_options.xl_native_filetype <> "2003" And ext = "xls" Then
