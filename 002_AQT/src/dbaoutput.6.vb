@@ -164,7 +164,7 @@ Partial Friend Class dbaoutput
                 CType(xgr, Xceed.Grid.CellRow).Cells(0).Value = val
                 CType(xgr, Xceed.Grid.CellRow).Cells(2).Value = ""
                 CType(xgr, Xceed.Grid.CellRow).Cells(3).Value = Nothing
-                CType(xgr, Xceed.Grid.CellRow).Cells(3).ResetBackColor()
+                CType(xgr, Xceed.Grid.CellRow).Cells(2).ResetBackColor()
             Next
             xg.Columns(2).Visible = False
             xg.Columns(3).Visible = False
@@ -246,7 +246,7 @@ Partial Friend Class dbaoutput
     Private Sub SetFileName(ByVal fullfilename As String)
         cmbfile.Text = fullfilename
         cmbdir_AddOne(fullfilename)
-        cmbdir_AddOne(opt.DefaultExportDirectory)
+        cmbdir_AddOne(opt.DefaultExportDirectory & "\")
         cmbdir.Text = file_dir(fullfilename)
     End Sub
 
