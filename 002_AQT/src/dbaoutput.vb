@@ -242,8 +242,8 @@ Partial Friend Class dbaoutput
         Label45.Enabled = Not doing
         cmbnull.Enabled = Not doing
         chkspace.Enabled = Not doing
-        chkheader.Enabled = Not doing
-        comhcol.Enabled = Not doing
+        chkheader.Enabled = chkheader.Enabled And Not doing
+        comhcol.Enabled = comhcol.Enabled And Not doing
 
 
         '   truncate lobs not available for grid export
@@ -293,6 +293,7 @@ Partial Friend Class dbaoutput
         doing_nodeclick = False
         Exit Sub
 errout:
+        doing_nodeclick = False
         err_msg_simple("nodeclick", Err.Description, "")
 
     End Sub
