@@ -154,7 +154,7 @@
 		chksave.TabIndex = 8
 		chksave.Text = "Remember parameter values between sessions"
 		chksave.UseVisualStyleBackColor = False
-		Me.AcceptButton = Me.comhelp
+		Me.AcceptButton = Me.comok
 		Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.SystemColors.Control
