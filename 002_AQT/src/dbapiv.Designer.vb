@@ -744,7 +744,7 @@
         '
         'dbapiv
         '
-        Me.AcceptButton = Me.comhelp
+        Me.AcceptButton = Me.comok
         Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 15.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
