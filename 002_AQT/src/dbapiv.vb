@@ -29,6 +29,7 @@ Friend Class dbapiv
                     chkslots.Visible = False
                     comslots.Visible = False
                     fpslot.Visible = False
+                    showing_slots = False
                     xg.Width = fp1.Width
                     xg.DataRows.Clear()
                     xg.Columns.Clear()
@@ -294,7 +295,7 @@ Err:
         ' From here, failures are passed over so the remaining options still load.
         On Error Resume Next
 
-        If pivot_options.no_anal_col Then chkanal.CheckState = CheckState.Checked
+        chkanal.CheckState = set_check(pivot_options.no_anal_col)
 
         chksort.Checked = pivot_options.sort_cols
         chkslots.Checked = pivot_options.use_buckets
@@ -562,9 +563,9 @@ Err:
 
 	Private Sub comok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comok.Click
 
-        pivot_options.do_pivot = True
-        ' do_pivot stays set even if validation fails and the form stays open.
+        ' do_pivot is set only once validation passes.
         If Not set_options() Then Exit Sub
+        pivot_options.do_pivot = True
 
         Me.Close()
 
