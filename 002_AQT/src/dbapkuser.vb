@@ -187,12 +187,14 @@ dbg_error:
 			End If
 		Next i
 		FileClose(k)
+		k = 0
 		' This flag follows the grid row count, so it is True even when every row was left out
 		' above.
 		db.has_pkfile = (xgpk.DataRows.Count > 0)
 		
 		Exit Sub
 dbg_error: 
+		If k > 0 Then FileClose(k)
 		Call err_msg_simple("pk_write", Err.Description, "")
 	End Sub
 	
