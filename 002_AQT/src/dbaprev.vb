@@ -39,7 +39,7 @@ Friend Class dbaprev
         Me.Close()
     End Sub
     Sub menget_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menget.Click
-        ' Errors end the handler without any message.
+        ' Errors end the handler with a message.
         On Error GoTo err_handler
 
         Dim savesql As String
@@ -93,7 +93,7 @@ Friend Class dbaprev
         Exit Sub
 
 err_handler:
-
+        Call err_msg_simple("prev>menget", Err.Description)
 
     End Sub
 	Private Sub menrun_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menrun.Click
@@ -228,6 +228,7 @@ err_handler:
         Exit Sub
 
 err_handler:
+        Call err_msg_simple("prev>mensave", Err.Description)
 
     End Sub
 
