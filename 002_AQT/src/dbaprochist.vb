@@ -63,6 +63,8 @@ Friend Class dbaprochist
             initialise_form(Me, False)
             set_backcolor(Me, Nothing)
             window_setpos_simple(Me, 3, 50, "ProcHist", False, False, 0, 0, 0, 0, False, False)
+            ' Each opening starts on the default file; a purge keeps the file opened here.
+            history_file = history_filename_proc_new
             GridSetup()
             init_menubar(MenuStrip1)
             set_caption()
@@ -88,9 +90,9 @@ Friend Class dbaprochist
             ' nameid, sect, ov, nameid2) hold the values Set_ProcHist reads by name.
             grid_setcols_xg(xgHist, "Date,Time,Database,Procedure,Parms,Elapsed,Result (click to expand),creator,name,parms,date,seq,nameid,sect,ov,nameid2", "80,50,80,180,140,60,200,10", False, "", "t,t,t,t,t,t,t,f,f,f,f,f,f,f,f,f", "", True, "", False, "")
 
-            ' This always resets history_file to the default file, so a purge after opening
-            ' another file reloads the default.
-            history_file = history_filename_proc_new
+            ' history_file is set to the default file only when no file has been chosen yet, so a
+            ' purge after opening another file reloads that file.
+            If history_file = "" Then history_file = history_filename_proc_new
             xgHist.RowSelectorPane.Visible = True
             Grid_Add_Numbers(xgHist)
             history_read_proc_xg(history_file, xgHist)
@@ -232,10 +234,10 @@ Friend Class dbaprochist
         Dim xcnt As Integer
         Dim n As Integer
         n = numentries
-        ' n is capped at one less than the row count: with 10 rows and 50 requested, n = 9 and
-        ' rows 8 down to 0 are written.
-        If numentries > xgHist.DataRows.Count - 1 Then
-            n = xgHist.DataRows.Count - 1
+        ' n is capped at the row count: with 10 rows and 50 requested, n = 10 and
+        ' rows 9 down to 0 are written.
+        If numentries > xgHist.DataRows.Count Then
+            n = xgHist.DataRows.Count
         End If
         Dim startdate As String = ""
         ' Append is False, so the file is overwritten, and it is written as UTF-16.
