@@ -2,6 +2,7 @@ Imports System.Drawing.Drawing2D
 Friend Class dbaprofiles
     Public db As AQTDatabase
     Private loadinggrid As Boolean
+    Private histsizeerr As String = ""
     ''' <summary>
     ''' Order matters: GetProfileInfo sets db.ProfilingIsActive before SetProfilingStatus reads it,
     ''' and both grids get their columns before LoadProfiles fills them.
@@ -74,6 +75,8 @@ Friend Class dbaprofiles
             End With
             SetStyles(xgprof)
         Catch ex As Exception
+            statmsg.Text = ex.Message
+            If Not cols Is Nothing Then cols.CloseQuery(funcname, True)
         Finally
             loadinggrid = False
         End Try
@@ -125,6 +128,8 @@ Friend Class dbaprofiles
             End With
             SetStyles(xgdet)
         Catch ex As Exception
+            statmsg.Text = ex.Message
+            If Not cols Is Nothing Then cols.CloseQuery(funcname, True)
         End Try
     End Sub
     ''' <summary>
@@ -167,9 +172,13 @@ Friend Class dbaprofiles
             If db Is Nothing Then Return
             Dim ss As String = "", res As String, sql As String = "SET @@profiling_history_size = " & histsize
             res = SQLExecD(db, sql, False, ss, True, True, Nothing, 0, Nothing)
-            If res = "" Then
+            histsizeerr = res
+            If res <> "" Then
+                statmsg.Text = res
             End If
         Catch ex As Exception
+            histsizeerr = ex.Message
+            statmsg.Text = ex.Message
         End Try
     End Sub
     Private Sub SetProfilingStatus()
@@ -213,12 +222,14 @@ Friend Class dbaprofiles
             ' A history size of 0 discards the stored profiles. The size is then set to 100,
             ' whatever txtsize showed before.
             SetProfilingHistorySize(0)
+            Dim cleared As Boolean = histsizeerr = ""
             SetProfilingHistorySize(100)
             If wason Then
                 SetProfiling(True)
                 s1 = "SET @@profiling_history_size = 1"
             End If
-            statmsg.Text = "Profiles have been cleared"
+            If cleared And histsizeerr = "" Then statmsg.Text = "Profiles have been cleared"
+            GetProfileInfo()
             LoadProfiles()
         Catch ex As Exception
         End Try
