@@ -59,7 +59,7 @@ Friend Class dbarowcol
             ' returns before DoResizeH.
             If fk <> "" Then
                 'if there, overwrite colname
-                Call get_vals(db, ds, lstvals, _statmsg_Panel1, comabort, fk, "", 500, coltype, Nothing, True, colname)
+                Call get_vals(db, ds, lstvals, _statmsg_Panel1, comabort, fk, "", 500, coltypec, Nothing, True, colname)
                 Exit Sub
             End If
         End If
