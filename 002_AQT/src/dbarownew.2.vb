@@ -123,7 +123,7 @@ Partial Friend Class dbarownew
                 If db.db2type Then
                     ' only works for one table queries
                     ' for DB2
-                    If aqtcol.colname.ToUpper = "RID" Then
+                    If aqtcol IsNot Nothing AndAlso aqtcol.colname.ToUpper = "RID" Then
                         t_colname = "RID(" & dbarow_tabname_quoted & ")"
                     End If
                 End If
@@ -144,7 +144,7 @@ Partial Friend Class dbarownew
 errhand:
         err_msg_simple("do_where", Err.Description, "")
 
-        Return getvar
+        Return ""
 
     End Function
 
