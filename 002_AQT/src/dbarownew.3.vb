@@ -379,7 +379,7 @@ err_handler:
                                 End If
                                 ' Strips the first and last characters when the value starts with
                                 ' the database's date delimiter.
-                                If Strings.Left(tquery, 1) = db.datechar Then row.Cells(4).Value = Mid(tquery, 2, Len(tquery) - 2)
+                                If Strings.Left(tquery, 1) = db.datechar And Len(tquery) >= 2 Then row.Cells(4).Value = Mid(tquery, 2, Len(tquery) - 2)
                             Case Database.COL_TYPE_ENUM.DB_DT_BIT
                                 Select Case tquery
                                     Case "1"
@@ -399,7 +399,7 @@ err_handler:
                             Case Else 'Character
                                 ' For example, 'O''Brien' becomes O'Brien: the outer quotes are
                                 ' dropped and doubled quotes are collapsed.
-                                If Strings.Left(tquery, 1) = "'" Then
+                                If Strings.Left(tquery, 1) = "'" And Len(tquery) >= 2 Then
                                     row.Cells(4).Value = Mid(tquery, 2, Len(tquery) - 2)
                                     row.Cells(4).Value = Replace(row.Cells(4).Value, "''", "'")
                                 End If
@@ -414,6 +414,7 @@ err_handler:
         formload = False
         Exit Sub
 err_handler:
+        formload = False
         err_msg_simple("do_quote_strings", Err.Description, "")
 
     End Sub
