@@ -54,6 +54,7 @@ Partial Friend Class dbarownew
                 ' A group-by header row has no column values to show.
                 If TypeOf xgdata.CurrentRow IsNot DataRow Then
                     MsgBox("Cannot display a Group-by header")
+                    formload = False
                     Exit Sub
                 End If
             End If
