@@ -34,7 +34,7 @@ Partial Friend Class dbarownew
                 quotestrings = False
                 haverowid = -1
                 has_made_changes = False
-                set_backcolor(Me, db)
+                set_backcolor(Me, dbref)
 
                 xgdata = xgrid
                 If xgdata Is Nothing Then
@@ -153,7 +153,7 @@ Partial Friend Class dbarownew
                     ' aqtcolinfo are skipped.
                     For pos = 0 To maxdatarow - 1
                         actual_column = xgdata.Columns.GetColumnAtVisibleIndex(pos)
-                        If CType(actual_column, Xceed.Grid.GridElement).Visible Then
+                        If Not actual_column Is Nothing AndAlso CType(actual_column, Xceed.Grid.GridElement).Visible Then
                             If TypeOf (CType(actual_column, Xceed.Grid.GridElement).Tag) Is aqtdbinterface.aqtcolinfo Then
                                 colinfo = CType(actual_column, Xceed.Grid.GridElement).Tag
                                 ' collnamesc and colinfoc are filled in step, so title number i+1
