@@ -445,9 +445,11 @@ err1:
     End If
     Exit Sub
 err1:
-    ' Only this error clears the cell. Any other error ends the method with no message.
+    ' Only this error clears the cell. Any other error is reported to the user.
     If Err.Description = "Invalid filename" Then
       drow.Cells(4).Value = ""
+    Else
+      err_msg_simple("dbarow2 > menfile_Click", Err.Description, "")
     End If
   End Sub
   Private Sub menfirst_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menfirst.Click
