@@ -368,6 +368,7 @@ menq_Click_Error:
 			show_listvals()
 
 		Catch ex As Exception
+			err_msg_simple("dbarow2 > GetVals: ", ex.Message, "")
 		End Try
 	End Sub
 
