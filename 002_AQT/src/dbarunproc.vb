@@ -1343,7 +1343,7 @@ err_label:
                     lstproc.Text = proc_name
                 Else
                     lstproc.Items.Clear()
-                    lstproc.Text = procname
+                    lstproc.Text = proc_name
                 End If
                 DoEvents()
                 If IsOraclePackage Then
@@ -1747,7 +1747,7 @@ err_label:
                 msg_box(f, Me, "Detail of Parameter", True, True, False, True, Nothing, True, Nothing, False, 0, False, False, "", False, False, Nothing)
                 Exit Sub
             End If
-            f = dr.Cells(3).GetDisplayText
+            f = dr.Cells(1).GetDisplayText
             msg_box(f, Me, "Detail of Parameter", True, True, False, True, xgParms, False, Nothing, False, 0, False, False, "", False, False, Nothing)
             '
         Catch ex As Exception
