@@ -12,6 +12,7 @@ Friend Class dbaselrel
 
     Private Sub comok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comok.Click
         ' Each row's Tag holds its relationship, which is handed back through dbaselrel_return.
+        If xgrel.CurrentRow Is Nothing Then Exit Sub
         dbaselrel_return = CType(xgrel.CurrentRow.Tag, QTabJoin)
         CloseMe()
     End Sub
@@ -26,6 +27,7 @@ Friend Class dbaselrel
     End Sub
     Private Sub xgrel_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles xgrel.MouseDoubleClick
         ' Double-clicking picks the row the same way as OK.
+        If xgrel.CurrentRow Is Nothing Then Exit Sub
         dbaselrel_return = CType(xgrel.CurrentRow.Tag, QTabJoin)
         CloseMe()
     End Sub
