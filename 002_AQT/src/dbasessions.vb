@@ -37,6 +37,7 @@ Public Class dbasessions
             If openmode = 0 Then
                 If MostRecentSystemSess = "" Then
                     layout_window(True)
+                    domsg()
                 Else
                     layout_window(False)
                     lst.SelectedItem = MostRecentSystemSess
