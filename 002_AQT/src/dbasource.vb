@@ -67,13 +67,13 @@ Friend Class dbasource
                             d2 = change_line_function(d2)
                             loopparm = CShort(loopparm + 1)
                         Loop
-                        ' The delimiter goes between items, and none is added after the row at the
-                        ' last index.
-                        foutput = d2 & IIf(i = f.getxgtab.DataRows.Count - 1, "", delim)
+                        ' The delimiter goes between items, written before every item except the
+                        ' first one output.
+                        foutput = IIf(o2 = 1, "", delim) & d2
                         lenght = Len(foutput)
-                        If (o2 + lenght) > Len(s2) Then
+                        Do While (o2 + lenght) > Len(s2)
                             s2 = s2 & Space(Len(s2))
-                        End If
+                        Loop
                         Mid(s2, o2) = foutput
                         o2 = o2 + lenght
                     End If
@@ -108,15 +108,15 @@ Friend Class dbasource
                 ' all columns in sequence
                 For i = 1 To f.getxgdata.DataRows.Count
                     d2 = otext
+                    ' $-3 is column 0 with underscores turned into hyphens, e.g. ORDER_ID gives
+                    ' ORDER-ID.
+                    d2 = Replace(d2, "$-3", Replace(CStr(f.getxgdata.DataRows(i - 1).Cells(0).Value), "_", "-"))
                     ' Column j of the data grid fills token gen3(j + 1), so column 0 becomes $3
                     ' and column 1 becomes $4. generate caps maxdatacol at 7, so j + 1 stays
                     ' within gen3(1) to gen3(8).
                     For j = 0 To maxdatacol
                         d2 = Replace(d2, gen3(j + 1), CStr(f.getxgdata.DataRows(i - 1).Cells(j).Value))
                     Next
-                    ' $-3 is column 0 with underscores turned into hyphens, e.g. ORDER_ID gives
-                    ' ORDER-ID.
-                    d2 = Replace(d2, "$-3", Replace(CStr(f.getxgdata.DataRows(i - 1).Cells(0).Value), "_", "-"))
                     ' $n is the 1-based row number of the column, and hidden rows are counted too.
                     d2 = Replace(d2, "$n", VB6Format(i, "0"))
 
@@ -331,15 +331,15 @@ errexit:
 
         flag = 2
         numitems = 0
-        For i = 0 To f.getxgdata.DataRows.Count - 1
-            If f.getxgdata.DataRows(i).Visible Then numitems = numitems + 1
+        For i = 0 To f.getxgtab.DataRows.Count - 1
+            If f.getxgtab.DataRows(i).Visible Then numitems = numitems + 1
         Next
         ' Any column token in the template switches from one repetition per table to one per
         ' column of the current table.
         For i = 1 To numgen3
             If InStr(tx, gen3(i)) > 0 Then
                 flag = 3
-                numitems = CInt(f.getxgtab.DataRows.Count - 1)
+                numitems = CInt(f.getxgdata.DataRows.Count)
                 Exit For
             End If
         Next
