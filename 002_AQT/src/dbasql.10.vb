@@ -143,7 +143,7 @@ Partial Friend Class dbasql
                         ContextType = ShowContextType.Column
                         ' SELECT with nothing after it on the line offers "*" and "* FROM" in
                         ' place of columns.
-                        If Mid(ec.CurrentLineText, pos).Trim = "" Then ContextType = ShowContextType.AfterSelect2
+                        If Mid(ec.CurrentLineText, ec.CurrentPosition.X).Trim = "" Then ContextType = ShowContextType.AfterSelect2
                     Case "BY" : ContextType = ShowContextType.Column
                     Case "SET" : ContextType = ShowContextType.Column
                     Case "WHERE" : ContextType = ShowContextType.WhereDialog
@@ -363,9 +363,10 @@ err_:
         Dim KeyName As Integer
         Dim LastPos As Integer = 0
 
-        ' Only LF and tab become spaces, so the keyword matches need spaces or line feeds around
+        ' CR, LF and tab become spaces, so the keyword matches need spaces or line breaks around
         ' them.
         TheSQL = txt.ToUpper
+        TheSQL = TheSQL.Replace(vbCr, " ")
         TheSQL = TheSQL.Replace(vbLf, " ")
         TheSQL = TheSQL.Replace(vbTab, " ")
         ' Padding with spaces lets a keyword at the very start or end of the text match its
