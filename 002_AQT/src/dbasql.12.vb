@@ -14,7 +14,7 @@ Partial Friend Class dbasql
     Private Sub CopyCellValuesToSQL()
         Dim tl As String
         Dim ftype As Short
-        Dim row As Short
+        Dim row As Integer
         Dim col As Long
         Dim newcol As Integer
         Dim cols As Xceed.Grid.Collections.ReadOnlyDataRowList
@@ -44,7 +44,7 @@ Partial Friend Class dbasql
             tl = ""
             For row = current_grdSel.GetStartRow To current_grdSel.GetEndRow
                 For newcol = col To endcellcol
-                    ftype = CShort(Val(CType(current_xg.Columns(newcol).Tag, aqtdbinterface.aqtcolinfo).coltype))
+                    ftype = CShort(Val(CType(current_xg.Columns.GetColumnAtDisplayableIndex(newcol).Tag, aqtdbinterface.aqtcolinfo).coltype))
                     rw = cols.Item(CInt(row))
                     cell = rw.Cells(current_xg.Columns.GetColumnAtDisplayableIndex(newcol).Index)
                     ' An empty cell becomes the bare word NULL, without quotes or formatting.
