@@ -141,6 +141,7 @@ Partial Friend Class dbagui
                 If qbsess IsNot Nothing Then
                     SessionDeleteGrid(xg)
                 End If
+                xg.Dispose()
 
             End If
 

@@ -76,7 +76,8 @@ Partial Friend Class dbasql
                         ' becomes "select a, " and "b from t".
                         If Not in_quotes And Not in_quotes_double And Not in_dbms_chars Then last_break = i + 1
                     Case db.dbms_char_left
-                        in_dbms_chars = True
+                        ' Identical left and right delimiters open and close the quoted name in turn.
+                        in_dbms_chars = Not in_dbms_chars Or db.dbms_char_left <> db.dbms_char_right
                     Case db.dbms_char_right
                         in_dbms_chars = False
                 End Select
@@ -138,11 +139,16 @@ L0:
         statsql.Text = "Wrapping SQL - please wait"
         newsql = ""
         wrappos = 1
+        ' The last line keeps its line break only where one follows it in the editor: the selection
+        ' ends with a break, or ends at the end of a line that further lines follow.
+        Dim breakafter As Boolean = sqltext.EndsWith(vbLf)
+        If txtafter <> "" Then breakafter = breakafter Or ec.GetLineText(ec.Selection.Bottom.VirtualLine).Length < ec.Selection.Bottom.VirtualColumn
         For i = 1 To linesget
             ' Trailing blanks are trimmed first so they neither count toward the limit nor become
             ' break points.
             sqlparts(i) = RTrim(sqlparts(i))
-            oneline = wrapline(sqlparts(i), wrapsize) & vbCrLf
+            oneline = wrapline(sqlparts(i), wrapsize)
+            If i < linesget Or breakafter Then oneline = oneline & vbCrLf
             addstring(newsql, oneline, wrappos)
             ' Abort is checked after each line and DoEvents lets the abort button click run. An
             ' aborted wrap leaves the editor text unchanged.
@@ -195,7 +201,7 @@ L0:     comabort.Enabled = False
         qp.parmvalue = do_expl_replace(p_explain(3), sql, explainid, explain_tab)
         queryparms.Add(qp) ' Add parm as array
     End Sub
-    Private Sub get_expl_rc(ByVal dbg As AQTDBGroup, ByVal rc As Integer, ByVal sqlerr As String, ByVal queryparms As Collection)
+    Private Sub get_expl_rc(ByVal dbg As AQTDBGroup, ByRef rc As Integer, ByRef sqlerr As String, ByVal queryparms As Collection)
         Dim p_explain() As String, i As Short
         Dim p_str As String
         ReDim p_explain(4)
@@ -328,11 +334,16 @@ L0:     comabort.Enabled = False
             Dim tp As TabPage
             ' Drop the reference to the previous grid, as all grids are about to be removed.
             last_xg = Nothing
+            Dim pages As New System.Collections.Generic.List(Of TabPage)
             For Each tp In tcgrid.TabPages
                 ClearOneTab(tp)
+                pages.Add(tp)
             Next
             ' No tab is selected before the tab pages are removed.
             tcgrid.SelectedTab = Nothing : last_tab_created = Nothing : tcgrid.TabPages.Clear()
+            For Each tp In pages
+                tp.Dispose()
+            Next
             ' Releases the memory held by the cleared grids.
             GC.Collect()
         Catch ex As Exception
@@ -350,6 +361,7 @@ L0:     comabort.Enabled = False
                 If Not sqlsess Is Nothing Then
                     SessionDeleteGrid(xg)
                 End If
+                xg.Dispose()
             End If
 
         Catch ex As Exception
@@ -447,7 +459,9 @@ L0:     comabort.Enabled = False
                 ec_apply_column_guides(ec)
                 ' Guides are measured with a copy of the editor font so they line up with the
                 ' text.
+                Dim oldFont As System.Drawing.Font = ec.ColumnGuidesMeasuringFont
                 ec.ColumnGuidesMeasuringFont = New System.Drawing.Font(ec.Font.Name, ec.Font.Size, ec.Font.Style)
+                If oldFont IsNot Nothing AndAlso oldFont IsNot ec.Font Then oldFont.Dispose()
             Else
                 ec.ShowColumnGuides = False
             End If
@@ -458,13 +472,14 @@ L0:     comabort.Enabled = False
     Private Sub Shortcut(sender As Object, e As EventArgs) Handles menshortcut.Click
         'Shows the shortcuts menu 
         Try
-            Dim frm As New dbaShortcutKeys
-            With frm
-                .menuname = windowname
-                ' The parent window must be a dbamdi.
-                .tsCol = DirectCast(MdiParent, dbamdi).MainMenu1.Items
-                .ShowDialog(MdiParent)
-            End With
+            Using frm As New dbaShortcutKeys
+                With frm
+                    .menuname = windowname
+                    ' The parent window must be a dbamdi.
+                    .tsCol = DirectCast(MdiParent, dbamdi).MainMenu1.Items
+                    .ShowDialog(MdiParent)
+                End With
+            End Using
         Catch ex As Exception
             err_msg_simple("dbasql > Shortcut: ", ex.Message, "")
         End Try
