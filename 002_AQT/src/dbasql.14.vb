@@ -197,11 +197,15 @@ Partial Friend Class dbasql
         first_word = -1 : quit_early = False
         'first non-blank char
         prev_char_position = findnb(sql_full_text, i, first_word, quit_early)
-        If prev_char_position = 0 Then Return
+        If prev_char_position = 0 Then
+            ContextUserList = ""
+            Return
+        End If
         ' The first non-blank character before the cursor must be "=", the same rule
         ' ShowContextVals applies.
         If Mid(sql_full_text, prev_char_position, 1) <> "=" Then
             statsql.Text = "Note: you need to be positioned at an equals sign to use this"
+            ContextUserList = ""
             Return
         End If
         ' The flag is True only for the duration of the ShowContextChoice call.
