@@ -362,7 +362,7 @@ Partial Friend Class dbasql
                     Dim L As Integer
                     Dim prevlines As Integer = 1
                     L = ec.Lines.Length
-                    For i = 0 To L
+                    For i = 0 To L - 1
 
                         Select Case UCase(get_aqtcomm_command(ec.Lines(i)))
                             Case "SETPARM"
@@ -617,7 +617,7 @@ Partial Friend Class dbasql
     End Sub
 
     Private Sub SetChangedLineMarkers(ByVal showmarker As Boolean)
-        ec.MarkChangedLines = False
+        ec.MarkChangedLines = showmarker
         ec.ChangedLinesMarkingLineColor = opt.SQL_ChangedLineIndicatorColor(db)
     End Sub
 
