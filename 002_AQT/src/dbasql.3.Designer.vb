@@ -1034,7 +1034,8 @@ Partial Friend Class dbasql
         'menwrap60
         '
         Me.menwrap60.Name = "menwrap60"
-        Me.menwrap60.ShortcutKeys = CType((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.W), System.Windows.Forms.Keys)
+        Me.menwrap60.ShortcutKeys = CType(((System.Windows.Forms.Keys.Alt Or System.Windows.Forms.Keys.Shift) _
+                    Or System.Windows.Forms.Keys.W), System.Windows.Forms.Keys)
         Me.menwrap60.Size = New System.Drawing.Size(272, 22)
         Me.menwrap60.Tag = "wrap60"
         Me.menwrap60.Text = "Wrap to 60 chars"
