@@ -101,7 +101,7 @@ Partial Friend Class dbasql
         savehist = False
       End If
 
-      If smode = "X" And DisplayDB.aqt_type = "O" And DisplayDB.aqt_type = "3" Then
+      If smode = "X" And (DisplayDB.aqt_type = "O" Or DisplayDB.aqt_type = "3") Then
         savehist = True
       End If
 
@@ -692,6 +692,8 @@ err_handler:
           Call set_query(fname, FileDateTimeS(fname))
           If FileReadOnly(fname) Then
             query_read_only = True
+          Else
+            query_read_only = False
           End If
         Else
           Call set_query(fname, "")
