@@ -179,8 +179,6 @@ err_set_caption:
         End If
         If Len(queryname) > 0 Then
             statcol2.Text = get_short_queryname(queryname)
-        Else
-            statcol2.Text = ""
         End If
         Exit Sub
 err_set_queryinfo:
