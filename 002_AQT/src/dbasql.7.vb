@@ -229,6 +229,9 @@ thist_err:
         colpos = 0
         Dim charpos As Integer = 0
 
+        ' The selection is deleted before the line and column are read, so the text goes in where
+        ' the selection was.
+        If ec.SelectedText <> "" Then ec.SelectedText = ""
         Call ec_get_line_col_pos(ec, lineno, lineoffset, colpos, charpos)
         linetext = ec.GetLineText(lineno)
         padding = ""
@@ -236,9 +239,9 @@ thist_err:
         ' there is no previous character, and it is treated as a space.
         If colpos > 1 Then
             ' A cursor past the end of the line gets spaces in front of the text so it lands at
-            ' the cursor column. A line "ab" with colpos 5 gives three spaces.
+            ' the cursor column. A line "ab" with colpos 5 gives two spaces.
             If colpos > Len(linetext) + 1 Then
-                padding = Space(colpos - Len(linetext))
+                padding = Space(colpos - Len(linetext) - 1)
                 linetext = linetext & padding
             End If
             prevchar = Mid(linetext, colpos - 1, 1)
@@ -263,9 +266,6 @@ thist_err:
             If pstring = ")" Then spacer = ""
         End If
         newtext = padding & spacer & pstring
-        ' The selection is deleted first, but the text goes in at the line and column read before
-        ' the deletion.
-        If ec.SelectedText <> "" Then ec.SelectedText = ""
         ec.InsertText(lineno, colpos, newtext)
         ec.Focus()
     End Sub
