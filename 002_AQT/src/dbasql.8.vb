@@ -101,6 +101,8 @@ Partial Friend Class dbasql
         End If
         Exit Sub
 err_get:
+        If statsql.Text = "Retrieving query...." Then statsql.Text = temp_status_text
+        err_msg_simple("menget", Err().Description, "")
     End Sub
     ''' <summary>
     ''' Returns True when the caller must abort, because the user chose Cancel or a save failed. Any
@@ -129,9 +131,9 @@ err_get:
                     Exit Function
                 ElseIf Msg = MsgBoxResult.Yes Then ' Evaluate response.
                     mensaveas_Click(Nothing, Nothing)
-                    ' If the name is still empty after save-as, no file was chosen, so the caller
-                    ' aborts.
-                    If dbasave_fname = "" Then
+                    ' If the query name is still empty after save-as, nothing was saved, so the
+                    ' caller aborts.
+                    If queryname = "" Then
                         check_file_save = True
                         Exit Function
 
@@ -483,7 +485,7 @@ err_rollback:
 
 			Call do_sql(sql_text, "S", "", "", True, True, "", Nothing, Nothing, False, Nothing)
 		Catch ex As Exception
-
+            err_msg_simple("menrows", ex.Message, "")
         End Try
     End Sub
     Private Sub menrunc_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menrunc.Click
@@ -536,7 +538,8 @@ err_rollback:
 err_save_as: '' Next two lines change to a save-as.
         mensaveas_Click(mensaveas, New System.EventArgs())
         Exit Sub
-err_save: '' Handle error elsewhere (Check_file_save)
+err_save: '' Report the error
+        err_msg_simple("mensave", Err().Description, "")
     End Sub
 
     Private Sub mensaveas_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mensaveas.Click
@@ -552,6 +555,9 @@ err_save: '' Handle error elsewhere (Check_file_save)
 
         If opt.DLEnableInterface.value Then
             status_label_text = ""
+            ' The last argument gets the local file name; a failure is reported in errmsg, which
+            ' is cleared first so an earlier message is not shown again.
+            errmsg = ""
             dbasave_fname = DLShowSaveDialog(file_spec, 1, False, status_label_text)
             If errmsg <> "" Then
                 MsgBox(errmsg)
@@ -614,6 +620,7 @@ err_save: '' Handle error elsewhere (Check_file_save)
         ec.Focus()
         Exit Sub
 err_save:
+        err_msg_simple("mensaveas", Err().Description, "")
     End Sub
     Private Sub mensynt_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mensynt.Click
         Dim sql_text As String
