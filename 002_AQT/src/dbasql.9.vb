@@ -600,7 +600,7 @@ err_:
                             For Each c As QTabCol In t.Cols
                                 If StrComp(c.Colname, leftword_no_alias, CompareMethod.Text) = 0 Then
                                     ShowFunctionList(controller, c.coltype, t.db)
-                                    leftword_no_alias = leftword
+                                    ColumnName = leftword
                                     DisplayFunction = True
                                     EnquoteName = False
                                 End If
