@@ -146,6 +146,7 @@ Partial Friend Class dbasql
             ' caps the whole list, not each table.
             If QB.QTabs.Count > 1 Then
                 Dim qtab As QTab
+                EnquoteName = False
                 For Each qtab In QB.QTabs
                     AddContextImage(key)
                     If qtab.Correl <> "" Then
@@ -163,7 +164,6 @@ Partial Friend Class dbasql
                         EnquoteName = True
                     End If
                 Next
-                EnquoteName = False
             End If
 
         Catch ex As Exception
