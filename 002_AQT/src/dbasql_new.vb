@@ -85,7 +85,7 @@ Partial Friend Class dbasql
         If always_get = True Then tab.RedoCols()
         butt_setenabled(Me.ts, "table", True)
         If tab.Cols.Count = 0 Then
-            If VB.Len(colinfo_err) > 0 Then
+            If VB.Len(tab.ColinfoErr) > 0 Then
                 Me.statsql.Text = tab.ColinfoErr
 
             Else
@@ -594,6 +594,10 @@ err_copy:
             always_get = False
 
             get_tlist(always_get)
+            If tlist = "" Then
+                MsgBox("Select a column first")
+                Exit Sub
+            End If
             ' The count column comes right after the selected columns, so it is sorted by position
             ' colcount + 1. With two columns selected this gives "order by 3 desc", the most
             ' duplicated groups first. tlist must hold exactly the selected columns for that
