@@ -107,6 +107,9 @@ Friend Class dbasqlcase
                 wc.col = pass_tabcol
             End If
             If wc.tab IsNot Nothing Then
+                ' Selecting the table reloads the columns and moves wc.col to the first one,
+                ' so the interpreted column is kept here for the column match below.
+                Dim keepcol As Object = wc.col
                 'select the table in the criteria grid (base)
                 For Each li As ListItemObj In Me.cmbtab.Items
                     If Object.Equals(li.Data, wc.tab) Then
@@ -114,7 +117,7 @@ Friend Class dbasqlcase
                     End If
                 Next
                 For Each li As ListItemObj In Me.cmbscol.Items
-                    If Object.Equals(li.Data, wc.col) Then
+                    If Object.Equals(li.Data, keepcol) Then
                         Me.cmbscol.SelectedItem = li
                     End If
                 Next
