@@ -60,7 +60,7 @@ Friend Class dbasqlcol
             tab = selected_tabcol.Tab
             txtexpr.Text = sql_format_colname_simple(db, selected_tabcol.Colname, tab.Correl, cmbfuncs.Text, tab.TabName, CShort(QB.QTabs.Count), 0)
         End If
-        If txtcolas.Text <> "" Then
+        If txtcolas.Text <> "" And Not chkliteral.Checked Then
             txtexpr.Text = txtexpr.Text & " as " & format_col_name(db, txtcolas.Text, False, False)
         End If
 		
@@ -90,7 +90,7 @@ Friend Class dbasqlcol
 	Private Sub save_changes() 'saves data if it has changed
 		On Error GoTo save_error
 		
-		If Not changed Then Exit Sub
+		If Not changed And dbasqlcol_calltype <> "a" Then Exit Sub
 		
         changed = False
         ' Clear insql on the old column before setting it on the new one, so reselecting the same
@@ -292,8 +292,8 @@ save_error:
             ' Check the box before filling txtexpr, because chkliteral_CheckedChanged clears
             ' txtexpr when the check state changes.
             chkliteral.Checked = True
-            txtexpr.Text = RTrim(col.Func)
             cmbfuncs.Text = ""
+            txtexpr.Text = RTrim(col.Func)
 
         Else
 
@@ -414,7 +414,7 @@ next_error:
 	End Sub
 	
 	Private Sub txtcolas_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtcolas.TextChanged
-		build_expr()
+		If Not chkliteral.Checked Then build_expr()
 		changed = True
 	End Sub
 	
