@@ -254,15 +254,14 @@ closeit:
                 End If
             ElseIf My.Application.OpenForms.Item(i).Name = "dbagui" Then
                 g = My.Application.OpenForms.Item(i)
-                ' TypeOf ... Is gives False for Nothing, so dbagui and dbafind windows are flagged
-                ' whenever they hold any database, whichever one it is. dbadata windows are
-                ' flagged only when they share this database.
-                If TypeOf g.db Is AQTDatabase Then
+                ' dbagui and dbafind windows, like dbadata windows, are flagged only when they
+                ' share this database.
+                If g.db Is db Then
                     g.dbsactive = False
                 End If
             ElseIf My.Application.OpenForms.Item(i).Name = "dbafind" Then
                 f = My.Application.OpenForms.Item(i)
-                If TypeOf f.db Is AQTDatabase Then
+                If f.db Is db Then
                     f.dbsactive = False
                 End If
             ElseIf My.Application.OpenForms.Item(i).Name = "dbasql" Then
@@ -390,6 +389,7 @@ closeit:
             dbanewtab_schemaonly = True
             dbanewtab_comfrom = "C" 'comparing
             dbanewtab_type = ""
+            dbanewtab_tabname = ""
             dbanewtab.db = db_comp
             dbanewtab.showdblist = True
             dbanewtab.allow_diffdb = True
