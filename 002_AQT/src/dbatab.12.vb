@@ -465,9 +465,9 @@ error_menqb:
 err_data_filt:
         Dim errmess As String
         errmess = Err.Description
-        ' Only an error whose description is exactly "400" is reported as the search window being
+        ' Only error number 400 is reported as the search window being
         ' open elsewhere; anything else goes to the generic handler.
-        If errmess = CStr(400) Then
+        If Err.Number = 400 Then
             Call MsgBox("Search table window Is open elsewhere. Please close this", MsgBoxStyle.Exclamation)
         Else
             Call err_msg_simple("data_filt", Err.Description)
@@ -589,7 +589,10 @@ err_rc_change:
         ' find out why
 164:    If tv.Nodes.Count < 2 And explorer_displayed = True Then
             ' no explorer items exist
-166:        If MsgBox("The Database Explorer has failed to load correctly. Retry?") Then
+166:        If MsgBox("The Database Explorer has failed to load correctly. Retry?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                Me.db_group.ObjTree.Clear()
+                Me.db_group.init()
+                getODBC_Coltypes(Me.db)
 168:            Call load_system_info(Me.db_group, Me.db.inifile)
 170:            tv_refresh(True)
             End If
