@@ -350,7 +350,6 @@ Err_:
 
                 End If
             End If
-            ObjDetail = Nothing
             ' True here keeps this automatic choice from overwriting the detail entry remembered
             ' for the object detail.
             ObjectListItemClicked(tabdetail, True)
