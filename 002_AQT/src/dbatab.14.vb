@@ -187,6 +187,7 @@ Partial Friend Class dbatab
         Catch EX As Exception
             ' On any error the refreshing flag is cleared so it is not left set.
             tv_refreshing = False
+            err_msg_simple("dbatab>tstv_ItemClicked", EX.Message)
         End Try
 
     End Sub
