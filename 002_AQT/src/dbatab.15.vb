@@ -185,9 +185,10 @@ err_hand:
                 SavingSession = False
             End If
         Catch ex As Exception
+            err_msg_simple("dbatab > SaveSession: ", ex.Message)
         Finally
             ' This resets the flag even when SaveSession throws. The exception itself is
-            ' discarded.
+            ' reported.
             SavingSession = False
         End Try
 
@@ -233,6 +234,7 @@ err_hand:
             A.SetHeader(caption)
             A.Show()
         Catch ex As Exception
+            err_msg_simple("do_chart", ex.Message)
 
         End Try
 
@@ -423,6 +425,7 @@ err_hand:
             A.setvars(fullname, Tname, "", systemDefaultChart, db, "", button_id, Tname, cname, True)
             A.Show()
         Catch ex As Exception
+            err_msg_simple("dbatab > OpenChart: ", ex.Message)
             Exit Sub
         End Try
 
@@ -618,7 +621,7 @@ err_hand:
     ''' search relies on the rows being sorted on that column.
     ''' </summary>
     Private Sub do_keycode_press(ByVal xg As GridControl, ByVal KeyCode As Keys)
-        Dim istr As String, words() As String, i As Int16
+        Dim istr As String, words() As String, i As Integer
 
         Try
             ' Keys 48 to 90 cover the digit keys 0-9 and the letters A-Z. Other keys, including
