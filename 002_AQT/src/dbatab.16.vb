@@ -480,10 +480,10 @@ Partial Friend Class dbatab
             Else
                 menfavaddschema.Enabled = False
             End If
-            ' The add-favourite item and the multi-add item are enabled only for display types 1
-            ' and 0.
+            ' The add-favourite item is enabled only for display type 1, and the multi-add item
+            ' only for display types 0 and 3.
             menfavd.Enabled = middle_grid_display_type = 1
-            menfavmult.Enabled = middle_grid_display_type = 0
+            menfavmult.Enabled = middle_grid_display_type = 0 Or middle_grid_display_type = 3
 
         Catch ex As Exception
 
