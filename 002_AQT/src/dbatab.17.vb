@@ -103,7 +103,7 @@ Partial Friend Class dbatab
             End If
             Dim nodetree As aqt_objtree = tvnode.Tag
             nodetree.nodefilter = txtfilters.Text
-            do_filter_schema(txtfilters.Text, selectedobjtype_node, creator)
+            do_filter_schema(txtfilters.Text, tvnode, creator)
         Catch ex As Exception
         End Try
     End Sub
