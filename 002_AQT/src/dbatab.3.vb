@@ -108,7 +108,11 @@ Partial Friend Class dbatab
         ' again, or the Add would fail on a duplicate key. Adding before position 1 moves the
         ' chosen entry to the front, so the list stays ordered most recent first.
         ExplorerHistory.Remove(hist.itemkey)
-        Call ExplorerHistory.Add(hist, hist.itemkey, 1)
+        If ExplorerHistory.Count = 0 Then
+            Call ExplorerHistory.Add(hist, hist.itemkey)
+        Else
+            Call ExplorerHistory.Add(hist, hist.itemkey, 1)
+        End If
         Exit Sub
 errl:
         err_msg_simple("histshow", Err.Description, "")
@@ -298,6 +302,7 @@ errl:
         setting_up = "N"
         Exit Sub
 errl:
+        setting_up = "N"
         err_msg_simple("build_tv", Err.Description, "")
         Exit Sub
         Resume Next
