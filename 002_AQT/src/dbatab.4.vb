@@ -128,7 +128,7 @@ err_renamed:
 				lblobj.Text = caption
 			End If
 
-			If Not sctab.Panel2Collapsed Then do_chart_local(xgtab, xctab, lblobj.Text, ObjListEntry.chartname, lbltabs)
+			If Not sctab.Panel2Collapsed And Not IsNothing(ObjListEntry) Then do_chart_local(xgtab, xctab, lblobj.Text, ObjListEntry.chartname, lbltabs)
 
 			'Clear Tname box since we are repopulating the grid and nothing is selected yet
 			Tname = ""
