@@ -188,6 +188,7 @@ L0:
             dbaload.Show()
             dbaload.Activate()
         Catch ex As Exception
+            err_msg_simple("Label5_Click", ex.Message, "")
         End Try
     End Sub
 
