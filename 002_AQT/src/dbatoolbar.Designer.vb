@@ -71,7 +71,7 @@ Partial Class dbatoolbar
         '
         Me.comhelp.BackColor = System.Drawing.SystemColors.Control
         Me.comhelp.Cursor = System.Windows.Forms.Cursors.Default
-        Me.comhelp.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.comhelp.DialogResult = System.Windows.Forms.DialogResult.None
         Me.comhelp.ForeColor = System.Drawing.SystemColors.ControlText
         Me.comhelp.Location = New System.Drawing.Point(371, 473)
         Me.comhelp.Name = "comhelp"
