@@ -70,9 +70,9 @@ Friend Class dbatoolbar
                 Case 1
                     Me._optcap_1.Checked = True
                 Case 2
-                    Me._optcap_2.Checked = True
-                Case 3
                     Me._optcap_3.Checked = True
+                Case 3
+                    Me._optcap_2.Checked = True
             End Select
             Call populate_grid_xg()
 
@@ -128,6 +128,7 @@ Friend Class dbatoolbar
             ElseIf Microsoft.VisualBasic.Left(icon, 3) = "mon" Then
                 r.Cells(1).Value = New System.Drawing.Bitmap(dbamdi.imglAQT.Images("sysmon"))
                 desc = "Monitor"
+                caption = ""
                 r.Cells(0).ReadOnly = True
             Else
 
@@ -255,7 +256,7 @@ err_hand:
                 newentry = lettersymbol & line
             End If
 
-            toollist = toollist & newentry & (IIf(row < xg.DataRows.Count, ",", ""))
+            toollist = toollist & newentry & (IIf(i < xg.DataRows.Count - 1, ",", ""))
 nextone:
 
         Next i
@@ -377,6 +378,7 @@ err_handler:
             ' the current row is set.
             xg.Columns("index").SortDirection = Xceed.Grid.SortDirection.Ascending
             r.EndEdit()
+            testpos = xg.DataRows.IndexOf(r)
             xg.CurrentRow = xg.DataRows(testpos)
             r = Nothing
         Catch ex As Exception
