@@ -9,6 +9,7 @@ Friend Class dbaudr
     Public Tname As String
 
     Public called_from_dbagui As Boolean
+    Private udr_write_failed As Boolean
 	
 	''' <summary>
 	''' Rebuilds the row's join in a temporary query builder, lets the user edit it in the join
@@ -234,6 +235,7 @@ load_udrs_err:
         msg = "load_udrs"
         err_msg_simple(msg, Err.Description, "")
         If udrlist_files <> 0 Then FileClose(udrlist_files)
+        AddHandler dataRowTemplate1.CellValueChanged, AddressOf dataRowTemplate1_CellValueChanged
     End Sub
     ''' <summary>
     ''' Rewrites the whole relationship file in Output mode from the grid, in grid order. Deleted
@@ -246,6 +248,7 @@ load_udrs_err:
         Dim s As String
         U = New udr_type
         Dim i As Short
+        udr_write_failed = False
         On Error GoTo udr_write_err
 
         hfile = FreeFile()
@@ -303,7 +306,9 @@ load_udrs_err:
 udr_write_err:
         Dim msg As String
         msg = "udr_write"
+        udr_write_failed = True
         err_msg_simple(msg, Err.Description, "")
+        If hfile <> 0 Then FileClose(hfile)
     End Sub
     ''' <summary>
     ''' Adds a row tagged "*", unlike loaded rows, which carry numeric tags. It then chains the
@@ -387,6 +392,7 @@ comedit_click_err:
 
     Private Sub comok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comok.Click
         udr_write_from_grid()
+        If udr_write_failed Then Exit Sub
         Me.comok.Enabled = False
     End Sub
 
@@ -512,7 +518,7 @@ err_handler:
             Case 1
                 get_table(c)
             Case 2
-                get_table(c, c.Value)
+                get_table(c, xgJoins.DataRows(row_index).Cells(1).Value)
             Case 3, 4
                 get_joins(row_index)
             Case 11
