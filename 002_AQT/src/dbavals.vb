@@ -40,7 +40,6 @@ Partial Friend Class dbavals
             ' Any filter other than All Values needs a real first value; the placeholder counts as
             ' empty. OK is disabled and txtwhere keeps its previous text.
             If txtval1.Text = "" Or txtval1.Text = ENTER_VALUE Then
-                txtval1.Text = ENTER_VALUE
                 comok.Enabled = False
                 Exit Sub
             End If
@@ -49,7 +48,6 @@ Partial Friend Class dbavals
         ' Only is between needs the second value.
         If opt = 3 Then
             If txtval2.Text = "" Or txtval2.Text = ENTER_VALUE Then
-                txtval2.Text = ENTER_VALUE
                 comok.Enabled = False
                 Exit Sub
             End If
@@ -265,6 +263,7 @@ ptrap:
             cmbcol.Text = colname
 
             chktdate.Visible = (db.aqt_type = "O")
+            gen_where()
         End If
 
 
