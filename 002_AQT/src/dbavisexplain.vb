@@ -47,6 +47,7 @@ Friend Class dbavisexplain
             init_window()
             Init_Diagram()
         Catch ex As Exception
+            err_msg_simple("dbavx > load", ex.Message, "")
         End Try
     End Sub
 
@@ -535,7 +536,7 @@ Friend Class dbavisexplain
             ' This creates a node with custom styles.
             Dim node1 As FilledPath
             If isobject Then
-                If vx.itemtype.ToLower = "index" Then
+                If LCase(vx.object_type) = "index" Then
                     node1 = New RoundRect(120.0F, 120.0F, 100.0F, 70.0F, CType(0, MeasureUnits))
                 Else
                     node1 = New Rectangle(120.0F, 120.0F, 100.0F, 70.0F)
@@ -1120,20 +1121,17 @@ err1:
             Next
         Else
             'create all the required columns - appropriately formatted!
-            If first_we_are_displaying Then
-                If c Is Nothing Then
-                    coltype = "C"
-                    grid_addcol(xgex, "Info", coltype)
+            If c Is Nothing Then
+                coltype = "C"
+                If first_we_are_displaying Then grid_addcol(xgex, "Info", coltype)
+                tags.Add(coltype)
+            Else
+                Dim colinfo As aqtcolinfo
+                For Each colinfo In c
+                    coltype = col_type2(colinfo.coltype)
+                    If first_we_are_displaying Then grid_addcol(xgex, colinfo.colname, coltype)
                     tags.Add(coltype)
-                Else
-                    Dim colinfo As aqtcolinfo
-                    For Each colinfo In c
-                        coltype = col_type2(colinfo.coltype)
-                        grid_addcol(xgex, colinfo.colname, coltype)
-                        tags.Add(coltype)
-                    Next
-                End If
-
+                Next
             End If
 
             'now add all data to the grid
@@ -1583,7 +1581,9 @@ candidate_found:
             If fname = "" Then Exit Sub
 
             b = diag.ExportDiagramAsImage(True)
-            b.Save(fname)
+            Using b
+                b.Save(fname)
+            End Using
         Catch ex As Exception
             err_msg_simple("dbavx > export", ex.Message, "")
         End Try
