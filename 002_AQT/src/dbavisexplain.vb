@@ -1465,6 +1465,7 @@ candidate_found:
             printdoc.DocumentName = "Explain Plan for " & explainid
             Dim pd As System.Windows.Forms.PrintDialog = New System.Windows.Forms.PrintDialog()
             With pd
+                .Document = printdoc
                 .AllowSomePages = True
                 .AllowCurrentPage = True
             End With
@@ -1485,6 +1486,8 @@ candidate_found:
             Dim pd As System.Windows.Forms.PrintPreviewDialog = New System.Windows.Forms.PrintPreviewDialog()
             pd.Document = printdoc
             pd.ShowDialog(Me)
+            pd.Dispose()
+            printdoc.Dispose()
         Catch ex As Exception
             err_msg_simple("dbavx > PrintPrev", ex.Message, "")
         End Try
@@ -1582,7 +1585,7 @@ candidate_found:
 
             b = diag.ExportDiagramAsImage(True)
             Using b
-                b.Save(fname)
+                b.Save(fname, System.Drawing.Imaging.ImageFormat.Jpeg)
             End Using
         Catch ex As Exception
             err_msg_simple("dbavx > export", ex.Message, "")

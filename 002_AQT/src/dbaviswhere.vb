@@ -201,6 +201,8 @@ Public Class dbaviswhere
             dlg.Document = prtdoc
 
             dlg.ShowDialog(Me)
+            dlg.Dispose()
+            prtdoc.Dispose()
 
 
         Catch ex As Exception
@@ -218,6 +220,7 @@ Public Class dbaviswhere
 
             Dim printSetup = New PrintDialog()
             With printSetup
+                .Document = prtdoc
                 .AllowSomePages = True
                 .AllowCurrentPage = True
             End With
@@ -249,9 +252,11 @@ Public Class dbaviswhere
             ' An empty name means the dialog was cancelled.
             If fname = "" Then Exit Sub
 
-            Dim img = diag.ExportDiagramAsImage(True)
+            Using img = diag.ExportDiagramAsImage(True)
 
-            img.Save(fname)
+                img.Save(fname, System.Drawing.Imaging.ImageFormat.Jpeg)
+
+            End Using
 
         Catch ex As Exception
             err_msg_simple("dbavw > export", ex.Message, "")
