@@ -787,12 +787,12 @@ bad:
             Case "IN"
                 optin.Checked = True
             Case "LIKE"
-                ' A LIKE value beginning with "%" selects starts with, and any other LIKE value
-                ' selects contains.
+                ' A LIKE value beginning with "%" selects contains, and any other LIKE value
+                ' selects starts with.
                 If strLeft(wc.value1, 1) = "%" Then
-                    optstarts.Checked = True
-                Else
                     optcontains.Checked = True
+                Else
+                    optstarts.Checked = True
                 End If
             ' Any other operator is shown through the other option, with its text placed in cmbop.
             Case Else
@@ -818,7 +818,7 @@ bad:
                     ' Only when aqt_type is "O" and the column type begins with DATE, a to_date
                     ' value is unwrapped for display and TO_DATE is ticked. IN lists are left as
                     ' they are.
-                    If StrComp(strLeft(v1, 7), "to_date", vbTextCompare) = 0 And StrComp(cmbop.Text, "IN", vbTextCompare) <> 0 Then
+                    If StrComp(strLeft(v1, 7), "to_date", vbTextCompare) = 0 And StrComp(wc.op, "IN", vbTextCompare) <> 0 Then
                         v1 = unformat_date_todate(db, v1)
                         v2 = unformat_date_todate(db, v2)
                         chktdate.Checked = True
@@ -1258,8 +1258,8 @@ bad:
         Else
             statmsg1.Text = ""
         End If
-        ' Entering expression mode drops any column values.
-        If Not ok Then
+        ' Entering expression mode drops any column values, except while load_where sets up.
+        If Not ok And Not dbawhere_setting_up Then
             wc.value1 = ""
             wc.value2 = ""
         End If
