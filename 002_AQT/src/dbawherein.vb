@@ -194,9 +194,14 @@ err_set_clause:
 
         For a = 1 To words_count
             ss = xg.DataRows.AddNew
-            ' Single quotes are stripped so the grid holds raw values; format_val adds the
-            ' formatting again when the clause is built.
-            temp = removechar(words(a), "'", False)
+            ' Enclosing single quotes are stripped and doubled quotes reduced so the grid holds raw
+            ' values; format_val adds the formatting again when the clause is built.
+            temp = Trim(words(a))
+            If Len(temp) >= 2 AndAlso temp.StartsWith("'") AndAlso temp.EndsWith("'") Then
+                temp = Mid(temp, 2, Len(temp) - 2).Replace("''", "'")
+            Else
+                temp = removechar(words(a), "'", False)
+            End If
             ss.Cells(0).Value = temp
             ss.EndEdit()
             ss = Nothing
