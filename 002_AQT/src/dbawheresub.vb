@@ -44,6 +44,7 @@ Friend Class dbawheresub
             tj = seljoins.Item(1)
             wc = ""
             For Each jc In tj.JoinCols
+                If wc <> "" Then wc = wc & " AND "
                 wc = wc & "a." & jc.TabCol1.Colname & " = " & jc.TabCol2.Colname
             Next jc
             txtsw.Text = wc
@@ -174,6 +175,7 @@ errorh:
             If f <> "" Then s = Replace(f, ":", s)
             t = t & " " & s
             t = t & " from " & txtstab.Text
+            If txtscorr.Text.Trim <> "" Then t = t & " " & txtscorr.Text.Trim
             If txtsw.Text.Trim <> "" Then
                 t = t & " where " & txtsw.Text
             End If
