@@ -132,6 +132,7 @@ errhand:
         next_index = -1
         next_index = 0
         For Each cc As Form In dbamdi.MdiChildren
+            k = next_index
             lstwin.Items.Add(cc.Text)
             form_array(next_index) = cc
             If Not f Is Nothing Then
