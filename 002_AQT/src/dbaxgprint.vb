@@ -17,7 +17,7 @@ Public Class dbaxgprint
             oPrintDoc.Print()
             Me.Close()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -25,11 +25,12 @@ Public Class dbaxgprint
         Try
             ' For a grid print preview
 
-            Dim csprintpreview As New PrintPreviewDialog
-            ' Applied before the preview so it reflects the current orientation and page range.
-            set_printer_options()
-            csprintpreview.Document = oPrintDoc
-            csprintpreview.ShowDialog()
+            Using csprintpreview As New PrintPreviewDialog
+                ' Applied before the preview so it reflects the current orientation and page range.
+                set_printer_options()
+                csprintpreview.Document = oPrintDoc
+                csprintpreview.ShowDialog()
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)
