@@ -266,7 +266,7 @@ Class ddl_options
                         format_view_defn = is_yes(ia)
 
                     Case "includecommit"
-                        format_view_defn = is_yes(ia)
+                        include_commit = is_yes(ia)
 
                     Case "genfor"
                         generate_ddl_for = ia
