@@ -133,7 +133,7 @@ err_label:
             eachword = words(rown)
 
             'Check for "not"
-            If VB.Left(eachword, 3) = "not" Then
+            If VB.Left(eachword, 3) = "not" And (Len(eachword) = 3 Or InStr(1, " <>=", Mid(eachword, 4, 1)) > 0) Then
                 negated = "not "
                 eachword = Trim(Mid(eachword, 4))
             Else
@@ -160,6 +160,10 @@ err_label:
                     eachword = ""
                     If operator_ = "" Then
                         operator_ = "="
+                    End If
+                    If negated <> "" And operator_ = "=" Then
+                        operator_ = "<>"
+                        negated = ""
                     End If
                 ' null skips literal formatting; "not null" gives " is not null".
                 Case "null"
@@ -595,7 +599,7 @@ err_label:
 
             ' A current column among the first three clears Search1 instead. Only one search
             ' column is cleared.
-            If xg.CurrentColumn Is Nothing Or xg.CurrentColumn.Index < 3 Then
+            If xg.CurrentColumn Is Nothing OrElse xg.CurrentColumn.Index < 3 Then
                 colno = 3
             Else
                 colno = xg.CurrentColumn.Index
@@ -603,7 +607,7 @@ err_label:
 
             ' Leaves the edit without committing, so the editor does not write its text back over
             ' the cleared cell.
-            If xg.CurrentCell.IsBeingEdited Then
+            If xg.CurrentCell IsNot Nothing AndAlso xg.CurrentCell.IsBeingEdited Then
                 xg.CurrentCell.LeaveEdit(False)
             End If
 
