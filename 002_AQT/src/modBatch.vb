@@ -93,10 +93,11 @@ Module Modbatch
                                 conn = v
                                 ' The whole command line, not just the value, is kept in
                                 ' startup_dbs.
-                                startup_dbs = c
+                                If setparms Then startup_dbs = c
                             Case "db"
                                 dbname = v
                             Case "options"
+                                If Not setparms Then Exit Select
                                 Dim s1 As String = ""
                                 Dim s2 As String = ""
                                 ' The value must itself be "name=value". Locked options are not
@@ -129,14 +130,14 @@ Module Modbatch
                         End Select
                     Next
                     ' Defaults are filled in only when a SQL file was given. The job directory
-                    ' comes from the SQL file's directory, then from the launching .bat file's
-                    ' directory.
+                    ' comes from the SQL file's directory, then from the directory of batch_filename
+                    ' when set, otherwise of the launching .bat file.
                     If sqlfile <> "" Then
                         If jobdir = "" Then
                             jobdir = file_dir(sqlfile)
                         End If
                         If jobdir = "" Then
-                            jobdir = file_dir(GetBatFileName())   ' Might as well set the job directory to the directory of the .bat file we're reading
+                            jobdir = file_dir(If(batch_filename <> "", batch_filename, GetBatFileName()))   ' Might as well set the job directory to the directory of the .bat file we're reading
                         End If
                         If logfile = "" Then
                             logfile = "logs\<jobname>_<datetime>.log"
@@ -185,7 +186,7 @@ Module Modbatch
                             Me.logfile = logfile
                         End If
                     End If
-                    appendval = append
+                    If append <> "" Then appendval = append
                     If appendval.ToLower = "noappend" Then
                         logappend = False
                     End If
@@ -586,7 +587,7 @@ Module Modbatch
         Dim sql As String
         Dim myc As Collection
         Dim ctxt As String = "process_batch_file"
-        Dim Exec_Time As TimeSpan
+        Dim Exec_Time As Date
         Dim j As Integer
         Dim int_result As Integer
         b = False
@@ -595,7 +596,7 @@ Module Modbatch
             b = True
             Dim sql_ok As Boolean = True
             Dim msg1 As String
-            Exec_Time = Now.TimeOfDay
+            Exec_Time = Now
             If db Is Nothing Then
                 msg1 = ""
             Else
@@ -627,6 +628,8 @@ Module Modbatch
                 emsg2 = ""
                 batch_message(emsg, emsg2)
                 sql_ok = False
+                b = False
+                ExitCode = 8
                 Exit Try
             End If
             ' When splitting fails, the run counts as failed with exit code 8 and no statement is
@@ -717,11 +720,12 @@ Module Modbatch
                                 ' cleared first so the request does not trigger the include again.
                                 ' Only a file that includes itself directly is refused; the name
                                 ' comparison is an exact string match.
+                                Dim include_named_db As Boolean = qr.include_db IsNot Nothing
                                 sql_ok = process_batch_file(db2, vf, dlm, batch_level + 1S, export_options, False, qr)
                                 ' db2 is passed ByRef. When the include named no database, a
                                 ' connection the included file switches to becomes the current one
                                 ' here too. When it did name one, the caller's connection is kept.
-                                If qr.include_db Is Nothing Then
+                                If Not include_named_db Then
                                     db = db2
                                 End If
                             End If
@@ -789,14 +793,15 @@ Module Modbatch
             emsg2 = ex.Message
             errmsg = ""
             err_msg_simple(ctxt, emsg2, errmsg)
+            b = False
+            ExitCode = 8
         End Try
         ' A separate Try makes sure the history line is written even when the loop above failed.
         Try
             If log_history And JobHistory IsNot Nothing Then
                 Dim elap_sec As Single
                 Dim t As TimeSpan
-                t = Now.TimeOfDay
-                t = t.Subtract(Exec_Time)
+                t = Now.Subtract(Exec_Time)
                 elap_sec = t.TotalSeconds
                 With JobHistory
                     .elapsed = format_elapsed(elap_sec)
@@ -1070,6 +1075,7 @@ Module Modbatch
             jobdesc = ""
             bat_file_aqtver = 11
             bi.jobname = file_basename(batfilename)
+            bi.batch_filename = batfilename
             For Each x As String In bl
                 x = Trim(x)
                 If x.ToLower.StartsWith("rem") Then
