@@ -327,6 +327,7 @@ Partial Module ModExport
          Dim directory As String = file_dir(filespec)
          If directory = "" Then
             export_options.filename = opt.DefaultExportDirectory & "\" & export_options.filename
+            filespec = opt.DefaultExportDirectory & "\" & filespec
             directory = file_dir(filespec)
          End If
          ModFile.Create_Dir_If_Doesnt_Exist(directory, True) 'Ensure that the output file directory exists
@@ -565,7 +566,7 @@ Partial Module ModExport
          outline &= " values("
 
          'break line up into insert_maxlen pieces
-         pos = InStrRev(outline, ",", export_options.insert_maxlen)
+         If export_options.insert_maxlen > 0 Then pos = InStrRev(outline, ",", export_options.insert_maxlen) Else pos = 0
          Do While Len(outline) >= export_options.insert_maxlen And pos <> 0
             sql_insert_pieces.Add(Left(outline, pos))
             outline = Mid(outline, pos + 1)
@@ -667,6 +668,7 @@ Partial Module ModExport
 
          If export_options.write_to_mult_files Then
             clock_start = Now.TimeOfDay
+            new_multi_file = False
 
             ' multrows counts rows in the current file. Reaching max_rows_per_file moves to the
             ' next sequence number, which is placed where "*m*" (or another "*" token) appears in
@@ -726,6 +728,7 @@ Partial Module ModExport
                   If Not (datarowcount < 0) Then
                      xlws.Range(xlws.Cells(firstrow, firstcol), xlws.Cells(firstrow + datarowcount, firstcol + querycols_count - 1)).Value = datarray
                      get_data_set_excel_cells(xlws, datarray, datarowcount + 1, querycols_count, firstrow, firstcol, lobfile)
+                     datarowcount = -1
                   End If
                End If
 
@@ -847,7 +850,7 @@ Partial Module ModExport
                ' colpos offset, both filled in by export_fixedformat_ctl_file.
                outline = New String(" "c, maxcolsize)
             Case "J"
-               If outrow = 1 Then
+               If multrows = 1 Then
                   outline = "   {"
                Else
                   outline = "  ,{"
