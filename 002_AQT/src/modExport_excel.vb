@@ -97,7 +97,7 @@ Partial Module ModExport
                                 Next
                                 ' When no sampled cell parses as a date, maxlen stays 0 and the
                                 ' column keeps its existing format.
-                                If maxlen > 4 Then
+                                If maxlen >= 10 Then
                                     xs(xs.Cells(r, c), xs.Cells(xlrowno, c)).NumberFormat = Left(excelfmt(k), maxlen) 'also mod in gmex_format_columns(); "& ".00" removed as per bug report S16691.
                                 End If
                             Else
@@ -202,11 +202,11 @@ Partial Module ModExport
                     xa.Selection.font.bold = True
                     With xa.Selection.Borders(Syncfusion.XlsIO.ExcelBordersIndex.EdgeTop)
                         .LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlContinuous
-                        .Weight = Syncfusion.XlsIO.ExcelLineStyle.Medium
+                        .Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlMedium
                     End With
                     With xa.Selection.Borders(Syncfusion.XlsIO.ExcelBordersIndex.EdgeBottom)
                         .LineStyle = Microsoft.Office.Interop.Excel.XlLineStyle.xlDouble
-                        .Weight = Syncfusion.XlsIO.ExcelLineStyle.Thick
+                        .Weight = Microsoft.Office.Interop.Excel.XlBorderWeight.xlThick
                     End With
                 End If
             End If

@@ -16,6 +16,11 @@ Namespace Microsoft.Office.Interop.Excel
         xlDouble = -4119
     End Enum
 
+    Public Enum XlBorderWeight
+        xlMedium = -4138
+        xlThick = 4
+    End Enum
+
     Public Enum XlVAlign
         xlVAlignTop = -4160
     End Enum
@@ -634,7 +639,7 @@ Namespace Microsoft.Office.Interop.Excel
             If lineStyle = XlLineStyle.xlDouble Then Return OfficeOpenXml.Style.ExcelBorderStyle.Double
             Select Case weight
                 Case -4138 : Return OfficeOpenXml.Style.ExcelBorderStyle.Medium
-                Case 4, 5 : Return OfficeOpenXml.Style.ExcelBorderStyle.Thick
+                Case 4 : Return OfficeOpenXml.Style.ExcelBorderStyle.Thick
                 Case 1 : Return OfficeOpenXml.Style.ExcelBorderStyle.Hair
             End Select
             Return OfficeOpenXml.Style.ExcelBorderStyle.Thin
@@ -675,8 +680,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return m_weight
             End Get
             Set(value As Integer)
-                ' the code passes XlsIO's line styles here: medium (2) is taken as medium, thick (5) as thick
-                m_weight = If(value = 2, -4138, value)
+                m_weight = value
                 Apply()
             End Set
         End Property
