@@ -129,8 +129,8 @@ err_sub:
         tn = tv.Nodes.Add(FAV_ROOT, db.name, "fav", "fav")
         tn.EnsureVisible()
         ' A folder node is attached under its parent's key, so a folder's line must come before
-        ' the lines of anything inside it. Otherwise Find returns no node, and the error is
-        ' reported and execution resumes at the next statement.
+        ' the lines of anything inside it. Otherwise Find returns no node and the entry is
+        ' skipped.
         For Each sline In favlist
             ' Insert folders first
             If sline = "" Or Left(sline, 1) = "'" Then Continue For
@@ -167,10 +167,12 @@ err_sub:
                     ' as the "db" node.
                     If sfolder <> "" Then ' node exists.
                         tdesc = get_objdesc_from_type(db.db_group, fav.objtype)
+                        Dim parentnodes As TreeNode() = tv.Nodes.Find(sfolder, True)
+                        If parentnodes.Length = 0 Then Continue For
                         If fav.IsSchemaEntry Then
-                            tn = tv.Nodes.Find(sfolder, True)(0).Nodes.Add(fav.folder, tname, tdesc, tdesc)
+                            tn = parentnodes(0).Nodes.Add(fav.folder, tname, tdesc, tdesc)
                         Else
-                            tn = tv.Nodes.Find(sfolder, True)(0).Nodes.Add(fav.folder, tname, "closed", "open")
+                            tn = parentnodes(0).Nodes.Add(fav.folder, tname, "closed", "open")
                         End If
                         Dim tag As New aqt_objtree
                         tag.creator = fav.ObjName           ' table that did creating.
