@@ -281,7 +281,7 @@ Partial Module ModGrid
             fs.Close()
             fs = Nothing
 
-            num_rows_written = xg.DataRows.Count
+            num_rows_written = If(abort, ctr + 1, row)
 
             If abort Then
                 str2 = "Export aborted"
