@@ -169,10 +169,9 @@ Module modJson
             ' The last character is never read as the start of a value.
             If spos >= Len(s) Then Exit Sub
             Select Case Mid(s, spos, 1)
-                ' An empty object or array consumes its closing bracket and returns, leaving c
-                ' empty.
+                ' An empty object or array returns with spos on its closing bracket, leaving c
+                ' empty, and the caller steps past it.
                 Case "]", "}"
-                    spos += 1
                     Exit Sub
             End Select
 
@@ -302,7 +301,7 @@ findnext:
                 Dim nodename As String
                 ' Scalars get the attribute icon, arrays get "jsons" and objects get "jsonc".
                 If je.elvalueC Is Nothing Then
-                    If je.elname Is Nothing Then
+                    If je.elname = "" Then
                         nodename = Json_quote_name(je.elvalue)
                     Else
                         nodename = Json_quote_name(je.elname) & " : " & Json_quote(je.elvalue)
@@ -408,31 +407,29 @@ findnext:
                 unreplace_JSON_chars = ""
                 Exit Function
             End If
-            instring = Replace(instring, "\r", vbCr)
-            instring = Replace(instring, "\n", vbLf)
-            instring = Replace(instring, "\t", vbTab)
-
-            ' This removes the backslash in front of each of \ / ' < > and the double quote. The
-            ' surrounding quotes of a value are only removed in the empty case above.
-            Dim specialchars As String = "\/'<>&" & Chr(34)
-            Dim codepage As Short
-            For codepage = 1 To Len(specialchars)
-                Dim scharc As String = Mid(specialchars, codepage, 1)
-                instring = Replace(instring, "\" & scharc, scharc)
-            Next
-
-            For codepage = 0 To 31
-                Dim codepagechar As String = Chr(codepage)
-                Dim hexchar As String = Right("0000" & Hex(codepage), 4)
-                Dim hexcharbackslash As String = "\u" & hexchar
-                instring = Replace(instring, hexcharbackslash, codepagechar)
-            Next
+            ' All escapes are decoded in one pass: \r, \n, \t, \u0000 to \u001F, and the backslash
+            ' in front of each of \ / ' < > & and the double quote is removed. The surrounding
+            ' quotes of a value are only removed in the empty case above.
+            instring = System.Text.RegularExpressions.Regex.Replace(instring, "\\([rnt]|u00[01][0-9A-F]|[\\/'<>&""])", AddressOf unreplace_JSON_match)
 
 
             unreplace_JSON_chars = instring
         Catch ex As Exception
 
         End Try
+    End Function
+    Private Function unreplace_JSON_match(m As System.Text.RegularExpressions.Match) As String
+        Dim esc As String = m.Groups(1).Value
+        Select Case esc
+            Case "r"
+                Return vbCr
+            Case "n"
+                Return vbLf
+            Case "t"
+                Return vbTab
+        End Select
+        If esc.Length = 5 Then Return ChrW(Convert.ToInt32(esc.Substring(1), 16))
+        Return esc
     End Function
     Friend Function JSON_convert_data(dataval As String) As String
         ' The original value is returned when it is shorter than 10 characters, does not start
@@ -475,7 +472,7 @@ findnext:
             ' skipped. Columns keep the order of their first appearance.
             For Each je As Json_element In xmldata
                 Dim datarow As Xceed.Grid.DataRow = Nothing
-                If je.eltype = "o" Then
+                If je.eltype = "o" AndAlso je.elvalueC IsNot Nothing Then
                     For Each jroweltype As Json_element In je.elvalueC
                         Dim colname As String = jroweltype.elname
                         If jroweltype.elvalueC Is Nothing Then
@@ -627,10 +624,10 @@ findnext:
                 Next
             End If
             For Each cnode As Xml.XmlNode In inNode.ChildNodes
-                ' Text sets the value and clears the type, making the element a leaf even if
+                ' Text or CDATA sets the value and clears the type, making the element a leaf even if
                 ' attributes were added as children. When there are several text nodes, the last
                 ' one wins.
-                If cnode.NodeType = Xml.XmlNodeType.Text Then
+                If cnode.NodeType = Xml.XmlNodeType.Text Or cnode.NodeType = Xml.XmlNodeType.CDATA Then
                     je.elvalue = cnode.Value
                     je.eltype = ""
                 ElseIf cnode.NodeType = Xml.XmlNodeType.Element Then
