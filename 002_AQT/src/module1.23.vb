@@ -13,14 +13,16 @@ Partial Module Module1
     Public Function replace_parms(ByVal sql As String, ByRef Parms() As String, ByRef numparms As Int16, Optional ByRef noquote As Boolean = False) As String
         Dim i As Integer
         Dim j As Integer
+        Dim k As Integer
         Dim str As String
 
         i = 1
+        k = 1
         Do While True
-            ' Each pass searches from the start of sql for the next "?". For example, "a = ? and b
+            ' Each pass searches past the previous substitution for the next "?". For example, "a = ? and b
             ' = '?'" with Parms "x" and "5" gives "a = 'x' and b = '5'". The second value gets no
             ' extra quotes because a quote comes just before its marker.
-            j = InStr(sql, "?")
+            j = InStr(k, sql, "?")
             If j = 0 Then Exit Do
             If Len(Parms(i)) = 0 Then Exit Do
             If IsNumeric(Parms(i)) Or Left(Parms(i), 1) = "'" _
@@ -32,6 +34,7 @@ Partial Module Module1
                 str = "'"
             End If
             sql = Left(sql, j - 1) & str & Parms(i) & str & Mid(sql, j + 1)
+            k = j + Len(str) * 2 + Len(Parms(i))
             i = i + 1
             If i > 9 Then Exit Do
         Loop
@@ -389,7 +392,7 @@ L4:
         If c3 = "dec" Or c3 = "num" Or c3 = "cur" Or c3 = "big" _
            Or InStr(1, coltype, "numeric", vbTextCompare) > 0 _
             Or InStr(1, coltype, "decimal", vbTextCompare) > 0 _
-            Or InStr(1, coltype, "int", vbTextCompare) > 0 _
+            Or (InStr(1, coltype, "int", vbTextCompare) > 0 And c6 <> "interv") _
             Or c3 = "mon" _
         Then
             col_type2_string = "N"
