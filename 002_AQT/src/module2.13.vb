@@ -522,9 +522,12 @@ Partial Module Module2
                 import_line = fr.ReadLine
                 tv_import_node(tv, import_line)
             Loop
-            ' An empty file makes Nodes(0) fail; the error is swallowed by the empty Catch.
-            tv.Nodes(0).ExpandAll()
+            ' An empty file leaves no nodes to expand.
+            If tv.Nodes.Count > 0 Then
+                tv.Nodes(0).ExpandAll()
+            End If
         Catch e
+            If dbug Then mod_trace("tv_import", e.Message, "", "", "", "", "", "", "")
         End Try
 
         If Not fr Is Nothing Then
