@@ -86,8 +86,8 @@ Module modunicode
         tmpfilename = keywords1_file
 
         kfilenum = FreeFile()
-        outfilenum = FreeFile()
         FileOpen(kfilenum, kfilename, OpenMode.Input)
+        outfilenum = FreeFile()
         FileOpen(outfilenum, tmpfilename, OpenMode.Output)
 
         i = 0
@@ -217,6 +217,7 @@ badini:
                     Exit For
                 End If
             Next
+            Dim reused As Boolean = Not lex Is Nothing
             If lex Is Nothing Then
                 lex = New ConfigLexem()
             End If
@@ -229,6 +230,7 @@ badini:
             lex.IsCollapsable = True
             lex.AllowTriggers = False
 
+            If Not reused Then
             sublex = New ConfigLexem()
             sublex.BeginBlock = word
             sublex.Type = FormatType.Comment
@@ -241,6 +243,7 @@ badini:
             lex.SubLexems.Add(sublex)
 
             ec.Language.Lexems.Add(lex)
+            End If
 
         Next
         DoEvents()
@@ -352,18 +355,18 @@ badini:
 
             Dim lc As Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem
             lc = New Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem("", "", FormatType.Custom, False)
-            ln.IsBeginRegex = True
-            ln.FormatName = "Comment"
+            lc.IsBeginRegex = True
+            lc.FormatName = "Comment"
 
             Dim ls As Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem
             ls = New Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem("", "", FormatType.Custom, False)
-            ln.IsBeginRegex = True
-            ln.FormatName = "String"
+            ls.IsBeginRegex = True
+            ls.FormatName = "String"
 
             Dim lo As Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem
             lo = New Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem("", "", FormatType.Custom, False)
-            ln.IsBeginRegex = True
-            ln.FormatName = "Operator"
+            lo.IsBeginRegex = True
+            lo.FormatName = "Operator"
 
             Dim lt As Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem
             lt = New Syncfusion.Windows.Forms.Edit.Implementation.Config.ConfigLexem("", "", FormatType.Custom, False)
@@ -873,7 +876,7 @@ err_handler:
         x = "unistr('"
         For i = 1 To Len(s)
             z = AscW(Mid(s, i, 1))
-            If z > 0 And z < 255 Then
+            If z > 0 And z < 255 And z <> 92 Then
                 x = x & Mid(s, i, 1)
             Else
                 y = Hex(z)
@@ -1071,7 +1074,7 @@ getout:
 
             word = Mid(s, startpos + 1, endpos - startpos - 1)
             'startpos -> endpos
-            If is_unicode(word) And Mid(s, startpos - 1, 1) <> "N" Then
+            If is_unicode(word) AndAlso (startpos = 1 OrElse Mid(s, startpos - 1, 1) <> "N") Then
                 ' add
                 s = Left(s, startpos - 1) & "N" & Mid(s, startpos)
                 ' The insert moves the closing quote right by one, so resuming at endpos + 2 lands
@@ -1214,9 +1217,9 @@ getout:
 
         unicodestring = New String(" "c, Length / 2)
 
-        For i = 0 To Length - 1
-            MSB = Asc(Mid(s, i * 2 + 1, 1))
-            LSB = Asc(Mid(s, i * 2, 1))
+        For i = 0 To Length \ 2 - 1
+            MSB = Asc(Mid(s, i * 2 + 2, 1))
+            LSB = Asc(Mid(s, i * 2 + 1, 1))
             UnicodeVal = MSB * 256 + LSB
             ' What about negative vals for some unicode chars??
             Mid(unicodestring, i + 1) = ChrW(UnicodeVal)
