@@ -197,9 +197,9 @@ err_handler:
                     xg = CType(.SubObjects.Item(i), admsubobj).xg
                     If xg IsNot Nothing Then
                         xg.DataRows.Clear()
-                        ' Only the first three sub-object grids are filled from the entry. Later
+                        ' Only the first four sub-object grids are filled from the entry. Later
                         ' grids are just cleared.
-                        If i < 4 Then
+                        If i < 5 Then
                             Call grid_import(xg, Nothing, entries(1 + i), ChrW(3), ChrW(4), False)
                         End If
                         GridSetColWidth(xg, opt.maxwidthSys.value, False, -1, False, Nothing)
