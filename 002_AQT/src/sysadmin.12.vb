@@ -136,7 +136,7 @@ Partial Module sysadmin
                         colname = i.ToString
                         ' Falls back to the column number when fewer names than columns were
                         ' returned.
-                        If (i <= query_colnames.Length) Then colname = query_colnames(i)
+                        If (i < query_colnames.Length) Then colname = query_colnames(i)
                         If sss <> "" Then sss &= ","
                         sss &= colname & "=" & rset(i)
                     Next
