@@ -145,7 +145,7 @@ nextq:
                         If t = 0 Then t = 1
                         For col = 1 To cols Step t
                             For i = 0 To t - 1
-                                Qs = newresults(col + i)
+                                If col + i <= cols Then Qs = newresults(col + i) Else Qs = ""
                                 If isnullstring(Qs) Then Qs = ""
                                 If Qs <> "" Then
                                     querylist(numqueries) = querylist(numqueries) & Qs
@@ -377,7 +377,7 @@ Bad:
 
         ' Load query spec from admobj
         admin_split_queryno(db, loadspec, sql, datatype, val, p3, p2, p1)
-        If Len(sql) = 0 Then Exit Sub
+        If Len(sql) = 0 Then GoTo out
         ' p3, p2 and p1 go into where-values 1, 2 and 3 in that order.
         If p3 <> "" Then
             sql_parms_value(1) = adm_gen_sql_obj(db, p3, adm, editmode, showif, 0, Nothing, Nothing, False, False, 1, Nothing, Nothing, 0, False)
