@@ -207,7 +207,7 @@ Partial Module sysadmin
                 Next
             End If
 
-212:        If Left(optval, 1) = "Q" Then
+212:        If Left(optval, 1) = "Q" AndAlso IsNumeric(Mid$(Split(optval, ".")(0), 2)) Then
 214:            split_two(optval, ".", qno, colno, True)
 216:            qno = Mid$(qno, 2)
 218:            If queryno = 0 Or queryno = Val(qno) Then
