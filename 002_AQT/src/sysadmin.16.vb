@@ -215,7 +215,7 @@ erh:
         If has_enabler Then
             'set up the parameter value in case an altenabled or enabled condition requires it
             For i = 1 To adm.Parameters.Count
-                If i < dr.Cells.Count Then
+                If i <= dr.Cells.Count Then
                     CType(adm.Parameters(i), admparm).Value = dr.Cells(i - 1).Value
                 End If
             Next i
