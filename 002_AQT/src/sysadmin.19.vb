@@ -59,14 +59,14 @@ Partial Module sysadmin
             buf = "action;" & objtype & ";" & admo.title & ";" & admo.actiontype & ";" & admo.menu_group & ";" & admo.ShowIf & ";"
             If admo.image <> "" Then buf = buf & "image=" & admo.image & ";"
             PrintLine(x, buf)
+            cnt += 1
             For Each aparm As String In admo.ActionParms
                 If aparm <> "" Then
                     ' Parameters are tab-indented on the lines that follow, and belong to the
                     ' action line above them.
                     buf = vbTab & aparm & ";"
                     PrintLine(x, buf)
-                    ' cnt counts parameter, ddl and query lines only. Action lines are not
-                    ' counted.
+                    ' cnt counts action, parameter, ddl and query lines.
                     cnt += 1
                 End If
             Next aparm
@@ -374,7 +374,7 @@ error_handler:
             If StrComp(inval, from_schema, CompareMethod.Text) = 0 Then
                 Return to_schema
             End If
-            out = Replace(inval, from_schema & ".", to_schema & ".", , , CompareMethod.Text)
+            out = System.Text.RegularExpressions.Regex.Replace(inval, "(?<![\w$#@])" & System.Text.RegularExpressions.Regex.Escape(from_schema) & "\.", Function(m) to_schema & ".", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Return out
         Catch ex As Exception
             Return inval
