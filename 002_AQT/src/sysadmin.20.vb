@@ -128,8 +128,9 @@ Partial Module sysadmin
         Catch ex As Exception
             adm_compare_objects_batch = "Error running compare " & ex.Message
             Exit Function
+        Finally
+            If Not abortbutton Is Nothing Then abortbutton.Enabled = False
         End Try
-        If Not abortbutton Is Nothing Then abortbutton.Enabled = False
     End Function
     ''' <summary>
     ''' Builds the list of compare choices. The main object always comes first with Do_Compare True.
@@ -479,7 +480,7 @@ next_object:
             End If
 
             object_ddl = adm_gen_ddl_obj(db, db.db_group, admr.obj_name, admr.obj_action_number, admr.relobj, _
-                datasource, dopt, False, admr.relobj.Auth_Gen_DDL, objects(1), objects(2), objects(3), _
+                datasource, dopt, False, If(admr.relobj Is Nothing, False, admr.relobj.Auth_Gen_DDL), objects(1), objects(2), objects(3), _
                 objects(4), stat, comabort, override_indexes_paras, gen_mode, msg, target_db, True, admr.gen_inline, True)
             '   in this special instance one results always remain in one file regardless of whether all_scripts_in_one_file is true
             If Len(object_ddl) > 0 Then
@@ -502,7 +503,7 @@ next_object:
             If abortddl Then Exit For
 next_relobject:
         Next retrieved_row
-        comabort.Enabled = True
+        If Not comabort Is Nothing Then comabort.Enabled = True
         Application.DoEvents()
     End Function
 
