@@ -238,6 +238,9 @@ Partial Module sysadmin
                         If dbug Then
                             mod_trace("adm_gen_ddl", v)
                         End If
+                        If comabort IsNot Nothing Then
+                            comabort.Enabled = False
+                        End If
                         Return v
                 End Select
             Next
