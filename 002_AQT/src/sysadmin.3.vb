@@ -214,6 +214,11 @@ Module sysadmin
                 ' The saved db2 name replaces whatever the last db2 row in the caching loop left
                 ' in aobj(1).
                 aobj(1).fullname = parmnames(value) 'ver mod 1.7  mod1.9
+                colnum = 0
+                For Each sobj As admsubobj In aobj(1).SubObjects
+                    colnum = colnum + 1
+                    sobj.flattened_object = subobj(value).Item(colnum)
+                Next
             Else
                 'empty this target parms collection
                 adm_clear_parms_obj(aobj(1))
