@@ -372,6 +372,8 @@ Partial Module sysadmin
                         e2 = True
                     End If
 
+                    If compdone2 Then objname0 = objname2 Else objname0 = objname1
+
                     If objcomp.gen_resync And resfile_has_parms Then
 
                         ' The per-object file is deleted on every pass, so each file holds only
@@ -493,14 +495,14 @@ Partial Module sysadmin
                                     adm_object_temp = adm_resync_copy(db(0), adm(0), db(1), adm(1))
                                     adm_replace_schemaname_in_parms(adm_object_temp, objschema2, objschema1)
                                     adm_object_temp.Set_Schema_Name(db(0), objschema1, objname2)
-                                    adm_compare_generate_resync("c", db(1), adm_object_temp, objcomp, Nothing,
-                                    "", "", db(0), True, True)
+                                    adm_compare_generate_resync("c", db(0), adm_object_temp, objcomp, Nothing,
+                                    "", "", db(1), True, True)
 
                                 End If
                             Else
                                 If objcomp.resync_drop Then
                                     ' drop table from schema2
-                                    adm(1).Set_Schema_Name(db(0), objschema2, objname2)
+                                    adm(1).Set_Schema_Name(db(1), objschema2, objname2)
                                     adm_compare_generate_resync("d", db(1), adm(1), objcomp, Nothing,
                                     "", "", db(1), True, True)
                                 End If
