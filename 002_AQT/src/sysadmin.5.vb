@@ -285,7 +285,7 @@ adm_set_cellstyle_error:
                             'similar code to #1602
                             If admp2.IsTypeParm Then
                                 admp2.Value = convert_coltype(db0.db_group, db1.db_group, admp2.Value)
-                                admp3.Value = convert_coltype(db0.db_group, db1.db_group, admp3.Value)
+                                If Not admp3 Is Nothing Then admp3.Value = convert_coltype(db0.db_group, db1.db_group, admp3.Value)
                             End If
                         Next
                         adm_compare_generate_subobj_resync(objcomp, "c", db1, admsub2, objcomp.resync_file_actual, _
@@ -361,7 +361,7 @@ adm_set_cellstyle_error:
                                         If objcomp.resync_schema1 Then
                                             admp2.Value = convert_coltype(db1.db_group, db0.db_group, compar2)
                                         Else
-                                            admp3.Value = convert_coltype(db0.db_group, db1.db_group, compar1)
+                                            If Not admp3 Is Nothing Then admp3.Value = convert_coltype(db0.db_group, db1.db_group, compar1)
                                         End If
                                     End If
                                 Case "length", "len"
@@ -496,6 +496,7 @@ adm_set_cellstyle_error:
                         'set values of objects to fit the other object here
                         If objcomp.resync_schema1 Then
                             admp2.Value = parmarr(i, l)
+                            If admp2.IsTypeParm Then admp2.Value = convert_coltype(db1.db_group, db0.db_group, admp2.Value)
                         Else
                             If Not admp3 Is Nothing Then
                                 admp3.Value = parmarr(i, l)
@@ -507,7 +508,7 @@ adm_set_cellstyle_error:
                                 If objcomp.resync_schema1 Then
                                     admp2.Value = convert_coltype(db1.db_group, db0.db_group, admp2.Value)
                                 Else
-                                    admp3.Value = convert_coltype(db0.db_group, db1.db_group, admp3.Value)
+                                    If Not admp3 Is Nothing Then admp3.Value = convert_coltype(db0.db_group, db1.db_group, admp3.Value)
                                 End If
                             End If
                         End If
