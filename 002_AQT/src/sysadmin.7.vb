@@ -357,12 +357,14 @@ errhandler:
         If xg IsNot Nothing Then
             If check_existing_data Then
                 For rowno = 1 To gridrowno
+                    parmno = 0
+                    colno = 0
                     For Each parm In adm.Parameters
-                        parmno = 0
+                        colno += 1
                         If parm.Special_Type <> "a" And parm.Special_Type <> "an" Then
                             parmno += 1
                             cellval = Parms(parmno)
-                            If xg.DataRows(rowno - 1).Cells(0).Value <> Parms(parmno) Then
+                            If xg.DataRows(rowno - 1).Cells(colno - 1).Value <> Parms(parmno) Then
                                 GoTo next_row
                             End If
                         End If
