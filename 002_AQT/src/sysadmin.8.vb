@@ -389,6 +389,10 @@ adm_flatten_subobjects_obj_error:
 120:        Next
 
 
+            For i = 1 To 5
+                sql(i) = ""
+            Next i
+
 122:        For i = 1 To subobject.sql.Count
                 'get the raw text from the skeleton
 
