@@ -169,6 +169,7 @@ nexttyp:
 
         For cp = 1 To condnum
             partnum = splitup_line_simple(condparts(cp), ":", 5, condpart)
+            isshow = False
             Select Case LCase(condpart(1))
                 Case "hasschema"
                     If Len(db.dbms_owner) > 0 Then isshow = True
