@@ -114,6 +114,32 @@ Public Class DataJobsTests
         Assert.Contains("4|four", result.Grid2)
     End Sub
 
+    <Fact>
+    Public Sub Data_compare_window_with_an_empty_two_pass_delay_compares_without_an_error()
+        WatchErrors()
+        Dim tab = Connect("AQTMariaDB")
+        Dim db As AQT.AQTDatabase = tab.db
+        MakeTable(db, "h1_comp1", "1=one", "2=two")
+        MakeTable(db, "h1_comp2", "1=one", "2=deux")
+        Dim result = OnUi(Function()
+                              AQT.ModComp.datacomp_options = New AQT.datacomp_options_type(False)
+                              GetType(AQT.dbatab).GetMethod("compare_data", Priv).Invoke(tab, {SampleDb, "h1_comp1"})
+                              Dim f = AQT.My.MyProject.Forms.dbadatacomp
+                              Application.DoEvents()
+                              f._txttable_1.Text = AQT.Module1.get_tabname(db, SampleDb, "h1_comp2", True, "", False, False, "")
+                              GetType(AQT.dbadatacomp).GetMethod("_txttable_1_Leave", Priv).Invoke(f, {f, EventArgs.Empty})
+                              ' the user clears the two-pass delay box
+                              f.txttwopassd.Text = ""
+                              f.comcomp.PerformClick()
+                              Return f.ToolStripStatusLabel1.Text & "|" & AQT.ModComp.datacomp_options.rows_different
+                          End Function)
+        Pump()
+        OnUi(Sub() AQT.My.MyProject.Forms.dbadatacomp.Close())
+        Assert.Equal("", String.Join(vbLf, Errors))
+        Assert.StartsWith("Compare complete", result)
+        Assert.EndsWith("|1", result)
+    End Sub
+
     <Theory>
     <InlineData("AQTMariaDB")>
     <InlineData("AQTPostgres")>

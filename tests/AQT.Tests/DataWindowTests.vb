@@ -208,6 +208,22 @@ Public Class DataWindowTests
     End Sub
 
     <Fact>
+    Public Sub DataFormat_hidden_column_comes_back_with_UnhideLast()
+        Dim w = DisplayTable("h1_format")
+        MdiForm.BeginInvoke(Sub() w.mendataformat.PerformClick())
+        Dim f = AdminHost.WaitForDialog(Of AQT.dbadataformat)()
+        OnUi(Sub()
+                 Dim amount = AdminHost.Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Single(Function(r) CStr(r.Cells("Column").Value) = "amount")
+                 amount.Cells("Hidden").Value = True
+                 f.comok.PerformClick()
+             End Sub)
+        Pump()
+        Assert.Equal({"id|name", "1|one", "2|two", "3|three"}, Shown(w))
+        OnUi(Sub() w.menunhideL.PerformClick())
+        Assert.Equal({"id|name|amount", "1|one|1.50", "2|two|2.00", "3|three|3.00"}, Shown(w))
+    End Sub
+
+    <Fact>
     Public Sub ViewValue_shows_the_current_cell_in_the_value_viewer()
         Dim w = DisplayTable("jdata_value")
         OnUi(Sub()
