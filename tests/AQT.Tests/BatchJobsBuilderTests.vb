@@ -123,6 +123,45 @@ Public Class BatchJobsBuilderTests
         Assert.True(ran = "ran", ran & vbLf & sql)
     End Sub
 
+    ''' <summary>New Column, answered with OK on the column it offers first, adds that column to the select list.</summary>
+    <Fact>
+    Public Sub QueryBuilder_new_column_taken_as_offered_is_added_to_the_query()
+        Dim ex = Connect("AQTMariaDB")
+        OnUi(Sub()
+                 For Each s In {"DROP TABLE IF EXISTS h2_cols", "CREATE TABLE h2_cols (id INTEGER, amt INTEGER)"}
+                     ex.db.dbobj.CreateQuery(-1).ExecDirect(s)
+                 Next
+                 If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
+             End Sub)
+        Dim sw = OnUi(Function()
+                          ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
+                          Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                      End Function)
+        Dim gui = OnUi(Function()
+                           sw.ec.Text = "SELECT amt FROM h2_cols"
+                           sw.mengui.PerformClick()
+                           Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
+                       End Function)
+        Pump()
+        Dim sql = OnUi(Function()
+                           Dim t As New Timer With {.Interval = 300}
+                           AddHandler t.Tick, Sub()
+                                                  Dim d = Application.OpenForms.OfType(Of AQT.dbasqlcol)().FirstOrDefault(Function(f) f.Visible)
+                                                  If d Is Nothing Then Return
+                                                  t.Stop()
+                                                  d.comok.PerformClick()
+                                              End Sub
+                           t.Start()
+                           gui.GetType().GetMethod("comnewcol_Click", Flags).Invoke(gui, {gui.comnewcol, EventArgs.Empty})
+                           Return gui.ec.Text
+                       End Function)
+        OnUi(Sub()
+                 gui.Close()
+                 sw.Close()
+             End Sub)
+        Assert.Matches("(?is)select\s+amt\s*,\s*id\s+from", sql)
+    End Sub
+
     ' ---- the script split that the batch job builder parses ----
 
     ''' <summary>A script split into its statements: a line comment inside a statement stays in it, and "go" on a line of its own ends a statement.</summary>

@@ -242,6 +242,60 @@ Public Class SqlWindowJobsTests
         Assert.Contains(files, Function(f) IO.File.ReadAllText(f).Contains(sql))
     End Sub
 
+    ''' <summary>Wrap on a selection that ends inside a line leaves the rest of that line right after it; on a
+    ''' selection that ends at a line end, the next line stays a line of its own.</summary>
+    <Fact>
+    Public Sub Wrap_leaves_the_text_after_the_selection_where_it_was()
+        Dim w = SqlWindow()
+        Dim sql = "select id from t" & vbCrLf & "select name from u"
+        Dim texts = OnUi(Function()
+                             w.ec.Text = sql
+                             w.ec.SetSelection(1, 1, 10, 1)      ' "select id"
+                             Handler(w, "menwrap60_Click")
+                             Dim insideLine = w.ec.Text
+                             w.ec.Text = sql
+                             w.ec.SetSelection(1, 1, 17, 1)      ' the whole first line
+                             Handler(w, "menwrap60_Click")
+                             Return {insideLine, w.ec.Text}
+                         End Function).Select(Function(s) s.Replace(vbCrLf, vbLf).TrimEnd(ControlChars.Lf)).ToArray()
+        Assert.Equal("select id from t" & vbLf & "select name from u", texts(0))
+        Assert.Equal("select id from t" & vbLf & "select name from u", texts(1))
+    End Sub
+
+    ''' <summary>Copy Cell Values to SQL formats each value by the type of its own column, also after the columns
+    ''' were moved: a name moved in front of the number is pasted quoted, the number unquoted.</summary>
+    <Fact>
+    Public Sub CopyCellValuesToSql_formats_a_moved_column_by_its_own_type()
+        Dim w = SqlWindow()
+        Dim pasted = OnUi(Function()
+                              w.mendata.PerformClick()              ' results in the window's own grid
+                              Try
+                                  w.ec.Text = "SELECT id, name FROM " & table & " ORDER BY id"
+                                  w.menrunquery.PerformClick()
+                                  Dim xg = CType(Member(w, "current_xg"), Xceed.Grid.GridControl)
+                                  xg.Columns("name").VisibleIndex = 0
+                                  CType(Member(w, "current_grdSel"), AQT.GridSelection).SetSelection(0, 0, 0, 1)
+                                  w.ec.Text = ""
+                                  w.CopyCellValueToSQLToolStripMenuItem.PerformClick()
+                                  Return w.ec.Text
+                              Finally
+                                  w.mendata.PerformClick()
+                              End Try
+                          End Function)
+        Assert.Equal("'one',1", pasted.Trim())
+    End Sub
+
+    ''' <summary>With an unnamed query, the status bar's table field shows the table the window was switched to.</summary>
+    <Fact>
+    Public Sub SwitchToAnotherTable_shows_the_table_in_the_status_bar()
+        Dim w = SqlWindow()
+        Dim shown = OnUi(Function()
+                             Handler(w, "item_clicked", "table1", table)
+                             Return CType(Member(w, "statcol2"), ToolStripStatusLabel).Text
+                         End Function)
+        Assert.Contains(table, shown)
+    End Sub
+
     ' ---- the batch job's export file mode ----
 
     ''' <summary>A file mode changed on the export step (Replace, then back to Create New) is saved as the one chosen last.</summary>
