@@ -59,7 +59,7 @@ Public Class CompareResyncTests
     ''' to compare all tables of r33_a with r33_b, writing report and the script that resyncs r33_b
     ''' (creates included) to script, never shown.
     ''' </summary>
-    Private Shared Function CompareWindow(ByVal ex As AQT.dbatab, ByVal report As String, ByVal script As String) As AQT.admcompare
+    Private Shared Function CompareWindow(ByVal ex As AQT.dbatab, ByVal report As String, ByVal script As String, Optional ByVal prefix As String = "r33") As AQT.admcompare
         OnUi(Sub()
                  ex.GetType().GetMethod("menreftv_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty})
                  Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
@@ -68,23 +68,23 @@ Public Class CompareResyncTests
         Pump()
         OnUi(Sub()
                  Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
-                 ex.tv.SelectedNode = top.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "r33_a")
+                 ex.tv.SelectedNode = top.Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = prefix & "_a")
                  ex.GetType().GetMethod("menrefm_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty})
              End Sub)
         Pump()
         Return OnUi(Function()
                         Dim grid = ex.getxgtab
                         grid.CurrentRow = Nothing
-                        grid.CurrentRow = grid.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value).Trim = "r33_t1")
+                        grid.CurrentRow = grid.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value).Trim = prefix & "_t1")
                         Dim ts As ToolStrip = Member(ex, "tsadmin")
                         Dim item = ts.Items.Cast(Of ToolStripItem).First(Function(it) it.Available And Val(CStr(it.Tag)) > 0 AndAlso AQT.sysadmin.adm_get_action(ex.db.db_group, CShort(Val(CStr(it.Tag)))).title = "Compare Tables")
                         ex.GetType().GetMethod("tsadmin_ItemClicked", Priv).Invoke(ex, {ts, New ToolStripItemClickedEventArgs(item)})
                         Dim f = Application.OpenForms.OfType(Of AQT.admcompare)().Last()
                         CType(Member(f, "_optcomp_1"), RadioButton).Checked = True
                         Dim creator As String() = Member(f, "creator")
-                        creator(0) = "r33_a" : creator(1) = "r33_b"
-                        CType(Member(f, "_txtschema_0"), TextBox).Text = "r33_a"
-                        CType(Member(f, "_txtschema_1"), TextBox).Text = "r33_b"
+                        creator(0) = prefix & "_a" : creator(1) = prefix & "_b"
+                        CType(Member(f, "_txtschema_0"), TextBox).Text = prefix & "_a"
+                        CType(Member(f, "_txtschema_1"), TextBox).Text = prefix & "_b"
                         CType(Member(f, "fprpt"), CheckBox).Checked = True
                         CType(Member(f, "txtfname"), TextBox).Text = report
                         CType(Member(f, "chkrpts"), CheckBox).Checked = False
@@ -166,6 +166,32 @@ Public Class CompareResyncTests
         Finally
             OnUi(Sub() AQT.ModLicense.regtype = regtype)
             Exec(pg, "DROP SCHEMA IF EXISTS r33_a CASCADE", "DROP SCHEMA IF EXISTS r33_b CASCADE")
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ''' <summary>A resync file per table (a name with &lt;table&gt;): the table only in the first schema, which sorts before the next pair, gets its create in its own file.</summary>
+    <Fact>
+    Public Sub CompareObjects_resync_file_per_table_holds_the_create_of_a_table_only_in_the_first_schema()
+        Dim pg = Connect("AQTPostgres")
+        Assert.Equal("", Exec(pg, "DROP SCHEMA IF EXISTS h4_a CASCADE", "DROP SCHEMA IF EXISTS h4_b CASCADE", "CREATE SCHEMA h4_a", "CREATE SCHEMA h4_b",
+                              "CREATE TABLE h4_a.h4_t0 (id INTEGER)", "CREATE TABLE h4_a.h4_t1 (id INTEGER)", "CREATE TABLE h4_b.h4_t1 (id INTEGER, extra INTEGER)"))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "h4_" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim regtype = OnUi(Function() AQT.ModLicense.regtype)
+        OnUi(Sub() AQT.ModLicense.regtype = "X")
+        Try
+            Dim f = CompareWindow(pg, IO.Path.Combine(dir, "report.txt"), IO.Path.Combine(dir, "<table>.sql"), "h4")
+            OnUi(Sub()
+                     f.GetType().GetMethod("comcomp_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
+                     f.Close()
+                 End Sub)
+            Dim t0 = IO.Path.Combine(dir, "h4_t0.sql")
+            Assert.True(IO.File.Exists(t0), String.Join(", ", IO.Directory.GetFiles(dir).Select(AddressOf IO.Path.GetFileName)))
+            Assert.Contains("create table h4_b.h4_t0", IO.File.ReadAllText(t0))
+        Finally
+            OnUi(Sub() AQT.ModLicense.regtype = regtype)
+            Exec(pg, "DROP SCHEMA IF EXISTS h4_a CASCADE", "DROP SCHEMA IF EXISTS h4_b CASCADE")
             IO.Directory.Delete(dir, True)
         End Try
     End Sub
