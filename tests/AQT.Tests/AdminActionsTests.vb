@@ -103,6 +103,13 @@ Public Class AdminActionsTests
                       End Sub)
     End Sub
 
+    ''' <summary>A show-if of several conditions holds only when every one of them holds.</summary>
+    <Fact>
+    Public Sub ShowIf_of_two_conditions_fails_when_the_second_fails()
+        Dim ex = Connect("AQTPostgres")
+        Assert.Equal({True, False}, OnUi(Function() {AQT.sysadmin.adm_showif(ex.db, "v:ge:0,v:ge:0", Nothing), AQT.sysadmin.adm_showif(ex.db, "v:ge:0,v:lt:0", Nothing)}))
+    End Sub
+
     ''' <summary>The admin toolbar's Alter button opens the table form in alter mode, where a column typed into the columns grid's insertion row is added to the table by Run.</summary>
     <Theory>
     <InlineData("AQTMariaDB")>
