@@ -429,6 +429,21 @@ Public Class ExportCompareTests
     End Sub
 
     <Fact>
+    Public Sub ExportScript_to_json_split_by_file_limit_writes_valid_json_in_every_file()
+        Dim explorer = Connect("AQTPostgres")
+        Dim dir = RunExportScript(explorer, "--aqt export,file=$dir/h3_rows.json,type=json,multfiles=yes,filelimit=1,prompt=no", "SELECT 1 AS id UNION ALL SELECT 2")
+        Try
+            Dim files = IO.Directory.GetFiles(dir, "*.json")
+            Assert.Equal(2, files.Length)
+            For Each f In files
+                Assert.DoesNotContain(",{", IO.File.ReadAllText(f).Replace(" ", ""))
+            Next
+        Finally
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExportScript_to_XmlDataset_escapes_an_ampersand_in_a_column_name()
         Dim explorer = Connect("AQTPostgres")
         Dim dir = RunExportScript(explorer, "--aqt export,file=$dir/ds.xml,type=xml,xmlformat=XmlDataset,prompt=no", "SELECT 1 AS ""a&b""")
