@@ -191,6 +191,21 @@ Public Class DataJobsTests
         Assert.Equal({"id", "name"}, shown.ToArray)
     End Sub
 
+    <Fact>
+    Public Sub Json_file_read_for_a_load_keeps_the_fields_after_an_empty_array()
+        StartProgram()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h3_rows.json")
+        IO.File.WriteAllText(file, "{""rows"":[{""id"":1,""tags"":[],""name"":""ann""},{""id"":2,""tags"":[],""name"":""bob""}]}")
+        ' what the Load window's JSON file box reads: the file, its "rows" array and the array's columns
+        Dim read = OnUi(Function()
+                            Dim errmsg = ""
+                            Dim rows = AQT.modJson.JSON_Get_One_Array(AQT.modJson.JSON_ReadFile(file, Nothing, New ToolStripStatusLabel, Nothing, errmsg), "rows")
+                            Return rows.Count & ":" & String.Join(",", AQT.modJson.JSON_Get_Datatypes(rows).Cast(Of AQT.ModString.twovals).Select(Function(t) t.s1))
+                        End Function)
+        IO.File.Delete(file)
+        Assert.Equal("2:id,name", read)
+    End Sub
+
     ' ---- compare of delimited and binary files (ModComp) ----
 
     <Fact>
