@@ -110,6 +110,18 @@ Public Class AdminActionsTests
         Assert.Equal({True, False}, OnUi(Function() {AQT.sysadmin.adm_showif(ex.db, "v:ge:0,v:ge:0", Nothing), AQT.sysadmin.adm_showif(ex.db, "v:ge:0,v:lt:0", Nothing)}))
     End Sub
 
+    ''' <summary>DDL options saved with "include commit" ticked (Options > Save, then Options > Open) come back with it ticked and view formatting left off.</summary>
+    <Fact>
+    Public Sub DDL_options_saved_with_include_commit_open_with_it_ticked()
+        StartProgram()
+        Dim back = OnUi(Function()
+                            Dim opened As New AQT.ddl_options
+                            Assert.Equal("", opened.FromString(New AQT.ddl_options With {.include_commit = True}.To_String(True)))
+                            Return {opened.include_commit, opened.format_view_defn}
+                        End Function)
+        Assert.Equal({True, False}, back)
+    End Sub
+
     ''' <summary>The admin toolbar's Alter button opens the table form in alter mode, where a column typed into the columns grid's insertion row is added to the table by Run.</summary>
     <Theory>
     <InlineData("AQTMariaDB")>
