@@ -72,6 +72,20 @@ Public Class BatchSessionTests
         Assert.Contains(winDir & "\main.sql", IO.File.ReadAllText(run.History.Replace("\", "/")))
     End Sub
 
+    ''' <summary>A batch run whose SQL file is not there fails: process_batch_file gives False and the exit code is 8.</summary>
+    <Fact>
+    Public Sub BatchJob_whose_sql_file_is_missing_fails_with_exit_code_8()
+        StartProgram()
+        Dim run = OnUi(Function()
+                           AQT.Module1.ExitCode = 0
+                           Dim ok = AQT.Modbatch.process_batch_file(Nothing, IO.Path.Combine(IO.Path.GetTempPath(), "h3_missing.sql"), ";", 1, New AQT.ModExport.export_options_type(False), False, Nothing)
+                           Dim code = AQT.Module1.ExitCode
+                           AQT.Module1.ExitCode = 0
+                           Return {CStr(ok), CStr(code)}
+                       End Function)
+        Assert.Equal({"False", "8"}, run)
+    End Sub
+
     <Fact>
     Public Sub RunSql_runs_a_script_of_sql_and_aqt_commands_in_the_sql_window()
         Dim explorer = Connect("AQTMariaDB")
