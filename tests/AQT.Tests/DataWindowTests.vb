@@ -197,6 +197,30 @@ Public Class DataWindowTests
         Assert.Equal({"id|name|amount", "2|two|2.00"}, Shown(w))
     End Sub
 
+    ''' <summary>The filter window (Tools > Query) takes a search value beginning with "not" as the value, and "not blank" as not empty.</summary>
+    <Fact>
+    Public Sub FilterWindow_takes_notes_as_a_value_and_not_blank_as_not_empty()
+        Dim w = DisplayTable("h3_dwfilter")
+        Dim filters = OnUi(Function()
+                               w.menquery.PerformClick()
+                               Dim q = AQT.My.MyProject.Forms.frmquery
+                               Dim rows = q.xg.DataRows.Cast(Of Xceed.Grid.DataRow).ToList()
+                               rows.ForEach(Sub(r) r.Cells(3).Value = "")
+                               Dim name = rows.First(Function(r) CStr(r.Cells(0).Value).Trim = "name")
+                               Dim r1 As New List(Of String)
+                               For Each v In {"notes", "not blank"}
+                                   name.Cells(3).Value = v
+                                   GetType(AQT.frmquery).GetMethod("gen_sql", Flags).Invoke(q, Nothing)
+                                   r1.Add(q.txtsql.Text)
+                               Next
+                               q.Close()
+                               w.Close()
+                               Return r1.ToArray()
+                           End Function)
+        Assert.Empty(errors)
+        Assert.Equal({"name='notes'", "name<>''"}, filters)
+    End Sub
+
     <Fact>
     Public Sub HideColumn_takes_the_current_column_off_the_grid()
         Dim w = DisplayTable("jdata_hide")
