@@ -396,4 +396,59 @@ Public Class GridStandInTests
         Assert.Equal({"1", "2", "3"}, totals)
     End Sub
 
+    ''' <summary>OK refused by the pivot dialog (analysis column = group column), then Cancel: no pivot runs. Table h7_pivot (id, name, amount).</summary>
+    <Fact>
+    Public Sub Pivot_cancelled_after_a_refused_OK_opens_no_result_window()
+        Exec("DROP TABLE IF EXISTS h7_pivot")
+        Exec("CREATE TABLE h7_pivot (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
+        Insert("h7_pivot", {"1", "one", "1.50"}, {"2", "two", "2.00"})
+        Dim ex = Explorer()
+        Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(ex, "xgtab"))
+        OnUi(Sub() ex.txtfilter.Text = "h7_pivot")
+        Pump()
+        Try
+            ClickRow(g, 0)
+            OnUi(Sub()
+                     AQT.Module1.last_window_created = Nothing
+                     Click(ex, "mendisp_Click")
+                 End Sub)
+            Pump(1000)
+        Finally
+            OnUi(Sub() ex.txtfilter.Text = "")
+        End Try
+        Dim w As AQT.dbadata = OnUi(Function() AQT.Module1.last_window_created)
+        Dim before = Messages.Count
+        Dim windows = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbadata)().ToList())
+        Dim asked = 0
+        MdiForm.BeginInvoke(New Action(Sub() w.menpiv.PerformClick()))
+        For i = 1 To 40
+            Pump(200)
+            OnUi(Sub()
+                     Dim d = Application.OpenForms.OfType(Of AQT.dbapiv)().FirstOrDefault(Function(x) x.Visible)
+                     If d Is Nothing OrElse asked > 0 Then Return
+                     asked = i
+                     d.chktab.Checked = False
+                     d.chkanal.Checked = False
+                     d.lstgroup.ClearSelected()
+                     d.lstgroup.SetSelected(d.lstgroup.Items.IndexOf("id"), True)
+                     d.lstpiv.SelectedItem = "name"
+                     d.lstanal.SelectedItem = "id"
+                     d.comok.PerformClick()
+                     d.comcan.PerformClick()
+                 End Sub)
+            If asked > 0 AndAlso i > asked + 8 Then Exit For
+        Next
+        Dim added = OnUi(Function() Application.OpenForms.OfType(Of AQT.dbadata)().Except(windows).ToList())
+        OnUi(Sub()
+                 For Each f In added
+                     f.Close()
+                 Next
+                 w.Close()
+             End Sub)
+        Exec("DROP TABLE IF EXISTS h7_pivot")
+        Assert.True(asked > 0, "no pivot dialog came up")
+        Assert.Contains(Messages.Skip(before), Function(m) m.Contains("Analysis column cannot be the same as a Group column"))
+        Assert.Empty(added)
+    End Sub
+
 End Class

@@ -87,4 +87,37 @@ Public Class RunProcHistoryTests
         Assert.Equal("7", proc)
     End Sub
 
+    <Fact>
+    Public Sub History_saved_to_a_file_keeps_every_entry_shown()
+        Dim ex = Connect("AQTPostgres")
+        Sql(ex, "DROP SCHEMA IF EXISTS h7_sch CASCADE", "CREATE SCHEMA h7_sch",
+            "CREATE PROCEDURE h7_sch.h7_addp(IN a INTEGER, INOUT b INTEGER) LANGUAGE plpgsql AS $$ BEGIN b := a + b; END $$")
+        SelectObject(ex, "Procedures", "h7_sch", "h7_addp")
+        Dim f = OpenRunProcedure(ex)
+        For Each b In {"2", "4"}
+            OnUi(Sub()
+                     Dim g As Xceed.Grid.GridControl = Member(f, "xgParms")
+                     g.DataRows(0).Cells(1).Value = "1"
+                     g.DataRows(1).Cells(1).Value = b
+                 End Sub)
+            Run(f)
+        Next
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h7_hist_" & Guid.NewGuid.ToString("N").Substring(0, 8) & ".txt")
+        OnUi(Sub() f.BeginInvoke(New Action(Sub() Click(f, "menhist_Click"))))
+        Dim hist = WaitForDialog(Of AQT.dbaprochist)()
+        ' Save As writes the grid's rows to the file chosen
+        Dim shown = OnUi(Function()
+                             Dim n = CType(Member(hist, "xgHist"), Xceed.Grid.GridControl).DataRows.Count
+                             hist.GetType().GetMethod("write_history", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(hist, {file, n, False})
+                             hist.Close()
+                             Return n
+                         End Function)
+        Pump()
+        OnUi(Sub() f.Close())
+        Dim lines = IO.File.ReadAllLines(file, Text.Encoding.Unicode).Where(Function(l) l.Trim <> "").Count()
+        IO.File.Delete(file)
+        Assert.True(shown >= 2)
+        Assert.Equal(shown, lines)
+    End Sub
+
 End Class
