@@ -455,4 +455,23 @@ Public Class ExportCompareTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ExportData_to_native_Excel_without_an_extension_names_the_file_xlsx()
+        Dim explorer = Connect("AQTPostgres")
+        Dim table = NewTable(explorer, "h7_xl_", "id INTEGER", {({"1"})})
+        Dim dir = NewDir("h7_xl_")
+        Try
+            SelectTable(explorer, "public", table)
+            ExportDialog(explorer, "excel", dir & "\h7_book",
+                         Sub(d)
+                             d.chkxlnative.Checked = True
+                             d.comrun.PerformClick()
+                         End Sub)
+            Assert.Equal({"h7_book.xlsx"}, IO.Directory.GetFiles(dir.Replace("\", "/")).Select(Function(f) IO.Path.GetFileName(f)).ToArray())
+        Finally
+            Drop(explorer, table)
+            IO.Directory.Delete(dir.Replace("\", "/"), True)
+        End Try
+    End Sub
+
 End Class
