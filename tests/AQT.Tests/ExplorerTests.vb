@@ -333,4 +333,28 @@ Public Class ExplorerTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Generate_text_counts_and_lists_only_the_tables_shown()
+        Dim ex = Explorer("AQTMariaDB")
+        OnUi(Sub() ex.txtfilter.Text = "expl_items")
+        Pump()
+        Try
+            SelectObject(ex, "expl_items")
+            Details(ex, "Columns")
+            ' Tools > Generate Text: one "$0:$2" per table shown, separated by ", "
+            Dim f = OnUi(Function()
+                             Click(ex, "mengensource_Click")
+                             Dim g = AQT.My.MyProject.Forms.dbasource
+                             g._optdelim_2.Checked = True
+                             g.txtsource.Text = "$0:$2"
+                             Return g
+                         End Function)
+            Dim text = AdminHost.ShownText(f, "comgen_Click")
+            OnUi(Sub() f.Close())
+            Assert.Equal("1:expl_items", text)
+        Finally
+            OnUi(Sub() ex.txtfilter.Text = "")
+        End Try
+    End Sub
+
 End Class
