@@ -190,6 +190,31 @@ Public Class SqlWindowJobsTests
     End Sub
 
     <Fact>
+    Public Sub History_filter_with_a_minus_hides_the_runs_that_hold_the_text()
+        Dim w = SqlWindow()
+        Dim hidden = "SELECT name AS h5_neg FROM " & table & " WHERE id = 2"
+        OnUi(Sub()
+                 w.ec.Text = "SELECT name FROM " & table & " WHERE id = 1"
+                 w.menrunquery.PerformClick()
+                 w.ec.Text = hidden
+                 w.menrunquery.PerformClick()
+                 w.menhist.PerformClick()
+             End Sub)
+        Pump()
+        Dim shown = OnUi(Function()
+                             Dim hist = Application.OpenForms.OfType(Of AQT.dbahist).Last()
+                             Dim xg = CType(Member(hist, "xgHist"), Xceed.Grid.GridControl)
+                             CType(Member(hist, "txtfilter"), TextBox).Text = "-h5_neg"
+                             Handler(hist, "btnfiltgo_Click")
+                             Dim r = xg.DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(d) d.Visible).Select(Function(d) CStr(d.Cells(2).Value)).ToList()
+                             hist.Close()
+                             Return r
+                         End Function)
+        Assert.NotEmpty(shown)
+        Assert.DoesNotContain(shown, Function(s) s.Contains("h5_neg"))
+    End Sub
+
+    <Fact>
     Public Sub Open_reads_a_query_file_and_Save_is_refused_in_the_evaluation()
         Dim w = SqlWindow()
         Dim sql = "SELECT name FROM " & table & " WHERE id = 2"
