@@ -153,6 +153,48 @@ Public Class ExportCompareTests
     End Sub
 
     <Fact>
+    Public Sub InsertColumnNames_copied_from_a_table_replace_the_names()
+        Dim explorer = Connect("AQTPostgres")
+        Dim source = NewTable(explorer, "h5_ics_", "id INTEGER, name VARCHAR(20)", {})
+        Dim target = NewTable(explorer, "h5_ict_", "tid INTEGER, tname VARCHAR(20)", {})
+        Try
+            SelectTable(explorer, "public", source)
+            MdiForm.BeginInvoke(Sub() Handler(explorer, "menexport_Click"))
+            Dim dialog = WaitForForm(Of AQT.dbaoutput)()
+            OnUi(Sub()
+                     dialog.nodeclick("insert")
+                     MdiForm.BeginInvoke(Sub() Handler(dialog, "comcol_Click"))
+                 End Sub)
+            Dim names = WaitForForm(Of AQT.dbainsertc)()
+            OnUi(Sub() MdiForm.BeginInvoke(Sub() Handler(names, "comcopy_Click")))
+            Dim pick = WaitForForm(Of AQT.dbanewtab)()
+            Pump()
+            OnUi(Sub()
+                     Dim xg = CType(Member(pick, "xgNewTab"), Xceed.Grid.GridControl)
+                     xg.CurrentRow = xg.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value).Trim() = target)
+                     pick.comok.PerformClick()
+                 End Sub)
+            Pump()
+            Dim shown = OnUi(Function()
+                                 Dim r = CType(Member(names, "xgcols"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(d) CStr(d.Cells(1).Value)).ToArray()
+                                 names.Close()
+                                 Return r
+                             End Function)
+            Pump()
+            OnUi(Sub() dialog.Close())
+            Pump()
+            OnUi(Sub()
+                     dialog.Dispose()
+                     pick.Dispose()
+                 End Sub)
+            Assert.Equal({"tid", "tname"}, shown)
+        Finally
+            Drop(explorer, source)
+            Drop(explorer, target)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExportAllTablesInSchema_writes_one_file_per_table()
         Dim explorer = Connect("AQTPostgres")
         Dim prefix = "xall" & Guid.NewGuid.ToString("N").Substring(0, 6) & "_"
