@@ -294,6 +294,29 @@ Public Class ExportCompareTests
     End Sub
 
     <Fact>
+    Public Sub ExportHistory_opened_from_another_file_lists_that_file_s_jobs()
+        Dim explorer = Connect("AQTPostgres")
+        Dim dir = NewDir("h5_xh_")
+        Dim file = dir.Replace("\", "/") & "/h5_hist.txt"
+        IO.File.WriteAllText(file, "2026-01-01 10:00:00;out.csv;;3;aqtsample;;;;h5_joba.bat;1;;N" & vbCrLf)
+        Try
+            Dim hist = OnUi(Function()
+                                Handler(explorer, "menexphist_Click")
+                                Return AQT.My.MyProject.Forms.dbaexporthist
+                            End Function)
+            WithFileDialog(False, file, Sub() Handler(hist, "menopen_Click"))
+            Dim jobs = OnUi(Function()
+                                Dim r = hist.cmbjob.Items.Cast(Of Object).Select(Function(i) CStr(i)).ToArray()
+                                hist.Close()
+                                Return r
+                            End Function)
+            Assert.Equal({"All", "h5_joba"}, jobs)
+        Finally
+            IO.Directory.Delete(dir.Replace("\", "/"), True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ExportToTable_copies_the_query_rows_into_a_new_table_of_another_database()
         Dim source = Connect("AQTMariaDB")
         Dim target = Connect("AQTPostgres")
