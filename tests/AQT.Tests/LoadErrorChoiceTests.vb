@@ -39,6 +39,23 @@ Public Class LoadErrorChoiceTests
         Assert.Equal("Stop after 3 Rollback / Stop after 3 Rollback", again)
     End Sub
 
+    ' A new Load window clears Create new table (the last load created its table): box and option agree.
+    <Fact>
+    Public Sub Create_new_table_is_cleared_on_a_new_window()
+        Dim ex = Connect("AQTMariaDB")
+        Sql(ex, "DROP TABLE IF EXISTS h6_opt", "CREATE TABLE h6_opt (id INTEGER)")
+        OnUi(Sub() AQT.ModLoad.load_options.create_table = True)
+        Dim shown = OnUi(Function()
+                             GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", SampleDb, "h6_opt"})
+                             Dim f = AQT.My.MyProject.Forms.dbaload
+                             Application.DoEvents()
+                             Dim s = f.chkcreate.Checked & "/" & AQT.ModLoad.load_options.create_table
+                             f.Close()
+                             Return s
+                         End Function)
+        Assert.Equal("False/False", shown)
+    End Sub
+
     ''' <summary>The checked buttons and the count on each line of the Error Handling tab.</summary>
     Private Shared Function Shown(f As AQT.dbaload) As String
         Dim checkedText = Function(bs As RadioButton()) String.Join("+", bs.Where(Function(b) b.Checked).Select(Function(b) b.Text))
