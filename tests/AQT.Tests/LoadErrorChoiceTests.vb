@@ -56,6 +56,32 @@ Public Class LoadErrorChoiceTests
         Assert.Equal("False/False", shown)
     End Sub
 
+    ' Mapping tab, Insert on the second source row: the new row lands above it and takes its order.
+    <Fact>
+    Public Sub Insert_puts_the_new_mapping_row_above_the_current_row()
+        Dim ex = Connect("AQTMariaDB")
+        Sql(ex, "DROP TABLE IF EXISTS h6_ins", "CREATE TABLE h6_ins (id INTEGER, name VARCHAR(20), city VARCHAR(20))")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h6_ins.csv")
+        IO.File.WriteAllText(file, "id,name,city" & vbLf & "1,ann,rome" & vbLf)
+        Dim rows = OnUi(Function()
+                            GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", SampleDb, "h6_ins"})
+                            Dim f = AQT.My.MyProject.Forms.dbaload
+                            Application.DoEvents()
+                            f.tvsource.SelectedNode = f.tvsource.Nodes.Find("F", True)(0)
+                            f._cmbfile_0.Text = file
+                            f.chkrowflag.Checked = True
+                            f.ss.SelectedTab = f._ss_TabPage1
+                            Application.DoEvents()
+                            Grid(f, "xgSource").CurrentRow = Grid(f, "xgSource").DataRows(1)
+                            f._comabove_0.PerformClick()
+                            Dim r = GridRows(Grid(f, "xgSource")).Select(Function(x) x.Split("|"c)(0) & ":" & x.Split("|"c)(4)).ToArray()
+                            f.Close()
+                            Return r
+                        End Function)
+        IO.File.Delete(file)
+        Assert.Equal({"id:0", ":1", "name:2", "city:3"}, rows)
+    End Sub
+
     ''' <summary>The checked buttons and the count on each line of the Error Handling tab.</summary>
     Private Shared Function Shown(f As AQT.dbaload) As String
         Dim checkedText = Function(bs As RadioButton()) String.Join("+", bs.Where(Function(b) b.Checked).Select(Function(b) b.Text))
