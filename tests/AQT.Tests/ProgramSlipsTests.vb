@@ -38,6 +38,21 @@ Public Class ProgramSlipsTests
         Assert.Matches("(?is)select.*sl_items", shown)
     End Sub
 
+    ' Hex Viewer of a 40-character text shows two rows of 20, no empty rows after them.
+    <Fact>
+    Public Sub Hex_viewer_shows_one_row_per_20_characters()
+        OnUi(Sub() MdiForm.BeginInvoke(New Action(Sub() AQT.Module1.msg_box(New String("a"c, 40), MdiForm, "h6"))))
+        Dim box = WaitForDialog(Of AQT.dbamsgbox)()
+        Dim rows = OnUi(Function()
+                            box._menwrap_2.PerformClick()
+                            Dim r = GridRows(Grid(box, "xgHex")).Select(Function(x) x.Split("|"c)(0)).ToArray()
+                            box.Close()
+                            Return r
+                        End Function)
+        Pump()
+        Assert.Equal({"1-20", "21-40"}, rows)
+    End Sub
+
     ''' <summary>Opens Run Procedure on schema.name of the PostgreSQL explorer and runs it once per set of values, giving each run's result rows.</summary>
     Private Shared Function RunProcedure(type As String, name As String, ParamArray runs As String()()) As List(Of String())
         Dim ex = Connect("AQTPostgres")
