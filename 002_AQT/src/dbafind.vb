@@ -431,11 +431,10 @@ Partial Friend Class dbafind
             cols_searched = New Collection
             For Each searchstring As String In fopt.SearchString
                 col_condition = ""
-                ' Doubling the quotes keeps the value inside the SQL string literal, so O'Brien
-                ' becomes O''Brien.
-                val = Replace(searchstring, "'", "''")
                 For Each col As column_type In tabinfo(tabid).cols
                     s = ""
+                    ' Doubling the quotes keeps the value inside the SQL string literal, so O'Brien
+                    ' becomes O''Brien.
                     val = Replace(searchstring, "'", "''")
                     f = col.type.ToLower
                     dfc = Nothing

@@ -2,7 +2,6 @@ Imports System.Drawing.Drawing2D
 Friend Class dbaprofiles
     Public db As AQTDatabase
     Private loadinggrid As Boolean
-    Private histsizeerr As String = ""
     ''' <summary>
     ''' Order matters: GetProfileInfo sets db.ProfilingIsActive before SetProfilingStatus reads it,
     ''' and both grids get their columns before LoadProfiles fills them.
@@ -167,20 +166,20 @@ Friend Class dbaprofiles
         End Try
     End Sub
 
-    Private Sub SetProfilingHistorySize(ByVal histsize As Integer)
+    Private Function SetProfilingHistorySize(ByVal histsize As Integer) As String
         Try
-            If db Is Nothing Then Return
+            If db Is Nothing Then Return ""
             Dim ss As String = "", res As String, sql As String = "SET @@profiling_history_size = " & histsize
             res = SQLExecD(db, sql, False, ss, True, True, Nothing, 0, Nothing)
-            histsizeerr = res
             If res <> "" Then
                 statmsg.Text = res
             End If
+            Return res
         Catch ex As Exception
-            histsizeerr = ex.Message
             statmsg.Text = ex.Message
+            Return ex.Message
         End Try
-    End Sub
+    End Function
     Private Sub SetProfilingStatus()
         Try
             If Not db Is Nothing Then
@@ -221,14 +220,13 @@ Friend Class dbaprofiles
             SetProfiling(False)
             ' A history size of 0 discards the stored profiles. The size is then set to 100,
             ' whatever txtsize showed before.
-            SetProfilingHistorySize(0)
-            Dim cleared As Boolean = histsizeerr = ""
-            SetProfilingHistorySize(100)
+            Dim errs As String = SetProfilingHistorySize(0)
+            errs &= SetProfilingHistorySize(100)
             If wason Then
                 SetProfiling(True)
                 s1 = "SET @@profiling_history_size = 1"
             End If
-            If cleared And histsizeerr = "" Then statmsg.Text = "Profiles have been cleared"
+            If errs = "" Then statmsg.Text = "Profiles have been cleared"
             GetProfileInfo()
             LoadProfiles()
         Catch ex As Exception

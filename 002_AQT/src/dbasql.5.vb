@@ -690,11 +690,7 @@ err_handler:
       If Len(fname) Then
         If Not IsDLFile(fname) Then
           Call set_query(fname, FileDateTimeS(fname))
-          If FileReadOnly(fname) Then
-            query_read_only = True
-          Else
-            query_read_only = False
-          End If
+          query_read_only = FileReadOnly(fname)
         Else
           Call set_query(fname, "")
           query_read_only = False

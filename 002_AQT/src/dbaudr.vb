@@ -9,7 +9,6 @@ Friend Class dbaudr
     Public Tname As String
 
     Public called_from_dbagui As Boolean
-    Private udr_write_failed As Boolean
 	
 	''' <summary>
 	''' Rebuilds the row's join in a temporary query builder, lets the user edit it in the join
@@ -239,16 +238,16 @@ load_udrs_err:
     End Sub
     ''' <summary>
     ''' Rewrites the whole relationship file in Output mode from the grid, in grid order. Deleted
-    ''' rows and rows missing a table or a column list disappear from the file.
+    ''' rows and rows missing a table or a column list disappear from the file. Returns False when
+    ''' the file could not be written.
     ''' </summary>
-    Private Sub udr_write_from_grid()
+    Private Function udr_write_from_grid() As Boolean
         Dim hfile As Short
         Dim j As Short
         Dim U As udr_type
         Dim s As String
         U = New udr_type
         Dim i As Short
-        udr_write_failed = False
         On Error GoTo udr_write_err
 
         hfile = FreeFile()
@@ -302,14 +301,13 @@ load_udrs_err:
             End If
         Next j
         FileClose(hfile)
-        Exit Sub
+        Return True
 udr_write_err:
         Dim msg As String
         msg = "udr_write"
-        udr_write_failed = True
         err_msg_simple(msg, Err.Description, "")
         If hfile <> 0 Then FileClose(hfile)
-    End Sub
+    End Function
     ''' <summary>
     ''' Adds a row tagged "*", unlike loaded rows, which carry numeric tags. It then chains the
     ''' from-table picker (only when Tname is blank), the to-table picker and the join dialog, and
@@ -391,8 +389,7 @@ comedit_click_err:
     End Sub
 
     Private Sub comok_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comok.Click
-        udr_write_from_grid()
-        If udr_write_failed Then Exit Sub
+        If Not udr_write_from_grid() Then Exit Sub
         Me.comok.Enabled = False
     End Sub
 
