@@ -1,4 +1,0 @@
-Partial Class dbajobs
-    Inherits System.Windows.Forms.Form
-
-End Class
