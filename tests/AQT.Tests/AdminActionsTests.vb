@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Admin actions of the catalogue files mariadb_adm.cfg and postgresql_adm.cfg: Authorities' Add to
-''' grid > Users and a grant to a chosen user (A4), revoke then grant back without Refresh (A4),
-''' the DDL generator for two tables (A6) and the toolbar's Alter button adding a column (A2).
+''' grid > Users and a grant to a chosen user, revoke then grant back without Refresh,
+''' the DDL generator for two tables and the toolbar's Alter button adding a column.
 ''' They run with the Extended edition's check passed as tests begin behind licence checks: the
 ''' module's regtype is "X" after sign-on, and is given back afterwards. Tables of their own: aact_*.
 ''' </summary>

@@ -1,8 +1,8 @@
 ''' <summary>
-''' The explorer's Simple DDL Generator (job A7); the query builder (G1-G4, G6, G7: related table
+''' The explorer's Simple DDL Generator; the query builder (related table
 ''' and its join, joins/where/order regenerated and run, union full SQL, send to the SQL window,
-''' Save As refused in the evaluation); Options OK saved and read back (O1); the registration
-''' screen refusing a key that is not valid (L1) and the about screen. PostgreSQL tables of their
+''' Save As refused in the evaluation); Options OK saved and read back; the registration
+''' screen refusing a key that is not valid and the about screen. PostgreSQL tables of their
 ''' own: adm_items (id, name) and adm_parts (part_no, item_id referencing adm_items, qty).
 ''' </summary>
 Public Class AdminBuilderOptionsTests

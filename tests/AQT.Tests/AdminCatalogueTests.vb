@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The admin component on the catalogue files mariadb_adm.cfg and postgresql_adm.cfg: create a
-''' table with two columns and a primary key (A1), add an index (A2), drop tables (A3), grant a
-''' privilege (A4), the System Monitor's sessions (A8) and the object compare of two schemas (P3).
+''' table with two columns and a primary key, add an index, drop tables, grant a
+''' privilege, the System Monitor's sessions and the object compare of two schemas.
 ''' Tables of their own: acat_*.
 ''' </summary>
 Public Class AdminCatalogueTests

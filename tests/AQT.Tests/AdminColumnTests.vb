@@ -1,10 +1,10 @@
 ''' <summary>
-''' The column object of mariadb_adm.cfg and postgresql_adm.cfg (issues 32, 37): its Nulls is the Y/N flag
+''' The column object of mariadb_adm.cfg and postgresql_adm.cfg: its Nulls is the Y/N flag
 ''' the table form sets (Y = nulls allowed), a column keeps its precision, scale and default, a length
 ''' only where its type takes one, and the table and column objects have drop and alter SQL.
-''' Create Table after a refused row with the form's own Nulls values (A1), Alter adding a column
+''' Create Table after a refused row with the form's own Nulls values, Alter adding a column
 ''' with the row's own Nulls value and changing an existing one, Delete Column striking its row out
-''' and dropping it (A1), Generate DDL with its drop, run under another name (A6). With the Extended
+''' and dropping it, Generate DDL with its drop, run under another name. With the Extended
 ''' edition's check passed as tests begin behind licence checks (regtype "X" after sign-on, given back
 ''' afterwards). Tables of their own: n32_*, n37_*, s44_*.
 ''' </summary>

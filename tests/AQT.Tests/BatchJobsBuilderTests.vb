@@ -1,6 +1,6 @@
 ''' <summary>
-''' Tools > Manage Batch Jobs (J2) on a new install and its Delete Job, and the query builder's
-''' WITH column list renamed (G4), on MariaDB tables of their own (prefix bjb_).
+''' Tools > Manage Batch Jobs on a new install and its Delete Job, and the query builder's
+''' WITH column list renamed, on MariaDB tables of their own (prefix bjb_).
 ''' </summary>
 Public Class BatchJobsBuilderTests
     Inherits AdminHost

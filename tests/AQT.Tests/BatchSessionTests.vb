@@ -1,5 +1,5 @@
 ''' <summary>
-''' Batch jobs and sessions (§2 S5, S11; §14 J5/J6): a script of SQL and --aqt commands run with no window, set up from a
+''' Batch jobs and sessions: a script of SQL and --aqt commands run with no window, set up from a
 ''' command line by the program's check_startup_command and run by process_batch_file, as
 ''' do_batch_mode runs it (do_batch_mode itself ends the process, so the test calls what it calls).
 ''' </summary>
@@ -117,7 +117,7 @@ Public Class BatchSessionTests
     End Sub
 
     ''' <summary>
-    ''' Sessions (§1 M2, §14 J5/J6): what Save Session and Open Session call once their dialogs are
+    ''' Sessions: what Save Session and Open Session call once their dialogs are
     ''' answered. The explorer is not asserted: its password is not saved here (see the report).
     ''' </summary>
     <Fact>
@@ -142,7 +142,7 @@ Public Class BatchSessionTests
         Assert.Equal(1, restored)
     End Sub
 
-    ''' <summary>S7: a script whose first line is "--aqt startup,mode=online" runs, its SQL through a SQL window, and the GUI goes on.</summary>
+    ''' <summary>A script whose first line is "--aqt startup,mode=online" runs, its SQL through a SQL window, and the GUI goes on.</summary>
     <Fact>
     Public Sub Batch_file_with_startup_online_runs_its_sql_in_a_sql_window_and_leaves_the_gui_on()
         Dim explorer = Connect("AQTMariaDB")
@@ -190,7 +190,7 @@ Public Class BatchSessionTests
         Assert.Equal({"5"}, run.Rows.ToArray())
     End Sub
 
-    ''' <summary>S6: one command as "aqtv11_x64.exe -verb,parms" passes it (run_startup_command ends the process, so its call is made here).</summary>
+    ''' <summary>One command as "aqtv11_x64.exe -verb,parms" passes it (run_startup_command ends the process, so its call is made here).</summary>
     <Fact>
     Public Sub One_command_gives_an_empty_message_when_processed_and_the_error_otherwise()
         Dim answers = OnUi(Function()
@@ -206,7 +206,7 @@ Public Class BatchSessionTests
         Assert.StartsWith("Parameter SECONDS of function SLEEP is invalid", answers(2))
     End Sub
 
-    ''' <summary>J1: Create Batch Job (ShowBatchAdd, the wizard dbabatchadd) writes the job's .bat and .sql in the job folder.</summary>
+    ''' <summary>Create Batch Job (ShowBatchAdd, the wizard dbabatchadd) writes the job's .bat and .sql in the job folder.</summary>
     <Fact>
     Public Sub CreateBatchJob_writes_the_bat_and_sql_files_of_the_job()
         Dim explorer = Connect("AQTMariaDB")
@@ -238,7 +238,7 @@ Public Class BatchSessionTests
         Assert.Contains(sql, IO.File.ReadAllText(IO.Path.Combine(dir, "bsess_job.sql")))
     End Sub
 
-    ''' <summary>M3: Manage Sessions (sess.ManageSessions, the dialog dbasessions) lists a saved session with its description and databases.</summary>
+    ''' <summary>Manage Sessions (sess.ManageSessions, the dialog dbasessions) lists a saved session with its description and databases.</summary>
     <Fact>
     Public Sub ManageSessions_lists_the_saved_session_with_its_details()
         Connect("AQTMariaDB")

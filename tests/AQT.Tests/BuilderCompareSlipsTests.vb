@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 38 items 4 and 6 on MariaDB: Ctrl+A in Compare Objects' report-file box before any
+''' On MariaDB: Ctrl+A in Compare Objects' report-file box before any
 ''' grid was chosen, and the query builder on a table named without schema (key column marked,
 ''' Related Tables from a second table adds only the new table, the built query runs). Tables of
 ''' their own: q38_cust (cust_id), q38_ord (ord_id, cust_id) and q38_line (line_id, ord_id).

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Issue 25, items 1 and 4, on MariaDB and PostgreSQL: the headings of Explorer > Object Details >
-''' Columns name what stands under them (E1), and Tools > Run Procedure started from a Find Objects
-''' result opens the found procedure with its parameters (E20). The table cfx_items (an auto-number
+''' On MariaDB and PostgreSQL: the headings of Explorer > Object Details >
+''' Columns name what stands under them, and Tools > Run Procedure started from a Find Objects
+''' result opens the found procedure with its parameters. The table cfx_items (an auto-number
 ''' id, a name with a default) and the procedure cfx_add(a, b) are made by the tests.
 ''' </summary>
 Public Class CatalogueFixTests

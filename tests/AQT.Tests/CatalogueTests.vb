@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The explorer's catalogue files cfg/mariadb.cfg and cfg/postgresql.cfg on MariaDB and PostgreSQL:
-''' the tree of object types and schemas (E1), the right grid's details and view text (E2, E10),
-''' Find Objects (E4), Run Procedure (E20), Explain (Q5) and Compare all Tables in Schema (K4).
+''' the tree of object types and schemas, the right grid's details and view text,
+''' Find Objects, Run Procedure, Explain and Compare all Tables in Schema.
 ''' The objects cat_items (id primary key, name; index on name), cat_child (a foreign key to it),
 ''' the view cat_view and the routine cat_double are made once per run.
 ''' </summary>

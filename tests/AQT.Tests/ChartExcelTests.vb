@@ -1,7 +1,7 @@
 ''' <summary>
-''' Charts and Excel on MariaDB: Chart SQL draws the query's numbers as a series (jobs Q17, H1);
-''' a script's export statement writes the rows to a native .xlsx workbook (jobs X1, D4); and the
-''' Data Loader loads a worksheet's rows into a table (job X6).
+''' Charts and Excel on MariaDB: Chart SQL draws the query's numbers as a series;
+''' a script's export statement writes the rows to a native .xlsx workbook; and the
+''' Data Loader loads a worksheet's rows into a table.
 ''' </summary>
 Public Class ChartExcelTests
 

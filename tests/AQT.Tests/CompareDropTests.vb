@@ -1,7 +1,7 @@
 ''' <summary>
-''' Compare Objects with DROP ticked (P3): on PostgreSQL, of two schemas (issue 37), postgresql_adm.cfg's
+''' Compare Objects with DROP ticked: on PostgreSQL, of two schemas, postgresql_adm.cfg's
 ''' table and column objects give the drop table, drop column and alter column statements, which
-''' Run Script runs; on MariaDB, of two tables (issue 42), Run Script runs the resync file under its
+''' Run Script runs; on MariaDB, of two tables, Run Script runs the resync file under its
 ''' title block of dashes, which MariaDB takes as a comment only when a space follows. With the
 ''' Extended edition's check passed as tests begin behind licence checks. Objects of their own: p37_*, q42_*.
 ''' </summary>

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Compare > To Saved Results of a data window (D18), the explorer's Referenced Tables of a child
-''' table (E2), the query builder on a WITH query (G4) and View > Procedure Parameters after a
-''' call with OUT parameters (Q24). Tables and procedures of their own, prefixed cpq_.
+''' Compare > To Saved Results of a data window, the explorer's Referenced Tables of a child
+''' table, the query builder on a WITH query and View > Procedure Parameters after a
+''' call with OUT parameters. Tables and procedures of their own, prefixed cpq_.
 ''' </summary>
 Public Class CompareProcQueryTests
 
@@ -91,7 +91,7 @@ Public Class CompareProcQueryTests
                              Application.DoEvents()
                              Dim d As Xceed.Grid.GridControl = ex.GetType().GetProperty("xgdata", Flags).GetValue(ex)
                              Dim fromcfg = d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim).ToArray()
-                             ' the same list as a database with no catalogue file gets it (ODBC catalogue, Module1.11's "R" entry)
+                             ' the same list as a database with no catalogue file gets it (ODBC catalogue, Module1's "R" entry)
                              AQT.Module1.get_odbc_fk_xg(ex.db, d, If(dsn = "AQTMariaDB", "", "public"), "cpq_child", "F", 0)
                              Return {String.Join(",", fromcfg)}.Concat(d.DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value).Trim & "|" & CStr(r.Cells(2).Value).Trim & "|" & CStr(r.Cells(3).Value).Trim)).ToArray()
                          End Function)

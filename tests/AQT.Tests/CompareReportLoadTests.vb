@@ -1,7 +1,7 @@
 ''' <summary>
-''' Tools > Compare all Tables in Schema with "Ignore case?" off (K4), the object compare's report
-''' file of two schemas (P3) and Load all Tables in Schema creating a new table from a file
-''' (LOADMULT, X7). PostgreSQL schemas and MariaDB tables of their own: crl_*.
+''' Tools > Compare all Tables in Schema with "Ignore case?" off, the object compare's report
+''' file of two schemas and Load all Tables in Schema creating a new table from a file
+''' (LOADMULT). PostgreSQL schemas and MariaDB tables of their own: crl_*.
 ''' </summary>
 Public Class CompareReportLoadTests
 

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Compare Objects' resync script of two PostgreSQL schemas, from the compare window (P3) and
-''' through the --aqt objcomp command over the schema (P4): a table only in the first schema and
+''' Compare Objects' resync script of two PostgreSQL schemas, from the compare window and
+''' through the --aqt objcomp command over the schema: a table only in the first schema and
 ''' two tables whose columns differ give a script with its header and every step, each statement
 ''' delimited, that the script window runs with no error, after which a new compare finds fewer
 ''' differences; the count reported matches the script. They run with the Extended edition's

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Data compare and data load on MariaDB through the program's own batch commands: DATACOMP
 ''' compares two tables and writes the resync script, which the script window (dbalog) runs to
-''' make the tables the same (jobs K1, K2); LOAD loads a delimited file into a table (job X6).
+''' make the tables the same; LOAD loads a delimited file into a table.
 ''' The results are read back from the database.
 ''' </summary>
 Public Class DataCompareLoadTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Compare Two Tables (K1) with a column's Compare? box unticked: the column is left out of the
+''' Compare Two Tables with a column's Compare? box unticked: the column is left out of the
 ''' compare, the others compared as before. Tables: g42_*.
 ''' </summary>
 Public Class DataCompareUntickTests

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Data jobs against the two real databases, through the program's own windows and routines:
-''' comparing the data of two tables (K1: the data-compare window's compare_data), loading a
-''' delimited file into a table (X6: the Load window's load_data), and the data window's column
-''' list (D20: Column info opens dbacols).
+''' comparing the data of two tables (the data-compare window's compare_data), loading a
+''' delimited file into a table (the Load window's load_data), and the data window's column
+''' list (Column info opens dbacols).
 ''' </summary>
 Public Class DataJobsTests
 

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The database explorer (dbatab) on MariaDB and PostgreSQL, with the cfg catalogue files (the catalogue
-''' path): the object tree and middle grid (E1, E8), filter objects (E3), the right grid's details (E2), display table
-''' (E11), Run SQL (E18), add a row (E15), summarise (E13), find text (E16), search table (E12),
-''' and the connection's reconnect (C10), commit/rollback (C12) and database details (C13).
+''' path): the object tree and middle grid, filter objects, the right grid's details, display table,
+''' Run SQL, add a row, summarise, find text, search table,
+''' and the connection's reconnect, commit/rollback and database details.
 ''' </summary>
 Public Class ExplorerTests
 

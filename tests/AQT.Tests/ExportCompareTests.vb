@@ -1,10 +1,10 @@
 ''' <summary>
 ''' Export and schema compare on PostgreSQL (and MariaDB as a target), through the explorer's own
 ''' menu handlers with their dialogs answered as a user answers them: Export Data in each file
-''' format (X1), Export all tables in schema (X2), the export script reused (X3), the export
-''' history (X4), Export to Table from a MariaDB SQL window into PostgreSQL (X5), and the
-''' simple compares of two tables' definitions (P1) and of two schemas (P2), and the scripted
-''' schema compare (P4).
+''' format, Export all tables in schema, the export script reused, the export
+''' history, Export to Table from a MariaDB SQL window into PostgreSQL, and the
+''' simple compares of two tables' definitions and of two schemas, and the scripted
+''' schema compare.
 ''' </summary>
 Public Class ExportCompareTests
 

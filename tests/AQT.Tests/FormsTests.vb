@@ -1,6 +1,6 @@
 ''' <summary>
-''' Forms opened from the explorer's menus (jobs E19/G1 Build Query, A9 Configure Admin Component,
-''' E17 Merge Table) and the data window's find panel (E11 Display Table, then find), each on a
+''' Forms opened from the explorer's menus (Build Query, Configure Admin Component,
+''' Merge Table) and the data window's find panel (Display Table, then find), each on a
 ''' small MariaDB table of its own chosen in the explorer as a user chooses it.
 ''' </summary>
 Public Class FormsTests

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The grid stand-in's check box cells, summary cells and insertion row as the program's forms use
-''' them: the data window's Group Calculations (D15) ticked with the mouse and with Space, and shown
-''' as text rows, on MariaDB; a grantee typed into Authorities' new row (A4) and ended by Enter or
+''' them: the data window's Group Calculations ticked with the mouse and with Space, and shown
+''' as text rows, on MariaDB; a grantee typed into Authorities' new row and ended by Enter or
 ''' by a click on another row, on PostgreSQL. Tables: g39_*, s44_*, a44_*.
 ''' </summary>
 Public Class GridCheckBoxTests

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Editing in the grid stand-in as the program's windows use it, on MariaDB: columns typed into
-''' Create Table's insertion row (A1) and the data window's filter row (D12). Tables: gedit_*.
+''' Create Table's insertion row and the data window's filter row. Tables: gedit_*.
 ''' </summary>
 Public Class GridEditingTests
 

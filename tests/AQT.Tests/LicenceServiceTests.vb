@@ -1,5 +1,5 @@
 ''' <summary>
-''' The program's web services (jobs L1, L2, M15): Help > Check for Updates asks the update service
+''' The program's web services: Help > Check for Updates asks the update service
 ''' for the current version; the License Server check is refused. The
 ''' stand-in servers (stubs/WebServices) are started in this process unless something already
 ''' listens on their ports.

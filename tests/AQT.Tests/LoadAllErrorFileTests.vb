@@ -1,5 +1,5 @@
 ''' <summary>
-''' Load all Tables in Schema's options grid (issue 57): "Write Error rows to" shows and keeps the
+''' Load all Tables in Schema's options grid: "Write Error rows to" shows and keeps the
 ''' error file, "Write Duplicate Rows to" the duplicates file. l57_e1 holds (1,'orig'); the file
 ''' l57_e1.csv (no heading line) has a duplicate (1,a), a bad row (x,b) and a good one (2,c).
 ''' </summary>

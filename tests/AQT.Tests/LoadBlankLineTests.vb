@@ -1,5 +1,5 @@
 ''' <summary>
-''' Ignore blank lines on the Load window's Options tab (issue 51): an empty line and a line of null
+''' Ignore blank lines on the Load window's Options tab: an empty line and a line of null
 ''' markers only are skipped and counted as blank lines when the box is ticked, and loaded as rows
 ''' (of NULLs) like any other when it is not.
 ''' </summary>

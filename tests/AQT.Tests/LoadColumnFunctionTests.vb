@@ -1,5 +1,5 @@
 ''' <summary>
-''' Load with Column Functions (issue 51): on the Load window's Options tab the column type
+''' Load with Column Functions: on the Load window's Options tab the column type
 ''' "char", then "all", is given the function "ucase"; a delimited file loaded through that
 ''' window must put its text columns in upper case and its int column as it is.
 ''' </summary>
@@ -32,7 +32,7 @@ Public Class LoadColumnFunctionTests
         End Try
     End Sub
 
-    ' Issue 60 (ModString.4.vb): the column function round with 0 decimals gives the rounded whole number.
+    ' The column function round with 0 decimals gives the rounded whole number.
     <Fact>
     Public Sub Column_function_round_with_no_decimals_gives_the_whole_number()
         Dim rounded = OnUi(Function() {"2.6", "2.4", "10.2", "-7.5"}.Select(Function(v) AQT.ModString.dofunc(v, "round(0)", "")).ToArray())

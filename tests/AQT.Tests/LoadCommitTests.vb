@@ -1,5 +1,5 @@
 ''' <summary>
-''' Commit Frequency and "Commit / Rollback" at a stop on the Load window (issue 54): with Once
+''' Commit Frequency and "Commit / Rollback" at a stop on the Load window: with Once
 ''' finished a load stopped at the third duplicate keeps or drops the rows it loaded as the stop's
 ''' choice says, Every Row keeps them as it goes, Every 2 rows commits each pair, a load that runs
 ''' to its end keeps its rows, and afterwards the connection commits each statement again.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The Load window's end box (issue 51): a load that runs to its end with rows rejected (2 rows
+''' The Load window's end box: a load that runs to its end with rows rejected (2 rows
 ''' already in the table and 2 new ones, Continue clicked for duplicates on the Error Handling
 ''' tab, the rest left as it is) shows the summary and offers the error report, as a stopped load
 ''' does.

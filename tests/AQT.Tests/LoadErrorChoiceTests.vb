@@ -1,5 +1,5 @@
 ''' <summary>
-''' The Load window's Error Handling tab (issue 54): on the Duplicate Row Errors and Other Errors
+''' The Load window's Error Handling tab: on the Duplicate Row Errors and Other Errors
 ''' lines, Continue / Stop after is one choice and Commit / Rollback another. A fresh window shows
 ''' the default choices (Continue on duplicates), Stop after 3 with Rollback can be set on both
 ''' lines together, and the choices are kept when the window is opened again.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The Load window's Error Handling tab (issue 51): "Stop after 3" lets rows between the rejected
+''' The Load window's Error Handling tab: "Stop after 3" lets rows between the rejected
 ''' ones load and stops at the third; "Continue" (the box still saying 3) loads past any number of
 ''' rejected rows. Duplicate rows (a key already in the table) and other errors (a non-numeric key)
 ''' follow the same rule.

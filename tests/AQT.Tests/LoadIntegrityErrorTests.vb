@@ -1,5 +1,5 @@
 ''' <summary>
-''' Rows the database refuses on load (issue 54): only a duplicate key counts under "Dups rejected"
+''' Rows the database refuses on load: only a duplicate key counts under "Dups rejected"
 ''' and goes to the duplicates file; a row breaking NOT NULL counts under "Other error" and goes to
 ''' the error file, on both databases (MariaDB reports both as SQLSTATE 23000).
 ''' </summary>

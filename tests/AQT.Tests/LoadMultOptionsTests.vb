@@ -1,5 +1,5 @@
 ''' <summary>
-''' LOADMULT's load options (issue 54): a --aqt loadmult line run in an SQL window takes more than
+''' LOADMULT's load options: a --aqt loadmult line run in an SQL window takes more than
 ''' one option in loadoptions=(...), and the line that Load all Tables in Schema's View Load Script
 ''' shows runs as written. k54d_l1 holds (1,'orig') and k54d_l2 is empty; the files k54d_l1.csv
 ''' (1,a 2,b 3,c) and k54d_l2.csv (1,x 2,y) have no heading line.

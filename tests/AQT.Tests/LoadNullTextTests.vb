@@ -1,5 +1,5 @@
 ''' <summary>
-''' Export then Load with the export's default null text (X jobs, issue 47): a table with NULLs in
+''' Export then Load with the export's default null text: a table with NULLs in
 ''' a text and a decimal column is exported to a delimited file through Tools > Export Data with
 ''' the null text left at "(null)", then that file is loaded into an empty copy through the Load
 ''' window; the load must take "(null)" for SQL NULL, as the program's isnullstring does.

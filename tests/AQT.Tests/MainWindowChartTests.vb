@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The main window (dbamdi): arrange, selectively tile or close, switch, rename windows, the
-''' window-list bar's layout and the exit decision (jobs M4, M6-M10); and charts (dbachart) made
-''' from a table in the explorer and the image export (jobs H1, H3, E14).
+''' window-list bar's layout and the exit decision; and charts (dbachart) made
+''' from a table in the explorer and the image export.
 ''' </summary>
 Public Class MainWindowChartTests
 

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Run Procedure (E20): an IN parameter whose Value cell holds the program's null text "(null)",
+''' Run Procedure: an IN parameter whose Value cell holds the program's null text "(null)",
 ''' as the window fills it on opening, reaches the server as SQL NULL. Objects: procedure
 ''' p43_nullin (MariaDB's sample schema, PostgreSQL's public).
 ''' </summary>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Saved passwords (C2, C6, J5, J6), paths from the file dialogs in this machine's "/" form (H2, X2,
-''' the Load all Tables in Schema folder listing), the program's file name as the batch jobs name
+''' Saved passwords, paths from the file dialogs in this machine's "/" form (the
+''' Load all Tables in Schema folder listing), the program's file name as the batch jobs name
 ''' it (Manage Batch Jobs) and the copy command (Copy SQL in the query builder), on MariaDB tables
 ''' of their own (prefix pp_).
 ''' </summary>

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Jobs that ended wrong in the program's own code: a script run from the SQL window (Q1), the row
-''' form opened from a result grid (Q19), a query builder parameter (G5) and Customize Shortcut keys
-''' (E22). MariaDB tables of their own: pj_script, pj_rows (1,'one'), (2,'two').
+''' Jobs that ended wrong in the program's own code: a script run from the SQL window, the row
+''' form opened from a result grid, a query builder parameter and Customize Shortcut keys.
+''' MariaDB tables of their own: pj_script, pj_rows (1,'one'), (2,'two').
 ''' </summary>
 Public Class ProgramJobsTests
 

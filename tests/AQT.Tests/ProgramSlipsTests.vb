@@ -1,7 +1,7 @@
 ''' <summary>
-''' Slips seen by use (issue 26): Show in XML Viewer on a view's text (E10), Run Procedure on a
-''' PostgreSQL schema outside the search path and its history (E20), and the recent connections
-''' kept over a restart with "Connect to this when AQT starts" (C2, C6). Objects of their own:
+''' Slips seen by use: Show in XML Viewer on a view's text, Run Procedure on a
+''' PostgreSQL schema outside the search path and its history, and the recent connections
+''' kept over a restart with "Connect to this when AQT starts". Objects of their own:
 ''' MariaDB sl_items, sl_view; PostgreSQL schema sl_s1 with sl_add (procedure) and sl_mul (function).
 ''' </summary>
 Public Class ProgramSlipsTests

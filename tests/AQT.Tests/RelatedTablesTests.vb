@@ -1,6 +1,6 @@
 ''' <summary>
-''' Query builder > Related Tables (job G2) on MariaDB, for a table named without schema as the
-''' SQL window sends it (issue 33 item 6). MariaDB tables of their own: g33_cust (id) and g33_ord
+''' Query builder > Related Tables on MariaDB, for a table named without schema as the
+''' SQL window sends it. MariaDB tables of their own: g33_cust (id) and g33_ord
 ''' (id, cust_id referencing g33_cust).
 ''' </summary>
 Public Class RelatedTablesTests

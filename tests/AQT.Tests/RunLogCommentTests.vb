@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The run log (dbalog) treats comment lines as the SQL window does, under the program's option
 ''' to remove comments: a script of two statements under Generate DDL's title blocks of dashes,
-''' run from the SQL window (A6), runs both (Compare Objects' Run Script: CompareDropTests). MariaDB
+''' run from the SQL window, runs both (Compare Objects' Run Script: CompareDropTests). MariaDB
 ''' takes "--" as a comment only when a space follows. Tables of their own: q42_*.
 ''' </summary>
 Public Class RunLogCommentTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Run Procedure (E20): parameter values typed into the parameter grid with the mouse and keyboard,
+''' Run Procedure: parameter values typed into the parameter grid with the mouse and keyboard,
 ''' and on MariaDB an INOUT parameter's value read back into its cell (an OUT parameter is read back
 ''' by the program's select of its session variable, in a result grid).
 ''' Objects: PostgreSQL schema e34_sch with procedure e34_calc; MariaDB procedures e34_calc and o35_calc.

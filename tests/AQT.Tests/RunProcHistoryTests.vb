@@ -1,5 +1,5 @@
 ''' <summary>
-''' Run Procedure's history, Retrieve (E20, issues 33 item 5 and 34 item 1): a PostgreSQL procedure's
+''' Run Procedure's history, Retrieve: a PostgreSQL procedure's
 ''' run picked from the history comes back with each stored value in its own parameter, and as a
 ''' procedure after a function has run. Objects of their own: PostgreSQL schema h34_sch with
 ''' h34_addp (procedure) and h34_mulf (function).

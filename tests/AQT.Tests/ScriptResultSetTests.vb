@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Statements that return rows inside a script run in the statements window (dbalog): a script
-''' run from the SQL window (Q1). Tables of their own: srs_*.
+''' run from the SQL window. Tables of their own: srs_*.
 ''' </summary>
 Public Class ScriptResultSetTests
 

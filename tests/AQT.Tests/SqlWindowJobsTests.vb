@@ -1,5 +1,5 @@
 ''' <summary>
-''' The SQL window's jobs beyond running SQL (catalogue §7: Q4, Q6-Q8, Q10, Q13-Q15, Q18), on
+''' The SQL window's jobs beyond running SQL, on
 ''' PostgreSQL, through the window that the explorer's Run SQL menu opens and the handlers its menus
 ''' call. The table jsql_rows holds (1,'one'), (2,'two'), (3,'two'), made again once per run.
 ''' </summary>

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The SQL window (dbasql) on MariaDB, opened from the explorer's Run SQL menu: Run SQL fills the
-''' result grid (job Q1), and Run Current Statement takes the statement under the caret (job Q2).
+''' result grid, and Run Current Statement takes the statement under the caret.
 ''' </summary>
 Public Class SqlWindowTests
 
@@ -88,7 +88,7 @@ Public Class SqlWindowTests
         Assert.Equal({"name", "two"}, ShownRows(w).ToArray())
     End Sub
 
-    ' Issue 60 (Module1.6.vb): Format SQL on a statement it does not format gives the statement back whole.
+    ' Format SQL on a statement it does not format gives the statement back whole.
     <Fact>
     Public Sub FormatSql_keeps_a_statement_it_does_not_format_whole()
         Dim sql = "update sqlwin_rows set name = 'x' where id = 1"

@@ -1,6 +1,6 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>The program's start, run as a new user starts it (jobs S1, M1, C1).</summary>
+''' <summary>The program's start, run as a new user starts it.</summary>
 Public Class StartupTests
 
     <Fact>

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' The main window's Selective Close, its window-list bar (a click on a button, the right-click
 ''' popup and Rename) and the explorer's Organize Favorites, with an explorer, a SQL window and a
-''' data window open, driven as the user's mouse drives them (issue 21).
+''' data window open, driven as the user's mouse drives them.
 ''' </summary>
 Public Class WindowListTests
 

@@ -1,6 +1,6 @@
 ''' <summary>
 ''' The program's calls into Windows parts, run as the program runs them: a job scheduled through
-''' ModSchedule (job J3) and the DoEvents wrapper, whose kernel32 Sleep is mapped to this machine's
+''' ModSchedule and the DoEvents wrapper, whose kernel32 Sleep is mapped to this machine's
 ''' counterpart in the program's .config.
 ''' </summary>
 Public Class WindowsPartsTests
