@@ -6,7 +6,7 @@
 ''' with the row's own Nulls value and changing an existing one, Delete Column striking its row out
 ''' and dropping it, Generate DDL with its drop, run under another name. With the Extended
 ''' edition's check passed as tests begin behind licence checks (regtype "X" after sign-on, given back
-''' afterwards). Tables of their own: n32_*, n37_*, s44_*.
+''' afterwards). Tables of their own: acol_*, acolchg_*, acoldel_*.
 ''' </summary>
 Public Class AdminColumnTests
     Inherits AdminHost
@@ -44,15 +44,15 @@ Public Class AdminColumnTests
     Public Sub CreateTable_after_a_refused_row_with_the_forms_own_Nulls_runs(dsn As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
-                          Exec(ex, "drop table if exists " & sch & ".n32_new")
-                          Exec(ex, "drop table if exists " & sch & ".n32_base")
-                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_base (id int)"))
-                          Choose(ex, sch, "n32_base")
+                          Exec(ex, "drop table if exists " & sch & ".acol_new")
+                          Exec(ex, "drop table if exists " & sch & ".acol_base")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".acol_base (id int)"))
+                          Choose(ex, sch, "acol_base")
                           Dim before = Messages.Count
                           AdminClick(ex, "Create Table")
                           Dim refused = OnUi(Function()
                                                  Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
-                                                 Fill(t, New Dictionary(Of String, String) From {{"Schema", sch}, {"Name", "n32_new"}})
+                                                 Fill(t, New Dictionary(Of String, String) From {{"Schema", sch}, {"Name", "acol_new"}})
                                                  EnterColumn(t, New Dictionary(Of String, String) From {{"Name", "id"}, {"Key", "Y"}})
                                                  Dim shown = CType(Member(t, "tsstatmsg"), ToolStripItem).Text
                                                  EnterColumn(t, New Dictionary(Of String, String) From {{"Type", "int"}})
@@ -64,8 +64,8 @@ Public Class AdminColumnTests
                                              End Function)
                           Assert.Equal("Warning: you must supply a value for the following parameters: Type", refused)
                           Assert.Equal("", NewMessages(before))
-                          Assert.Equal({"id|NO", "label|YES", "amount|NO|9|2|0.00"}, Values(ex, "select column_name, is_nullable, numeric_precision, numeric_scale, column_default from information_schema.columns where table_schema = '" & sch & "' and table_name = 'n32_new' order by ordinal_position").Select(Function(v) If(v.StartsWith("amount"), v, String.Join("|", v.Split("|"c).Take(2)))))
-                          Assert.Equal({"id"}, Values(ex, "select k.column_name from information_schema.table_constraints c join information_schema.key_column_usage k on k.constraint_name = c.constraint_name and k.table_schema = c.table_schema and k.table_name = c.table_name where c.constraint_type = 'PRIMARY KEY' and c.table_schema = '" & sch & "' and c.table_name = 'n32_new'"))
+                          Assert.Equal({"id|NO", "label|YES", "amount|NO|9|2|0.00"}, Values(ex, "select column_name, is_nullable, numeric_precision, numeric_scale, column_default from information_schema.columns where table_schema = '" & sch & "' and table_name = 'acol_new' order by ordinal_position").Select(Function(v) If(v.StartsWith("amount"), v, String.Join("|", v.Split("|"c).Take(2)))))
+                          Assert.Equal({"id"}, Values(ex, "select k.column_name from information_schema.table_constraints c join information_schema.key_column_usage k on k.constraint_name = c.constraint_name and k.table_schema = c.table_schema and k.table_name = c.table_name where c.constraint_type = 'PRIMARY KEY' and c.table_schema = '" & sch & "' and c.table_name = 'acol_new'"))
                       End Sub)
     End Sub
 
@@ -77,7 +77,7 @@ Public Class AdminColumnTests
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
                           Dim before = Messages.Count
-                          AlterTable(ex, sch, "n32_alt", "id int not null primary key, amount decimal(9,2) default 0.00")
+                          AlterTable(ex, sch, "acol_alt", "id int not null primary key, amount decimal(9,2) default 0.00")
                           Dim shown = OnUi(Function()
                                                Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
                                                Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
@@ -90,7 +90,7 @@ Public Class AdminColumnTests
                                            End Function)
                           Assert.Equal("Length=9|Scale=2|Nulls=Y|Default=0.00", shown)
                           Assert.Equal("", NewMessages(before))
-                          Assert.StartsWith("note|YES|" & If(dsn = "AQTPostgres", "character varying", "varchar") & "|30|", Columns(ex, sch, "n32_alt").Last())
+                          Assert.StartsWith("note|YES|" & If(dsn = "AQTPostgres", "character varying", "varchar") & "|30|", Columns(ex, sch, "acol_alt").Last())
                       End Sub)
     End Sub
 
@@ -102,7 +102,7 @@ Public Class AdminColumnTests
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
                           Dim before = Messages.Count
-                          AlterTable(ex, sch, "n37_alt", "id int not null primary key, label varchar(20), amount decimal(9,2), price decimal(9,2)")
+                          AlterTable(ex, sch, "acolchg_alt", "id int not null primary key, label varchar(20), amount decimal(9,2), price decimal(9,2)")
                           Dim shown = OnUi(Function()
                                                Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
                                                Dim g As Xceed.Grid.GridControl = Member(t, "xgcol_0")
@@ -127,7 +127,7 @@ Public Class AdminColumnTests
                                                Return copied
                                            End Function)
                           For i = 1 To 50
-                              If Columns(ex, sch, "n37_alt").Count = 5 AndAlso Columns(ex, sch, "n37_alt")(1).StartsWith(label) Then Exit For
+                              If Columns(ex, sch, "acolchg_alt").Count = 5 AndAlso Columns(ex, sch, "acolchg_alt")(1).StartsWith(label) Then Exit For
                               Pump(200)
                           Next
                           OnUi(Sub()
@@ -136,7 +136,7 @@ Public Class AdminColumnTests
                                End Sub)
                           Assert.Equal("9,2|,", shown)
                           Assert.Equal("", NewMessages(before))
-                          Dim cols = Columns(ex, sch, "n37_alt")
+                          Dim cols = Columns(ex, sch, "acolchg_alt")
                           Assert.StartsWith(label, cols(1))
                           Assert.StartsWith(qty, cols(4))
                       End Sub)
@@ -150,7 +150,7 @@ Public Class AdminColumnTests
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
                           Dim before = Messages.Count
-                          AlterTable(ex, sch, "s44_del", "id int not null primary key, note varchar(20)")
+                          AlterTable(ex, sch, "acoldel_del", "id int not null primary key, note varchar(20)")
                           Dim shown = ""
                           Dim errors = ErrorsOf(Sub() shown = OnUi(Function()
                                                                        Dim t = Application.OpenForms.OfType(Of AQT.admtab)().Last()
@@ -161,7 +161,7 @@ Public Class AdminColumnTests
                                                                    End Function))
                           OnUi(Sub() Click(Application.OpenForms.OfType(Of AQT.admtab)().Last(), "comrun_Click"))
                           For i = 1 To 50
-                              If Values(ex, "select column_name from information_schema.columns where table_schema = '" & sch & "' and table_name = 's44_del'").Count = 1 Then Exit For
+                              If Values(ex, "select column_name from information_schema.columns where table_schema = '" & sch & "' and table_name = 'acoldel_del'").Count = 1 Then Exit For
                               Pump(200)
                           Next
                           OnUi(Sub()
@@ -171,7 +171,7 @@ Public Class AdminColumnTests
                           Assert.Empty(errors)
                           Assert.Equal("", NewMessages(before))
                           Assert.Equal("Undelete|True", shown)
-                          Assert.Equal({"id"}, Values(ex, "select column_name from information_schema.columns where table_schema = '" & sch & "' and table_name = 's44_del'"))
+                          Assert.Equal({"id"}, Values(ex, "select column_name from information_schema.columns where table_schema = '" & sch & "' and table_name = 'acoldel_del'"))
                       End Sub)
     End Sub
 
@@ -182,29 +182,29 @@ Public Class AdminColumnTests
     Public Sub DDL_keeps_precision_scale_and_default(dsn As String, amount As String)
         Extended(dsn, Sub(ex)
                           Dim sch = Schema(dsn)
-                          Exec(ex, "drop table if exists " & sch & ".n32_ddl")
-                          Exec(ex, "drop table if exists " & sch & ".n32_copy")
-                          Assert.Equal("", Exec(ex, "create table " & sch & ".n32_ddl (id int not null primary key, label varchar(20), amount decimal(9,2) not null default 0.00, code varchar(5) default 'x', note text, day date)"))
-                          Choose(ex, sch, "n32_ddl")
+                          Exec(ex, "drop table if exists " & sch & ".acol_ddl")
+                          Exec(ex, "drop table if exists " & sch & ".acol_copy")
+                          Assert.Equal("", Exec(ex, "create table " & sch & ".acol_ddl (id int not null primary key, label varchar(20), amount decimal(9,2) not null default 0.00, code varchar(5) default 'x', note text, day date)"))
+                          Choose(ex, sch, "acol_ddl")
                           AdminClick(ex, "Generate DDL")
                           Dim f = OnUi(Function()
                                            Dim d = Application.OpenForms.OfType(Of AQT.admddl)().Last()
                                            CType(Member(d, "_optsend_0"), RadioButton).Checked = True
                                            For Each r As Xceed.Grid.DataRow In CType(Member(d, "xg"), Xceed.Grid.GridControl).DataRows
-                                               r.Cells(0).Value = CStr(r.Cells(1).Value) = "n32_ddl"
+                                               r.Cells(0).Value = CStr(r.Cells(1).Value) = "acol_ddl"
                                            Next
                                            Return d
                                        End Function)
                           Assert.True(OnUi(Function() f.chkdrop.Checked))
                           Dim text = ShownText(f, "comgen_Click")
                           OnUi(Sub() f.Close())
-                          Assert.Contains("--drop table " & sch & ".n32_ddl", text)
+                          Assert.Contains("--drop table " & sch & ".acol_ddl", text)
                           Assert.Contains(", " & amount & ", ", text)
-                          Dim start = text.IndexOf("create table " & sch & ".n32_ddl (")
+                          Dim start = text.IndexOf("create table " & sch & ".acol_ddl (")
                           Assert.True(start >= 0, text)
                           Dim ddl = text.Substring(start, text.IndexOf(");", start) + 1 - start)
-                          Assert.Equal("", Exec(ex, ddl.Replace(".n32_ddl (", ".n32_copy (")))
-                          Assert.Equal(Columns(ex, sch, "n32_ddl"), Columns(ex, sch, "n32_copy"))
+                          Assert.Equal("", Exec(ex, ddl.Replace(".acol_ddl (", ".acol_copy (")))
+                          Assert.Equal(Columns(ex, sch, "acol_ddl"), Columns(ex, sch, "acol_copy"))
                       End Sub)
     End Sub
 

@@ -4,7 +4,7 @@
 ''' Authorities (admauth) on PostgreSQL: a revoke and a grant in one Run leave nothing to Preview,
 ''' and a privilege set back generates its revoke. Drop Tables (admmult): both tables dropped and
 ''' both rows unticked. They run with the Extended edition's check passed as tests begin behind
-''' licence checks. Tables of their own: l33_*.
+''' licence checks. Tables of their own: alog_*.
 ''' </summary>
 Public Class AdminLogResultsTests
     Inherits AdminHost
@@ -57,11 +57,11 @@ Public Class AdminLogResultsTests
     Public Sub Authorities_two_statement_run_makes_the_new_baseline()
         Extended("AQTPostgres", Sub(ex)
                                     AnswerErrors()
-                                    Exec(ex, "drop table if exists public.l33_auth")
-                                    Assert.Equal("", Exec(ex, "create table public.l33_auth (id int)"))
-                                    Assert.Equal("", Exec(ex, "grant select on public.l33_auth to postgres"))
-                                    Assert.Equal("", Exec(ex, "grant update on public.l33_auth to public"))
-                                    Choose(ex, "public", "l33_auth")
+                                    Exec(ex, "drop table if exists public.alog_auth")
+                                    Assert.Equal("", Exec(ex, "create table public.alog_auth (id int)"))
+                                    Assert.Equal("", Exec(ex, "grant select on public.alog_auth to postgres"))
+                                    Assert.Equal("", Exec(ex, "grant update on public.alog_auth to public"))
+                                    Choose(ex, "public", "alog_auth")
                                     AdminClick(ex, "Table Privileges")
                                     Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admauth)().Last())
                                     OnUi(Sub()
@@ -77,10 +77,10 @@ Public Class AdminLogResultsTests
                                     Dim setback = ShownText(f, "comprev_Click", 10)
                                     OnUi(Sub() f.Close())
                                     Assert.All(log, Sub(l) Assert.Contains(" => SQL executed OK", l))
-                                    Assert.Equal({"grant select, insert on public.l33_auth to PUBLIC => OK", "revoke select on public.l33_auth from postgres => OK"}, ran)
+                                    Assert.Equal({"grant select, insert on public.alog_auth to PUBLIC => OK", "revoke select on public.alog_auth from postgres => OK"}, ran)
                                     Assert.Equal("", unchanged)
                                     Assert.Equal("No entries generated", said)
-                                    Assert.Equal("revoke insert on public.l33_auth from PUBLIC", setback.Trim().TrimEnd(";"c))
+                                    Assert.Equal("revoke insert on public.alog_auth from PUBLIC", setback.Trim().TrimEnd(";"c))
                                     Assert.Empty(errors)
                                 End Sub)
     End Sub
@@ -90,12 +90,12 @@ Public Class AdminLogResultsTests
     Public Sub DropTables_two_statement_run_unticks_the_dropped_rows()
         Extended("AQTPostgres", Sub(ex)
                                     AnswerErrors()
-                                    Dim names = {"l33_drop1", "l33_drop2"}
+                                    Dim names = {"alog_drop1", "alog_drop2"}
                                     For Each t In names
                                         Exec(ex, "drop table if exists public." & t)
                                         Assert.Equal("", Exec(ex, "create table public." & t & " (id int)"))
                                     Next
-                                    Choose(ex, "public", "l33_drop1")
+                                    Choose(ex, "public", "alog_drop1")
                                     AdminClick(ex, "Drop Tables")
                                     Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admmult)().Last())
                                     Dim rows = OnUi(Function() Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(r) names.Contains(CStr(r.Cells(2).Value).Trim)).ToList())
@@ -107,7 +107,7 @@ Public Class AdminLogResultsTests
                                     Assert.All(log, Sub(l) Assert.Contains(" => SQL executed OK", l))
                                     Assert.Equal({False, False}, ticked)
                                     Assert.Empty(errors)
-                                    Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = 'public' and table_name like 'l33_drop%'"))
+                                    Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = 'public' and table_name like 'alog_drop%'"))
                                 End Sub)
     End Sub
 

@@ -2,17 +2,17 @@
 ''' On MariaDB: Ctrl+A in Compare Objects' report-file box before any
 ''' grid was chosen, and the query builder on a table named without schema (key column marked,
 ''' Related Tables from a second table adds only the new table, the built query runs). Tables of
-''' their own: q38_cust (cust_id), q38_ord (ord_id, cust_id) and q38_line (line_id, ord_id).
+''' their own: bcs_cust (cust_id), bcs_ord (ord_id, cust_id) and bcs_line (line_id, ord_id).
 ''' </summary>
 Public Class BuilderCompareSlipsTests
     Inherits AdminHost
 
     Private Shared Sub Tables(ex As AQT.dbatab)
-        For Each s In {"DROP TABLE IF EXISTS q38_line", "DROP TABLE IF EXISTS q38_ord", "DROP TABLE IF EXISTS q38_cust",
-                       "CREATE TABLE q38_cust (cust_id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
-                       "CREATE TABLE q38_ord (ord_id INTEGER NOT NULL PRIMARY KEY, cust_id INTEGER, FOREIGN KEY (cust_id) REFERENCES q38_cust (cust_id))",
-                       "CREATE TABLE q38_line (line_id INTEGER NOT NULL PRIMARY KEY, ord_id INTEGER, FOREIGN KEY (ord_id) REFERENCES q38_ord (ord_id))",
-                       "INSERT INTO q38_cust VALUES (1, 'Ann')", "INSERT INTO q38_ord VALUES (10, 1)", "INSERT INTO q38_line VALUES (100, 10)"}
+        For Each s In {"DROP TABLE IF EXISTS bcs_line", "DROP TABLE IF EXISTS bcs_ord", "DROP TABLE IF EXISTS bcs_cust",
+                       "CREATE TABLE bcs_cust (cust_id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
+                       "CREATE TABLE bcs_ord (ord_id INTEGER NOT NULL PRIMARY KEY, cust_id INTEGER, FOREIGN KEY (cust_id) REFERENCES bcs_cust (cust_id))",
+                       "CREATE TABLE bcs_line (line_id INTEGER NOT NULL PRIMARY KEY, ord_id INTEGER, FOREIGN KEY (ord_id) REFERENCES bcs_ord (ord_id))",
+                       "INSERT INTO bcs_cust VALUES (1, 'Ann')", "INSERT INTO bcs_ord VALUES (10, 1)", "INSERT INTO bcs_line VALUES (100, 10)"}
             Assert.Equal("", Exec(ex, s))
         Next
     End Sub
@@ -21,7 +21,7 @@ Public Class BuilderCompareSlipsTests
     Public Sub CompareObjects_CtrlA_in_the_report_file_box_leaves_the_program_running()
         Extended("AQTMariaDB", Sub(ex)
                                    Tables(ex)
-                                   Choose(ex, SampleDb, "q38_cust")
+                                   Choose(ex, SampleDb, "bcs_cust")
                                    AdminClick(ex, "Compare Tables")
                                    Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admcompare)().Last())
                                    ' Ctrl+A pressed in the report-file box on the Options tab, as the keyboard hands it on
@@ -44,14 +44,14 @@ Public Class BuilderCompareSlipsTests
         Dim gui = OnUi(Function()
                            ex.GetType().GetMethod("mensql_Click", Priv).Invoke(ex, {ex.mensql, EventArgs.Empty})
                            Dim sw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
-                           sw.ec.Text = "select * from q38_cust"
+                           sw.ec.Text = "select * from bcs_cust"
                            sw.mengui.PerformClick()
                            Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
                        End Function)
         Pump()
         Dim qb As AQT.aqtQB = OnUi(Function() gui.GetType().GetField("QB", Priv).GetValue(gui))
         Dim before = OnUi(Function() Messages.Count)
-        ' Related Tables from q38_cust adds q38_ord, which it selects; Related Tables again adds q38_line alone; then Keys
+        ' Related Tables from bcs_cust adds bcs_ord, which it selects; Related Tables again adds bcs_line alone; then Keys
         OnUi(Sub()
                  gui.mentabrel_Click(gui.mentabrel, EventArgs.Empty)
                  gui.mentabrel_Click(gui.mentabrel, EventArgs.Empty)
@@ -59,7 +59,7 @@ Public Class BuilderCompareSlipsTests
              End Sub)
         Pump()
         Dim tabs = OnUi(Function() qb.QTabs.Cast(Of AQT.QTab).Select(Function(t) t.tname).ToList())
-        Dim key = OnUi(Function() qb.QTabs.Cast(Of AQT.QTab).First(Function(t) t.tname = "q38_cust").Cols.Cast(Of AQT.QTabCol).Any(Function(c) c.colname = "cust_id" And c.pkcol))
+        Dim key = OnUi(Function() qb.QTabs.Cast(Of AQT.QTab).First(Function(t) t.tname = "bcs_cust").Cols.Cast(Of AQT.QTabCol).Any(Function(c) c.colname = "cust_id" And c.pkcol))
         ' Run: the status line reports the rows or the database's error
         Dim ran = OnUi(Function()
                            gui.menrun_Click(gui.menrun, EventArgs.Empty)
@@ -69,7 +69,7 @@ Public Class BuilderCompareSlipsTests
         Dim shown = OnUi(Function() Messages.Skip(before).ToArray())
         OnUi(Sub() gui.Close())
         Assert.True(key, "cust_id is not marked as the key")
-        Assert.Equal({"q38_cust", "q38_ord", "q38_line"}, tabs)
+        Assert.Equal({"bcs_cust", "bcs_ord", "bcs_line"}, tabs)
         Assert.Empty(shown)
         Assert.StartsWith("1 row displayed", ran)
     End Sub

@@ -3,7 +3,7 @@
 ''' table and column objects give the drop table, drop column and alter column statements, which
 ''' Run Script runs; on MariaDB, of two tables, Run Script runs the resync file under its
 ''' title block of dashes, which MariaDB takes as a comment only when a space follows. With the
-''' Extended edition's check passed as tests begin behind licence checks. Objects of their own: p37_*, q42_*.
+''' Extended edition's check passed as tests begin behind licence checks. Objects of their own: cdrop_*, cdropt_*.
 ''' </summary>
 Public Class CompareDropTests
     Inherits AdminHost
@@ -31,34 +31,34 @@ Public Class CompareDropTests
                     End Function)
     End Function
 
-    ''' <summary>Compare Objects of p37_a with p37_b, DROP ticked: the script drops the table and the column p37_a lacks and alters the column that differs; Run Script runs it and a new compare finds every table the same.</summary>
+    ''' <summary>Compare Objects of cdrop_a with cdrop_b, DROP ticked: the script drops the table and the column cdrop_a lacks and alters the column that differs; Run Script runs it and a new compare finds every table the same.</summary>
     <Fact>
     Public Sub Compare_with_DROP_writes_drop_and_alter_statements_that_Run_Script_runs()
         Dim pg = Connect("AQTPostgres")
-        For Each stmt In {"drop schema if exists p37_a cascade", "drop schema if exists p37_b cascade", "create schema p37_a", "create schema p37_b",
-                         "create table p37_a.p37_t1 (id int, name varchar(20))", "create table p37_b.p37_t1 (id int, name varchar(20), extra int)",
-                         "create table p37_a.p37_t2 (id int, code varchar(10) not null)", "create table p37_b.p37_t2 (id int, code int)", "create table p37_b.p37_t0 (id int)"}
+        For Each stmt In {"drop schema if exists cdrop_a cascade", "drop schema if exists cdrop_b cascade", "create schema cdrop_a", "create schema cdrop_b",
+                         "create table cdrop_a.cdrop_t1 (id int, name varchar(20))", "create table cdrop_b.cdrop_t1 (id int, name varchar(20), extra int)",
+                         "create table cdrop_a.cdrop_t2 (id int, code varchar(10) not null)", "create table cdrop_b.cdrop_t2 (id int, code int)", "create table cdrop_b.cdrop_t0 (id int)"}
             Assert.Equal("", Exec(pg, stmt))
         Next
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "p37_" & Guid.NewGuid.ToString("N"))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "cdrop_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Dim script = IO.Path.Combine(dir, "resync.sql")
         Extended("AQTPostgres", Sub(ex)
                                     OnUi(Sub() ex.GetType().GetMethod("menreftv_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
-                                    Choose(ex, "p37_a", "p37_t1")
+                                    Choose(ex, "cdrop_a", "cdrop_t1")
                                     AdminClick(ex, "Compare Tables")
                                     Dim f = OnUi(Function()
                                                      Dim c = Application.OpenForms.OfType(Of AQT.admcompare)().Last()
                                                      CType(Member(c, "_optcomp_1"), RadioButton).Checked = True
                                                      Dim creator As String() = Member(c, "creator")
-                                                     creator(0) = "p37_a" : creator(1) = "p37_b"
-                                                     CType(Member(c, "_txtschema_0"), TextBox).Text = "p37_a"
-                                                     CType(Member(c, "_txtschema_1"), TextBox).Text = "p37_b"
+                                                     creator(0) = "cdrop_a" : creator(1) = "cdrop_b"
+                                                     CType(Member(c, "_txtschema_0"), TextBox).Text = "cdrop_a"
+                                                     CType(Member(c, "_txtschema_1"), TextBox).Text = "cdrop_b"
                                                      Return CompareWithDrop(c, script)
                                                  End Function)
                                     Dim stmts = IO.File.ReadAllLines(script).Where(Function(l) l.TrimEnd.EndsWith(";")).ToArray()
-                                    Assert.Equal({"alter table p37_b.p37_t1 drop column extra;", "alter table p37_b.p37_t2 alter column code set not null;",
-                                                  "alter table p37_b.p37_t2 alter column code type VARCHAR(10) using code::VARCHAR(10);", "drop table p37_b.p37_t0;"}, stmts.OrderBy(Function(x) x))
+                                    Assert.Equal({"alter table cdrop_b.cdrop_t1 drop column extra;", "alter table cdrop_b.cdrop_t2 alter column code set not null;",
+                                                  "alter table cdrop_b.cdrop_t2 alter column code type VARCHAR(10) using code::VARCHAR(10);", "drop table cdrop_b.cdrop_t0;"}, stmts.OrderBy(Function(x) x))
                                     Dim results = RunScript(f)
                                     Assert.True(results.Length = 4 And results.All(Function(r) r <> "" And Not r.StartsWith("Error")), String.Join(vbLf, results))
                                     Dim again = OnUi(Function()
@@ -68,28 +68,28 @@ Public Class CompareDropTests
                                                      End Function)
                                     Assert.StartsWith("2 objects compared. same=2 diff=0 not in other schema=0.", again)
                                 End Sub)
-        Exec(pg, "drop schema if exists p37_a cascade")
-        Exec(pg, "drop schema if exists p37_b cascade")
+        Exec(pg, "drop schema if exists cdrop_a cascade")
+        Exec(pg, "drop schema if exists cdrop_b cascade")
         IO.Directory.Delete(dir, True)
     End Sub
 
-    ''' <summary>Compare Objects of the MariaDB table q42_a with q42_b, DROP ticked: Run Script runs the resync file under its title block of dashes, and a new compare finds the tables the same.</summary>
+    ''' <summary>Compare Objects of the MariaDB table cdropt_a with cdropt_b, DROP ticked: Run Script runs the resync file under its title block of dashes, and a new compare finds the tables the same.</summary>
     <Fact>
     Public Sub Compare_resync_with_DROP_runs_through_Run_Script_on_MariaDB()
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "q42_" & Guid.NewGuid.ToString("N"))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "cdropt_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Dim script = IO.Path.Combine(dir, "resync.sql")
         Extended("AQTMariaDB", Sub(ex)
-                                   For Each stmt In {"drop table if exists q42_a", "drop table if exists q42_b", "create table q42_a (id int, name varchar(20))", "create table q42_b (id int, name varchar(20), extra int)"}
+                                   For Each stmt In {"drop table if exists cdropt_a", "drop table if exists cdropt_b", "create table cdropt_a (id int, name varchar(20))", "create table cdropt_b (id int, name varchar(20), extra int)"}
                                        Assert.Equal("", Exec(ex, stmt))
                                    Next
-                                   Choose(ex, SampleDb, "q42_a")
+                                   Choose(ex, SampleDb, "cdropt_a")
                                    AdminClick(ex, "Compare Tables")
                                    Dim f = OnUi(Function()
                                                     Dim c = Application.OpenForms.OfType(Of AQT.admcompare)().Last()
                                                     Dim creator As String() = Member(c, "creator"), tname As String() = Member(c, "Tname")
-                                                    creator(1) = SampleDb : tname(1) = "q42_b"
-                                                    CType(Member(c, "_txtobj_1"), TextBox).Text = SampleDb & ".q42_b"
+                                                    creator(1) = SampleDb : tname(1) = "cdropt_b"
+                                                    CType(Member(c, "_txtobj_1"), TextBox).Text = SampleDb & ".cdropt_b"
                                                     CType(Member(c, "_txtschema_1"), TextBox).Text = SampleDb
                                                     Return CompareWithDrop(c, script)
                                                 End Function)
@@ -101,9 +101,9 @@ Public Class CompareDropTests
                                                         f.Close()
                                                         Return CType(Member(f, "btnrscript"), Button).Enabled
                                                     End Function)
-                                   Dim columns = Values(ex, "select column_name from information_schema.columns where table_schema = '" & SampleDb & "' and table_name = 'q42_b' order by ordinal_position")
-                                   Exec(ex, "drop table if exists q42_a")
-                                   Exec(ex, "drop table if exists q42_b")
+                                   Dim columns = Values(ex, "select column_name from information_schema.columns where table_schema = '" & SampleDb & "' and table_name = 'cdropt_b' order by ordinal_position")
+                                   Exec(ex, "drop table if exists cdropt_a")
+                                   Exec(ex, "drop table if exists cdropt_b")
                                    Assert.True(results.Length > 0 And results.All(Function(r) r <> "" And Not r.StartsWith("Error")), String.Join(vbLf, results) & vbLf & text)
                                    Assert.Equal({"id", "name"}, columns)
                                    Assert.False(again, "a new compare still wrote a resync file")

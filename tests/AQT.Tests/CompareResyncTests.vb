@@ -4,7 +4,7 @@
 ''' two tables whose columns differ give a script with its header and every step, each statement
 ''' delimited, that the script window runs with no error, after which a new compare finds fewer
 ''' differences; the count reported matches the script. They run with the Extended edition's
-''' check passed as tests begin behind licence checks. Schemas and tables of their own: r33_*.
+''' check passed as tests begin behind licence checks. Schemas and tables of their own: rsync_*.
 ''' </summary>
 Public Class CompareResyncTests
 
@@ -42,24 +42,24 @@ Public Class CompareResyncTests
     End Function
 
     ''' <summary>
-    ''' The schemas r33_a and r33_b: r33_t0 only in r33_a, r33_t1 with a column more in r33_b and
-    ''' r33_t2 with a column more in r33_a.
+    ''' The schemas rsync_a and rsync_b: rsync_t0 only in rsync_a, rsync_t1 with a column more in rsync_b and
+    ''' rsync_t2 with a column more in rsync_a.
     ''' </summary>
     Private Shared Function Schemas() As AQT.dbatab
         Dim pg = Connect("AQTPostgres")
-        Assert.Equal("", Exec(pg, "DROP SCHEMA IF EXISTS r33_a CASCADE", "DROP SCHEMA IF EXISTS r33_b CASCADE", "CREATE SCHEMA r33_a", "CREATE SCHEMA r33_b",
-                              "CREATE TABLE r33_a.r33_t0 (id INTEGER, label VARCHAR(10))",
-                              "CREATE TABLE r33_a.r33_t1 (id INTEGER, name VARCHAR(20))", "CREATE TABLE r33_b.r33_t1 (id INTEGER, name VARCHAR(20), extra INTEGER)",
-                              "CREATE TABLE r33_a.r33_t2 (id INTEGER, name VARCHAR(20), amount INTEGER)", "CREATE TABLE r33_b.r33_t2 (id INTEGER, name VARCHAR(20))"))
+        Assert.Equal("", Exec(pg, "DROP SCHEMA IF EXISTS rsync_a CASCADE", "DROP SCHEMA IF EXISTS rsync_b CASCADE", "CREATE SCHEMA rsync_a", "CREATE SCHEMA rsync_b",
+                              "CREATE TABLE rsync_a.rsync_t0 (id INTEGER, label VARCHAR(10))",
+                              "CREATE TABLE rsync_a.rsync_t1 (id INTEGER, name VARCHAR(20))", "CREATE TABLE rsync_b.rsync_t1 (id INTEGER, name VARCHAR(20), extra INTEGER)",
+                              "CREATE TABLE rsync_a.rsync_t2 (id INTEGER, name VARCHAR(20), amount INTEGER)", "CREATE TABLE rsync_b.rsync_t2 (id INTEGER, name VARCHAR(20))"))
         Return pg
     End Function
 
     ''' <summary>
     ''' The compare window from the explorer's admin toolbar (Compare Tables), set as a user sets it
-    ''' to compare all tables of r33_a with r33_b, writing report and the script that resyncs r33_b
+    ''' to compare all tables of rsync_a with rsync_b, writing report and the script that resyncs rsync_b
     ''' (creates included) to script, never shown.
     ''' </summary>
-    Private Shared Function CompareWindow(ByVal ex As AQT.dbatab, ByVal report As String, ByVal script As String, Optional ByVal prefix As String = "r33") As AQT.admcompare
+    Private Shared Function CompareWindow(ByVal ex As AQT.dbatab, ByVal report As String, ByVal script As String, Optional ByVal prefix As String = "rsync") As AQT.admcompare
         OnUi(Sub()
                  ex.GetType().GetMethod("menreftv_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty})
                  Dim top = ex.tv.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text.Trim = "Tables")
@@ -101,7 +101,7 @@ Public Class CompareResyncTests
         Return IO.File.ReadAllLines(script).Where(Function(l) l.TrimEnd.EndsWith(";")).ToArray()
     End Function
 
-    ''' <summary>The script as the script window loads and runs it on r33_b's connection: each statement with its result.</summary>
+    ''' <summary>The script as the script window loads and runs it on rsync_b's connection: each statement with its result.</summary>
     Private Shared Function RunScript(ByVal pg As AQT.dbatab, ByVal script As String) As String()
         Return OnUi(Function()
                         Dim log As New AQT.dbalog
@@ -125,7 +125,7 @@ Public Class CompareResyncTests
     <Fact>
     Public Sub CompareObjects_resync_script_holds_every_step_and_Run_Script_runs_it()
         Dim pg = Schemas()
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "r33_" & Guid.NewGuid.ToString("N"))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "rsync_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Dim script = IO.Path.Combine(dir, "resync.sql")
         Dim regtype = OnUi(Function() AQT.ModLicense.regtype)
@@ -137,14 +137,14 @@ Public Class CompareResyncTests
                                  Return f.ToolStripStatusLabel1.Text
                              End Function)
             Dim text = IO.File.ReadAllText(script)
-            Assert.Contains("-- Resync r33_b.r33_t1", text)
-            Assert.Contains("alter table r33_b.r33_t1 drop column extra;", text)
-            Assert.Contains("-- Resync r33_b.r33_t2", text)
+            Assert.Contains("-- Resync rsync_b.rsync_t1", text)
+            Assert.Contains("alter table rsync_b.rsync_t1 drop column extra;", text)
+            Assert.Contains("-- Resync rsync_b.rsync_t2", text)
             Dim stmts = Statements(script)
-            Assert.True(stmts.Length = 3 AndAlso stmts(0).StartsWith("create table r33_b.r33_t0") AndAlso stmts(1) = "alter table r33_b.r33_t1 drop column extra;" AndAlso stmts(2).StartsWith("alter table r33_b.r33_t2 add amount"), text)
+            Assert.True(stmts.Length = 3 AndAlso stmts(0).StartsWith("create table rsync_b.rsync_t0") AndAlso stmts(1) = "alter table rsync_b.rsync_t1 drop column extra;" AndAlso stmts(2).StartsWith("alter table rsync_b.rsync_t2 add amount"), text)
             Assert.StartsWith("3 objects compared. same=0 diff=2 not in other schema=1. SQL statements written to resync file: 3", first)
 
-            ' Run Script: the script window opens on r33_b's connection holding the script's statements
+            ' Run Script: the script window opens on rsync_b's connection holding the script's statements
             MdiForm.BeginInvoke(Sub() f.GetType().GetMethod("btnrscript_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty}))
             Dim log = WaitForForm(Of AQT.dbalog)()
             Dim results = OnUi(Function()
@@ -165,7 +165,7 @@ Public Class CompareResyncTests
             Assert.True(Differences(second) < Differences(first), first & " / " & second)
         Finally
             OnUi(Sub() AQT.ModLicense.regtype = regtype)
-            Exec(pg, "DROP SCHEMA IF EXISTS r33_a CASCADE", "DROP SCHEMA IF EXISTS r33_b CASCADE")
+            Exec(pg, "DROP SCHEMA IF EXISTS rsync_a CASCADE", "DROP SCHEMA IF EXISTS rsync_b CASCADE")
             IO.Directory.Delete(dir, True)
         End Try
     End Sub
@@ -199,7 +199,7 @@ Public Class CompareResyncTests
     <Fact>
     Public Sub ObjComp_command_over_the_schema_writes_a_delimited_script_that_runs()
         Dim pg = Schemas()
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "r33_" & Guid.NewGuid.ToString("N"))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "rsync_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Dim script = IO.Path.Combine(dir, "resync.sql"), report = IO.Path.Combine(dir, "report.txt")
         Dim regtype = OnUi(Function() AQT.ModLicense.regtype)
@@ -227,7 +227,7 @@ Public Class CompareResyncTests
             Assert.Contains("Resync delimiter: ;" & vbCrLf, first)
             Assert.Contains("3 tables compared. same=0 diff=2 not in other schema=1", first)
             Assert.Matches("SQL statements written to resync file: " & stmts.Length & "\b", first)
-            Assert.True(stmts.Length = 3 AndAlso stmts(0).StartsWith("create table r33_b.r33_t0") AndAlso stmts(1) = "alter table r33_b.r33_t1 drop column extra;" AndAlso stmts(2).StartsWith("alter table r33_b.r33_t2 add amount"), IO.File.ReadAllText(script))
+            Assert.True(stmts.Length = 3 AndAlso stmts(0).StartsWith("create table rsync_b.rsync_t0") AndAlso stmts(1) = "alter table rsync_b.rsync_t1 drop column extra;" AndAlso stmts(2).StartsWith("alter table rsync_b.rsync_t2 add amount"), IO.File.ReadAllText(script))
 
             Dim results = RunScript(pg, script)
             Assert.True(results.Length = 3 And results.All(Function(r) Not r.StartsWith(":") And Not r.StartsWith("Error")), String.Join(vbLf, results))
@@ -235,7 +235,7 @@ Public Class CompareResyncTests
             Assert.True(Differences(second) < Differences(first), second)
         Finally
             OnUi(Sub() AQT.ModLicense.regtype = regtype)
-            Exec(pg, "DROP SCHEMA IF EXISTS r33_a CASCADE", "DROP SCHEMA IF EXISTS r33_b CASCADE")
+            Exec(pg, "DROP SCHEMA IF EXISTS rsync_a CASCADE", "DROP SCHEMA IF EXISTS rsync_b CASCADE")
             IO.Directory.Delete(dir, True)
         End Try
     End Sub

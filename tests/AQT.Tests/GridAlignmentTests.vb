@@ -4,16 +4,16 @@
 ''' alignment the grid draws its cells with), the text and date columns not turned right-aligned.
 ''' Two columns set Right and Center in the Amend Layout dialog (dbadataformat) come back so through
 ''' Layout > Save Layout and Layout > Load Layout in a new window, and the columns left general stay
-''' general. Table k48_emp of its own, made again on each run.
+''' general. Table galign_emp of its own, made again on each run.
 ''' </summary>
 Public Class GridAlignmentTests
     Inherits AdminHost
 
     ''' <summary>The table made again, and its data window as the explorer's Display Table opens it.</summary>
     Private Shared Function Display(ex As AQT.dbatab, dsn As String, Optional make As Boolean = True) As AQT.dbadata
-        If make Then Sql(ex, "DROP TABLE IF EXISTS k48_emp", "CREATE TABLE k48_emp (name VARCHAR(20), city VARCHAR(20), salary DECIMAL(10,2), hired DATE)",
-                         "INSERT INTO k48_emp VALUES ('Ann', 'Oslo', 1200.50, '2020-01-15'), ('Bob', 'Rome', 980.00, '2021-06-01'), ('Cid', 'Lima', 1500.25, '2019-11-30')")
-        Choose(ex, Schema(dsn), "k48_emp")
+        If make Then Sql(ex, "DROP TABLE IF EXISTS galign_emp", "CREATE TABLE galign_emp (name VARCHAR(20), city VARCHAR(20), salary DECIMAL(10,2), hired DATE)",
+                         "INSERT INTO galign_emp VALUES ('Ann', 'Oslo', 1200.50, '2020-01-15'), ('Bob', 'Rome', 980.00, '2021-06-01'), ('Cid', 'Lima', 1500.25, '2019-11-30')")
+        Choose(ex, Schema(dsn), "galign_emp")
         OnUi(Sub()
                  AQT.Module1.last_window_created = Nothing
                  Click(ex, "mendisp_Click")
@@ -65,7 +65,7 @@ Public Class GridAlignmentTests
     <InlineData("AQTPostgres")>
     Public Sub Saved_layout_loads_back_each_columns_alignment(dsn As String)
         Dim ex = Connect(dsn)
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k48_layout_" & dsn & ".txt")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "galign_layout_" & dsn & ".txt")
         IO.File.Delete(file)
         Dim before = Messages.Count
         Dim w = Display(ex, dsn)

@@ -2,7 +2,7 @@
 ''' The grid stand-in's check box cells, summary cells and insertion row as the program's forms use
 ''' them: the data window's Group Calculations ticked with the mouse and with Space, and shown
 ''' as text rows, on MariaDB; a grantee typed into Authorities' new row and ended by Enter or
-''' by a click on another row, on PostgreSQL. Tables: g39_*, s44_*, a44_*.
+''' by a click on another row, on PostgreSQL. Tables: gcb_*, gcbt_*, gcb_*.
 ''' </summary>
 Public Class GridCheckBoxTests
     Inherits AdminHost
@@ -53,7 +53,7 @@ Public Class GridCheckBoxTests
 
     <Fact>
     Public Sub GroupCalculations_boxes_ticked_by_click_and_Space_give_each_group_its_footer()
-        Dim calc = GroupCalculations("g39_calc")
+        Dim calc = GroupCalculations("gcb_calc")
         Dim w = calc.Data, f = calc.Dialog
         Dim g = OnUi(Function() Grid(f, "xg"))
         Dim rows = RowOf(g)
@@ -78,7 +78,7 @@ Public Class GridCheckBoxTests
     ''' <summary>Group Calculations with "Show as text row": each group's text row reads that group's values.</summary>
     <Fact>
     Public Sub GroupCalculations_as_text_rows_show_each_groups_values()
-        Dim calc = GroupCalculations("s44_calc")
+        Dim calc = GroupCalculations("gcbt_calc")
         Dim w = calc.Data, f = calc.Dialog
         Dim g = OnUi(Function() Grid(f, "xg"))
         Dim rows = RowOf(g)
@@ -126,7 +126,7 @@ Public Class GridCheckBoxTests
     <Fact>
     Public Sub Authorities_grantee_typed_into_the_new_row_is_granted_by_one_Preview_and_Run()
         Extended("AQTPostgres", Sub(ex)
-                                    Dim f = Authorities(ex, "g39_auth")
+                                    Dim f = Authorities(ex, "gcb_auth")
                                     ' the grantee and Select = Y typed into the new row, which Enter ends
                                     OnUi(Sub()
                                              Dim ins As Xceed.Grid.InsertionRow = f.GetType().GetProperty("InsertionRow1", Priv).GetValue(f)
@@ -137,7 +137,7 @@ Public Class GridCheckBoxTests
                                              Next
                                              ins.EndEdit()
                                          End Sub)
-                                    PreviewAndRunGrant(ex, f, "g39_auth")
+                                    PreviewAndRunGrant(ex, f, "gcb_auth")
                                 End Sub)
     End Sub
 
@@ -145,7 +145,7 @@ Public Class GridCheckBoxTests
     <Fact>
     Public Sub Authorities_new_row_left_by_a_click_on_another_row_is_granted_by_Preview_and_Run()
         Extended("AQTPostgres", Sub(ex)
-                                    Dim f = Authorities(ex, "a44_leave")
+                                    Dim f = Authorities(ex, "gcb_leave")
                                     Dim g = OnUi(Function() Grid(f, "xg"))
                                     ' the new row is the last row the grid draws, below the owner's row
                                     Dim ins = OnUi(Function() View(g).RowCount - 1)
@@ -154,7 +154,7 @@ Public Class GridCheckBoxTests
                                     ClickCell(g, ins, 1)
                                     TypeKeys(f, "Y")
                                     ClickCell(g, 0, 0)
-                                    PreviewAndRunGrant(ex, f, "a44_leave")
+                                    PreviewAndRunGrant(ex, f, "gcb_leave")
                                 End Sub)
     End Sub
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Load all Tables in Schema's options grid: "Write Error rows to" shows and keeps the
-''' error file, "Write Duplicate Rows to" the duplicates file. l57_e1 holds (1,'orig'); the file
-''' l57_e1.csv (no heading line) has a duplicate (1,a), a bad row (x,b) and a good one (2,c).
+''' error file, "Write Duplicate Rows to" the duplicates file. lall_e1 holds (1,'orig'); the file
+''' lall_e1.csv (no heading line) has a duplicate (1,a), a bad row (x,b) and a good one (2,c).
 ''' </summary>
 Public Class LoadAllErrorFileTests
     Inherits AdminHost
@@ -12,11 +12,11 @@ Public Class LoadAllErrorFileTests
     Public Sub Error_rows_row_sets_the_error_file(dsn As String)
         Dim ex = Connect(dsn)
         Dim sch = Schema(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS " & sch & ".l57_e1", "CREATE TABLE " & sch & ".l57_e1 (id INT PRIMARY KEY, name VARCHAR(20))", "INSERT INTO " & sch & ".l57_e1 VALUES (1, 'orig')")
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "l57_" & dsn)
+        Sql(ex, "DROP TABLE IF EXISTS " & sch & ".lall_e1", "CREATE TABLE " & sch & ".lall_e1 (id INT PRIMARY KEY, name VARCHAR(20))", "INSERT INTO " & sch & ".lall_e1 VALUES (1, 'orig')")
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "lall_" & dsn)
         If IO.Directory.Exists(dir) Then IO.Directory.Delete(dir, True)
         IO.Directory.CreateDirectory(dir)
-        IO.File.WriteAllText(IO.Path.Combine(dir, "l57_e1.csv"), "1,a" & vbLf & "x,b" & vbLf & "2,c" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "lall_e1.csv"), "1,a" & vbLf & "x,b" & vbLf & "2,c" & vbLf)
         ' the load options as a fresh install has them (other tests change them)
         OnUi(Sub()
                  AQT.ModLoad.load_options = New AQT.AQTLoadOptions(False)
@@ -24,9 +24,9 @@ Public Class LoadAllErrorFileTests
                  AQT.Module2.Save_Setting("Settings", "loadoptM", "")
              End Sub)
         Dim paths = Function(f As AQT.dbaloadM) OnUi(Function() {CStr(OptionCell(f, "Write Error rows to").Value), CStr(OptionCell(f, "Write Duplicate Rows to").Value)})
-        Dim w = OpenLoadAll(ex, sch, "l57_e1", dir, "l57_e1")
+        Dim w = OpenLoadAll(ex, sch, "lall_e1", dir, "lall_e1")
         Dim fresh = paths(w)
-        Dim dups = fresh(1).Replace("<tname>", "l57_e1").Replace("\", "/")
+        Dim dups = fresh(1).Replace("<tname>", "lall_e1").Replace("\", "/")
         If IO.File.Exists(dups) Then IO.File.Delete(dups)
         Dim typed = dir & "/my_errors_<tname>.csv"
         OnUi(Sub()
@@ -39,15 +39,15 @@ Public Class LoadAllErrorFileTests
         OnUi(Sub() w.btnload.PerformClick())
         Pump()
         OnUi(Sub() w.Close())
-        Dim errors = IO.Path.Combine(dir, "my_errors_l57_e1.csv")
+        Dim errors = IO.Path.Combine(dir, "my_errors_lall_e1.csv")
         Dim errorText = If(IO.File.Exists(errors), IO.File.ReadAllText(errors), "(none)")
         Dim dupText = If(IO.File.Exists(dups), IO.File.ReadAllText(dups), "(none)")
-        w = OpenLoadAll(ex, sch, "l57_e1", dir, "l57_e1")
+        w = OpenLoadAll(ex, sch, "lall_e1", dir, "lall_e1")
         Dim again = paths(w)
         OnUi(Sub() w.Close())
         Assert.Matches("load_errors_<tname>\.csv$", fresh(0))
         Assert.Matches("load_dups_<tname>\.csv$", fresh(1))
-        Assert.Equal({"1|orig", "2|c"}, Values(ex, "SELECT id, name FROM " & sch & ".l57_e1 ORDER BY id").ToArray)
+        Assert.Equal({"1|orig", "2|c"}, Values(ex, "SELECT id, name FROM " & sch & ".lall_e1 ORDER BY id").ToArray)
         Assert.Contains("x,b", errorText)
         Assert.Contains("1,a", dupText)
         Assert.Equal({typed, fresh(1)}, again)

@@ -11,19 +11,19 @@ Public Class LoadColumnFunctionTests
     <InlineData("AQTPostgres")>
     Public Sub Load_applies_the_column_functions_of_the_options_tab(dsn As String)
         Dim ex = Connect(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS k51c_emp", "CREATE TABLE k51c_emp (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20), city VARCHAR(20))")
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k51c_" & dsn & ".csv")
+        Sql(ex, "DROP TABLE IF EXISTS lcfun_emp", "CREATE TABLE lcfun_emp (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20), city VARCHAR(20))")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "lcfun_" & dsn & ".csv")
         IO.File.WriteAllText(file, "id,name,city" & vbCrLf & "1,anna,paris" & vbCrLf & "20,bob,rome" & vbCrLf)
         Try
             For Each coltype In {"char", "all"}
-                Sql(ex, "DELETE FROM k51c_emp")
-                Dim status = LoadFile(ex, Schema(dsn), "k51c_emp", file, Sub(f)
+                Sql(ex, "DELETE FROM lcfun_emp")
+                Dim status = LoadFile(ex, Schema(dsn), "lcfun_emp", file, Sub(f)
                                                                              f.ss.SelectedTab = f._ss_TabPage2
                                                                              f.txtcoltype1.Text = coltype
                                                                              f.txtcolfunc1.Text = "ucase"
                                                                          End Sub)
                 Assert.StartsWith("Loaded OK=2", status)
-                Assert.Equal({"1|ANNA|PARIS", "20|BOB|ROME"}, Values(ex, "SELECT id, name, city FROM k51c_emp ORDER BY id").ToArray)
+                Assert.Equal({"1|ANNA|PARIS", "20|BOB|ROME"}, Values(ex, "SELECT id, name, city FROM lcfun_emp ORDER BY id").ToArray)
             Next
         Finally
             IO.File.Delete(file)

@@ -12,16 +12,16 @@ Public Class LoadEndBoxTests
     <InlineData("AQTPostgres")>
     Public Sub Load_with_rejected_rows_offers_the_error_report(dsn As String)
         Dim ex = Connect(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS k51e_emp", "CREATE TABLE k51e_emp (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
-            "INSERT INTO k51e_emp VALUES (1, 'ann'), (2, 'bob')")
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k51e_" & dsn & ".csv")
+        Sql(ex, "DROP TABLE IF EXISTS lend_emp", "CREATE TABLE lend_emp (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
+            "INSERT INTO lend_emp VALUES (1, 'ann'), (2, 'bob')")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "lend_" & dsn & ".csv")
         IO.File.WriteAllText(file, "id,name" & vbLf & "1,ann" & vbLf & "3,cid" & vbLf & "2,bob" & vbLf & "4,dan" & vbLf)
         Dim before = Messages.Count
-        Dim status = LoadFile(ex, Schema(dsn), "k51e_emp", file, Sub(f) f._optdupstop_0.PerformClick())
+        Dim status = LoadFile(ex, Schema(dsn), "lend_emp", file, Sub(f) f._optdupstop_0.PerformClick())
         IO.File.Delete(file)
         Assert.StartsWith("Loaded OK=2. Dups rejected=2", status)
         Assert.Matches("Loaded OK=2\. Dups rejected=2.*\r?\nDo you want to view the error report", NewMessages(before))
-        Assert.Equal({"4"}, Values(ex, "SELECT COUNT(*) FROM k51e_emp").ToArray)
+        Assert.Equal({"4"}, Values(ex, "SELECT COUNT(*) FROM lend_emp").ToArray)
     End Sub
 
 End Class

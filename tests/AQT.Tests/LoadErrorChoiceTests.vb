@@ -12,13 +12,13 @@ Public Class LoadErrorChoiceTests
     <InlineData("AQTPostgres")>
     Public Sub Error_choices_are_two_choices_and_kept(dsn As String)
         Dim ex = Connect(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS k54a_t", "CREATE TABLE k54a_t (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))")
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k54a_" & dsn & ".csv")
+        Sql(ex, "DROP TABLE IF EXISTS lech_t", "CREATE TABLE lech_t (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "lech_" & dsn & ".csv")
         IO.File.WriteAllText(file, "id,name" & vbLf & "1,a" & vbLf & "2,b" & vbLf)
         ' the load options as the program's start-up makes them (no load done yet)
         OnUi(Sub() AQT.ModLoad.load_options = New AQT.AQTLoadOptions(False))
         Dim fresh = "", chosen = ""
-        Dim status = LoadFile(ex, Schema(dsn), "k54a_t", file, Sub(f)
+        Dim status = LoadFile(ex, Schema(dsn), "lech_t", file, Sub(f)
                                                                   fresh = Shown(f)
                                                                   f._optdupstop_1.Checked = True : f.txtdup.Text = "3" : f._optdup_1.Checked = True
                                                                   f._optotherstop_1.Checked = True : f.txterr.Text = "3" : f._optother_1.Checked = True
@@ -29,7 +29,7 @@ Public Class LoadErrorChoiceTests
         Assert.Equal("Continue 20 Commit / Stop after 20 Commit", fresh)
         Assert.Equal("Stop after 3 Rollback / Stop after 3 Rollback", chosen)
         Dim again = OnUi(Function()
-                             GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", Schema(dsn), "k54a_t"})
+                             GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", Schema(dsn), "lech_t"})
                              Dim f = AQT.My.MyProject.Forms.dbaload
                              Application.DoEvents()
                              Dim s = Shown(f)

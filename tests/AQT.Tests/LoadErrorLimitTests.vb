@@ -14,26 +14,26 @@ Public Class LoadErrorLimitTests
     <InlineData("AQTPostgres", "x")>
     Public Sub Load_stops_after_N_rejected_rows_or_continues(dsn As String, bad As String)
         Dim ex = Connect(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS k51d_t", "CREATE TABLE k51d_t (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))", "INSERT INTO k51d_t VALUES (1, 'old')")
-        Choose(ex, Schema(dsn), "k51d_t")
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "k51d_" & dsn & ".csv")
+        Sql(ex, "DROP TABLE IF EXISTS lelim_t", "CREATE TABLE lelim_t (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))", "INSERT INTO lelim_t VALUES (1, 'old')")
+        Choose(ex, Schema(dsn), "lelim_t")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "lelim_" & dsn & ".csv")
         ' Stop after 3: the rows between the first three rejected rows are loaded
         IO.File.WriteAllText(file, "id,name" & vbLf & bad & ",a" & vbLf & "2,b" & vbLf & bad & ",c" & vbLf & "4,d" & vbLf & bad & ",e" & vbLf & "6,f" & vbLf)
-        Dim status = LoadFile(ex, Schema(dsn), "k51d_t", file, Sub(f)
+        Dim status = LoadFile(ex, Schema(dsn), "lelim_t", file, Sub(f)
                                                                    f._optdupstop_1.Checked = True : f.txtdup.Text = "3"
                                                                    f._optotherstop_1.Checked = True : f.txterr.Text = "3"
                                                                End Sub)
         Assert.Contains("stopped", status)
-        Assert.Equal({"1", "2", "4"}, Values(ex, "SELECT id FROM k51d_t ORDER BY id").ToArray)
+        Assert.Equal({"1", "2", "4"}, Values(ex, "SELECT id FROM lelim_t ORDER BY id").ToArray)
         ' Continue: 25 rejected rows, then 2 new rows
         IO.File.WriteAllText(file, "id,name" & vbLf & String.Concat(Enumerable.Repeat(bad & ",z" & vbLf, 25)) & "7,g" & vbLf & "8,h" & vbLf)
-        status = LoadFile(ex, Schema(dsn), "k51d_t", file, Sub(f)
+        status = LoadFile(ex, Schema(dsn), "lelim_t", file, Sub(f)
                                                               f._optdupstop_1.Checked = True : f.txtdup.Text = "3" : f._optdupstop_0.Checked = True
                                                               f._optotherstop_1.Checked = True : f.txterr.Text = "3" : f._optotherstop_0.Checked = True
                                                           End Sub)
         IO.File.Delete(file)
         Assert.StartsWith("Loaded OK=2", status)
-        Assert.Equal({"1", "2", "4", "7", "8"}, Values(ex, "SELECT id FROM k51d_t ORDER BY id").ToArray)
+        Assert.Equal({"1", "2", "4", "7", "8"}, Values(ex, "SELECT id FROM lelim_t ORDER BY id").ToArray)
     End Sub
 
 End Class

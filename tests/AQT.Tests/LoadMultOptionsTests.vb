@@ -1,8 +1,8 @@
 ''' <summary>
 ''' LOADMULT's load options: a --aqt loadmult line run in an SQL window takes more than
 ''' one option in loadoptions=(...), and the line that Load all Tables in Schema's View Load Script
-''' shows runs as written. k54d_l1 holds (1,'orig') and k54d_l2 is empty; the files k54d_l1.csv
-''' (1,a 2,b 3,c) and k54d_l2.csv (1,x 2,y) have no heading line.
+''' shows runs as written. lmult_l1 holds (1,'orig') and lmult_l2 is empty; the files lmult_l1.csv
+''' (1,a 2,b 3,c) and lmult_l2.csv (1,x 2,y) have no heading line.
 ''' </summary>
 Public Class LoadMultOptionsTests
     Inherits AdminHost
@@ -10,13 +10,13 @@ Public Class LoadMultOptionsTests
     ''' <summary>The tables made again and the files written to a folder of their own; the folder.</summary>
     Private Shared Function Setup(ex As AQT.dbatab, dsn As String) As String
         Dim sch = Schema(dsn)
-        Sql(ex, "DROP TABLE IF EXISTS " & sch & ".k54d_l1", "DROP TABLE IF EXISTS " & sch & ".k54d_l2",
-            "CREATE TABLE " & sch & ".k54d_l1 (id INT PRIMARY KEY, name VARCHAR(20))", "CREATE TABLE " & sch & ".k54d_l2 (id INT PRIMARY KEY, name VARCHAR(20))",
-            "INSERT INTO " & sch & ".k54d_l1 VALUES (1, 'orig')")
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "k54d_" & dsn)
+        Sql(ex, "DROP TABLE IF EXISTS " & sch & ".lmult_l1", "DROP TABLE IF EXISTS " & sch & ".lmult_l2",
+            "CREATE TABLE " & sch & ".lmult_l1 (id INT PRIMARY KEY, name VARCHAR(20))", "CREATE TABLE " & sch & ".lmult_l2 (id INT PRIMARY KEY, name VARCHAR(20))",
+            "INSERT INTO " & sch & ".lmult_l1 VALUES (1, 'orig')")
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "lmult_" & dsn)
         IO.Directory.CreateDirectory(dir)
-        IO.File.WriteAllText(IO.Path.Combine(dir, "k54d_l1.csv"), "1,a" & vbLf & "2,b" & vbLf & "3,c" & vbLf)
-        IO.File.WriteAllText(IO.Path.Combine(dir, "k54d_l2.csv"), "1,x" & vbLf & "2,y" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "lmult_l1.csv"), "1,a" & vbLf & "2,b" & vbLf & "3,c" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "lmult_l2.csv"), "1,x" & vbLf & "2,y" & vbLf)
         Return dir
     End Function
 
@@ -33,10 +33,10 @@ Public Class LoadMultOptionsTests
                           End Function)
         Pump()
         Assert.DoesNotContain("Unknown parameter", status)
-        Assert.Equal({"1|orig", "2|b", "3|c"}, Values(ex, "SELECT id, name FROM " & Schema(dsn) & ".k54d_l1 ORDER BY id").ToArray)
-        Assert.Equal({"1|x", "2|y"}, Values(ex, "SELECT id, name FROM " & Schema(dsn) & ".k54d_l2 ORDER BY id").ToArray)
+        Assert.Equal({"1|orig", "2|b", "3|c"}, Values(ex, "SELECT id, name FROM " & Schema(dsn) & ".lmult_l1 ORDER BY id").ToArray)
+        Assert.Equal({"1|x", "2|y"}, Values(ex, "SELECT id, name FROM " & Schema(dsn) & ".lmult_l2 ORDER BY id").ToArray)
         Dim report = IO.File.ReadAllText(OnUi(Function() AQT.Module1.opt.defdir.value).Replace("\", "/") & "/load/loadmult.txt")
-        Assert.Matches("k54d_l1 from file .*\r?\nLoaded OK=2\. Dups rejected=1\.", report)
+        Assert.Matches("lmult_l1 from file .*\r?\nLoaded OK=2\. Dups rejected=1\.", report)
     End Sub
 
     <Theory>
@@ -45,7 +45,7 @@ Public Class LoadMultOptionsTests
     Public Sub Loadmult_line_takes_two_load_options(dsn As String)
         Dim ex = Connect(dsn)
         Dim dir = Setup(ex, dsn)
-        RunAndCheck(ex, dsn, "--aqt loadmult,dbs=" & dsn & ",schema=" & Schema(dsn) & ",source_type=F,dir=" & dir & "/,filetype=csv,colnames=no,filter=k54d_l,loadoptions=(del=n,dupcont=y)")
+        RunAndCheck(ex, dsn, "--aqt loadmult,dbs=" & dsn & ",schema=" & Schema(dsn) & ",source_type=F,dir=" & dir & "/,filetype=csv,colnames=no,filter=lmult_l,loadoptions=(del=n,dupcont=y)")
     End Sub
 
     ''' <summary>Load all Tables in Schema from the explorer: no source schema, files from the folder with no heading line, the two tables ticked, the contents kept; View Load Script's line, run in an SQL window.</summary>
@@ -55,7 +55,7 @@ Public Class LoadMultOptionsTests
     Public Sub View_Load_Script_line_runs_as_written(dsn As String)
         Dim ex = Connect(dsn)
         Dim dir = Setup(ex, dsn)
-        Dim f = OpenLoadAll(ex, Schema(dsn), "k54d_l1", dir, "k54d_l")
+        Dim f = OpenLoadAll(ex, Schema(dsn), "lmult_l1", dir, "lmult_l")
         OnUi(Sub() OptionCell(f, "Delete table contents before loading?").Value = "False")
         Pump()
         Dim line = ShownText(f, "menviewopt_Click")

@@ -3,7 +3,7 @@
 ''' Run All once Authorities is closed leaves the program running with the results in the log, and
 ''' Run Selected of a failed Drop Tables statement unticks that statement's own row. The Close
 ''' button lies inside the window. PostgreSQL, with the Extended edition's check passed as tests
-''' begin behind licence checks. Tables of their own: l38_*.
+''' begin behind licence checks. Tables of their own: logw_*.
 ''' </summary>
 Public Class LogWindowTests
     Inherits AdminHost
@@ -24,11 +24,11 @@ Public Class LogWindowTests
     <Fact>
     Public Sub Run_All_after_Authorities_is_closed_shows_the_results()
         Extended("AQTPostgres", Sub(ex)
-                                    Exec(ex, "drop table if exists public.l38_auth")
-                                    Assert.Equal("", Exec(ex, "create table public.l38_auth (id int)"))
-                                    Assert.Equal("", Exec(ex, "grant select on public.l38_auth to postgres"))
-                                    Assert.Equal("", Exec(ex, "grant update on public.l38_auth to public"))
-                                    Choose(ex, "public", "l38_auth")
+                                    Exec(ex, "drop table if exists public.logw_auth")
+                                    Assert.Equal("", Exec(ex, "create table public.logw_auth (id int)"))
+                                    Assert.Equal("", Exec(ex, "grant select on public.logw_auth to postgres"))
+                                    Assert.Equal("", Exec(ex, "grant update on public.logw_auth to public"))
+                                    Choose(ex, "public", "logw_auth")
                                     AdminClick(ex, "Table Privileges")
                                     Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admauth)().Last())
                                     OnUi(Sub()
@@ -63,21 +63,21 @@ Public Class LogWindowTests
     <Fact>
     Public Sub Run_Selected_unticks_the_row_of_the_statement_run()
         Extended("AQTPostgres", Sub(ex)
-                                    Dim names = {"l38_drop1", "l38_drop2"}
-                                    Exec(ex, "drop table if exists public.l38_ref")
+                                    Dim names = {"logw_drop1", "logw_drop2"}
+                                    Exec(ex, "drop table if exists public.logw_ref")
                                     For Each t In names
                                         Exec(ex, "drop table if exists public." & t)
                                         Assert.Equal("", Exec(ex, "create table public." & t & " (id int primary key)"))
                                     Next
-                                    Assert.Equal("", Exec(ex, "create table public.l38_ref (id int references public.l38_drop2)"))
-                                    Choose(ex, "public", "l38_drop1")
+                                    Assert.Equal("", Exec(ex, "create table public.logw_ref (id int references public.logw_drop2)"))
+                                    Choose(ex, "public", "logw_drop1")
                                     AdminClick(ex, "Drop Tables")
                                     Dim f = OnUi(Function() Application.OpenForms.OfType(Of AQT.admmult)().Last())
                                     Dim rows = OnUi(Function() Grid(f, "xg").DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(r) names.Contains(CStr(r.Cells(2).Value).Trim)).ToList())
                                     OnUi(Sub() rows.ForEach(Sub(r) r.Cells(0).Value = True))
                                     Dim d = RunToLog(f)
                                     Dim first = OnUi(Function() rows.Select(Function(r) CBool(r.Cells(0).Value)).ToArray())
-                                    Assert.Equal("", Exec(ex, "drop table public.l38_ref"))
+                                    Assert.Equal("", Exec(ex, "drop table public.logw_ref"))
                                     OnUi(Sub()
                                              Dim dg As DataGridView = d.GetType().GetProperty("dg", Priv).GetValue(d)
                                              dg.ClearSelection()
@@ -94,7 +94,7 @@ Public Class LogWindowTests
                                     Assert.Equal({False, True}, first)
                                     Assert.All(log, Sub(l) Assert.Contains(" => SQL executed OK", l))
                                     Assert.Equal({False, False}, ticked)
-                                    Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = 'public' and table_name like 'l38_drop%'"))
+                                    Assert.Empty(Values(ex, "select table_name from information_schema.tables where table_schema = 'public' and table_name like 'logw_drop%'"))
                                 End Sub)
     End Sub
 

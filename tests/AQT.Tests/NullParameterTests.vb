@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Run Procedure: an IN parameter whose Value cell holds the program's null text "(null)",
 ''' as the window fills it on opening, reaches the server as SQL NULL. Objects: procedure
-''' p43_nullin (MariaDB's sample schema, PostgreSQL's public).
+''' npar_nullin (MariaDB's sample schema, PostgreSQL's public).
 ''' </summary>
 Public Class NullParameterTests
     Inherits AdminHost
@@ -11,11 +11,11 @@ Public Class NullParameterTests
     <InlineData("AQTPostgres")>
     Public Sub Null_text_in_an_integer_in_cell_runs_as_sql_null(dsn As String)
         Dim ex = Connect(dsn)
-        Sql(ex, "DROP PROCEDURE IF EXISTS p43_nullin",
+        Sql(ex, "DROP PROCEDURE IF EXISTS npar_nullin",
             If(dsn = "AQTPostgres",
-               "CREATE PROCEDURE p43_nullin(IN a INTEGER, OUT r VARCHAR) LANGUAGE plpgsql AS $$ BEGIN r := CASE WHEN a IS NULL THEN 'a is null' ELSE 'a is ' || a END; END $$",
-               "CREATE PROCEDURE p43_nullin(IN a INTEGER, OUT r VARCHAR(20)) SET r = IF(a IS NULL, 'a is null', CONCAT('a is ', a))"))
-        SelectObject(ex, "Procedures", Schema(dsn), "p43_nullin")
+               "CREATE PROCEDURE npar_nullin(IN a INTEGER, OUT r VARCHAR) LANGUAGE plpgsql AS $$ BEGIN r := CASE WHEN a IS NULL THEN 'a is null' ELSE 'a is ' || a END; END $$",
+               "CREATE PROCEDURE npar_nullin(IN a INTEGER, OUT r VARCHAR(20)) SET r = IF(a IS NULL, 'a is null', CONCAT('a is ', a))"))
+        SelectObject(ex, "Procedures", Schema(dsn), "npar_nullin")
         Dim before = Messages.Count
         Dim f = OpenRunProcedure(ex)
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))

@@ -2,7 +2,7 @@
 ''' The data window's parameters panel: a query with a parameter, run from the SQL window, shows its
 ''' rows with the panel; a new value typed there and Go run the query again with that value. A ?
 ''' query answered in the parameters dialog after a few seconds shows in the status bar a time of
-''' zero or more and less than the time the dialog was open. Tables k43_emp (id, dept) and k47b_t
+''' zero or more and less than the time the dialog was open. Tables ppg_emp (id, dept) and ppg_t
 ''' (id) of their own, made again on each run.
 ''' </summary>
 Public Class ParmPanelGoTests
@@ -24,12 +24,12 @@ Public Class ParmPanelGoTests
     <InlineData("AQTMariaDB")>
     <InlineData("AQTPostgres")>
     Public Sub Go_runs_the_query_with_the_value_typed_in_the_panel(dsn As String)
-        Dim w = SqlWindow(dsn, "DROP TABLE IF EXISTS k43_emp", "CREATE TABLE k43_emp (id INTEGER, dept INTEGER)", "INSERT INTO k43_emp VALUES (11, 1), (21, 2), (31, 3), (32, 3)")
+        Dim w = SqlWindow(dsn, "DROP TABLE IF EXISTS ppg_emp", "CREATE TABLE ppg_emp (id INTEGER, dept INTEGER)", "INSERT INTO ppg_emp VALUES (11, 1), (21, 2), (31, 3), (32, 3)")
         ' Parameters switched on, as OK on Parameters > View/Edit Parameters sets them; Run: the
         ' parameters dialog asks for pdept, OK takes its value 2
         OnUi(Sub()
                  AQT.Module1.opt_enable_parms = True
-                 w.ec.Text = "--aqt queryparm,parm=pdept,value=2" & vbCrLf & "SELECT id, dept FROM k43_emp WHERE dept = $pdept ORDER BY id"
+                 w.ec.Text = "--aqt queryparm,parm=pdept,value=2" & vbCrLf & "SELECT id, dept FROM ppg_emp WHERE dept = $pdept ORDER BY id"
                  MdiForm.BeginInvoke(Sub() w.menrunquery.PerformClick())
              End Sub)
         Try
@@ -61,9 +61,9 @@ Public Class ParmPanelGoTests
     <InlineData("AQTMariaDB")>
     <InlineData("AQTPostgres")>
     Public Sub Time_after_the_parameters_dialog_is_not_negative(dsn As String)
-        Dim w = SqlWindow(dsn, "DROP TABLE IF EXISTS k47b_t", "CREATE TABLE k47b_t (id INTEGER)", "INSERT INTO k47b_t VALUES (1), (2)")
+        Dim w = SqlWindow(dsn, "DROP TABLE IF EXISTS ppg_t", "CREATE TABLE ppg_t (id INTEGER)", "INSERT INTO ppg_t VALUES (1), (2)")
         OnUi(Sub()
-                 w.ec.Text = "SELECT id FROM k47b_t WHERE id = ?"
+                 w.ec.Text = "SELECT id FROM ppg_t WHERE id = ?"
                  MdiForm.BeginInvoke(Sub() w.menrunquery.PerformClick())
              End Sub)
         Try

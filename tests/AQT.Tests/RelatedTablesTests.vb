@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Query builder > Related Tables on MariaDB, for a table named without schema as the
-''' SQL window sends it. MariaDB tables of their own: g33_cust (id) and g33_ord
-''' (id, cust_id referencing g33_cust).
+''' SQL window sends it. MariaDB tables of their own: rel_cust (id) and rel_ord
+''' (id, cust_id referencing rel_cust).
 ''' </summary>
 Public Class RelatedTablesTests
     Inherits AdminHost
@@ -12,9 +12,9 @@ Public Class RelatedTablesTests
     Public Sub RelatedTables_on_a_MariaDB_table_named_without_schema_adds_the_table_with_its_foreign_key()
         Dim ex = Connect("AQTMariaDB")
         OnUi(Sub()
-                 For Each s In {"DROP TABLE IF EXISTS g33_ord", "DROP TABLE IF EXISTS g33_cust",
-                                "CREATE TABLE g33_cust (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
-                                "CREATE TABLE g33_ord (id INTEGER NOT NULL PRIMARY KEY, cust_id INTEGER, FOREIGN KEY (cust_id) REFERENCES g33_cust (id))"}
+                 For Each s In {"DROP TABLE IF EXISTS rel_ord", "DROP TABLE IF EXISTS rel_cust",
+                                "CREATE TABLE rel_cust (id INTEGER NOT NULL PRIMARY KEY, name VARCHAR(20))",
+                                "CREATE TABLE rel_ord (id INTEGER NOT NULL PRIMARY KEY, cust_id INTEGER, FOREIGN KEY (cust_id) REFERENCES rel_cust (id))"}
                      Dim q = ex.db.dbobj.CreateQuery(-1)
                      Dim rc = q.ExecDirect(s)
                      Assert.True(rc = 0 Or rc = 1, s & ": " & q.GetError)
@@ -26,7 +26,7 @@ Public Class RelatedTablesTests
         Dim gui = OnUi(Function()
                            ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
                            Dim sw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
-                           sw.ec.Text = "select * from g33_cust"
+                           sw.ec.Text = "select * from rel_cust"
                            sw.mengui.PerformClick()
                            Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
                        End Function)
@@ -42,7 +42,7 @@ Public Class RelatedTablesTests
         OnUi(Sub() gui.Close())
         Assert.Empty(errors)
         Assert.Empty(shown)
-        Assert.Matches("(?is)from\s+\S*g33_cust\s+inner join\s+\S*g33_ord\s+on\s+\S*g33_cust\.id\s*=\s*\S*g33_ord\.cust_id", sql)
+        Assert.Matches("(?is)from\s+\S*rel_cust\s+inner join\s+\S*rel_ord\s+on\s+\S*rel_cust\.id\s*=\s*\S*rel_ord\.cust_id", sql)
     End Sub
 
 End Class

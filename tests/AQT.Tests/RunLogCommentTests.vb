@@ -2,7 +2,7 @@
 ''' The run log (dbalog) treats comment lines as the SQL window does, under the program's option
 ''' to remove comments: a script of two statements under Generate DDL's title blocks of dashes,
 ''' run from the SQL window, runs both (Compare Objects' Run Script: CompareDropTests). MariaDB
-''' takes "--" as a comment only when a space follows. Tables of their own: q42_*.
+''' takes "--" as a comment only when a space follows. Tables of their own: rlc_*.
 ''' </summary>
 Public Class RunLogCommentTests
     Inherits AdminHost
@@ -15,7 +15,7 @@ Public Class RunLogCommentTests
         Dim ex = Connect(dsn)
         Dim dashes = New String("-"c, 50)
         Dim script = ""
-        For Each t In {"q42_ddl1", "q42_ddl2"}
+        For Each t In {"rlc_ddl1", "rlc_ddl2"}
             Assert.Equal("", Exec(ex, "drop table if exists " & t))
             script &= dashes & vbCrLf & "-- Create Table " & t & vbCrLf & dashes & vbCrLf & "--drop table " & t & ";" & vbCrLf & "create table " & t & " (id int, name varchar(20));" & vbCrLf
         Next
@@ -33,8 +33,8 @@ Public Class RunLogCommentTests
                        End Function)
         Assert.Equal(2, log.Length)
         Assert.All(log, Sub(r) Assert.DoesNotContain("Error", r))
-        Assert.Equal({"q42_ddl1", "q42_ddl2"}, Values(ex, "select table_name from information_schema.tables where table_schema = '" & Schema(dsn) & "' and table_name like 'q42_ddl%' order by table_name"))
-        For Each t In {"q42_ddl1", "q42_ddl2"}
+        Assert.Equal({"rlc_ddl1", "rlc_ddl2"}, Values(ex, "select table_name from information_schema.tables where table_schema = '" & Schema(dsn) & "' and table_name like 'rlc_ddl%' order by table_name"))
+        For Each t In {"rlc_ddl1", "rlc_ddl2"}
             Exec(ex, "drop table if exists " & t)
         Next
     End Sub

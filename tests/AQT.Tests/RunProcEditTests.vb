@@ -2,7 +2,7 @@
 ''' Run Procedure: parameter values typed into the parameter grid with the mouse and keyboard,
 ''' and on MariaDB an INOUT parameter's value read back into its cell (an OUT parameter is read back
 ''' by the program's select of its session variable, in a result grid).
-''' Objects: PostgreSQL schema e34_sch with procedure e34_calc; MariaDB procedures e34_calc and o35_calc.
+''' Objects: PostgreSQL schema rpe_sch with procedure rpe_calc; MariaDB procedures rpe_calc and rpeio_calc.
 ''' </summary>
 Public Class RunProcEditTests
     Inherits AdminHost
@@ -12,15 +12,15 @@ Public Class RunProcEditTests
     <InlineData("AQTPostgres")>
     Public Sub Parameters_typed_into_the_grid_are_the_runs_values(dsn As String)
         Dim ex = Connect(dsn)
-        Dim schema = If(dsn = "AQTPostgres", "e34_sch", SampleDb)
+        Dim schema = If(dsn = "AQTPostgres", "rpe_sch", SampleDb)
         If dsn = "AQTPostgres" Then
-            Sql(ex, "DROP SCHEMA IF EXISTS e34_sch CASCADE", "CREATE SCHEMA e34_sch",
-                "CREATE PROCEDURE e34_sch.e34_calc(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) LANGUAGE plpgsql AS $$ BEGIN c := a * b; b := a + b; END $$")
+            Sql(ex, "DROP SCHEMA IF EXISTS rpe_sch CASCADE", "CREATE SCHEMA rpe_sch",
+                "CREATE PROCEDURE rpe_sch.rpe_calc(IN a INTEGER, INOUT b INTEGER, OUT c INTEGER) LANGUAGE plpgsql AS $$ BEGIN c := a * b; b := a + b; END $$")
         Else
-            Sql(ex, "DROP PROCEDURE IF EXISTS e34_calc",
-                "CREATE PROCEDURE e34_calc(IN a INTEGER, IN b INTEGER, OUT c INTEGER) SET c = a * b")
+            Sql(ex, "DROP PROCEDURE IF EXISTS rpe_calc",
+                "CREATE PROCEDURE rpe_calc(IN a INTEGER, IN b INTEGER, OUT c INTEGER) SET c = a * b")
         End If
-        SelectObject(ex, "Procedures", schema, "e34_calc")
+        SelectObject(ex, "Procedures", schema, "rpe_calc")
         Dim before = Messages.Count
         Dim f = OpenRunProcedure(ex)
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(f, "xgParms"))
@@ -47,8 +47,8 @@ Public Class RunProcEditTests
 
     ''' <summary>The values are typed into the cells; the cell's text is compared whole (a NUL in it is not passed over). A procedure that also returns rows gets its out values only after them.</summary>
     <Theory>
-    <InlineData("o35_calc", "")>
-    <InlineData("o38_rows", " SELECT a AS x;")>
+    <InlineData("rpeio_calc", "")>
+    <InlineData("rpeio_rows", " SELECT a AS x;")>
     Public Sub MariaDB_inout_value_comes_back_into_its_cell(proc As String, rows As String)
         Dim ex = Connect("AQTMariaDB")
         Sql(ex, "DROP PROCEDURE IF EXISTS " & proc,

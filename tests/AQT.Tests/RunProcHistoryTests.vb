@@ -1,15 +1,15 @@
 ''' <summary>
 ''' Run Procedure's history, Retrieve: a PostgreSQL procedure's
 ''' run picked from the history comes back with each stored value in its own parameter, and as a
-''' procedure after a function has run. Objects of their own: PostgreSQL schema h34_sch with
-''' h34_addp (procedure) and h34_mulf (function).
+''' procedure after a function has run. Objects of their own: PostgreSQL schema rph_sch with
+''' rph_addp (procedure) and rph_mulf (function).
 ''' </summary>
 Public Class RunProcHistoryTests
     Inherits AdminHost
 
-    ''' <summary>Opens Run Procedure on the routine made current in the explorer (Procedures or Functions of h34_sch) and runs it with values.</summary>
+    ''' <summary>Opens Run Procedure on the routine made current in the explorer (Procedures or Functions of rph_sch) and runs it with values.</summary>
     Private Shared Function OpenAndRun(ex As AQT.dbatab, type As String, name As String, ParamArray values As String()) As AQT.dbarunproc
-        SelectObject(ex, type, "h34_sch", name)
+        SelectObject(ex, type, "rph_sch", name)
         Dim f = OpenRunProcedure(ex)
         OnUi(Sub()
                  Dim g As Xceed.Grid.GridControl = Member(f, "xgParms")
@@ -34,13 +34,13 @@ Public Class RunProcHistoryTests
                     End Function)
     End Function
 
-    ''' <summary>Opens the history from the Run Procedure window, picks the latest run of h34_sch.h34_addp with parms (as shown), and Retrieves it.</summary>
+    ''' <summary>Opens the history from the Run Procedure window, picks the latest run of rph_sch.rph_addp with parms (as shown), and Retrieves it.</summary>
     Private Shared Sub Retrieve(f As AQT.dbarunproc, parms As String)
         OnUi(Sub() f.BeginInvoke(New Action(Sub() Click(f, "menhist_Click"))))
         Dim hist = WaitForDialog(Of AQT.dbaprochist)()
         OnUi(Sub()
                  Dim g As Xceed.Grid.GridControl = Member(hist, "xgHist")
-                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).Last(Function(r) CStr(r.Cells(3).Value) = "h34_sch.h34_addp" AndAlso CStr(r.Cells(4).Value) = parms)
+                 g.CurrentRow = g.DataRows.Cast(Of Xceed.Grid.DataRow).Last(Function(r) CStr(r.Cells(3).Value) = "rph_sch.rph_addp" AndAlso CStr(r.Cells(4).Value) = parms)
                  Click(hist, "comret_Click")
              End Sub)
         Pump()
@@ -48,9 +48,9 @@ Public Class RunProcHistoryTests
 
     Private Shared Function Setup() As AQT.dbatab
         Dim ex = Connect("AQTPostgres")
-        Sql(ex, "DROP SCHEMA IF EXISTS h34_sch CASCADE", "CREATE SCHEMA h34_sch",
-            "CREATE PROCEDURE h34_sch.h34_addp(IN a INTEGER, INOUT b INTEGER) LANGUAGE plpgsql AS $$ BEGIN b := a + b; END $$",
-            "CREATE FUNCTION h34_sch.h34_mulf(a INTEGER, b INTEGER) RETURNS INTEGER LANGUAGE sql AS 'SELECT a * b'")
+        Sql(ex, "DROP SCHEMA IF EXISTS rph_sch CASCADE", "CREATE SCHEMA rph_sch",
+            "CREATE PROCEDURE rph_sch.rph_addp(IN a INTEGER, INOUT b INTEGER) LANGUAGE plpgsql AS $$ BEGIN b := a + b; END $$",
+            "CREATE FUNCTION rph_sch.rph_mulf(a INTEGER, b INTEGER) RETURNS INTEGER LANGUAGE sql AS 'SELECT a * b'")
         Return ex
     End Function
 
@@ -58,7 +58,7 @@ Public Class RunProcHistoryTests
     Public Sub History_retrieve_puts_each_stored_value_in_its_parameter_and_reruns()
         Dim ex = Setup()
         Dim before = Messages.Count
-        Dim f = OpenAndRun(ex, "Procedures", "h34_addp", "2", "5")
+        Dim f = OpenAndRun(ex, "Procedures", "rph_addp", "2", "5")
         Dim first = Result(f)
         Retrieve(f, "2,5,")
         Dim values = OnUi(Function() CType(Member(f, "xgParms"), Xceed.Grid.GridControl).DataRows.Cast(Of Xceed.Grid.DataRow).Select(Function(r) CStr(r.Cells(1).Value)).ToArray())
@@ -74,8 +74,8 @@ Public Class RunProcHistoryTests
     Public Sub History_retrieve_after_a_function_runs_the_procedure_as_a_procedure()
         Dim ex = Setup()
         Dim before = Messages.Count
-        OpenAndRun(ex, "Procedures", "h34_addp", "3", "4")
-        Dim f = OpenAndRun(ex, "Functions", "h34_mulf", "6", "7")
+        OpenAndRun(ex, "Procedures", "rph_addp", "3", "4")
+        Dim f = OpenAndRun(ex, "Functions", "rph_mulf", "6", "7")
         Dim func = Result(f)
         Retrieve(f, "3,4,")
         Dim title = OnUi(Function() f.Text)
