@@ -350,7 +350,7 @@ Public Class aqtdb
         Dim p As IntPtr = WStr(dbname)
         Dim rc As Short
         Try
-            rc = SQLSetConnectAttrW(hdbc, SQL_ATTR_CURRENT_CATALOG, p, CInt(SQL_NTS))
+            rc = SQLSetConnectAttrW(hdbc, SQL_ATTR_CURRENT_CATALOG, p, SQL_NTS)
         Finally
             FreeW(p)
         End Try

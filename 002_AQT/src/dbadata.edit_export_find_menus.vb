@@ -167,7 +167,7 @@ err_mencompare_click:
             Case 2
                 If Not xgData.CurrentRow Is Nothing Then
                     If TypeOf xgData.CurrentRow Is DataRow Then
-                        xgdata_BeforeDelete(DirectCast(xgData.CurrentRow, Xceed.Grid.Row))
+                        xgdata_BeforeDelete(xgData.CurrentRow)
                     End If
                 End If
         End Select
@@ -422,7 +422,7 @@ err_handler_menemode:
                         ' looked up through GetSortedDataRows before it is made current for the
                         ' delete.
                         xgData.CurrentRow = xgData.DataRows.Item(xgData.GetSortedDataRows(False)(drow).Index)
-                        didit = xgdata_BeforeDelete(DirectCast(xgData.CurrentRow, Xceed.Grid.Row))
+                        didit = xgdata_BeforeDelete(xgData.CurrentRow)
 
                         If didit Then
                             dcount = dcount - 1
@@ -434,7 +434,7 @@ err_handler_menemode:
 
             End If
         Else
-            didit = xgdata_BeforeDelete(DirectCast(xgData.CurrentRow, Xceed.Grid.Row))
+            didit = xgdata_BeforeDelete(xgData.CurrentRow)
 
         End If
 

@@ -200,21 +200,21 @@ err_:
         Dim fname As String = ""
         ftitle = ""
         If index < 2 Then
-            fname = CStr(txtgenfile(index).Text)
+            fname = txtgenfile(index).Text
         Else
             Select Case index
                 Case 2
-                    fname = CStr(txtgensep_0.Text)
+                    fname = txtgensep_0.Text
                 Case 3
-                    fname = CStr(txtgensep_1.Text)
+                    fname = txtgensep_1.Text
                 Case 4
-                    fname = CStr(txtgensep_2.Text)
+                    fname = txtgensep_2.Text
                 Case 5
-                    fname = CStr(txtdifffile.Text)
+                    fname = txtdifffile.Text
                 Case 6
-                    fname = CStr(txtxlfile.Text)
+                    fname = txtxlfile.Text
                 Case 7
-                    fname = CStr(txtresynclogfile.Text)
+                    fname = txtresynclogfile.Text
             End Select
         End If
         Select Case index

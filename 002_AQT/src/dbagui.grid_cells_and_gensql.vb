@@ -270,7 +270,7 @@ colmsg_err:
                     where.leftbrak = CType(where.leftbrak - 1, Short)
                 End If
                 ' The cell shows one bracket per count; a count of zero gives an empty string.
-                cell.Value = CStr(New String("("c, CInt(Val(CStr(CInt(where.leftbrak)))))) 'displays blank if 0
+                cell.Value = New String("("c, CInt(Val(CStr(CInt(where.leftbrak))))) 'displays blank if 0
                 newflag = True
             Case 3
                 If e.Button = Windows.Forms.MouseButtons.Left Then
@@ -280,7 +280,7 @@ colmsg_err:
                     If where.rightbrak = 0 Then Exit Sub
                     where.rightbrak = CType(where.rightbrak - 1, Short)
                 End If
-                cell.Value = CStr(New String(")"c, CInt(Val(CStr(CInt(where.rightbrak)))))) 'displays blank if 0
+                cell.Value = New String(")"c, CInt(Val(CStr(CInt(where.rightbrak))))) 'displays blank if 0
                 newflag = True
         End Select
         If newflag Then

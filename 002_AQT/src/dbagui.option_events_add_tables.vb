@@ -230,7 +230,7 @@ already_set_error:
 				txt = "You must join your tables." & vbNewLine & "Click on a column and drag it to a related column in the other table."
 				do_screen_msg(txt, Me, 50, 2, "gui")
 				statmsg.Text = "Note: " & Replace(txt, vbNewLine, " ")
-			ElseIf QB.QJoins.Count < CInt(QB.QTabs.Count) - 1 Then
+			ElseIf QB.QJoins.Count < QB.QTabs.Count - 1 Then
 				txt = "Warning: you have some tables that are not joined to any other tables." & vbNewLine &
 				  "For your query to be valid, all table must be in a join."
 				do_screen_msg(txt, Me, 50, 2, "gui")

@@ -339,7 +339,7 @@ errexit:
         For i = 1 To numgen3
             If InStr(tx, gen3(i)) > 0 Then
                 flag = 3
-                numitems = CInt(f.getxgdata.DataRows.Count)
+                numitems = f.getxgdata.DataRows.Count
                 Exit For
             End If
         Next
@@ -626,7 +626,7 @@ menerror:
         ' The file's first line holds two digits: the delimiter option index, then the repeat
         ' option index. The template follows after the CRLF, and "21" selects comma and Entire
         ' Text. This is the layout mensave_Click writes.
-        i = CInt(InStr(txt, vbCrLf))
+        i = InStr(txt, vbCrLf)
         If i = 0 Then GoTo vberror
         s = strLeft(txt, i - 1)
         ' A file with no line break or a non-numeric first line is rejected before any option is

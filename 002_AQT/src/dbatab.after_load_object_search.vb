@@ -258,7 +258,7 @@ Partial Friend Class dbatab
             If xgdata.CurrentCell Is Nothing Then Exit Sub
             If xgdata.CurrentCell.Value Is Nothing Then Exit Sub
 
-            cell_value = CStr(xgdata.CurrentCell.Value.ToString)
+            cell_value = xgdata.CurrentCell.Value.ToString
             ' Only values longer than 30 characters open in a message box. Shorter values are
             ' ignored on double-click.
             If Len(cell_value) > 30 Then
