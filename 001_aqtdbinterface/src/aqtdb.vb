@@ -176,7 +176,7 @@ Public Class aqtdb
         rc = SQLAllocConnect(mvarEnvHandle, hdbc)
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then
             Dim st As String = ""
-            errmsg = "Unable to allocate a connection handle " & DiagRecords(1, mvarEnvHandle, st)
+            errmsg = "Unable to allocate a connection handle " & DiagRecords(SQL_HANDLE_ENV, mvarEnvHandle, st)
         End If
     End Sub
 
@@ -363,7 +363,7 @@ Public Class aqtdb
     Public Function SetTransMode(ByVal seton As Boolean) As Short
         Dim rc As Short
         errmsg = ""
-        rc = SQLSetConnectAttrW(hdbc, SQL_ATTR_AUTOCOMMIT, New IntPtr(CInt(IIf(seton, 0, 1))), SQL_IS_UINTEGER)
+        rc = SQLSetConnectAttrW(hdbc, SQL_ATTR_AUTOCOMMIT, New IntPtr(CInt(IIf(seton, SQL_AUTOCOMMIT_OFF, SQL_AUTOCOMMIT_ON))), SQL_IS_UINTEGER)
         If rc <> SQL_SUCCESS And rc <> SQL_SUCCESS_WITH_INFO Then Return SetErrorFromDbc("SetTransMode", rc)
         mvarInTransaction = seton
         mvarNumUpdates = 0
@@ -662,7 +662,7 @@ Public Class aqtdb
         Return CatalogRows(place, Function(h As IntPtr) As Short
                                       Dim p1 As IntPtr = WStr(dbname), p2 As IntPtr = WStr(creator), p3 As IntPtr = WStr(Tname)
                                       Try
-                                          Return SQLStatisticsW(h, p1, WLen(dbname), p2, WLen(creator), p3, WLen(Tname), CShort(IIf(uniqueonly, 0, 1)), 1)
+                                          Return SQLStatisticsW(h, p1, WLen(dbname), p2, WLen(creator), p3, WLen(Tname), CShort(IIf(uniqueonly, SQL_INDEX_UNIQUE, SQL_INDEX_ALL)), SQL_ENSURE)
                                       Finally
                                           FreeW(p1) : FreeW(p2) : FreeW(p3)
                                       End Try
@@ -805,7 +805,7 @@ Public Class aqtdb
     ''' <summary>The data types of the data source (SQLGetTypeInfo).</summary>
     Public Function GetTypes(ByRef errtext As String) As Collection
         Dim res As New Collection
-        Dim rows As List(Of String()) = CatalogRows("GetTypes", Function(h As IntPtr) SQLGetTypeInfoW(h, 0), errtext)
+        Dim rows As List(Of String()) = CatalogRows("GetTypes", Function(h As IntPtr) SQLGetTypeInfoW(h, SQL_ALL_TYPES), errtext)
         If rows Is Nothing Then Return res
         For Each r As String() In rows
             Dim t As New aqtdb_Type
