@@ -143,8 +143,7 @@ Public Class aqtdb
 
     Friend Sub mod_trace(ByVal p As String, Optional ByVal p1 As String = "", Optional ByVal p2 As String = "", Optional ByVal p3 As String = "")
         If dbug And Not dbenv Is Nothing Then
-            Dim c As String = "aqtdb " & connection_id
-            dbenv.mod_trace_env(c, p, p1, p2, p3)
+            dbenv.mod_trace_env("aqtdb " & connection_id, p, p1, p2, p3)
         End If
     End Sub
 

@@ -342,8 +342,7 @@ Partial Module ModExport
                 ' procok is only set true here, when no table had errors or was aborted.
                 procok = True
             End If
-            Dim endtime As TimeSpan = Now.Subtract(starttime)
-            tottime = endtime.TotalSeconds
+            tottime = Now.Subtract(starttime).TotalSeconds
             s = s & " (" & format_elapsed(tottime) & " sec)"
             If dbug Then mod_trace(ML, s, "", "", "", "", "", "", "")
         Catch ex As Exception

@@ -896,8 +896,7 @@ Friend Class aqtQB
             Dim expr As String = s.Substring(0, Math.Min(i + 1, s.Length))
             correl = Trim(s.Substring(Math.Min(i + 1, s.Length)))
             If UCase(correl).StartsWith("AS ") Then correl = Trim(Mid(correl, 4))
-            Dim te As QTab = AddTable(db, expr, True, "", "", correl)
-            Return te
+            Return AddTable(db, expr, True, "", "", correl)
         End If
         Dim m = System.Text.RegularExpressions.Regex.Match(s, "^((?:""[^""]*""|\[[^\]]*\]|`[^`]*`|[^\s""\[`])+)(?:\s+(?:as\s+)?(\S+))?\s*$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim name As String = s
