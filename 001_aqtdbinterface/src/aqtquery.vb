@@ -534,7 +534,7 @@ Public Class aqtquery
     ''' 100 at the end, or the ODBC error code with GetError set. maxlen caps the length of each
     ''' value unless nomaxcol; rtrim trims trailing blanks.
     ''' </summary>
-    Public Function FetchOne(ByRef values() As String, Optional ByVal maxlen As Integer = 0, Optional ByVal p2 As Object = Nothing, Optional ByVal dateconv As Boolean = False, Optional ByVal show_len As Boolean = False, Optional ByVal showblobs As Boolean = True, Optional ByVal nomaxcol As Boolean = False, Optional ByVal p7 As Boolean = False, Optional ByVal rtrim As Boolean = False, Optional ByVal lobdir As String = "", Optional ByVal lobtype As String = "", Optional ByVal blobprefix As Object = Nothing, Optional ByVal ebcdic As Boolean = False, Optional ByVal p13 As Boolean = False) As Integer
+    Public Function FetchOne(ByRef values() As String, Optional ByVal maxlen As Integer = 0, Optional ByVal p2 As Object = Nothing, Optional ByVal dateconv As Boolean = False, Optional ByVal show_len As Boolean = False, Optional ByVal showblobs As Boolean = True, Optional ByVal nomaxcol As Boolean = False, Optional ByVal ascii_conv As Boolean = False, Optional ByVal rtrim As Boolean = False, Optional ByVal lobdir As String = "", Optional ByVal lobtype As String = "", Optional ByVal blobprefix As Object = Nothing, Optional ByVal ebcdic As Boolean = False, Optional ByVal p13 As Boolean = False) As Integer
         Dim rc As Short
         Dim isnull As Boolean
         Do While paused And Not aborted
