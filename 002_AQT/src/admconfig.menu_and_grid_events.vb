@@ -343,7 +343,7 @@ err_init:
                     For i = 1 To dbg.actions.admactions.Count
                         admact1 = dbg.actions.admactions.Item(i)
                         If Object.Equals(admact, admact1) Then
-                            dbg.actions.admactions.Remove(CInt(i))
+                            dbg.actions.admactions.Remove(i)
                             Exit For
                         End If
                     Next

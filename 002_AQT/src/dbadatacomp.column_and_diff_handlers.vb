@@ -247,7 +247,7 @@ err_:
         ' An empty name from the dialog leaves the field unchanged.
         If fname <> "" Then
             If index < 2 Then
-                txtgenfile(index).Text = CStr(fname)
+                txtgenfile(index).Text = fname
             Else
                 Select Case index
                     Case 2

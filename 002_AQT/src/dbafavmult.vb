@@ -63,7 +63,7 @@ Friend Class dbafavmult
                     newx.Cells(3).Value = ""
                     ' The id is taken from the last column of the source grid, whatever its width.
                     Dim tname As String = dr.Cells(ColumnCount - 1).Value
-                    newx.Cells(4).Value = CStr(tname)
+                    newx.Cells(4).Value = tname
                     If ColumnCount > 1 Then newx.Cells(5).Value = Trim(tname)
                     newx.Cells(6).Value = dr.Tag
                     newx.EndEdit()

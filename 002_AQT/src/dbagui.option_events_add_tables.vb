@@ -57,28 +57,28 @@ Partial Friend Class dbagui
 	Private Sub optinnerjoin_CheckedChanged(ByVal eventSender As System.Windows.Forms.RadioButton, ByVal index As Short)
 		On Error Resume Next
 		If eventSender.Checked Then
-			Qopt.inner_jtype = CShort(index)
+			Qopt.inner_jtype = index
 			gensql(db)
 		End If
 	End Sub
 	Private Sub optkeycase_CheckedChanged(ByVal eventSender As System.Windows.Forms.RadioButton, ByVal index As Short)
 		On Error Resume Next
 		If eventSender.Checked Then
-			Qopt.keywords_case = CShort(index)
+			Qopt.keywords_case = index
 			gensql(db)
 		End If
 	End Sub
 	Private Sub optordname_CheckedChanged(ByVal eventSender As System.Windows.Forms.RadioButton, ByVal index As Short)
 		On Error Resume Next
 		If eventSender.Checked Then
-			Qopt.ordnames = CShort(index)
+			Qopt.ordnames = index
 			gensql(db)
 		End If
 	End Sub
 	Private Sub optouterjoin_CheckedChanged(ByVal eventSender As System.Windows.Forms.RadioButton, ByVal index As Short)
 		On Error Resume Next
 		If eventSender.Checked Then
-			Qopt.outer_jtype = CShort(index)
+			Qopt.outer_jtype = index
 			gensql(db)
 		End If
 	End Sub

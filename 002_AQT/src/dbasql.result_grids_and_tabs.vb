@@ -45,7 +45,7 @@ Partial Friend Class dbasql
             For row = current_grdSel.GetStartRow To current_grdSel.GetEndRow
                 For newcol = col To endcellcol
                     ftype = CShort(Val(CType(current_xg.Columns.GetColumnAtDisplayableIndex(newcol).Tag, aqtdbinterface.aqtcolinfo).coltype))
-                    rw = cols.Item(CInt(row))
+                    rw = cols.Item(row)
                     cell = rw.Cells(current_xg.Columns.GetColumnAtDisplayableIndex(newcol).Index)
                     ' An empty cell becomes the bare word NULL, without quotes or formatting.
                     If cell.Value Is Nothing Then
