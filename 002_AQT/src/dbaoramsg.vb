@@ -69,7 +69,7 @@ Public Class dbaoramsg
             ' Clearing the flag first means changed reflects only this assignment, so saving and
             ' reapplying happen only then.
             opt.UseOracleDBATablesNew.ResetChanged()
-            opt.UseOracleDBATablesNew.value = CInt(cmbdba.SelectedIndex)
+            opt.UseOracleDBATablesNew.value = cmbdba.SelectedIndex
             If opt.UseOracleDBATablesNew.changed Then
                 opt.UseOracleDBATablesNew.SaveValue("Options")
                 Set_Oracle_DBA_Option_All()
