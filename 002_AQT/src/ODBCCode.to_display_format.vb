@@ -14,15 +14,15 @@ Partial Module ODBCCode
         Dim t As Short = CShort(Val(CStr(dtype)))
         Dim l As Integer = CInt(dlen)
         Select Case t
-            Case 9
+            Case SQL_DATE
                 Dim ddt As New Database.date_type
                 Return format_date_change(v, db.dformat, False, date_dud, ddt, db)
-            Case 10
+            Case SQL_TIME
                 Dim ttt As New Database.time_type
                 Return format_time_change(v, db.tformat, False, date_dud, ttt, db)
-            Case 11
+            Case SQL_TIMESTAMP
                 Return format_timestamp_change(v, db.dformat, db.tformat, opt.date_format(db), opt.time_format(db), False, l, db.showts = "A", db)
-            Case -7
+            Case SQL_BIT
                 Select Case LCase(v)
                     Case "false"
                         Return "0"
