@@ -359,11 +359,11 @@ Partial Module ModGrid
 
         Dim wc As New WinComboBox
 
-        col.CellEditorManager = New ComboBoxEditor(CType(wc, WinComboBox))
+        col.CellEditorManager = New ComboBoxEditor(wc)
         wc.AllowFreeText = allowfreetext
         ' The dropdown is 30 pixels narrower than the column, e.g. a 130-wide column gives a
         ' 100x50 list.
-        CType(wc, WinComboBox).DropDownSize = New Size(col.Width - 30, 50)
+        wc.DropDownSize = New Size(col.Width - 30, 50)
 
         Return wc
 

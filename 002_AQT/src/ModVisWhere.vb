@@ -379,8 +379,8 @@ Module ModVisWhere
 
             ' Both shapes must carry a vwnode in Tag. Shapes drawn with a Nothing tag, such as the
             ' warning and the invisible node, must not be passed here.
-            Dim fromtype As Integer = CType(CType(ndfrom, Node).Tag, vwnode).nodetype
-            Dim totype As Integer = CType(CType(ndto, Node).Tag, vwnode).nodetype
+            Dim fromtype As Integer = CType(ndfrom.Tag, vwnode).nodetype
+            Dim totype As Integer = CType(ndto.Tag, vwnode).nodetype
 
             ' force the bottom centre or top centre port on the start and end nodes
             If fromtype = 0 Or fromtype = 2 Then fromPort = ndfrom.CentralPort

@@ -568,7 +568,7 @@ Partial Friend Class admmon
         ' 12. If the grid was empty beforehand, every new row is blue.
         For Each d In xgMon.DataRows
             For I = 1 To n
-                If CType(d, DataRow).Cells(0).Value = lastlist(I) Then
+                If d.Cells(0).Value = lastlist(I) Then
                     d.ResetForeColor()
                     GoTo donext
                 End If

@@ -189,7 +189,7 @@ err_:
             'This will place the columns in the where that are not already there, keeping the order as
             'shown in the lstcols list
             For Each litem In lstcols.Items
-                tcol = CType(litem, ListItemObj).Data
+                tcol = litem.Data
                 If tcol.insql = False Then
                     addto_colexpressions(db, tcol)
                 End If

@@ -77,7 +77,7 @@ Partial Friend Class dbatab
                 hcounter += 1
                 If hentry.nd IsNot Nothing And hentry.Caption <> "" Then
                     mm = add_toolbar_dropdownitem(ts, hentry.Caption, hentry.image, "Hist" & CStr(hcounter), False, "", True, "")
-                    mm.Tag = CType(hentry, ExplorerHist)
+                    mm.Tag = hentry
                 End If
             Next
             ' The button is disabled when no entry has both a node and a caption.
