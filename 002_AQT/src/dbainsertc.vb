@@ -126,7 +126,7 @@ err_Renamed:
             CType(row, Xceed.Grid.CellRow).EndEdit()
         Next col
         xgcols.Visible = True
-        CType(xgcols, Xceed.Grid.GridControl).RowSelectorPane.Visible = True
+        xgcols.RowSelectorPane.Visible = True
 
         SetRowSelectorWidth(xgcols)
         Exit Sub

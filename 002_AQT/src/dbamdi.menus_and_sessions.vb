@@ -72,17 +72,17 @@ Partial Friend Class dbamdi
             Select Case optmdialign
                 Case 0
                     ' Item tooltips are shown for every dock position except the bottom.
-                    CType(ts, Windows.Forms.ToolStrip).Dock = DockStyle.Top
-                    CType(ts, Windows.Forms.ToolStrip).ShowItemToolTips = True
+                    ts.Dock = DockStyle.Top
+                    ts.ShowItemToolTips = True
                 Case 1
-                    CType(ts, Windows.Forms.ToolStrip).Dock = DockStyle.Bottom
-                    CType(ts, Windows.Forms.ToolStrip).ShowItemToolTips = False
+                    ts.Dock = DockStyle.Bottom
+                    ts.ShowItemToolTips = False
                 Case 2
-                    CType(ts, Windows.Forms.ToolStrip).Dock = DockStyle.Left
-                    CType(ts, Windows.Forms.ToolStrip).ShowItemToolTips = True
+                    ts.Dock = DockStyle.Left
+                    ts.ShowItemToolTips = True
                 Case 3
-                    CType(ts, Windows.Forms.ToolStrip).Dock = DockStyle.Right
-                    CType(ts, Windows.Forms.ToolStrip).ShowItemToolTips = True
+                    ts.Dock = DockStyle.Right
+                    ts.ShowItemToolTips = True
             End Select
             set_button_widths()
             If savesettings Then save_dbamdi_options()
@@ -476,8 +476,8 @@ errhand:
             menstate(q).Visible = b_bt_selected
         Next q
         'setup
-        _menalign_0.Checked = (CType(ts, Windows.Forms.ToolStrip).Dock = DockStyle.Top)
-        _menalign_1.Checked = (CType(ts, Windows.Forms.ToolStrip).Dock = DockStyle.Bottom)
+        _menalign_0.Checked = (ts.Dock = DockStyle.Top)
+        _menalign_1.Checked = (ts.Dock = DockStyle.Bottom)
         menalign2.Checked = ts.Dock = DockStyle.Left
         menalign3.Checked = ts.Dock = DockStyle.Right
 
