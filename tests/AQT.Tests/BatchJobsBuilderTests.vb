@@ -128,7 +128,7 @@ Public Class BatchJobsBuilderTests
     Public Sub QueryBuilder_new_column_taken_as_offered_is_added_to_the_query()
         Dim ex = Connect("AQTMariaDB")
         OnUi(Sub()
-                 For Each s In {"DROP TABLE IF EXISTS h2_cols", "CREATE TABLE h2_cols (id INTEGER, amt INTEGER)"}
+                 For Each s In {"DROP TABLE IF EXISTS qbnew_cols", "CREATE TABLE qbnew_cols (id INTEGER, amt INTEGER)"}
                      ex.db.dbobj.CreateQuery(-1).ExecDirect(s)
                  Next
                  If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
@@ -138,7 +138,7 @@ Public Class BatchJobsBuilderTests
                           Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
                       End Function)
         Dim gui = OnUi(Function()
-                           sw.ec.Text = "SELECT amt FROM h2_cols"
+                           sw.ec.Text = "SELECT amt FROM qbnew_cols"
                            sw.mengui.PerformClick()
                            Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
                        End Function)
@@ -168,11 +168,11 @@ Public Class BatchJobsBuilderTests
     <Fact>
     Public Sub Script_split_keeps_a_line_comment_in_its_statement_and_ends_statements_at_go()
         Dim r = OnUi(Function()
-                         Dim semi = AQT.Module2.SplitSQLIntoStmts("SELECT id -- the key" & vbCrLf & "FROM g6_t;" & vbCrLf & "SELECT 2;", Nothing, ";")
+                         Dim semi = AQT.Module2.SplitSQLIntoStmts("SELECT id -- the key" & vbCrLf & "FROM stsplit_t;" & vbCrLf & "SELECT 2;", Nothing, ";")
                          Dim go = AQT.Module2.SplitSQLIntoStmts("SELECT 1" & vbCrLf & "go" & vbCrLf & "SELECT 2" & vbCrLf & "go", Nothing, "go")
                          Return New With {.Semi = semi.Cast(Of String).ToArray(), .Go = go.Cast(Of String).ToArray()}
                      End Function)
-        Assert.Equal({"SELECT id -- the key" & vbCrLf & "FROM g6_t", "SELECT 2"}, r.Semi)
+        Assert.Equal({"SELECT id -- the key" & vbCrLf & "FROM stsplit_t", "SELECT 2"}, r.Semi)
         Assert.Equal({"SELECT 1", "SELECT 2"}, r.Go)
     End Sub
 

@@ -78,7 +78,7 @@ Public Class BatchSessionTests
         StartProgram()
         Dim run = OnUi(Function()
                            AQT.Module1.ExitCode = 0
-                           Dim ok = AQT.Modbatch.process_batch_file(Nothing, IO.Path.Combine(IO.Path.GetTempPath(), "h3_missing.sql"), ";", 1, New AQT.ModExport.export_options_type(False), False, Nothing)
+                           Dim ok = AQT.Modbatch.process_batch_file(Nothing, IO.Path.Combine(IO.Path.GetTempPath(), "nofile_batch.sql"), ";", 1, New AQT.ModExport.export_options_type(False), False, Nothing)
                            Dim code = AQT.Module1.ExitCode
                            AQT.Module1.ExitCode = 0
                            Return {CStr(ok), CStr(code)}

@@ -117,22 +117,22 @@ Public Class CompareDropTests
     <Fact>
     Public Sub Compare_keeps_only_differences_ticked_and_applied()
         Dim pg = Connect("AQTPostgres")
-        For Each stmt In {"drop schema if exists g7_a cascade", "drop schema if exists g7_b cascade", "create schema g7_a", "create schema g7_b",
-                         "create table g7_a.g7_t1 (id int)", "create table g7_b.g7_t1 (id int)",
-                         "create table g7_a.g7_t2 (id int, name varchar(20))", "create table g7_b.g7_t2 (id int)"}
+        For Each stmt In {"drop schema if exists cdiff_a cascade", "drop schema if exists cdiff_b cascade", "create schema cdiff_a", "create schema cdiff_b",
+                         "create table cdiff_a.cdiff_t1 (id int)", "create table cdiff_b.cdiff_t1 (id int)",
+                         "create table cdiff_a.cdiff_t2 (id int, name varchar(20))", "create table cdiff_b.cdiff_t2 (id int)"}
             Assert.Equal("", Exec(pg, stmt))
         Next
         Extended("AQTPostgres", Sub(ex)
                                     OnUi(Sub() ex.GetType().GetMethod("menreftv_Click", Priv).Invoke(ex, {Nothing, EventArgs.Empty}))
-                                    Choose(ex, "g7_a", "g7_t1")
+                                    Choose(ex, "cdiff_a", "cdiff_t1")
                                     AdminClick(ex, "Compare Tables")
                                     Dim shown = OnUi(Function()
                                                          Dim c = Application.OpenForms.OfType(Of AQT.admcompare)().Last()
                                                          CType(Member(c, "_optcomp_1"), RadioButton).Checked = True
                                                          Dim creator As String() = Member(c, "creator")
-                                                         creator(0) = "g7_a" : creator(1) = "g7_b"
-                                                         CType(Member(c, "_txtschema_0"), TextBox).Text = "g7_a"
-                                                         CType(Member(c, "_txtschema_1"), TextBox).Text = "g7_b"
+                                                         creator(0) = "cdiff_a" : creator(1) = "cdiff_b"
+                                                         CType(Member(c, "_txtschema_0"), TextBox).Text = "cdiff_a"
+                                                         CType(Member(c, "_txtschema_1"), TextBox).Text = "cdiff_b"
                                                          CType(Member(c, "chkrpts"), CheckBox).Checked = False
                                                          Click(c, "chkdiff_Click")
                                                          Click(c, "comcomp_Click")
@@ -143,8 +143,8 @@ Public Class CompareDropTests
                                                      End Function)
                                     Assert.Equal("True|1/2", shown)
                                 End Sub)
-        Exec(pg, "drop schema if exists g7_a cascade")
-        Exec(pg, "drop schema if exists g7_b cascade")
+        Exec(pg, "drop schema if exists cdiff_a cascade")
+        Exec(pg, "drop schema if exists cdiff_b cascade")
     End Sub
 
 End Class

@@ -174,24 +174,24 @@ Public Class CompareResyncTests
     <Fact>
     Public Sub CompareObjects_resync_file_per_table_holds_the_create_of_a_table_only_in_the_first_schema()
         Dim pg = Connect("AQTPostgres")
-        Assert.Equal("", Exec(pg, "DROP SCHEMA IF EXISTS h4_a CASCADE", "DROP SCHEMA IF EXISTS h4_b CASCADE", "CREATE SCHEMA h4_a", "CREATE SCHEMA h4_b",
-                              "CREATE TABLE h4_a.h4_t0 (id INTEGER)", "CREATE TABLE h4_a.h4_t1 (id INTEGER)", "CREATE TABLE h4_b.h4_t1 (id INTEGER, extra INTEGER)"))
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "h4_" & Guid.NewGuid.ToString("N"))
+        Assert.Equal("", Exec(pg, "DROP SCHEMA IF EXISTS rsfile_a CASCADE", "DROP SCHEMA IF EXISTS rsfile_b CASCADE", "CREATE SCHEMA rsfile_a", "CREATE SCHEMA rsfile_b",
+                              "CREATE TABLE rsfile_a.rsfile_t0 (id INTEGER)", "CREATE TABLE rsfile_a.rsfile_t1 (id INTEGER)", "CREATE TABLE rsfile_b.rsfile_t1 (id INTEGER, extra INTEGER)"))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "rsfile_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
         Dim regtype = OnUi(Function() AQT.ModLicense.regtype)
         OnUi(Sub() AQT.ModLicense.regtype = "X")
         Try
-            Dim f = CompareWindow(pg, IO.Path.Combine(dir, "report.txt"), IO.Path.Combine(dir, "<table>.sql"), "h4")
+            Dim f = CompareWindow(pg, IO.Path.Combine(dir, "report.txt"), IO.Path.Combine(dir, "<table>.sql"), "rsfile")
             OnUi(Sub()
                      f.GetType().GetMethod("comcomp_Click", Priv).Invoke(f, {Nothing, EventArgs.Empty})
                      f.Close()
                  End Sub)
-            Dim t0 = IO.Path.Combine(dir, "h4_t0.sql")
+            Dim t0 = IO.Path.Combine(dir, "rsfile_t0.sql")
             Assert.True(IO.File.Exists(t0), String.Join(", ", IO.Directory.GetFiles(dir).Select(AddressOf IO.Path.GetFileName)))
-            Assert.Contains("create table h4_b.h4_t0", IO.File.ReadAllText(t0))
+            Assert.Contains("create table rsfile_b.rsfile_t0", IO.File.ReadAllText(t0))
         Finally
             OnUi(Sub() AQT.ModLicense.regtype = regtype)
-            Exec(pg, "DROP SCHEMA IF EXISTS h4_a CASCADE", "DROP SCHEMA IF EXISTS h4_b CASCADE")
+            Exec(pg, "DROP SCHEMA IF EXISTS rsfile_a CASCADE", "DROP SCHEMA IF EXISTS rsfile_b CASCADE")
             IO.Directory.Delete(dir, True)
         End Try
     End Sub

@@ -119,14 +119,14 @@ Public Class DataJobsTests
         WatchErrors()
         Dim tab = Connect("AQTMariaDB")
         Dim db As AQT.AQTDatabase = tab.db
-        MakeTable(db, "h1_comp1", "1=one", "2=two")
-        MakeTable(db, "h1_comp2", "1=one", "2=deux")
+        MakeTable(db, "dcdelay_comp1", "1=one", "2=two")
+        MakeTable(db, "dcdelay_comp2", "1=one", "2=deux")
         Dim result = OnUi(Function()
                               AQT.ModComp.datacomp_options = New AQT.datacomp_options_type(False)
-                              GetType(AQT.dbatab).GetMethod("compare_data", Priv).Invoke(tab, {SampleDb, "h1_comp1"})
+                              GetType(AQT.dbatab).GetMethod("compare_data", Priv).Invoke(tab, {SampleDb, "dcdelay_comp1"})
                               Dim f = AQT.My.MyProject.Forms.dbadatacomp
                               Application.DoEvents()
-                              f._txttable_1.Text = AQT.Module1.get_tabname(db, SampleDb, "h1_comp2", True, "", False, False, "")
+                              f._txttable_1.Text = AQT.Module1.get_tabname(db, SampleDb, "dcdelay_comp2", True, "", False, False, "")
                               GetType(AQT.dbadatacomp).GetMethod("_txttable_1_Leave", Priv).Invoke(f, {f, EventArgs.Empty})
                               ' the user clears the two-pass delay box
                               f.txttwopassd.Text = ""
@@ -194,7 +194,7 @@ Public Class DataJobsTests
     <Fact>
     Public Sub Json_file_read_for_a_load_keeps_the_fields_after_an_empty_array()
         StartProgram()
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h3_rows.json")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "jsonarr_rows.json")
         IO.File.WriteAllText(file, "{""rows"":[{""id"":1,""tags"":[],""name"":""ann""},{""id"":2,""tags"":[],""name"":""bob""}]}")
         ' what the Load window's JSON file box reads: the file, its "rows" array and the array's columns
         Dim read = OnUi(Function()
@@ -211,7 +211,7 @@ Public Class DataJobsTests
     <Fact>
     Public Sub File_compare_finds_the_first_differing_byte_and_decimal_columns_match()
         StartProgram()
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "g2_filecomp")
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "fcmp_files")
         IO.Directory.CreateDirectory(dir)
         Dim f1 = IO.Path.Combine(dir, "a.out"), f2 = IO.Path.Combine(dir, "b.out")
         Dim size As Integer

@@ -200,7 +200,7 @@ Public Class DataWindowTests
     ''' <summary>The filter window (Tools > Query) takes a search value beginning with "not" as the value, and "not blank" as not empty.</summary>
     <Fact>
     Public Sub FilterWindow_takes_notes_as_a_value_and_not_blank_as_not_empty()
-        Dim w = DisplayTable("h3_dwfilter")
+        Dim w = DisplayTable("filtnot_data")
         Dim filters = OnUi(Function()
                                w.menquery.PerformClick()
                                Dim q = AQT.My.MyProject.Forms.frmquery
@@ -233,7 +233,7 @@ Public Class DataWindowTests
 
     <Fact>
     Public Sub DataFormat_hidden_column_comes_back_with_UnhideLast()
-        Dim w = DisplayTable("h1_format")
+        Dim w = DisplayTable("unhide_data")
         MdiForm.BeginInvoke(Sub() w.mendataformat.PerformClick())
         Dim f = AdminHost.WaitForDialog(Of AQT.dbadataformat)()
         OnUi(Sub()

@@ -294,10 +294,10 @@ Public Class ExplorerTests
     <InlineData("AQTPostgres")>
     Public Sub Find_text_passes_over_a_table_with_no_text_columns(dsn As String)
         Dim ex = Explorer(dsn)
-        Exec(ex, "DROP TABLE IF EXISTS h5_nums")
-        Exec(ex, "CREATE TABLE h5_nums (id INTEGER NOT NULL PRIMARY KEY, qty INTEGER)")
+        Exec(ex, "DROP TABLE IF EXISTS notext_nums")
+        Exec(ex, "CREATE TABLE notext_nums (id INTEGER NOT NULL PRIMARY KEY, qty INTEGER)")
         Explorer(dsn)
-        SelectObject(ex, "h5_nums")
+        SelectObject(ex, "notext_nums")
         Dim found = OnUi(Function()
                              Click(ex, "menfindtext_Click")
                              Dim f = AQT.My.MyProject.Forms.dbafind
@@ -305,9 +305,9 @@ Public Class ExplorerTests
                              Click(f, "comsearch_Click")
                              Dim tables = GridRows(Member(f, "xgtables"))
                              f.Close()
-                             Return tables.Where(Function(r) r.Contains("|h5_nums|")).ToList()
+                             Return tables.Where(Function(r) r.Contains("|notext_nums|")).ToList()
                          End Function)
-        Assert.Equal({"True|h5_nums|TABLE|0 of 2|0|No columns of the chosen types to search"}, found.ToArray)
+        Assert.Equal({"True|notext_nums|TABLE|0 of 2|0|No columns of the chosen types to search"}, found.ToArray)
     End Sub
 
     <Theory>

@@ -155,8 +155,8 @@ Public Class ExportCompareTests
     <Fact>
     Public Sub InsertColumnNames_copied_from_a_table_replace_the_names()
         Dim explorer = Connect("AQTPostgres")
-        Dim source = NewTable(explorer, "h5_ics_", "id INTEGER, name VARCHAR(20)", {})
-        Dim target = NewTable(explorer, "h5_ict_", "tid INTEGER, tname VARCHAR(20)", {})
+        Dim source = NewTable(explorer, "xicn_src_", "id INTEGER, name VARCHAR(20)", {})
+        Dim target = NewTable(explorer, "xicn_tgt_", "tid INTEGER, tname VARCHAR(20)", {})
         Try
             SelectTable(explorer, "public", source)
             MdiForm.BeginInvoke(Sub() Handler(explorer, "menexport_Click"))
@@ -296,9 +296,9 @@ Public Class ExportCompareTests
     <Fact>
     Public Sub ExportHistory_opened_from_another_file_lists_that_file_s_jobs()
         Dim explorer = Connect("AQTPostgres")
-        Dim dir = NewDir("h5_xh_")
-        Dim file = dir.Replace("\", "/") & "/h5_hist.txt"
-        IO.File.WriteAllText(file, "2026-01-01 10:00:00;out.csv;;3;aqtsample;;;;h5_joba.bat;1;;N" & vbCrLf)
+        Dim dir = NewDir("xhfile_")
+        Dim file = dir.Replace("\", "/") & "/xhfile_hist.txt"
+        IO.File.WriteAllText(file, "2026-01-01 10:00:00;out.csv;;3;aqtsample;;;;xhfile_joba.bat;1;;N" & vbCrLf)
         Try
             Dim hist = OnUi(Function()
                                 Handler(explorer, "menexphist_Click")
@@ -310,7 +310,7 @@ Public Class ExportCompareTests
                                 hist.Close()
                                 Return r
                             End Function)
-            Assert.Equal({"All", "h5_joba"}, jobs)
+            Assert.Equal({"All", "xhfile_joba"}, jobs)
         Finally
             IO.Directory.Delete(dir.Replace("\", "/"), True)
         End Try
@@ -471,7 +471,7 @@ Public Class ExportCompareTests
 
     ''' <summary>Runs an export script statement ($dir stands for a new directory) and its query through the program's script runner, error dialogs answered with OK; the directory.</summary>
     Private Shared Function RunExportScript(ByVal explorer As AQT.dbatab, ByVal export As String, ByVal sql As String) As String
-        Dim dir = NewDir("xg3_").Replace("\", "/")
+        Dim dir = NewDir("xstmt_").Replace("\", "/")
         Dim result = "", ok As Boolean
         Dim errors = AdminHost.ErrorsOf(Sub() OnUi(Sub()
                                                        Dim stmts As New Collection From {export.Replace("$dir", dir), sql}
@@ -496,7 +496,7 @@ Public Class ExportCompareTests
     <Fact>
     Public Sub ExportScript_to_json_split_by_file_limit_writes_valid_json_in_every_file()
         Dim explorer = Connect("AQTPostgres")
-        Dim dir = RunExportScript(explorer, "--aqt export,file=$dir/h3_rows.json,type=json,multfiles=yes,filelimit=1,prompt=no", "SELECT 1 AS id UNION ALL SELECT 2")
+        Dim dir = RunExportScript(explorer, "--aqt export,file=$dir/xjson_rows.json,type=json,multfiles=yes,filelimit=1,prompt=no", "SELECT 1 AS id UNION ALL SELECT 2")
         Try
             Dim files = IO.Directory.GetFiles(dir, "*.json")
             Assert.Equal(2, files.Length)
@@ -523,16 +523,16 @@ Public Class ExportCompareTests
     <Fact>
     Public Sub ExportData_to_native_Excel_without_an_extension_names_the_file_xlsx()
         Dim explorer = Connect("AQTPostgres")
-        Dim table = NewTable(explorer, "h7_xl_", "id INTEGER", {({"1"})})
-        Dim dir = NewDir("h7_xl_")
+        Dim table = NewTable(explorer, "xlnat_", "id INTEGER", {({"1"})})
+        Dim dir = NewDir("xlnat_")
         Try
             SelectTable(explorer, "public", table)
-            ExportDialog(explorer, "excel", dir & "\h7_book",
+            ExportDialog(explorer, "excel", dir & "\xlnat_book",
                          Sub(d)
                              d.chkxlnative.Checked = True
                              d.comrun.PerformClick()
                          End Sub)
-            Assert.Equal({"h7_book.xlsx"}, IO.Directory.GetFiles(dir.Replace("\", "/")).Select(Function(f) IO.Path.GetFileName(f)).ToArray())
+            Assert.Equal({"xlnat_book.xlsx"}, IO.Directory.GetFiles(dir.Replace("\", "/")).Select(Function(f) IO.Path.GetFileName(f)).ToArray())
         Finally
             Drop(explorer, table)
             IO.Directory.Delete(dir.Replace("\", "/"), True)

@@ -107,17 +107,17 @@ Public Class FormsTests
     <Fact>
     Public Sub AdminConfigUserFileKeepsAUserActionWithoutParameters()
         StartProgram()
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h4_" & Guid.NewGuid.ToString("N") & ".cfg")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "uadm_" & Guid.NewGuid.ToString("N") & ".cfg")
         Dim regtype = OnUi(Function() AQT.ModLicense.regtype)
         OnUi(Sub() AQT.ModLicense.regtype = "X")
         Try
             OnUi(Sub()
                      Dim act As New AQT.AQTCfgActions
-                     act.admactions.Add(New AQT.admactionobj With {.title = "h4 entry", .actiontype = "M", .user_entry = True})
+                     act.admactions.Add(New AQT.admactionobj With {.title = "uadm entry", .actiontype = "M", .user_entry = True})
                      AQT.sysadmin.write_admin_info(act, file, True)
                  End Sub)
             Assert.True(IO.File.Exists(file), "the user admin file was deleted")
-            Assert.StartsWith("action;;h4 entry;M;", IO.File.ReadAllText(file))
+            Assert.StartsWith("action;;uadm entry;M;", IO.File.ReadAllText(file))
         Finally
             OnUi(Sub() AQT.ModLicense.regtype = regtype)
             IO.File.Delete(file)

@@ -343,15 +343,15 @@ Public Class GridStandInTests
 
     ' ---- a pivot that sums the grid's first column ----
 
-    ''' <summary>A pivot whose analysis column is the grid's first column sums it: g6_pivot (id, name, amount) grouped by amount, pivoted on name, summing id.</summary>
+    ''' <summary>A pivot whose analysis column is the grid's first column sums it: pivsum_data (id, name, amount) grouped by amount, pivoted on name, summing id.</summary>
     <Fact>
     Public Sub Pivot_sums_the_first_column_when_it_is_the_analysis_column()
-        Exec("DROP TABLE IF EXISTS g6_pivot")
-        Exec("CREATE TABLE g6_pivot (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
-        Insert("g6_pivot", {"1", "one", "1.50"}, {"2", "two", "2.00"}, {"3", "one", "3.00"})
+        Exec("DROP TABLE IF EXISTS pivsum_data")
+        Exec("CREATE TABLE pivsum_data (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
+        Insert("pivsum_data", {"1", "one", "1.50"}, {"2", "two", "2.00"}, {"3", "one", "3.00"})
         Dim ex = Explorer()
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(ex, "xgtab"))
-        OnUi(Sub() ex.txtfilter.Text = "g6_pivot")
+        OnUi(Sub() ex.txtfilter.Text = "pivsum_data")
         Pump()
         Try
             ClickRow(g, 0)
@@ -391,20 +391,20 @@ Public Class GridStandInTests
                  pivot.Close()
                  w.Close()
              End Sub)
-        Exec("DROP TABLE IF EXISTS g6_pivot")
+        Exec("DROP TABLE IF EXISTS pivsum_data")
         Assert.True(asked > 0, "no pivot dialog came up")
         Assert.Equal({"1", "2", "3"}, totals)
     End Sub
 
-    ''' <summary>OK refused by the pivot dialog (analysis column = group column), then Cancel: no pivot runs. Table h7_pivot (id, name, amount).</summary>
+    ''' <summary>OK refused by the pivot dialog (analysis column = group column), then Cancel: no pivot runs. Table pivref_data (id, name, amount).</summary>
     <Fact>
     Public Sub Pivot_cancelled_after_a_refused_OK_opens_no_result_window()
-        Exec("DROP TABLE IF EXISTS h7_pivot")
-        Exec("CREATE TABLE h7_pivot (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
-        Insert("h7_pivot", {"1", "one", "1.50"}, {"2", "two", "2.00"})
+        Exec("DROP TABLE IF EXISTS pivref_data")
+        Exec("CREATE TABLE pivref_data (id INTEGER PRIMARY KEY, name VARCHAR(20), amount DECIMAL(10,2))")
+        Insert("pivref_data", {"1", "one", "1.50"}, {"2", "two", "2.00"})
         Dim ex = Explorer()
         Dim g As Xceed.Grid.GridControl = OnUi(Function() Member(ex, "xgtab"))
-        OnUi(Sub() ex.txtfilter.Text = "h7_pivot")
+        OnUi(Sub() ex.txtfilter.Text = "pivref_data")
         Pump()
         Try
             ClickRow(g, 0)
@@ -445,7 +445,7 @@ Public Class GridStandInTests
                  Next
                  w.Close()
              End Sub)
-        Exec("DROP TABLE IF EXISTS h7_pivot")
+        Exec("DROP TABLE IF EXISTS pivref_data")
         Assert.True(asked > 0, "no pivot dialog came up")
         Assert.Contains(Messages.Skip(before), Function(m) m.Contains("Analysis column cannot be the same as a Group column"))
         Assert.Empty(added)

@@ -43,10 +43,10 @@ Public Class LoadErrorChoiceTests
     <Fact>
     Public Sub Create_new_table_is_cleared_on_a_new_window()
         Dim ex = Connect("AQTMariaDB")
-        Sql(ex, "DROP TABLE IF EXISTS h6_opt", "CREATE TABLE h6_opt (id INTEGER)")
+        Sql(ex, "DROP TABLE IF EXISTS lnewtab_t", "CREATE TABLE lnewtab_t (id INTEGER)")
         OnUi(Sub() AQT.ModLoad.load_options.create_table = True)
         Dim shown = OnUi(Function()
-                             GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", SampleDb, "h6_opt"})
+                             GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", SampleDb, "lnewtab_t"})
                              Dim f = AQT.My.MyProject.Forms.dbaload
                              Application.DoEvents()
                              Dim s = f.chkcreate.Checked & "/" & AQT.ModLoad.load_options.create_table
@@ -60,11 +60,11 @@ Public Class LoadErrorChoiceTests
     <Fact>
     Public Sub Insert_puts_the_new_mapping_row_above_the_current_row()
         Dim ex = Connect("AQTMariaDB")
-        Sql(ex, "DROP TABLE IF EXISTS h6_ins", "CREATE TABLE h6_ins (id INTEGER, name VARCHAR(20), city VARCHAR(20))")
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h6_ins.csv")
+        Sql(ex, "DROP TABLE IF EXISTS lmapins_t", "CREATE TABLE lmapins_t (id INTEGER, name VARCHAR(20), city VARCHAR(20))")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "lmapins_t.csv")
         IO.File.WriteAllText(file, "id,name,city" & vbLf & "1,ann,rome" & vbLf)
         Dim rows = OnUi(Function()
-                            GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", SampleDb, "h6_ins"})
+                            GetType(AQT.dbatab).GetMethod("load_data", Priv, Nothing, {GetType(String), GetType(String), GetType(String)}, Nothing).Invoke(ex, {"T", SampleDb, "lmapins_t"})
                             Dim f = AQT.My.MyProject.Forms.dbaload
                             Application.DoEvents()
                             f.tvsource.SelectedNode = f.tvsource.Nodes.Find("F", True)(0)

@@ -69,20 +69,20 @@ Public Class LoadMultOptionsTests
     <Fact>
     Public Sub Loadmult_create_mode_makes_a_column_of_numbers_and_dates_character()
         Dim ex = Connect("AQTPostgres")
-        Sql(ex, "DROP TABLE IF EXISTS public.g3_mix")
-        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "g3_mix_" & Guid.NewGuid.ToString("N"))
+        Sql(ex, "DROP TABLE IF EXISTS public.lmixed_vals")
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "lmixed_vals_" & Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(dir)
-        IO.File.WriteAllText(IO.Path.Combine(dir, "g3_mix.csv"), "v" & vbLf & "1" & vbLf & "2020-01-05" & vbLf)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "lmixed_vals.csv"), "v" & vbLf & "1" & vbLf & "2020-01-05" & vbLf)
         Try
             Dim res = ""
             Dim errors = ErrorsOf(Sub() res = OnUi(Function()
                                                Dim db As AQT.AQTDatabase = ex.db, newdb As AQT.AQTDatabase = Nothing
                                                Dim r As String = ""
-                                               Return AQT.Module2.interpret_aqtcomm("--aqt loadmult,dbs=" & ex.db.name & ",schema=public,source_type=F,dir=" & dir & ",filetype=csv,filter=g3_mix,createmode=yes,showrpt=0", db, newdb, r) & r
+                                               Return AQT.Module2.interpret_aqtcomm("--aqt loadmult,dbs=" & ex.db.name & ",schema=public,source_type=F,dir=" & dir & ",filetype=csv,filter=lmixed_vals,createmode=yes,showrpt=0", db, newdb, r) & r
                                            End Function))
-            Assert.True({"1", "2020-01-05"}.SequenceEqual(Values(ex, "SELECT v FROM public.g3_mix ORDER BY v")), res & " / " & String.Join(" / ", errors))
+            Assert.True({"1", "2020-01-05"}.SequenceEqual(Values(ex, "SELECT v FROM public.lmixed_vals ORDER BY v")), res & " / " & String.Join(" / ", errors))
         Finally
-            Sql(ex, "DROP TABLE IF EXISTS public.g3_mix")
+            Sql(ex, "DROP TABLE IF EXISTS public.lmixed_vals")
             IO.Directory.Delete(dir, True)
         End Try
     End Sub

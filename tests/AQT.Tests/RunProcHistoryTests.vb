@@ -90,9 +90,9 @@ Public Class RunProcHistoryTests
     <Fact>
     Public Sub History_saved_to_a_file_keeps_every_entry_shown()
         Dim ex = Connect("AQTPostgres")
-        Sql(ex, "DROP SCHEMA IF EXISTS h7_sch CASCADE", "CREATE SCHEMA h7_sch",
-            "CREATE PROCEDURE h7_sch.h7_addp(IN a INTEGER, INOUT b INTEGER) LANGUAGE plpgsql AS $$ BEGIN b := a + b; END $$")
-        SelectObject(ex, "Procedures", "h7_sch", "h7_addp")
+        Sql(ex, "DROP SCHEMA IF EXISTS phsave_sch CASCADE", "CREATE SCHEMA phsave_sch",
+            "CREATE PROCEDURE phsave_sch.phsave_addp(IN a INTEGER, INOUT b INTEGER) LANGUAGE plpgsql AS $$ BEGIN b := a + b; END $$")
+        SelectObject(ex, "Procedures", "phsave_sch", "phsave_addp")
         Dim f = OpenRunProcedure(ex)
         For Each b In {"2", "4"}
             OnUi(Sub()
@@ -102,7 +102,7 @@ Public Class RunProcHistoryTests
                  End Sub)
             Run(f)
         Next
-        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "h7_hist_" & Guid.NewGuid.ToString("N").Substring(0, 8) & ".txt")
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "phsave_hist_" & Guid.NewGuid.ToString("N").Substring(0, 8) & ".txt")
         OnUi(Sub() f.BeginInvoke(New Action(Sub() Click(f, "menhist_Click"))))
         Dim hist = WaitForDialog(Of AQT.dbaprochist)()
         ' Save As writes the grid's rows to the file chosen

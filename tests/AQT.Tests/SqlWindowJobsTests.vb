@@ -192,7 +192,7 @@ Public Class SqlWindowJobsTests
     <Fact>
     Public Sub History_filter_with_a_minus_hides_the_runs_that_hold_the_text()
         Dim w = SqlWindow()
-        Dim hidden = "SELECT name AS h5_neg FROM " & table & " WHERE id = 2"
+        Dim hidden = "SELECT name AS negfilt_col FROM " & table & " WHERE id = 2"
         OnUi(Sub()
                  w.ec.Text = "SELECT name FROM " & table & " WHERE id = 1"
                  w.menrunquery.PerformClick()
@@ -204,14 +204,14 @@ Public Class SqlWindowJobsTests
         Dim shown = OnUi(Function()
                              Dim hist = Application.OpenForms.OfType(Of AQT.dbahist).Last()
                              Dim xg = CType(Member(hist, "xgHist"), Xceed.Grid.GridControl)
-                             CType(Member(hist, "txtfilter"), TextBox).Text = "-h5_neg"
+                             CType(Member(hist, "txtfilter"), TextBox).Text = "-negfilt_col"
                              Handler(hist, "btnfiltgo_Click")
                              Dim r = xg.DataRows.Cast(Of Xceed.Grid.DataRow).Where(Function(d) d.Visible).Select(Function(d) CStr(d.Cells(2).Value)).ToList()
                              hist.Close()
                              Return r
                          End Function)
         Assert.NotEmpty(shown)
-        Assert.DoesNotContain(shown, Function(s) s.Contains("h5_neg"))
+        Assert.DoesNotContain(shown, Function(s) s.Contains("negfilt_col"))
     End Sub
 
     <Fact>
@@ -330,7 +330,7 @@ Public Class SqlWindowJobsTests
         OnUi(Sub() w.ec.Text = "SELECT id FROM " & table & " WHERE id = 2")
         Dim add = Dialog(Of AQT.dbabatchadd)(w, "menbatch_Click")
         OnUi(Sub()
-                 CType(Member(add, "txtname"), TextBox).Text = "g8_filemode_job"
+                 CType(Member(add, "txtname"), TextBox).Text = "bjfmode_job"
                  Dim nxt = CType(Member(add, "btnnext"), Button)
                  Dim mode = CType(Member(add, "cmbfilemode"), ComboBox)
                  nxt.PerformClick()               ' name, to the SQL step
@@ -343,7 +343,7 @@ Public Class SqlWindowJobsTests
                  CType(Member(add, "btnsave"), Button).PerformClick()
              End Sub)
         Pump(1000)
-        Dim files = IO.Directory.GetFiles(Environment.GetEnvironmentVariable("HOME"), "g8_filemode_job*", IO.SearchOption.AllDirectories)
+        Dim files = IO.Directory.GetFiles(Environment.GetEnvironmentVariable("HOME"), "bjfmode_job*", IO.SearchOption.AllDirectories)
         Assert.Contains(files, Function(f) IO.File.ReadAllText(f).Contains("filemode=new"))
         Assert.DoesNotContain(files, Function(f) IO.File.ReadAllText(f).Contains("filemode=replace"))
     End Sub
