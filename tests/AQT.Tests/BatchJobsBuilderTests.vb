@@ -5,8 +5,6 @@
 Public Class BatchJobsBuilderTests
     Inherits AdminHost
 
-    Private Const Flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
     ''' <summary>Opens Tools > Manage Batch Jobs of the explorer and gives the job names it lists.</summary>
     Private Shared Function OpenJobs(ByVal ex As AQT.dbatab) As String()
         Return OnUi(Function()
@@ -55,7 +53,7 @@ Public Class BatchJobsBuilderTests
         OnUi(Sub()
                  Dim jobs = AQT.My.MyProject.Forms.dbajobs
                  Dim row = jobs.xgJobs.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "bjb_job")
-                 Dim history = CStr(jobs.GetType().GetField("job_history_filename", Flags).GetValue(jobs))
+                 Dim history = CStr(jobs.GetType().GetField("job_history_filename", Priv).GetValue(jobs))
                  AQT.Modbatch.DeleteJob(row.Tag, False, history)
                  jobs.Close()
              End Sub)
@@ -73,7 +71,7 @@ Public Class BatchJobsBuilderTests
                  If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
              End Sub)
         Dim sw = OnUi(Function()
-                          ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
+                          ex.GetType().GetMethod("mensql_Click", Priv).Invoke(ex, {ex.mensql, EventArgs.Empty})
                           Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
                       End Function)
         Dim gui = OnUi(Function()
@@ -84,7 +82,7 @@ Public Class BatchJobsBuilderTests
         Pump()
         ' Edit WITH on the table's row, answered with the new column list
         OnUi(Sub()
-                 Dim xgtabs As Xceed.Grid.GridControl = gui.GetType().GetProperty("xgtabs", Flags).GetValue(gui)
+                 Dim xgtabs As Xceed.Grid.GridControl = gui.GetType().GetProperty("xgtabs", Priv).GetValue(gui)
                  gui.sstab.SelectedIndex = 1
                  xgtabs.CurrentRow = xgtabs.DataRows(0)
                  ' the Edit WITH button stands on the page of the statement type
@@ -134,7 +132,7 @@ Public Class BatchJobsBuilderTests
                  If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
              End Sub)
         Dim sw = OnUi(Function()
-                          ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
+                          ex.GetType().GetMethod("mensql_Click", Priv).Invoke(ex, {ex.mensql, EventArgs.Empty})
                           Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
                       End Function)
         Dim gui = OnUi(Function()
@@ -152,7 +150,7 @@ Public Class BatchJobsBuilderTests
                                                   d.comok.PerformClick()
                                               End Sub
                            t.Start()
-                           gui.GetType().GetMethod("comnewcol_Click", Flags).Invoke(gui, {gui.comnewcol, EventArgs.Empty})
+                           gui.GetType().GetMethod("comnewcol_Click", Priv).Invoke(gui, {gui.comnewcol, EventArgs.Empty})
                            Return gui.ec.Text
                        End Function)
         OnUi(Sub()

@@ -6,8 +6,6 @@
 Public Class RelatedTablesTests
     Inherits AdminHost
 
-    Private Const Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance
-
     <Fact>
     Public Sub RelatedTables_on_a_MariaDB_table_named_without_schema_adds_the_table_with_its_foreign_key()
         Dim ex = Connect("AQTMariaDB")
@@ -24,7 +22,7 @@ Public Class RelatedTablesTests
              End Sub)
         ' SQL window > Query Builder with the table named without schema, then Related Tables
         Dim gui = OnUi(Function()
-                           ex.GetType().GetMethod("mensql_Click", Flags).Invoke(ex, {ex.mensql, EventArgs.Empty})
+                           ex.GetType().GetMethod("mensql_Click", Priv).Invoke(ex, {ex.mensql, EventArgs.Empty})
                            Dim sw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
                            sw.ec.Text = "select * from rel_cust"
                            sw.mengui.PerformClick()
