@@ -126,7 +126,7 @@ Public Class BatchJobsBuilderTests
     Public Sub QueryBuilder_new_column_taken_as_offered_is_added_to_the_query()
         Dim ex = Connect("AQTMariaDB")
         OnUi(Sub()
-                 For Each s In {"DROP TABLE IF EXISTS qbnew_cols", "CREATE TABLE qbnew_cols (id INTEGER, amt INTEGER)"}
+                 For Each s In {"DROP TABLE IF EXISTS bjb_newcols", "CREATE TABLE bjb_newcols (id INTEGER, amt INTEGER)"}
                      ex.db.dbobj.CreateQuery(-1).ExecDirect(s)
                  Next
                  If ex.db.dbobj.InTransaction Then ex.db.dbobj.Commit()
@@ -136,7 +136,7 @@ Public Class BatchJobsBuilderTests
                           Return CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
                       End Function)
         Dim gui = OnUi(Function()
-                           sw.ec.Text = "SELECT amt FROM qbnew_cols"
+                           sw.ec.Text = "SELECT amt FROM bjb_newcols"
                            sw.mengui.PerformClick()
                            Return Application.OpenForms.OfType(Of AQT.dbagui)().Last()
                        End Function)
