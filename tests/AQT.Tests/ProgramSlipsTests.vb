@@ -41,7 +41,7 @@ Public Class ProgramSlipsTests
     ' Hex Viewer of a 40-character text shows two rows of 20, no empty rows after them.
     <Fact>
     Public Sub Hex_viewer_shows_one_row_per_20_characters()
-        OnUi(Sub() MdiForm.BeginInvoke(New Action(Sub() AQT.Module1.msg_box(New String("a"c, 40), MdiForm, "h6"))))
+        OnUi(Sub() MdiForm.BeginInvoke(New Action(Sub() AQT.Module1.msg_box(New String("a"c, 40), MdiForm, "Hex"))))
         Dim box = WaitForDialog(Of AQT.dbamsgbox)()
         Dim rows = OnUi(Function()
                             box._menwrap_2.PerformClick()
