@@ -20,11 +20,26 @@ Module TestMain
         Dim runner = Xunit.Runners.AssemblyRunner.WithoutAppDomain(GetType(TestMain).Assembly.Location)
         ' AQT_TESTS runs only the tests whose names hold one of its comma-separated parts.
         Dim only = Environment.GetEnvironmentVariable("AQT_TESTS")
-        If only <> "" Then runner.TestCaseFilter = Function(tc) only.Split(","c).Any(Function(part) tc.DisplayName.Contains(part))
-        runner.OnTestPassed = Sub(info) Threading.Interlocked.Increment(passed)
+        ' AQT_RESULTS names a file that keeps one "passed"/"failed" line for each finished test: a run that
+        ' goes on after a crashed one skips the tests it holds and counts them in its closing line.
+        Dim results = Environment.GetEnvironmentVariable("AQT_RESULTS")
+        Dim finished As New Dictionary(Of String, String)
+        If results <> "" AndAlso IO.File.Exists(results) Then
+            For Each line In IO.File.ReadAllLines(results)
+                finished(line.Split(vbTab(0))(1)) = line.Split(vbTab(0))(0)
+            Next
+        End If
+        passed = finished.Values.Where(Function(r) r = "passed").Count()
+        failed = finished.Values.Where(Function(r) r = "failed").Count()
+        runner.TestCaseFilter = Function(tc) (only = "" OrElse only.Split(","c).Any(Function(part) tc.DisplayName.Contains(part))) AndAlso Not finished.ContainsKey(tc.DisplayName)
+        runner.OnTestPassed = Sub(info)
+                                  Threading.Interlocked.Increment(passed)
+                                  If results <> "" Then IO.File.AppendAllText(results, "passed" & vbTab & info.TestDisplayName & vbLf)
+                              End Sub
         runner.OnTestSkipped = Sub(info) Threading.Interlocked.Increment(skipped)
         runner.OnTestFailed = Sub(info)
                                             Threading.Interlocked.Increment(failed)
+                                            If results <> "" Then IO.File.AppendAllText(results, "failed" & vbTab & info.TestDisplayName & vbLf)
                                             Console.WriteLine("FAILED " & info.TestDisplayName & ": " & info.ExceptionMessage & vbLf & info.ExceptionStackTrace)
                                         End Sub
         runner.OnExecutionComplete = Sub(info) done.Set()
