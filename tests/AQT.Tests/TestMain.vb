@@ -26,7 +26,8 @@ Module TestMain
         Dim finished As New Dictionary(Of String, String)
         If results <> "" AndAlso IO.File.Exists(results) Then
             For Each line In IO.File.ReadAllLines(results)
-                finished(line.Split(vbTab(0))(1)) = line.Split(vbTab(0))(0)
+                Dim resultAndName = line.Split(vbTab(0))
+                finished(resultAndName(1)) = resultAndName(0)
             Next
         End If
         passed = finished.Values.Where(Function(r) r = "passed").Count()
