@@ -1086,7 +1086,7 @@ Module ODBC
     ''' The first handle is a statement handle. Character attributes land in CharacterAttributePtr,
     ''' with BufferLength in bytes; numeric ones land in NumericAttributePtr.
     ''' </summary>
-    Public Declare Function SQLColAttribute Lib "odbc32.dll" (ByVal hdbc As IntPtr, ByVal ColumnNumber As Short, ByVal FieldIdentifier As Short, ByVal CharacterAttributePtr As IntPtr, ByVal BufferLength As Short, ByRef StringLengthPtr As IntPtr, ByRef NumericAttributePtr As Integer) As Short
+    Public Declare Function SQLColAttribute Lib "odbc32.dll" (ByVal hdbc As IntPtr, ByVal ColumnNumber As Short, ByVal FieldIdentifier As Short, ByVal CharacterAttributePtr As IntPtr, ByVal BufferLength As Short, ByRef StringLengthPtr As IntPtr, ByRef NumericAttributePtr As IntPtr) As Short
     Public Declare Function SQLDisconnect Lib "odbc32.dll" (ByVal hdbc As IntPtr) As Short
     Public Declare Function SQLExecDirectP Lib "odbc32.dll" Alias "SQLExecDirect" (ByVal hstmt As IntPtr, ByVal szSqlPtr As IntPtr, ByVal cbSqlStr As Integer) As Short
     Public Declare Function SQLExecDirectWP Lib "odbc32.dll" Alias "SQLExecDirectW" (ByVal hstmt As IntPtr, ByVal szSqlPtr As IntPtr, ByVal cbSqlStr As Integer) As Short ' Wide character input:
@@ -1146,7 +1146,7 @@ Module ODBC
     Public Declare Function SQLColumnsDCT Lib "odbc32.dll" Alias "SQLColumns" (ByVal hstmt As IntPtr, ByVal szCatQualifier As String, ByVal cbCatQualifier As Short, ByVal szTblOwner As String, ByVal cbTblOwner As Short, ByVal szTblName As String, ByVal cbTblName As Short, ByVal szColumns As Integer, ByVal cbColumns As Short) As Short
     Public Declare Function SQLColumnsCT Lib "odbc32.dll" Alias "SQLColumns" (ByVal hstmt As IntPtr, ByVal szCatQualifier As Integer, ByVal cbCatQualifier As Short, ByVal szTblOwner As String, ByVal cbTblOwner As Short, ByVal szTblName As String, ByVal cbTblName As Short, ByVal szColumns As Integer, ByVal cbColumns As Short) As Short
     Public Declare Function SQLColumnsT Lib "odbc32.dll" Alias "SQLColumns" (ByVal hstmt As IntPtr, ByVal szCatQualifier As Integer, ByVal cbCatQualifier As Short, ByVal szTblOwner As Integer, ByVal cbTblOwner As Short, ByVal szTblName As String, ByVal cbTblName As Short, ByVal szColumns As Integer, ByVal cbColumns As Short) As Short
-    Public Declare Function SQLTablePrivileges Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByRef szCatQualifier As Integer, ByVal cbCatQualifier As Short, ByVal szTblOwner As String, ByVal cbTblOwner As Short, ByVal szTblName As String, ByVal cbTblName As Short) As Short
+    Public Declare Function SQLTablePrivileges Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal szCatQualifier As IntPtr, ByVal cbCatQualifier As Short, ByVal szTblOwner As String, ByVal cbTblOwner As Short, ByVal szTblName As String, ByVal cbTblName As Short) As Short
     Public Declare Function SQLTablePrivilegesT Lib "odbc32.dll" Alias "SQLTablePrivileges" (ByVal hstmt As IntPtr, ByVal szCatQualifier As Integer, ByVal cbCatQualifier As Short, ByVal szTblOwner As Integer, ByVal cbTblOwner As Short, ByVal szTblName As String, ByVal cbTblName As Short) As Short
     ''' <summary>
     ''' Naming the primary-key table, as the P forms do, returns the foreign keys that refer to it.
@@ -1176,7 +1176,7 @@ Module ODBC
     ''' </summary>
     Public Declare Function SQLBindParameterIP Lib "odbc32.dll" Alias "SQLBindParameter" (ByVal hstmt As IntPtr, ByVal ipar As Short, ByVal fParamType As Short, ByVal fCType As Short, ByVal fSqlType As Short, ByVal cbColDef As IntPtr, ByVal ibScale As Short, ByVal rgbValuePtr As IntPtr, ByVal cbValueMax As IntPtr, ByVal pcbValue As IntPtr) As Short
     Public Declare Function SQLBindParameterP64 Lib "odbc32.dll" Alias "SQLBindParameter" (ByVal hstmt As IntPtr, ByVal ipar As Short, ByVal fParamType As Short, ByVal fCType As Short, ByVal fSqlType As Short, ByVal cbColDef As Int64, ByVal ibScale As Short, ByVal rgbValue As IntPtr, ByVal cbValueMax As Int64, ByVal pcbValue As IntPtr) As Short
-    Public Declare Function SQLBindParameterIP64 Lib "odbc32.dll" Alias "SQLBindParameter" (ByVal hstmt As IntPtr, ByVal ipar As Short, ByVal fParamType As Short, ByVal fCType As Short, ByVal fSqlType As Short, ByVal cbColDef As Int64, ByVal ibScale As Short, ByRef rgbValue As Short, ByVal cbValueMax As Int64, ByVal pcbValue As IntPtr) As Short
+    Public Declare Function SQLBindParameterIP64 Lib "odbc32.dll" Alias "SQLBindParameter" (ByVal hstmt As IntPtr, ByVal ipar As Short, ByVal fParamType As Short, ByVal fCType As Short, ByVal fSqlType As Short, ByVal cbColDef As Int64, ByVal ibScale As Short, ByVal rgbValue As IntPtr, ByVal cbValueMax As Int64, ByVal pcbValue As IntPtr) As Short
 
     ''' <summary>
     ''' With SQL_DRIVER_NOPROMPT an incomplete connection string returns SQL_ERROR instead of
@@ -1219,7 +1219,7 @@ Module ODBC
     ''' parameter. SQLPutData sends that parameter's pieces, and the next SQLParamData moves on. The
     ''' last SQLParamData returns the result of the execution itself.
     ''' </summary>
-    Public Declare Function SQLParamData Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByRef prgbValue As Short) As Short
+    Public Declare Function SQLParamData Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByRef prgbValue As IntPtr) As Short
     Public Declare Function SQLParamDataP Lib "odbc32.dll" Alias "SQLParamData" (ByVal hstmt As IntPtr, ByRef prgbValue As IntPtr) As Short
     ''' <summary>
     ''' cbValue counts bytes from rgbValue. Repeated calls for one parameter append their pieces in
@@ -1291,7 +1291,7 @@ Module ODBC
     ''' Integer attributes go by value in vParam, and vLen is ignored for them.
     ''' </summary>
     Public Declare Function SQLSetStmtAttr Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParam As Integer, ByVal vLen As Integer) As Short
-    Public Declare Function SQLGetStmtAttr Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal Attr As Integer, ByRef ValuePtr As Integer, ByVal BufferLen As Integer, ByRef BufferLenPtr As Integer) As Short
+    Public Declare Function SQLGetStmtAttr Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal Attr As Integer, ByRef ValuePtr As IntPtr, ByVal BufferLen As Integer, ByRef BufferLenPtr As Integer) As Short
     Public Declare Function SQLSetConnectAttrP Lib "odbc32.dll" Alias "SQLSetConnectAttr" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParamP As IntPtr, ByVal vLen As Integer) As Short
     Public Declare Function SQLSetConnectAttr Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParam As String, ByVal vLen As Integer) As Short
     Public Declare Function SQLSetConnectAttrL Lib "odbc32.dll" Alias "SQLSetConnectAttr" (ByVal hstmt As IntPtr, ByVal fAttr As Integer, ByVal vParam As IntPtr, ByVal vLen As Integer) As Short 'used for DB2 style compiles
@@ -1355,7 +1355,7 @@ Module ODBC
     ''' (10010) or its neighbours. RecNumber counts from 1.
     ''' </summary>
     Public Declare Function SQLSetDescField Lib "odbc32.dll" (ByVal hstmt As IntPtr, ByVal RecNumber As Short, ByVal FieldId As Short, ByVal Value As Integer, ByVal BufferLength As Integer) As Short
-    Public Declare Function SQLSetDescFieldP Lib "odbc32.dll" Alias "SQLSetDescField" (ByVal hstmt As IntPtr, ByVal RecNumber As Short, ByVal FieldId As Short, ByVal ValuePtr As IntPtr, ByRef BufferLength As Integer) As Short
+    Public Declare Function SQLSetDescFieldP Lib "odbc32.dll" Alias "SQLSetDescField" (ByVal hstmt As IntPtr, ByVal RecNumber As Short, ByVal FieldId As Short, ByVal ValuePtr As IntPtr, ByVal BufferLength As Integer) As Short
 
     ''' <summary>
     ''' A module-level field shared by all code, 0 until assigned.
