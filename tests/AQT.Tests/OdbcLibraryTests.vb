@@ -51,6 +51,23 @@ Public Class OdbcLibraryTests
         Return table
     End Function
 
+    ''' <summary>
+    ''' Calls one of the library's ODBC declares (its module is not public) with args, where Nothing
+    ''' stands for an output argument of the declared type; args then hold what came back.
+    ''' </summary>
+    Private Shared Function Odbc(ByVal name As String, ByVal args() As Object) As Short
+        Dim m = GetType(aqtdbinterface.aqtdb).Assembly.GetType("aqtdbinterface.ODBC").GetMethod(name)
+        Dim ps = m.GetParameters
+        For i As Integer = 0 To ps.Length - 1
+            If args(i) Is Nothing Then args(i) = Activator.CreateInstance(ps(i).ParameterType.GetElementType)
+        Next
+        Return CShort(m.Invoke(Nothing, args))
+    End Function
+
+    Private Shared Function StmtHandle(ByVal q As aqtdbinterface.aqtquery) As IntPtr
+        Return CType(GetType(aqtdbinterface.aqtquery).GetField("hstmt", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(q), IntPtr)
+    End Function
+
     Private Shared Sub DropTable(ByVal db As aqtdbinterface.aqtdb, ByVal table As String)
         db.CreateQuery(-1).ExecDirect("DROP TABLE " & table)
         db.Disconnect()
@@ -153,5 +170,54 @@ Public Class OdbcLibraryTests
         Dim db = Open(dsn, "wrong")
         Assert.False(db.Connected)
         Assert.Contains(message, db.GetError)
+    End Sub
+
+    <Theory>
+    <InlineData("AQTMariaDB")>
+    <InlineData("AQTPostgres")>
+    Public Sub Data_at_execution_gives_back_the_whole_parameter_token(ByVal dsn As String)
+        Dim db = Open(dsn)
+        Dim q = db.CreateQuery(-1)
+        Dim token As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(8)
+        Dim ind As IntPtr = Runtime.InteropServices.Marshal.AllocHGlobal(8)
+        Dim text As IntPtr = Runtime.InteropServices.Marshal.StringToHGlobalAnsi("xyz")
+        Try
+            Assert.Equal(0, q.Prepare("SELECT ?"))
+            Dim h As IntPtr = StmtHandle(q)
+            Runtime.InteropServices.Marshal.WriteInt64(ind, -2)     'SQL_DATA_AT_EXEC
+            Assert.Equal(0S, Odbc("SQLBindParameterIP", {h, 1S, 1S, 1S, 12S, New IntPtr(20), 0S, token, IntPtr.Zero, ind}))
+            Assert.Equal(99S, Odbc("SQLExecute", {h}))              'SQL_NEED_DATA
+            Dim args() As Object = {h, Nothing}
+            Assert.Equal(99S, Odbc("SQLParamData", args))
+            Assert.Equal(token.ToInt64, CLng(args(1).ToString))
+            Assert.Equal(0S, Odbc("SQLPutDataP", {h, text, New IntPtr(3)}))
+            Assert.Equal(0S, Odbc("SQLParamDataP", {h, Nothing}))
+            Dim vals() As String = Nothing
+            Assert.Equal(0, q.FetchOne(vals, 0))
+            Assert.Equal("xyz", vals(1))
+            q.CloseQuery("test")
+        Finally
+            Runtime.InteropServices.Marshal.FreeHGlobal(token)
+            Runtime.InteropServices.Marshal.FreeHGlobal(ind)
+            Runtime.InteropServices.Marshal.FreeHGlobal(text)
+            db.Disconnect()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Column_attribute_beyond_32_bits_comes_back_whole()
+        Dim db = Open("AQTMariaDB")
+        Dim table As String = "odbcattr_" & Guid.NewGuid.ToString("N").Substring(0, 10)
+        Assert.Equal(0, db.CreateQuery(-1).ExecDirect("CREATE TABLE " & table & " (b LONGBLOB)"))
+        Try
+            Dim q = db.CreateQuery(-1)
+            Assert.Equal(0, q.ExecDirect("SELECT b FROM " & table))
+            Dim args() As Object = {StmtHandle(q), 1S, 1003S, IntPtr.Zero, 0S, Nothing, Nothing}    'SQL_DESC_LENGTH
+            Assert.Equal(0S, Odbc("SQLColAttribute", args))
+            Assert.Equal(4294967295L, CLng(args(6).ToString))
+            q.CloseQuery("test")
+        Finally
+            DropTable(db, table)
+        End Try
     End Sub
 End Class
