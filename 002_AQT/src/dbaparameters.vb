@@ -118,13 +118,11 @@ L0:
             Dim parmname As String = CType(datarow.Cells(0).Value, String)
             Dim i As Integer
             Dim gp As aqt_global_parm
-            ' batch_parms is indexed from 1. Only the first entry with a matching name is removed,
-            ' and the grid row goes only when such an entry exists.
+            ' batch_parms is indexed from 1. The grid row goes only when an entry with a matching
+            ' name exists; batch_parms itself is rebuilt from the grid on OK, so Cancel keeps it.
             For i = batch_parms.Count To 1 Step -1
                 gp = CType(batch_parms.Item(i), aqt_global_parm)
                 If gp.Name = parmname Then
-                    batch_parms_changed = True
-                    batch_parms.Remove(i)
                     datarow.Remove()
                     Exit Sub
                 End If
