@@ -1805,14 +1805,15 @@ exit_canusel:
                 s1 = s1 & ",layout=" & st
             End If
 
-            ' CR becomes a space and LF becomes <lf>; FromScript turns <lf> back into LF.
+            ' CR becomes a space and LF becomes <lf>; FromScript turns <lf> back into LF. Quotes
+            ' in the SQL are doubled, and FromScript turns them back into one.
             If replace_lf Then
                 s2 = Replace(Me.sql, vbCr, " ")
                 s2 = Replace(s2, vbLf, "<lf>")
             Else
                 s2 = Me.sql
             End If
-            s1 = s1 & ",sql=""" & s2 & """"
+            s1 = s1 & ",sql=""" & Replace(s2, """", """""") & """"
 
             If Me.db IsNot Nothing Then
                 s2 = Me.db.basename
@@ -1908,7 +1909,7 @@ exit_canusel:
                         layoutname = s1
                     Case "sql"
                         If load_sql_info Then
-                            Me.sql = s1
+                            Me.sql = Replace(s1, """""", """")
                             Me.sql = Replace(Me.sql, "<lf>", vbLf)
                         End If
                     Case "dbs"

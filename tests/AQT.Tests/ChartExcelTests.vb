@@ -193,4 +193,21 @@ Public Class ChartExcelTests
         Assert.Equal("label|=|b,c", back)
     End Sub
 
+    ''' <summary>Chart SQL with quoted identifiers, saved with the chart's script and read back, is the same SQL.</summary>
+    <Fact>
+    Public Sub Chart_sql_with_double_quotes_is_read_back_the_same()
+        Dim sql = "SELECT label AS ""Label, text"", amount FROM ""chart data"""
+        Dim back = OnUi(Function()
+                            Dim xc As New Xceed.Chart.ChartControl
+                            Dim ch As New AQT.AQTChart(xc)
+                            ch.sql = sql
+                            ch.dbname = "AQTMariaDB"
+                            Dim script = ch.ToScript(xc, True, False, "")
+                            Dim again As New AQT.AQTChart(xc)
+                            again.FromScript(script, True)
+                            Return again.sql & "|" & again.dbname
+                        End Function)
+        Assert.Equal(sql & "|AQTMariaDB", back)
+    End Sub
+
 End Class
