@@ -5,7 +5,7 @@ Partial Friend Class dbaoptions
     Private Function save_options_v8() As Boolean
         On Error GoTo L1
 
-        Dim c As Short
+        Dim c As Integer
         Dim i As Integer
         Dim j, k As String
         Dim l As Integer
