@@ -5,7 +5,7 @@ Partial Friend Class dbasql
   Inherits System.Windows.Forms.Form
 
   Public Sub do_sql(ByRef sql As String, ByVal smode As String, ByRef qname As String, ByRef qtime As String, Optional ByRef onlyonestmt As Boolean = False,
-                    Optional ByVal processed_ok As Boolean = True, Optional ByVal run_result As String = "",
+                    Optional ByRef processed_ok As Boolean = True, Optional ByRef run_result As String = "",
                     Optional ByVal DisplayGrid As GridControl = Nothing, Optional ByVal DisplayDB As AQTDatabase = Nothing, Optional get_explain_cost As Boolean = False,
                     Optional ByVal qr As AQTQueryReq = Nothing)
 

@@ -86,6 +86,20 @@ Public Class ProgramJobsTests
         Assert.Equal({"7"}, DbRows("SELECT id FROM pj_script"))
     End Sub
 
+    ''' <summary>A statement run through the SQL window's do_sql, as a script run online does, gives back that it failed and why.</summary>
+    <Fact>
+    Public Sub DoSql_gives_back_whether_the_statement_ran_and_its_message()
+        Dim w = SqlWindow()
+        Dim result = OnUi(Function()
+                              Dim ok = True, msg = ""
+                              w.ec.Text = "SELECT id FROM pj_no_such_table"
+                              w.do_sql(w.ec.Text, "S", "", "", False, ok, msg)
+                              Return New With {ok, msg}
+                          End Function)
+        Assert.False(result.ok, result.msg)
+        Assert.Contains("pj_no_such_table", result.msg)
+    End Sub
+
     <Fact>
     Public Sub UpdateRow_from_a_result_grid_updates_the_row_without_an_error()
         Dim w = SqlWindow()
