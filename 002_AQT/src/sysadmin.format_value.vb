@@ -507,16 +507,16 @@ again2:
                     str1 = " " & parr(2) & " "
                     p1 = findstring(subval, 1, outlen, str1, False, "", False, "", False, True, False, False, True)
                     If p1 > 0 And p1 > pos Then
-                        pos = pos + 4
+                        pos = pos + Len(parr(1)) + 2
                         Return Trim(Mid(dataval, pos, p1 - pos))
                     End If
                 End If
             Case "sqlmxuser"
                 If IsNumeric(dataval) Then
                     dval = CDbl(dataval)
-                    ' Splits the number into a value/256 part and a remainder part: 258 gives
+                    ' Splits the number into a whole value/256 part and a remainder part: 258 gives
                     ' "[1,2]". Non-numeric input is returned unchanged.
-                    row1 = CInt(Val(dval) / 256)
+                    row1 = Fix(dval / 256)
                     subval = "[" & row1 & ","
                     row1 = dval Mod 256
                     Return subval & row1 & "]"
