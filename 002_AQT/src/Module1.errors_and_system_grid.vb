@@ -451,13 +451,12 @@ endproc:
         For Each c In tabinfo(slotno).cols
             j = j + 1
             i = orderarray(j)
-            coldumm(j) = c
+            coldumm(j) = tabinfo(slotno).cols(i)
         Next
 
-        j = 0
-        For Each c In tabinfo(slotno).cols
-            j = j + 1
-            c = coldumm(j)
+        tabinfo(slotno).cols.Clear()
+        For j = 1 To n
+            tabinfo(slotno).cols.Add(coldumm(j))
         Next
 
     End Sub '4352

@@ -1,8 +1,9 @@
 ''' <summary>
 ''' Slips seen by use: Show in XML Viewer on a view's text, Run Procedure on a
 ''' PostgreSQL schema outside the search path and its history, and the recent connections
-''' kept over a restart with "Connect to this when AQT starts". Objects of their own:
-''' MariaDB sl_items, sl_view; PostgreSQL schema sl_s1 with sl_add (procedure) and sl_mul (function).
+''' kept over a restart with "Connect to this when AQT starts", and a table's columns read in name
+''' order. Objects of their own: MariaDB sl_items, sl_view, sl_colsort; PostgreSQL schema sl_s1 with
+''' sl_add (procedure) and sl_mul (function).
 ''' </summary>
 Public Class ProgramSlipsTests
     Inherits AdminHost
@@ -105,6 +106,18 @@ Public Class ProgramSlipsTests
                             Return r
                         End Function)
         Assert.Contains(rows, Function(r) r.Contains("|sl_s1.sl_add|8,9,"))
+    End Sub
+
+    ''' <summary>A table's column info read with the columns sorted lists them in name order.</summary>
+    <Fact>
+    Public Sub ColumnInfo_read_sorted_lists_the_columns_in_name_order()
+        Dim ex = Connect("AQTMariaDB")
+        Sql(ex, "DROP TABLE IF EXISTS sl_colsort", "CREATE TABLE sl_colsort (zeta INTEGER, alpha INTEGER, mid INTEGER)")
+        Dim names = OnUi(Function()
+                             Dim slot = AQT.Module1.get_colinfo(ex.db, SampleDb & ".sl_colsort", "", "", "", "", "", Nothing, Nothing, True, False, True)
+                             Return AQT.Module1.tabinfo(slot).cols.Cast(Of AQT.column_type).Select(Function(c) c.Name).ToArray()
+                         End Function)
+        Assert.Equal({"alpha", "mid", "zeta"}, names)
     End Sub
 
     ''' <summary>Closes the explorers (ProgramHost connects them again when a test asks) and disconnects every database, as the disconnect command does.</summary>
