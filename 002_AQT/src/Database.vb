@@ -1174,6 +1174,7 @@ done:
                 Exit Sub
             End If
         Catch ex As Exception
+            errmsg = ex.Message
         End Try
     End Sub
     ''' <summary>
