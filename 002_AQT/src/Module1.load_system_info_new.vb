@@ -117,14 +117,17 @@ Partial Module Module1
         indb = False
 
         If fname <> "" Then
-            ' A name that IsDLFile accepts is only fetched through DLGetFileFromRepository; the
-            ' sub then returns without parsing it, after showing any error message.
+            ' A name that IsDLFile accepts is fetched through DLGetFileFromRepository and the
+            ' fetched copy is parsed; on an error the message is shown and the sub returns.
             If IsDLFile(fname) Then
                 Dim mydirectlink As String
 
                 mydirectlink = DLGetFileFromRepository(fname, errmsg, False)
-                If errmsg <> "" Then err_msg(errmsg)
-                Exit Sub
+                If errmsg <> "" Then
+                    err_msg(errmsg)
+                    Exit Sub
+                End If
+                ff = mydirectlink
             Else
                 ff = fname
             End If
