@@ -240,7 +240,7 @@ Partial Class dbamerge
                                     .oracle_delcond = txt2del.Text
                                 End If
                             Else
-                                If rb1D.Checked Then
+                                If rb2d.Checked Then
                                     .matchaction = "d"
 
                                 Else
