@@ -386,8 +386,9 @@ Friend Class dbasumm
             ' load summary query columns
             '
             qb.QCols.Clear()
-            ' The QCols are rebuilt from the two lists every time, so the list order becomes the
-            ' SELECT order: group columns first, then statistics.
+            qb.GroupCols.Clear()
+            ' The QCols and GroupCols are rebuilt from the two lists every time, so the list order
+            ' becomes the SELECT order: group columns first, then statistics.
             qb.Qopt.qual = True ' set flag to qualify column names so there is no ambiguity
 
             groupno = 0
