@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Forms opened from the explorer's menus (Build Query, Configure Admin Component,
-''' Merge Table) and the data window's find panel (Display Table, then find), each on a
-''' small MariaDB table of its own chosen in the explorer as a user chooses it.
+''' Merge Table), the data window's find panel (Display Table, then find) and the SQL window's
+''' Summarize, each on a small MariaDB table of its own chosen in the explorer as a user chooses it.
 ''' </summary>
 Public Class FormsTests
 
@@ -155,6 +155,60 @@ Public Class FormsTests
         press("left")
         Assert.Equal("2:pear", current())
         OnUi(Sub() data.Close())
+    End Sub
+
+    ''' <summary>Merge Table with only the second extra clause set (Match, Delete) and the first left at none: its SQL deletes.</summary>
+    <Fact>
+    Public Sub MergeSecondExtraClauseKeepsItsOwnAction()
+        Dim ex = ExplorerOnTable("mrgclause_into", "plum")
+        OnUi(Sub() CType(Member(ex, "menmerge"), ToolStripMenuItem).PerformClick())
+        Pump()
+        Dim sql = OnUi(Function()
+                           Dim merge = Shown(Of AQT.dbamerge)()
+                           merge.txtfrom.Text = "mrgclause_into"
+                           merge.txtcols1.Text = "id"
+                           merge.txtcols2.Text = "id"
+                           merge.rbMN.Checked = True
+                           merge.rbNN.Checked = True
+                           merge.cmb2.SelectedIndex = 0
+                           merge.rb2d.Checked = True
+                           merge.btnsql.PerformClick()
+                           Dim text = CType(Member(merge, "dbasql_form"), AQT.dbasql).ec.Text
+                           merge.Close()
+                           Return text
+                       End Function)
+        Assert.True(Text.RegularExpressions.Regex.IsMatch(sql, "(?i)when matched then delete"), sql)
+    End Sub
+
+    ''' <summary>
+    ''' Summarize on "select count(*) ... group by fruit" in the SQL window: with both lists emptied,
+    ''' then the row count and id put in, the SQL groups by id alone.
+    ''' </summary>
+    <Fact>
+    Public Sub SummarizeGroupsOnlyByTheListedColumns()
+        Dim ex = ExplorerOnTable("sumregen_fruit", "plum", "pear")
+        Dim sql = OnUi(Function()
+                           CType(Member(ex, "mensql"), ToolStripMenuItem).PerformClick()
+                           Dim sw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                           sw.ec.Text = "select count(*) from sumregen_fruit group by fruit"
+                           sw.mensumm.PerformClick()
+                           Dim f = AQT.My.MyProject.Forms.dbasumm
+                           Dim xs As Xceed.Grid.GridControl = Member(f, "xgsumm")
+                           Dim xt As Xceed.Grid.GridControl = Member(f, "xgstat")
+                           f.lstsumm.SelectedIndex = 0
+                           f.btndel1.PerformClick()
+                           f.lststat.SelectedIndex = 0
+                           f.btndel2.PerformClick()
+                           xt.CurrentRow = xt.DataRows(0)
+                           f.GetType().GetMethod("btnadd2_Click", Flags).Invoke(f, {Nothing, EventArgs.Empty})
+                           xs.CurrentRow = xs.DataRows.Cast(Of Xceed.Grid.DataRow).First(Function(r) CStr(r.Cells(0).Value) = "id")
+                           f.GetType().GetMethod("btnadd1_Click", Flags).Invoke(f, {Nothing, EventArgs.Empty})
+                           Dim text = f.txtsql.Text
+                           f.Close()
+                           sw.Close()
+                           Return text
+                       End Function)
+        Assert.True(Text.RegularExpressions.Regex.IsMatch(sql, "(?is)group by\s+\S*id\s*$"), sql)
     End Sub
 
 End Class
