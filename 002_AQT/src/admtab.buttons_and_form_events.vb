@@ -435,8 +435,8 @@ eventErrorHandler:
                             Case Else
                                 cc.Enabled = condition_result
                                 con_index = .combutton_index
-                                If con_index >= 0 Then
-                                    com.Enabled = False
+                                If Not .combutton Is Nothing Then
+                                    .combutton.Enabled = condition_result
                                 End If
                                 cc.BackColor = adm_control_colour(condition_result)
                         End Select
