@@ -74,7 +74,7 @@ Friend Class aqtQB
     End Property
 
     ''' <summary>
-    ''' Columns of the GROUP BY clause that are not selected columns.
+    ''' Columns of the GROUP BY clause in its order, selected columns among them.
     ''' </summary>
     Public ReadOnly Property GroupCols() As Collection
         Get
@@ -739,8 +739,8 @@ Friend Class aqtQB
                         c = New QCol(Me)
                         set_col_from_text(c, item)
                         c.ShowCol = False
-                        vGroupCols.Add(c)
                     End If
+                    vGroupCols.Add(c)
                     c.GroupOrder = g
                 Next
             End If
