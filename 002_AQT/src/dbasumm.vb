@@ -310,7 +310,7 @@ Friend Class dbasumm
                 ' Get summary columns
                 For Each qc In qb.GroupCols
                     scol = New AQTSummCol(db, qc.TabCol)
-                    scol.func = qc.Func
+                    scol.func = IIf(qc.TabCol Is Nothing, qc.Expression, qc.Func)
                     scol.aliasname = qc.asname
                     olbi = New ListItemObj(qc.Expression, scol)
                     lstsumm.Items.Add(olbi)
@@ -322,7 +322,9 @@ Friend Class dbasumm
                     ' Get summary stats cols
                     If qc.GroupOrder = 0 Then
                         scol = New AQTSummCol(db, qc.TabCol)
-                        scol.func = qc.Func
+                        ' The parser keeps an expression on no table column, such as count(*),
+                        ' whole in Expression and leaves Func empty.
+                        scol.func = IIf(qc.TabCol Is Nothing, qc.Expression, qc.Func)
                         scol.aliasname = qc.asname
                         olbi = New ListItemObj(qc.Expression, scol)
                         lststat.Items.Add(olbi)

@@ -211,4 +211,25 @@ Public Class FormsTests
         Assert.True(Text.RegularExpressions.Regex.IsMatch(sql, "(?is)group by\s+\S*id\s*$"), sql)
     End Sub
 
+    ''' <summary>
+    ''' Summarize on the summary query "select fruit, count(*) ... group by fruit" keeps fruit as
+    ''' the group-by column and count(*) as the statistic in the SQL it makes.
+    ''' </summary>
+    <Fact>
+    Public Sub SummarizeKeepsTheGroupColumnAndStatisticOfASummaryQuery()
+        Dim ex = ExplorerOnTable("sumopen_fruit", "plum", "pear")
+        Dim sql = OnUi(Function()
+                           CType(Member(ex, "mensql"), ToolStripMenuItem).PerformClick()
+                           Dim sw = CType(AQT.My.MyProject.Forms.dbamdi.ActiveMdiChild, AQT.dbasql)
+                           sw.ec.Text = "select fruit, count(*) from sumopen_fruit group by fruit"
+                           sw.mensumm.PerformClick()
+                           Dim f = AQT.My.MyProject.Forms.dbasumm
+                           Dim text = f.txtsql.Text
+                           f.Close()
+                           sw.Close()
+                           Return text
+                       End Function)
+        Assert.True(Text.RegularExpressions.Regex.IsMatch(sql, "(?is)^select\s+\S*fruit\s*,\s*count\(\*\)\s+from\s.*group by\s+\S*fruit\s*$"), sql)
+    End Sub
+
 End Class
