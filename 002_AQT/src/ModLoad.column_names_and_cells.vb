@@ -110,6 +110,7 @@ Partial Module ModLoad
                     xs = excel_open_file(fname, sheetname, xa, xw, err, False, False, xlro)
                 Else
                     xs = excel_open_sheet(sheetname, xa, xw)
+                    If xs Is Nothing Then err = errmsg
                 End If
             End If
             If err <> "" Then err_msg(err) : GoTo endit

@@ -46,7 +46,7 @@ Partial Module ModLoad
         If s <> "" Then
 
             ret = excel_open_sheet(s, xa, xw)
-            If msg <> "" Then errmsg = msg : Return Nothing
+            If ret Is Nothing Then errmsg = Module1.errmsg : Return Nothing
         End If
 
         Return ret
