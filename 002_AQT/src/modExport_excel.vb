@@ -339,8 +339,8 @@ Partial Module ModExport
     End Sub
 
     ''' <summary>
-    ''' A null workbook does nothing, and any exception from Save is swallowed, so the caller cannot
-    ''' tell whether the save succeeded.
+    ''' A null workbook does nothing. An exception from Save is reported through err_msg_simple (an
+    ''' error window, or the batch log in batch mode).
     ''' </summary>
     Private Sub SaveExcelFile(ByRef xwI As Syncfusion.XlsIO.IWorkbook)
 
@@ -352,6 +352,7 @@ Partial Module ModExport
                 xwI.Save()
             End If
         Catch ex As Exception
+            err_msg_simple(pname, ex, "")
         End Try
 
     End Sub

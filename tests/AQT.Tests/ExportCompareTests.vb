@@ -520,6 +520,52 @@ Public Class ExportCompareTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A batch job's native Excel export into a workbook that another program holds open (it may read
+    ''' it, not write it): the save fails and the job's log says so.
+    ''' </summary>
+    <Fact>
+    Public Sub Native_Excel_export_whose_save_fails_says_so_in_the_batch_log()
+        Dim explorer = Connect("AQTPostgres")
+        Dim table = NewTable(explorer, "xlsave_", "id INTEGER", {({"1"})})
+        Dim dir = NewDir("xlsave_")
+        ' a name with no folder goes to the default export folder
+        Dim book = OnUi(Function() (AQT.Module1.opt.DefaultExportDirectory & "\" & table & ".xlsx").Replace("\", "/"))
+        Try
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(book))
+            Using p As New OfficeOpenXml.ExcelPackage()
+                p.Workbook.Worksheets.Add("Other").Cells(1, 1).Value = "x"
+                p.SaveAs(New IO.FileInfo(book))
+            End Using
+            IO.File.WriteAllText(dir.Replace("\", "/") & "/main.sql",
+                "--aqt use,dbs=" & OnUi(Function() explorer.db.name) & vbLf &
+                "--aqt export,file=" & table & ".xlsx,type=excel,xlnative=yes,xlfiletype=xlsx,sheet=People,header=yes,prompt=no" & vbLf &
+                "SELECT id FROM " & table & ";" & vbLf)
+            Using held As New IO.FileStream(book, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
+                OnUi(Sub()
+                         Dim parms = AQT.Module1.batch_parms.Count
+                         Try
+                             AQT.Modbatch.check_startup_command("sqlfile=" & dir & "\main.sql,logfile=run.log")
+                             AQT.Modbatch.process_batch_file(Nothing, AQT.Module1.batchfile, ";", 1, New AQT.ModExport.export_options_type(False), False, Nothing)
+                         Finally
+                             AQT.Module1.batchmode = False
+                             AQT.Module1.batchfile = ""
+                             AQT.Module1.batchlog = ""
+                             AQT.Module1.ExitCode = 0
+                             While AQT.Module1.batch_parms.Count > parms
+                                 AQT.Module1.batch_parms.Remove(AQT.Module1.batch_parms.Count)
+                             End While
+                         End Try
+                     End Sub)
+            End Using
+            Assert.Contains("Processing error at SaveExcelFile", IO.File.ReadAllText(dir.Replace("\", "/") & "/run.log"))
+        Finally
+            Drop(explorer, table)
+            IO.File.Delete(book)
+            IO.Directory.Delete(dir.Replace("\", "/"), True)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ExportData_to_native_Excel_without_an_extension_names_the_file_xlsx()
         Dim explorer = Connect("AQTPostgres")
