@@ -1119,7 +1119,7 @@ Module Modbatch
             If fileexists(batfilename) Then
                 ' Shell starts the .bat file and returns at once. The status only says the job was
                 ' submitted.
-                Shell(batfilename, AppWinStyle.MinimizedFocus)
+                Shell(enquoteD(batfilename), AppWinStyle.MinimizedFocus)
                 If stat IsNot Nothing Then
                     stat.Text = "Job " + file_basename(batfilename) + " submitted " + IIf(show_longer_msg, ". Check the History tab to see the results once it has completed.", "")
                 End If

@@ -238,6 +238,33 @@ Public Class BatchSessionTests
         Assert.Contains(sql, IO.File.ReadAllText(IO.Path.Combine(dir, "bsess_job.sql")))
     End Sub
 
+    ''' <summary>
+    ''' Run Job starts the job's .bat file when the job folder's name holds a space, and not a program
+    ''' beside that folder named like the folder's first word (the .bat files here are shell scripts).
+    ''' </summary>
+    <Fact>
+    Public Sub RunBatchJob_starts_the_job_in_a_folder_whose_name_has_a_space()
+        StartProgram()
+        Dim parent = IO.Path.Combine(IO.Path.GetTempPath(), "brunjob_" & Guid.NewGuid().ToString("N").Substring(0, 8))
+        Dim dir = IO.Path.Combine(parent, "nightly run")
+        IO.Directory.CreateDirectory(dir)
+        For Each script In {(IO.Path.Combine(dir, "brunjob.bat"), "job"), (IO.Path.Combine(parent, "nightly"), "other")}
+            IO.File.WriteAllText(script.Item1, "#!/bin/sh" & vbLf & "echo ran > '" & IO.Path.Combine(parent, script.Item2 & ".txt") & "'" & vbLf)
+            Process.Start("chmod", "+x """ & script.Item1 & """").WaitForExit()
+        Next
+        Try
+            OnUi(Sub() AQT.Modbatch.RunBatchJob(IO.Path.Combine(dir, "brunjob.bat"), New ToolStripStatusLabel, False))
+            For i = 1 To 50
+                If IO.Directory.GetFiles(parent, "*.txt").Length > 0 Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Threading.Thread.Sleep(300)
+            Assert.Equal({"job.txt"}, IO.Directory.GetFiles(parent, "*.txt").Select(Function(f) IO.Path.GetFileName(f)).ToArray())
+        Finally
+            IO.Directory.Delete(parent, True)
+        End Try
+    End Sub
+
     ''' <summary>Manage Sessions (sess.ManageSessions, the dialog dbasessions) lists a saved session with its description and databases.</summary>
     <Fact>
     Public Sub ManageSessions_lists_the_saved_session_with_its_details()
