@@ -446,10 +446,7 @@ endproc:
         do_sort(n, ptrarray, orderarray, False, True) '<cLen>11758
 
         'Now copy across to old ones in right order
-        j = 0
-
-        For Each c In tabinfo(slotno).cols
-            j = j + 1
+        For j = 1 To n
             i = orderarray(j)
             coldumm(j) = tabinfo(slotno).cols(i)
         Next

@@ -395,13 +395,11 @@ eventErrorHandler:
         Dim column_num As Short
         Dim condition_result As Boolean
         Dim got_condition As Boolean
-        Dim con_index As Short
 
         need_tab_name = False
         need_schema = False
         column_num = 0
         got_condition = False
-        con_index = 0
         condition_result = False
         ' A parameter with no Enabled or Alt_Enabled expression keeps its current enabled state.
         For Each parm In adm.Parameters
@@ -434,7 +432,6 @@ eventErrorHandler:
                                 cc.BackColor = adm_control_colour(condition_result)
                             Case Else
                                 cc.Enabled = condition_result
-                                con_index = .combutton_index
                                 If Not .combutton Is Nothing Then
                                     .combutton.Enabled = condition_result
                                 End If
